@@ -1,0 +1,86 @@
+Imports System
+Imports System.Data.OleDb
+Imports System.Reflection
+Imports System.Data.SQLite
+
+Partial Public Class DataSearchMc
+    Private _tableName As String
+    Private _dataGen As DataGen
+
+    ''' <summary>
+    ''' For mode 1, an empty list returns False, and equal neighbours still count as ascending, so
+    ''' {1, 2, 2, 3} gives True. Any other mode returns True without reading the list.
+    ''' </summary>
+    Private Function IsAscending(ByVal values As System.Collections.Generic.List(Of Integer), ByVal mode As Integer) As Boolean
+        If mode = 1 Then
+            If values.Count > 0 Then
+                Dim sorted As Boolean = True
+                Dim lastIndex As Integer = (values.Count - 1)
+                ' The loop never exits early, so every pair is compared even after a drop is
+                ' found.
+                For i As Integer = 1 To lastIndex
+                    If (values.Item(i) < values.Item((i - 1))) Then
+                        sorted = False
+                    End If
+                Next
+                Return sorted
+            End If
+            Return False
+        End If
+        Return True
+    End Function
+
+    Public Function UpdateChange() As Integer
+        Return _dataGen.UpdateChange(_tableName)
+    End Function
+
+    Public Function RejectChange() As Integer
+        Return _dataGen.RejectChange(_tableName)
+    End Function
+
+    Private Shared ReadOnly s_keyChars1 As Char()
+    Private Shared ReadOnly s_strings1 As String()
+    Private Shared ReadOnly s_keyChars3 As Char()
+    Private Shared ReadOnly s_strings3 As String()
+    Private Shared ReadOnly s_keyChars2 As Char()
+    Private Shared ReadOnly s_strings2 As String()
+
+    ''' <summary>
+    ''' DataDocClass2.Initialize runs before any table here is filled.
+    ''' </summary>
+    Shared Sub New()
+        DataDocClass2.Initialize()
+
+        Dim token1 As Byte() = System.Reflection.Assembly.GetExecutingAssembly().GetName().GetPublicKeyToken()
+        Dim length1 As Integer = token1.Length
+        Dim chars1 As Char() = New Char(length1 - 1) {}
+        For i As Integer = 0 To length1 - 1
+            Dim value As Integer = token1(i) And 255
+            ' The result can exceed 255: a byte of 0x12 gives 0x12 Xor 0x120 = 0x132.
+            chars1(i) = ChrW(value Xor (value << 4))
+        Next
+        s_keyChars1 = chars1
+        ' The upper bound is inclusive, so this holds 613 entries, all Nothing until set.
+        s_strings1 = New String(612) {}
+
+        Dim token2 As Byte() = System.Reflection.Assembly.GetExecutingAssembly().GetName().GetPublicKeyToken()
+        Dim length2 As Integer = token2.Length
+        Dim chars2 As Char() = New Char(length2 - 1) {}
+        For i As Integer = 0 To length2 - 1
+            Dim value As Integer = token2(i) And 255
+            chars2(i) = ChrW(value Xor (value << 4))
+        Next
+        s_keyChars2 = chars2
+        s_strings2 = New String(566) {}
+
+        Dim token3 As Byte() = System.Reflection.Assembly.GetExecutingAssembly().GetName().GetPublicKeyToken()
+        Dim length3 As Integer = token3.Length
+        Dim chars3 As Char() = New Char(length3 - 1) {}
+        For i As Integer = 0 To length3 - 1
+            Dim value As Integer = token3(i) And 255
+            chars3(i) = ChrW(value Xor (value << 4))
+        Next
+        s_keyChars3 = chars3
+        s_strings3 = New String(620) {}
+    End Sub
+End Class

@@ -1,0 +1,88 @@
+Public Class C3DArrow
+    Implements IDisposable
+    Public Structure TPoint2d
+        Dim x As Integer
+        Dim y As Integer
+    End Structure
+    Private m_code As Integer
+    Private m_ww As Integer
+    Private m_hh As Integer
+    Private selectedPath As System.Drawing.Drawing2D.GraphicsPath
+
+    Private x1 As Integer
+    Private x2 As Integer
+    Private x3 As Integer
+    Private x4 As Integer
+
+    Private y1 As Integer
+    Private y2 As Integer
+    Private y3 As Integer
+    Private y4 As Integer
+
+    Private vpath As System.Drawing.Drawing2D.GraphicsPath
+
+    Private selected As Boolean
+
+    Private m_color1 As System.Drawing.Color
+    Private m_color2 As System.Drawing.Color
+
+    Sub New(ByVal color1 As System.Drawing.Color, ByVal color2 As System.Drawing.Color)
+        m_color1 = color1
+        m_color2 = color2
+        selected = False
+    End Sub
+    ''' <summary>
+    ''' Releases the two paths only when disposing is True; each is skipped if unset.
+    ''' </summary>
+    Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            ' Free other state(managed objects).
+            If Not IsNothing(selectedPath) Then
+                selectedPath.Dispose()
+            End If
+            If Not IsNothing(vpath) Then
+                vpath.Dispose()
+            End If
+        End If
+
+    End Sub
+    Public Overloads Sub Dispose() Implements IDisposable.Dispose
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+    End Sub
+    Public Sub drawVol(ByVal g As System.Drawing.Graphics)
+
+        ' Selection swaps the colours: the outer path takes color1 and the inner path color2 when
+        ' selected, and the reverse otherwise.
+        If selected Then
+            g.FillPath(New System.Drawing.SolidBrush(m_color1), selectedPath)
+            g.FillPath(New System.Drawing.SolidBrush(m_color2), vpath)
+        Else
+            g.FillPath(New System.Drawing.SolidBrush(m_color2), selectedPath)
+            g.FillPath(New System.Drawing.SolidBrush(m_color1), vpath)
+
+        End If
+        ' The white outline is drawn last so it stays on top of both fills.
+        g.DrawPath(New System.Drawing.Pen(System.Drawing.Color.White), selectedPath)
+    End Sub
+
+    ''' <summary>
+    ''' Tests the point against the outer path only; the selected flag is neither read nor changed
+    ''' here.
+    ''' </summary>
+    Public Function isSelected(ByVal mX As Integer, ByVal mY As Integer) As Boolean
+        If selectedPath.IsVisible(mX, mY) Then
+            Return True
+        Else
+            Return False
+        End If
+    End Function
+
+    Public Sub showSelected()
+        selected = True
+    End Sub
+    Public Sub showUnSelected()
+        selected = False
+    End Sub
+
+End Class

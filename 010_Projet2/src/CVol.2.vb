@@ -1,0 +1,171 @@
+Imports QlmLicence
+
+Partial Public Class CVol
+
+#Region "Methods"
+
+
+    ''' <summary>
+    ''' Blends minColor towards maxColor channel by channel, in proportion to where valMcNb sits
+    ''' between minMcNb and maxMcNb; valMcNb must stay in that range, or a channel leaves 0..255 and
+    ''' FromArgb throws.
+    ''' </summary>
+    Public Function getNbMcColor(ByVal minMcNb As Integer, ByVal maxMcNb As Integer, _
+                                  ByVal valMcNb As Integer, ByVal minColor As Color, _
+                                  ByVal maxColor As Color) As Color
+
+        Dim revMin As Integer
+        Dim revMax As Integer
+        Dim vertMin As Integer
+        Dim vertMax As Integer
+        Dim bleuMin As Integer
+        Dim bleuMax As Integer
+        Dim RgAdd As Single
+        Dim rg As Integer
+        Dim vrAdd As Single
+        Dim vr As Integer
+        Dim clAdd As Single
+        Dim cl As Integer
+
+        Dim trouve As New Color
+
+        Dim etape As Integer = 4
+
+        While True
+
+            Select Case etape
+                Case 4
+                    revMin = minColor.R
+                    vertMin = minColor.G
+                    bleuMin = minColor.B
+                    etape = 2
+                Case 2
+                    revMax = maxColor.R
+                    vertMax = maxColor.G
+                    bleuMax = maxColor.B
+                    etape = 11
+                Case 11
+                    ' An empty range would divide by zero, so minColor is returned as is.
+                    If minMcNb <> maxMcNb Then
+                        etape = 0
+                    Else
+                        etape = 6
+                    End If
+                Case 0
+                    ' Example: red 0 to 200 over counts 0 to 10 gives a step of 20, so count 5
+                    ' gives red 100.
+                    RgAdd = (revMax - revMin) / (maxMcNb - minMcNb)
+                    rg = CInt(revMin + (valMcNb - minMcNb) * RgAdd)
+                    etape = 10
+                Case 10
+                    vrAdd = (vertMax - vertMin) / (maxMcNb - minMcNb)
+                    vr = CInt(vertMin + (valMcNb - minMcNb) * vrAdd)
+                    etape = 1
+                Case 1
+                    clAdd = (bleuMax - bleuMin) / (maxMcNb - minMcNb)
+                    cl = CInt(bleuMin + (valMcNb - minMcNb) * clAdd)
+                    etape = 9
+                Case 9
+                    trouve = Color.FromArgb(255, rg, vr, cl)
+                    etape = 5
+                Case 5
+                    Return (trouve)
+                Case 6
+                    Return (minColor)
+                Case Else
+                    etape = 4
+            End Select
+
+        End While
+
+    End Function
+    ''' <summary>
+    ''' Keeps the red of maxColor and lowers green and blue together as the share of combined items
+    ''' grows; nbCombMc must lie between 0 and nbTotMc.
+    ''' </summary>
+    Public Function getCombColor(ByVal nbTotMc As Integer, ByVal nbCombMc As Integer, _
+                                     ByVal maxColor As Color) As Color
+
+        Dim opacityAdd As Single
+        Dim intensity As Integer
+        Dim opacityToPower As Single
+        Dim trouve As New Color
+
+        Dim etape As Integer = 2
+
+        While etape <> 3
+
+            Select Case etape
+
+                Case 2
+                    ' A total of 0 or 1 gives full intensity whatever nbCombMc is.
+                    If nbTotMc > 1 Then
+                        etape = 8
+                    Else
+                        etape = 4
+                    End If
+
+                Case 4
+                    intensity = 255
+                    etape = 14
+
+                Case 8
+                    If nbCombMc <> 0 Then
+                        etape = 13
+                    Else
+                        etape = 0
+                    End If
+
+                Case 0
+                    intensity = 0
+                    etape = 14
+
+                Case 13
+                    If nbCombMc <> nbTotMc Then
+                        etape = 9
+                    Else
+                        etape = 12
+                    End If
+
+                Case 12
+                    intensity = 255
+                    etape = 14
+
+                Case 9
+                    opacityAdd = 255 / nbTotMc
+                    intensity = CInt(nbCombMc * opacityAdd)
+                    etape = 14
+
+                Case 14
+                    ' Bends the linear share along exp, so 0 stays 0, 255 stays 255 and middle
+                    ' shares come out lighter.
+                    Dim opacity As Single = 2 * intensity / 255
+                    opacityToPower = Math.Exp(opacity) - 1
+                    etape = 6
+
+                Case 6
+                    ' Example: 2 of 4 gives 128, then about 69, so green and blue are 186.
+                    Dim intensToPow As Single = 255 * opacityToPower / (Math.Exp(2) - 1)
+                    intensity = CInt(intensToPow)
+                    etape = 10
+
+                Case 10
+                    Dim intensBlack As Integer
+                    intensBlack = 255 - intensity
+
+                    trouve = Color.FromArgb(255, maxColor.R, intensBlack, intensBlack)
+                    etape = 3
+
+                Case Else
+                    etape = 2
+
+            End Select
+
+        End While
+
+        Return (trouve)
+
+    End Function
+#End Region
+
+End Class

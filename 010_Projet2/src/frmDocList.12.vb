@@ -1,0 +1,89 @@
+Imports Projet2Library
+Imports Projet2LibPdf
+Imports System.Runtime.InteropServices
+Imports System.Data.SqlClient
+Imports System.Net.Mail
+Imports System.Security
+Imports System.Security.Cryptography
+Imports System.io
+Imports System.text
+Imports System.ComponentModel
+Imports System.IO.Compression
+
+Partial Public Class frmDocList
+    Inherits System.Windows.Forms.Form
+
+    Private Sub bw_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
+        dlgi = New dlgInfoProgress(2, Me.oDataRsx.getMessage("wait"), Me.oDataRsx.getMessage("s1509_#00003"))
+        dlgi.Height = 150
+        dlgi.btnOk.Text = "Arrêter"
+        dlgi.StartPosition = FormStartPosition.Manual
+        dlgi.ControlBox = False
+        dlgi.pBarSource.Value = 1
+        dlgi.pBarSource.Maximum = Me.oCDgeGen.Rows.Count
+        dlgi.pBarSource.Step = 1
+        Dim oDocFile As New Projet2Library.DocFile(CStr(MData.oDataSettings.getSettingsVal("Zip", "ZipMainColumnName", "Main")), Me.GdLn1, Me.GdLn2, CStr(MData.oDataSettings.getSettingsVal("Zip", "Version", "1")), Me.TempDirPdf, Me.pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("Fichiers", "originalFilesDir", "Originaux")))
+        Dim mBuffer() As Byte
+        Dim newFileName As String
+        Dim nb As Integer = 0
+        ' je vais entrer dans un chemin Zip alors j'ai besoin de savoir si je suis dans le fichier original ou le fichier Pdf
+        For Each oRow As DataGridViewRow In Me.oCDgeGen.Rows
+            ' When the dialog was hidden but should be visible, it is put back at its last
+            ' position and its bar is reset to the number of rows already handled.
+            If Me.dlgi.Visible = False AndAlso Me.dlgiVisible = True Then
+                Me.dlgi.Left = Me.lastx
+                Me.dlgi.Top = Me.lasty
+                Me.dlgi.pBarSource.Value = nb
+                Me.dlgi.Show()
+                Application.DoEvents()
+            End If
+            If Me.dlgi.Visible = True Then
+                ' The stop request is checked before the next row is fetched, so stopping never
+                ' writes a partial row.
+                If Me.dlgi.arret = True Then Exit For
+                Me.dlgi.pBarSource.PerformStep()
+                Application.DoEvents()
+            End If
+            ' Each row needs a Cook_Id cell that converts to Integer.
+            Dim cookID As Integer = CInt(oRow.Cells("Cook_Id").Value)
+            ' récupérer
+            If Me.IOFileOrigin = True Then
+                mBuffer = oDocFile.getOriginBytes(cookID, 0)
+            Else
+                mBuffer = oDocFile.getPdfBytes(cookID, 0, Nothing, True)
+            End If
+            'Renommer
+            If IsNothing(mBuffer) = False Then
+                If Me.IOFileOrigin = True Then
+                    ' Both modes write into the folder from the cheminPdf setting, which defaults
+                    ' to "Pdf".
+                    newFileName = CStr(MData.oDataSettings.getSettingsVal("Dossiers", "cheminPdf", "Pdf") & "\" & oDocFile.fileName)
+                Else
+                    ' The stored name keeps its base and gets a pdf extension, so "plan.dwg"
+                    ' becomes "plan.pdf".
+                    newFileName = CStr(MData.oDataSettings.getSettingsVal("Dossiers", "cheminPdf", "Pdf") & "\" & IO.Path.GetFileNameWithoutExtension(oDocFile.fileName) & ".pdf")
+                End If
+                'sauvegarder
+                oDocFile.convertBytesToFile(mBuffer, newFileName)
+            End If
+            mBuffer = Nothing
+            nb += 1
+        Next
+
+        'Libérer
+        oDocFile.dispose()
+        oDocFile = Nothing
+        Me.dlgi.Close()
+    End Sub
+
+    Private Sub DataGridView1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles oCDgeGen.DataError
+        Me.oDlgQuestion = New DlgQuestion(Me.oDataRsx.getMessage("query"), Me.oDataRsx.getMessage("s909_#00002"), False)
+        Me.oDlgQuestion.StartPosition = FormStartPosition.CenterScreen
+        Me.oDlgQuestion.ShowDialog()
+        ' The grid's own exception is suppressed because the application is closed right after the
+        ' warning.
+        e.ThrowException = False
+        Application.Exit()
+        Exit Sub
+    End Sub
+End Class
