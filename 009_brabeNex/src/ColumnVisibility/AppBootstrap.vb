@@ -217,5 +217,19 @@ Partial Friend Module AppBootstrap
         Return items.GetEnumerator()
     End Function
 
+    ''' <summary>
+    ''' Makes sure the folder that the setting names exists.
+    ''' </summary>
+    Public Sub CheckSetting(ByVal formName As String, ByVal controlName As String, ByVal propertyName As String)
+        Dim folder As String = CStr(Settings.getSettingsVal(formName, controlName, propertyName))
+        If folder > "" AndAlso Not IO.Directory.Exists(folder) Then
+            IO.Directory.CreateDirectory(folder)
+        End If
+    End Sub
+
+    Public Sub LoadSetting(ByVal formName As String, ByVal controlName As String, ByVal propertyName As String)
+        CheckSetting(formName, controlName, propertyName)
+    End Sub
+
 End Module
 End Namespace

@@ -194,5 +194,52 @@ Public Class ColumnVisibilityForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' Columns is the grid's own collection: the dialog shows and hides its columns in place, and
+    ''' Cancel puts back what Load saved.
+    ''' </summary>
+    Public Sub New(ByRef Columns As DataGridViewColumnCollection)
+        InitializeComponent()
+        modelColumns = Columns
+        columnSource = New BindingSource
+        rsx = New Projet2Library.DataRsx(IO.Path.GetFileNameWithoutExtension(My.Resources.ResourceManager.BaseName), Me.Name, GetType(ColumnVisibilityForm).Assembly, New Globalization.CultureInfo(My.Application.UICulture.Name))
+    End Sub
+
+    Friend Shared Function GetCellStyle(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewCellStyle
+        If (key1 Xor key2) = 67 Then
+            Return grid.DefaultCellStyle
+        Else
+            Return grid.ColumnHeadersDefaultCellStyle
+        End If
+    End Function
+
+    Friend Shared Function GetColumns(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewColumnCollection
+        Return grid.Columns
+    End Function
+
+    Friend Shared Function GetInvalidNameChars(ByVal key1 As Integer, ByVal key2 As Integer) As Char()
+        If (key1 Xor key2) = 80 Then
+            Return IO.Path.GetInvalidFileNameChars()
+        Else
+            Return IO.Path.GetInvalidPathChars()
+        End If
+    End Function
+
+    Friend Shared Sub SelectMailFolder(ByVal mail As Projet2LibMAil.ExchangeOwa, ByVal folderName As String, ByVal fromDate As Object, ByVal key1 As Integer, ByVal key2 As Integer)
+        mail.selectFolder(folderName, fromDate)
+    End Sub
+
+    Friend Shared Function GetDataRsxValue(ByVal resources As Projet2Library.DataRsx, ByVal name As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return resources.GetDataRsx(name)
+    End Function
+
+    Friend Shared Function GetKeyCode(ByVal e As KeyEventArgs, ByVal key1 As Integer, ByVal key2 As Integer) As Keys
+        Return e.KeyCode
+    End Function
+
+    Friend Shared Function GetMessageCount(ByVal mail As Projet2LibMAil.ExchangeOwa, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return mail.getNbMessages()
+    End Function
+
 End Class
 End Namespace

@@ -20,6 +20,10 @@ Public Class GreyTextCell
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, displayText, displayText, errorText, cellStyle, advancedBorderStyle, paintParts)
     End Sub
 
+    Friend Shared Function FromBase64(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Byte()
+        Return Convert.FromBase64String(value)
+    End Function
+
 End Class
 
 End Namespace

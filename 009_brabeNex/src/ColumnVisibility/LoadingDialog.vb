@@ -12,5 +12,18 @@ Partial Public Class LoadingDialog
         OkClicked = True
     End Sub
 
+
+    Friend Shared Function GetNodeLabel(ByVal node As TreeNode, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return node.Name
+    End Function
+
+    Friend Shared Function JoinThreeStrings(ByVal first As String, ByVal second As String, ByVal third As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return first & second & third
+    End Function
+
+    Friend Shared Sub SetGridColor(ByVal grid As DataGridView, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
+        grid.BackgroundColor = color
+    End Sub
+
 End Class
 End Namespace

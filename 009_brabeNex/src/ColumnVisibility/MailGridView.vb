@@ -26,6 +26,25 @@ Namespace ColumnVisibility
         Private mouseDownArgs As MouseEventArgs
         Public IsRowSelected As Boolean
 
+        ''' <summary>
+        ''' dbTableName prefixes the resource specs of the default columns; the three names after
+        ''' the table are the parameter table, its type column and the data set table that
+        ''' DataTypeParam reads the stored layout from.
+        ''' </summary>
+        Public Sub New(ByVal frmName As String, ByVal dbTableName As String, ByVal table As DataTable, ByVal dbParamTableName As String, ByVal dbParamTypeColName As String, ByVal dsParamTableName As String)
+            settingsKey = frmName
+            resourcePrefix = dbTableName
+            gridTable = table
+            paramSection = dbParamTableName
+            paramOwner = dbParamTypeColName
+            paramScope = dsParamTableName
+            gridSource = New BindingSource
+            SetStyle(ControlStyles.AllPaintingInWmPaint, True)
+            resourceData = New Projet2Library.DataRsx(Path.GetFileNameWithoutExtension(My.Resources.ResourceManager.BaseName), frmName, GetType(MailGridView).Assembly, New Globalization.CultureInfo(My.Application.UICulture.Name))
+            AddHandler Disposed, AddressOf GridDisposed
+            AddHandler KeyDown, AddressOf GridKeyDown
+        End Sub
+
         Public Sub PopulateRows(ByVal paramType As Integer, ByVal paramGroup As Integer)
             Dim loaded As Boolean = False
             Dim headerText As String = Nothing
@@ -295,6 +314,29 @@ Namespace ColumnVisibility
                 mAllowRowDrag = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' A left-button press on a row starts a possible drag: it keeps the press and a box of the
+        ''' system drag size around it. With AllowRowDrag the grid gets the press only at release,
+        ''' so a press on a selected row keeps the selection that is dragged.
+        ''' </summary>
+        Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+            Dim dragSize As Size
+            mouseDownArgs = Nothing
+            dragBox = Rectangle.Empty
+            If (TemplateColumn.GetMouseButton(e, 0, 0) And System.Windows.Forms.MouseButtons.Left) = System.Windows.Forms.MouseButtons.Left Then
+                dragRowIndex = HitTest(e.X, e.Y).RowIndex
+                If dragRowIndex >= 0 Then
+                    dragSize = GetDragSize(0, 0)
+                    dragBox = New Rectangle(New Point(e.X - dragSize.Width \ 2, e.Y - dragSize.Height \ 2), dragSize)
+                    mouseDownArgs = e
+                    If AllowRowDrag Then
+                        Return
+                    End If
+                End If
+            End If
+            MyBase.OnMouseDown(e)
+        End Sub
 
         ''' <summary>
         ''' A left-button release replays the stored mouse-down to the base grid, but only when

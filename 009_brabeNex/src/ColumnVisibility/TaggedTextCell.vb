@@ -27,5 +27,47 @@ Public Class TaggedTextCell
             Return ""
         End If
     End Function
+
+    Friend Shared Function PickCellColor(ByVal key1 As Integer, ByVal key2 As Integer) As Color
+        Select Case key1 Xor key2
+            Case 58
+                Return Color.White
+            Case 59
+                Return SystemColors.Window
+            Case 61
+                Return Color.Transparent
+            Case Else
+                Return Color.Navy
+        End Select
+    End Function
+
+    Friend Shared Sub ApplyLabelFlag(ByVal label As Label, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        label.AutoSize = value
+    End Sub
+
+    Friend Shared Sub ApplyProgressSetting(ByVal bar As ProgressBar, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        If (key1 Xor key2) = 13 Then
+            bar.Minimum = value
+        Else
+            bar.Maximum = value
+        End If
+    End Sub
+
+    Friend Shared Sub LoadFolders(ByVal mail As Projet2LibMAil.WebMail, ByVal tree As TreeView, ByVal key1 As Integer, ByVal key2 As Integer)
+        mail.getFolders(tree)
+    End Sub
+
+    Friend Shared Function SplitText(ByVal text As String, ByVal separator As String, ByVal limit As Integer, ByVal compare As CompareMethod, ByVal key1 As Integer, ByVal key2 As Integer) As String()
+        Return Split(text, separator, limit, compare)
+    End Function
+
+    Friend Shared Function GetStartupPath(ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return Application.StartupPath
+    End Function
+
+    Friend Shared Sub DisposeMail(ByVal mails As Projet2Library.DataMail, ByVal key1 As Integer, ByVal key2 As Integer)
+        mails.dispose()
+    End Sub
+
 End Class
 End Namespace

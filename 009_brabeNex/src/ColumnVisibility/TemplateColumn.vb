@@ -9,5 +9,18 @@ Public Class TemplateColumn
         Me.CellTemplate = New TaggedTextCell
         Me.SortMode = DataGridViewColumnSortMode.Automatic
     End Sub
+
+    Friend Shared Function GetTableRows(ByVal table As DataTable, ByVal key1 As Integer, ByVal key2 As Integer) As DataRowCollection
+        Return table.Rows
+    End Function
+
+    Friend Shared Function GetCurrentCell(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewCell
+        Return grid.FirstDisplayedCell
+    End Function
+
+    Friend Shared Function GetMouseButton(ByVal e As MouseEventArgs, ByVal key1 As Integer, ByVal key2 As Integer) As MouseButtons
+        Return e.Button
+    End Function
+
 End Class
 End Namespace

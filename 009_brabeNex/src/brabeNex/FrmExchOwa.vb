@@ -32,10 +32,10 @@ Public Class frmExchOwa
     Private Sub frmExchOwa_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim dlg As QuestionDialog
 
-        disMail = New Projet2Library.DataMail(CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Database", "MailDb")))
+        disMail = New Projet2Library.DataMail(CStr(AppBootstrap.Settings.getSettingsVal("App", "DataBase", "Connection")))
         MessageDialog.RemoveAllMails(disMail, 530, 635)
         My.MyComputer.QueryMails(disMail, "init", 93, 13)
-        exchOwa = New Projet2LibMAil.ExchangeOwa(My.MyApplication.GetMailColumnId(disMail, 101, 87), My.MyApplication.GetMailColumnId(disMail, 861, 878), My.MyApplication.GetMailColumnId(disMail, 609, 597), My.MyApplication.GetMailColumnId(disMail, 901, 944), My.MyApplication.GetMailColumnId(disMail, 337, 359), My.MyApplication.GetMailColumnId(disMail, 467, 484), My.MyApplication.GetMailColumnId(disMail, 159, 167), My.MyApplication.GetMailColumnId(disMail, 857, 864), CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "tmpmail")), CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "attachdir")), dgr.GetDataRsx("TXT_ROOTFOLDER"), iceberg)
+        exchOwa = New Projet2LibMAil.ExchangeOwa(My.MyApplication.GetMailColumnId(disMail, 101, 87), My.MyApplication.GetMailColumnId(disMail, 861, 878), My.MyApplication.GetMailColumnId(disMail, 609, 597), My.MyApplication.GetMailColumnId(disMail, 901, 944), My.MyApplication.GetMailColumnId(disMail, 337, 359), My.MyApplication.GetMailColumnId(disMail, 467, 484), My.MyApplication.GetMailColumnId(disMail, 159, 167), My.MyApplication.GetMailColumnId(disMail, 857, 864), CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail")), CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirFile")), dgr.GetDataRsx("TXT_ROOTFOLDER"), iceberg)
         ' The grid is created in code and placed in Panel2 below lblFolder. Its height is the
         ' panel height minus borderSize and the label height.
         Me.MessageGrid = New MailGridView(Me.Name, disMail.dbTableName, disMail.dt, head1, head2, currMailDir)
@@ -54,13 +54,13 @@ Public Class frmExchOwa
 
         ' Only a successful connect sets chdone. On failure the form shows an error and closes, so
         ' folder handlers never run without a connection.
-        If exchOwa.connect(CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Exchange", "server")), CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Exchange", "username")), CStr(AppBootstrap.DecryptSetting(AppBootstrap.ExchangeUrl)), CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Exchange", "domain")), CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Exchange", "mailbox")), CInt(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Exchange", "port"))) Then
+        If exchOwa.connect(CStr(AppBootstrap.Settings.getSettingsVal("App", "Exch", "ServerName")), CStr(AppBootstrap.Settings.getSettingsVal("App", "Exch", "Username")), CStr(AppBootstrap.DecryptSetting(AppBootstrap.ExchangeUrl)), CStr(AppBootstrap.Settings.getSettingsVal("App", "Exch", "Domain")), CStr(AppBootstrap.Settings.getSettingsVal("App", "Exch", "MailboxUri")), CInt(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Exchange", "port"))) Then
             Me.lblFolder.Width = Me.MainSplitter.Panel2.Width
             Me.lblFolder.Font = New System.Drawing.Font("Arial", 10.0F)
             ' FixedPanel.Panel1 keeps the folder pane width when the form resizes. The splitter
             ' distance is read from the value saved in FormClosing.
             Me.MainSplitter.FixedPanel = FixedPanel.Panel1
-            Me.MainSplitter.SplitterDistance = CInt(AppBootstrap.Settings.getSettingsVal(Me.Name, "SplitContainer1", "SplitterDistance"))
+            Me.MainSplitter.SplitterDistance = CInt(AppBootstrap.Settings.getSettingsVal(Me.Name, "Splitter", "SplitterDistance"))
             Me.MessageGrid.Width = Me.MainSplitter.Panel2.Width
             Me.MessageGrid.Height = Me.MainSplitter.Panel2.Height - 8 - Me.lblFolder.Height
             Me.lblFolder.Width = Me.MainSplitter.Panel2.Width
@@ -84,7 +84,7 @@ Public Class frmExchOwa
             Me.MessageGrid.CurrentCell = TemplateColumn.GetCurrentCell(Me.MessageGrid, 681, 659)
         End If
 
-        Me.Text = CStr("Exchange OWA - " & AppBootstrap.Settings.getSettingsVal("ExchOwa", "Exchange", "server"))
+        Me.Text = CStr("Exchange OWA - " & AppBootstrap.Settings.getSettingsVal("App", "Exch", "ServerName"))
 
         If Not IsNothing(Me.FolderTree.Nodes) Then
             If Me.FolderTree.Nodes.Count > 0 Then
@@ -94,7 +94,7 @@ Public Class frmExchOwa
 
         ' Leftover drag filter file, marker file and *.tmp files from an earlier session are
         ' removed. Failures such as a locked file are ignored.
-        ls = CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "tmpmail") & "\" & AppBootstrap.Settings.getSettingsVal("ExchOwa", "Files", "dragfilter"))
+        ls = CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail") & "\" & AppBootstrap.Settings.getSettingsVal("App", "DragDrop", "FileEvtOk"))
         If Dir(ls, FileAttribute.Normal) > "" Then
             Try
                 Kill(ls)
@@ -103,7 +103,7 @@ Public Class frmExchOwa
             End Try
         End If
 
-        ls = CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "tmpmail") & "\" & AppBootstrap.Settings.getSettingsVal("ExchOwa", "Files", "sybfile"))
+        ls = CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail") & "\" & AppBootstrap.Settings.getSettingsVal("App", "DragDrop", "FileEvtEnd"))
         If Dir(ls, FileAttribute.Normal) > "" Then
             Try
                 Kill(ls)
@@ -114,7 +114,7 @@ Public Class frmExchOwa
 
         ' Kill with a wildcard throws when nothing matches, so an empty folder lands in the Catch.
         Try
-            Kill(CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "tmpmail") & "\" & "*.tmp"))
+            Kill(CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail") & "\" & "*.tmp"))
         Catch ex As Exception
 
         End Try
@@ -138,9 +138,9 @@ Public Class frmExchOwa
     ''' </summary>
     Private Sub frmHotMail_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         createSYB()
-        AppBootstrap.Settings.setDataSettings(Me.Name, "Form", "Location", Me.Location)
-        AppBootstrap.Settings.setDataSettings(Me.Name, "Form", "Size", Me.Size)
-        AppBootstrap.Settings.setDataSettings(Me.Name, "SplitContainer1", "SplitterDistance", Me.MainSplitter.SplitterDistance)
+        AppBootstrap.Settings.setDataSettings(Me.Name, "Screen", "Location", Me.Location)
+        AppBootstrap.Settings.setDataSettings(Me.Name, "Screen", "Size", Me.Size)
+        AppBootstrap.Settings.setDataSettings(Me.Name, "Splitter", "SplitterDistance", Me.MainSplitter.SplitterDistance)
 
     End Sub
 
@@ -275,7 +275,7 @@ Public Class frmExchOwa
                 colId = My.MyApplication.GetMailColumnId(disMail, 420, 401)
                 ' Picks the newest stored row of this folder. Its date is passed to the folder
                 ' selection and to the list call; a folder with no rows passes Nothing.
-                dr = disMail.dt.Select("folder = '" & nodeText & "'", colId & " DESC")
+                dr = disMail.dt.Select("MsgFolder = '" & nodeText & "'", colId & " DESC")
 
                 If Not IsNothing(dr) AndAlso dr.Length > 0 Then
                     msgDate = CDate(dr(0)(colId))
@@ -417,7 +417,7 @@ Public Class frmExchOwa
 
     Private Sub cms2Item1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FolderRenameItem.Click
         Me.Cursor = Cursors.WaitCursor
-        Dim a As New DlgMail(Me.exchOwa, CStr(Me.MessageGrid.CurrentRow.Cells("mailId").Value), CDate(Me.MessageGrid.CurrentRow.Cells("mailDate").Value))
+        Dim a As New DlgMail(Me.exchOwa, CStr(Me.MessageGrid.CurrentRow.Cells("MsgUniqueId").Value), CDate(Me.MessageGrid.CurrentRow.Cells("MsgDate").Value))
         a.ShowDialog()
 
         Me.Cursor = Cursors.Default
@@ -454,10 +454,10 @@ Public Class frmExchOwa
                     ' lastsort "eml" saves by message id alone. Any other value saves as msg,
                     ' named after the cleaned subject.
                     If lastsort = "eml" Then
-                        Me.exchOwa.saveMessageEml2(CStr(Me.MessageGrid.Rows(ndx).Cells("mailId").Value))
+                        Me.exchOwa.saveMessageEml2(CStr(Me.MessageGrid.Rows(ndx).Cells("MsgUniqueId").Value))
                     Else
-                        msgName = AppBootstrap.ReplaceTokens(CStr(Me.MessageGrid.Rows(ndx).Cells("mailsubject").Value))
-                        Me.exchOwa.saveMessageMsg2(CStr(Me.MessageGrid.Rows(ndx).Cells("mailId").Value), msgName)
+                        msgName = AppBootstrap.ReplaceTokens(CStr(Me.MessageGrid.Rows(ndx).Cells("MsgSubject").Value))
+                        Me.exchOwa.saveMessageMsg2(CStr(Me.MessageGrid.Rows(ndx).Cells("MsgUniqueId").Value), msgName)
                     End If
 
                     disVm.ProgressBar.PerformStep()
@@ -499,7 +499,7 @@ Public Class frmExchOwa
         If eArgs.RowIndex >= 0 Then
             i = My.MyComputer.GetColumnText(Me.MessageGrid.Columns(eArgs.ColumnIndex), 886, 805)
 
-            If Me.MessageGrid.Rows(eArgs.RowIndex).Cells("mailReadStatus").Value = False Then
+            If Me.MessageGrid.Rows(eArgs.RowIndex).Cells("MsgIsRead").Value = False Then
                 cstyle = eArgs.CellStyle.Font
                 eArgs.CellStyle.Font = New System.Drawing.Font(cstyle, FontStyle.Bold)
             End If
@@ -526,8 +526,8 @@ Public Class frmExchOwa
 
         Dim r2 As Rectangle
         If eArgs.Button = Windows.Forms.MouseButtons.Right Then
-            ' The row menu opens only when a current row exists, because its item reads mailId and
-            ' mailDate from CurrentRow.
+            ' The row menu opens only when a current row exists, because its item reads MsgUniqueId and
+            ' MsgDate from CurrentRow.
             If Me.MessageGrid.Rows.Count > 0 And Not IsNothing(Me.MessageGrid.CurrentRow) Then
 
                 r2 = sender.GetCellDisplayRectangle(eArgs.ColumnIndex, eArgs.RowIndex, True)
@@ -549,8 +549,8 @@ Public Class frmExchOwa
                     Me.Cursor = Cursors.WaitCursor
                     a = New DlgMail( _
                         exchOwa, _
-                        CStr(MessageGrid.CurrentRow.Cells("mailId").Value), _
-                        CDate(MessageGrid.CurrentRow.Cells("mailDate").Value) _
+                        CStr(MessageGrid.CurrentRow.Cells("MsgUniqueId").Value), _
+                        CDate(MessageGrid.CurrentRow.Cells("MsgDate").Value) _
                     )
 
                     a.ShowDialog()
@@ -585,23 +585,23 @@ Public Class frmExchOwa
                 ' "Invoice|eml". The subject goes through ReplaceTokens first so it matches the
                 ' name SaveSelectedMessages later writes with.
                 For Each currmsg In Me.MessageGrid.SelectedRows
-                    msgName = AppBootstrap.ReplaceTokens(CStr(currmsg.Cells("mailsubject").Value))
+                    msgName = AppBootstrap.ReplaceTokens(CStr(currmsg.Cells("MsgSubject").Value))
                     msginfosL.Add(msgName & "|" & lastsort)
                 Next
 
                 forcesync = False
-                tmpFilter = CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Files", "dragfilter"))
+                tmpFilter = CStr(AppBootstrap.Settings.getSettingsVal("App", "DragDrop", "FileEvtOk"))
 
                 ' An earlier drag filter file is deleted first so the next creation raises Created
                 ' again. A missing file makes Kill throw, and that is ignored.
                 Try
-                    Kill(CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "tmpmail") & "\" & tmpFilter))
+                    Kill(CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail") & "\" & tmpFilter))
                 Catch mye As Exception
 
                 End Try
 
                 fswSync = New FileSystemWatcher()
-                fswSync.Path = CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "tmpmail"))
+                fswSync.Path = CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail"))
                 fswSync.Filter = tmpFilter
                 AddHandler fswSync.Created, AddressOf fswCreated
                 fswSync.EnableRaisingEvents = True
@@ -660,13 +660,60 @@ Public Class frmExchOwa
         Dim f As String
         Dim fsy As StreamWriter
 
-        f = CStr(AppBootstrap.Settings.getSettingsVal("ExchOwa", "Dirs", "tmpmail") & "\" & AppBootstrap.Settings.getSettingsVal("ExchOwa", "Files", "sybfile"))
+        f = CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail") & "\" & AppBootstrap.Settings.getSettingsVal("App", "DragDrop", "FileEvtEnd"))
         If Dir(f, FileAttribute.Normal) = Nothing Then
             fsy = New StreamWriter(f)
             fsy.Write("T_syb_headl")
             fsy.Close()
             fsy = Nothing
         End If
+    End Sub
+
+    Public Sub New()
+        InitializeComponent()
+        dgr = New Projet2Library.DataRsx(IO.Path.GetFileNameWithoutExtension(My.Resources.ResourceManager.BaseName), Me.Name, GetType(frmExchOwa).Assembly, New Globalization.CultureInfo(My.Application.UICulture.Name))
+        ' The folder header sits above the grid that Load places in Panel2.
+        Me.MainSplitter.Panel2.Controls.Add(Me.lblFolder)
+        borderSize = 8
+        frpss = String.Empty
+        ' The format mails are saved in: "eml", else Outlook .msg.
+        lastsort = CStr(AppBootstrap.Settings.getSettingsVal("App", "Exch", "ExtractFormat"))
+    End Sub
+
+    Friend Shared Function IsNullOrDbNull(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        If (key1 Xor key2) = 120 Then
+            Return IsNothing(value)
+        Else
+            Return IsDBNull(value)
+        End If
+    End Function
+
+    Friend Shared Function CompareStrings(ByVal first As String, ByVal second As String, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return CompilerServices.Operators.CompareString(first, second, textCompare)
+    End Function
+
+    Friend Shared Function GetCharAt(ByVal text As String, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Char
+        Return text.Chars(index)
+    End Function
+
+    Friend Shared Function GetCollectionCount(ByVal columns As DataGridViewColumnCollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return columns.Count
+    End Function
+
+    Friend Shared Function GetColumnDisplayIndex(ByVal column As DataGridViewColumn, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return column.DisplayIndex
+    End Function
+
+    Friend Shared Function IntToText(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return CStr(value)
+    End Function
+
+    Friend Shared Function SelectRows(ByVal table As DataTable, ByVal filter As String, ByVal key1 As Integer, ByVal key2 As Integer) As DataRow()
+        Return table.Select(filter)
+    End Function
+
+    Friend Shared Sub SetControlBounds(ByVal control As Control, ByVal left As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        control.Left = left
     End Sub
 
 End Class

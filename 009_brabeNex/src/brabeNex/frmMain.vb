@@ -42,6 +42,18 @@ Partial Public Class frmMain
         Return idx
     End Function
 
+    Friend Shared Function CreateDecryptorTransform(ByVal algorithm As System.Security.Cryptography.SymmetricAlgorithm, ByVal key As Byte(), ByVal iv As Byte(), ByVal key1 As Integer, ByVal key2 As Integer) As System.Security.Cryptography.ICryptoTransform
+        Return algorithm.CreateDecryptor(key, iv)
+    End Function
+
+    Friend Shared Function RectanglesDiffer(ByVal first As Rectangle, ByVal second As Rectangle, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return first <> second
+    End Function
+
+    Friend Shared Sub SetHostText(ByVal item As ToolStripItem, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        item.Text = text
+    End Sub
+
 End Class
 
 End Namespace

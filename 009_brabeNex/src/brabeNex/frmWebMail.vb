@@ -885,6 +885,40 @@ Namespace brabeNex
 
         End Sub
 
+        Public Sub New()
+
+            InitializeComponent()
+
+            iRsx = New DataRsx(IO.Path.GetFileNameWithoutExtension(My.Resources.ResourceManager.BaseName), Me.Name, GetType(frmWebMail).Assembly, New Globalization.CultureInfo(My.Application.UICulture.Name))
+            ' The folder header sits above the grid that Load places in Panel2.
+            szLabelFolder = New Label
+            SplitContainer1.Panel2.Controls.Add(szLabelFolder)
+            lblHeightCalc = 8
+            tvFolderMail = String.Empty
+
+            AddHandler Load, AddressOf frmWebMail_Load
+            AddHandler Shown, AddressOf tvFolder_load
+            AddHandler FormClosing, AddressOf frmWebMail_FormClosing
+            AddHandler FormClosed, AddressOf frmWebMail_FormClosed
+            MailGridView.AddHelpButtonHandler(Me, AddressOf frmWebMail_HelpButtonClicked, 0, 0)
+            AddHandler Resize, AddressOf frmWebMail_Resize
+            AddHandler ResizeEnd, AddressOf frmWebMail_ResizeEnd
+            AddHandler SizeChanged, AddressOf frmWebMail_SizeChanged
+
+        End Sub
+
+        Friend Shared Sub SetBindingSource(ByVal source As BindingSource, ByVal table As DataTable, ByVal key1 As Integer, ByVal key2 As Integer)
+            source.DataSource = table
+        End Sub
+
+        Friend Shared Function GetMouseCoordinate(ByVal e As MouseEventArgs, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+            If (key1 Xor key2) = 90 Then
+                Return e.X
+            Else
+                Return e.Y
+            End If
+        End Function
+
     End Class
 
 End Namespace

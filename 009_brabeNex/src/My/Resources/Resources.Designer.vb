@@ -14,6 +14,10 @@ Namespace My.Resources
      Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
     Partial Friend Module Resources
         
+        Private resourceMan As Global.System.Resources.ResourceManager
+        
+        Private resourceCulture As Global.System.Globalization.CultureInfo
+        
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
