@@ -152,7 +152,7 @@ Public Class ColumnVisibilityForm
         Dgr1.Columns.Add(column)
         column.DataPropertyName = "Name"
         column.Name = rsx.GetDataRsx("Name")
-        column.Width = 0
+        column.Width = column.MinimumWidth
         column.Visible = True
         column.ReadOnly = True
         column.DefaultCellStyle.BackColor = Drawing.Color.DarkGray
