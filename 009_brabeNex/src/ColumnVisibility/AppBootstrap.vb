@@ -218,17 +218,19 @@ Partial Friend Module AppBootstrap
     End Function
 
     ''' <summary>
-    ''' Makes sure the folder that the setting names exists.
+    ''' A folder setting that names no existing folder is pointed at the temp folder.
     ''' </summary>
     Public Sub CheckSetting(ByVal formName As String, ByVal controlName As String, ByVal propertyName As String)
-        Dim folder As String = CStr(Settings.getSettingsVal(formName, controlName, propertyName))
-        If folder > "" AndAlso Not IO.Directory.Exists(folder) Then
-            IO.Directory.CreateDirectory(folder)
+        If Not IO.Directory.Exists(CStr(Settings.getSettingsVal(formName, controlName, propertyName))) Then
+            Settings.setDataSettings(formName, controlName, propertyName, IO.Path.GetTempPath())
         End If
     End Sub
 
+    ''' <summary>
+    ''' Points a folder setting at the temp folder.
+    ''' </summary>
     Public Sub LoadSetting(ByVal formName As String, ByVal controlName As String, ByVal propertyName As String)
-        CheckSetting(formName, controlName, propertyName)
+        Settings.setDataSettings(formName, controlName, propertyName, IO.Path.GetTempPath())
     End Sub
 
 End Module
