@@ -19,5 +19,16 @@ Public Class MainForm
 
     End Sub
 
+    ' Hidden string: its text is not in the repository and is not decoded.
+    Friend Shared Function DecodeString(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Sets whether web requests wait for the server's 100-Continue before sending their body;
+    ' the retry after a failed release turns it off.
+    Friend Shared Sub ConfigureApplication(ByVal expect100Continue As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        Net.ServicePointManager.Expect100Continue = expect100Continue
+    End Sub
+
 
 End Class
