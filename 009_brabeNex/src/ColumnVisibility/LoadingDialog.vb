@@ -12,7 +12,6 @@ Partial Public Class LoadingDialog
         OkClicked = True
     End Sub
 
-
     Friend Shared Function GetNodeLabel(ByVal node As TreeNode, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return node.Name
     End Function
