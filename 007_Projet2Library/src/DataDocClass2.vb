@@ -113,4 +113,13 @@ Public Class DataDocClass2
     Public Function RejectChange() As Integer
         Return gen.RejectChange(m_dtName)
     End Function
+    ''' <summary>
+    ''' Called first by the shared constructors of DataSearchMc, DataTag and Ⴈ.Ⴅ; nothing there
+    ''' reads any state from it, so there is nothing to set up.
+    ''' </summary>
+    Friend Shared Sub Initialize()
+    End Sub
+    Friend Shared Sub Ⴍ()
+        Initialize()
+    End Sub
 End Class

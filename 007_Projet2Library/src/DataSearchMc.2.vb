@@ -4,14 +4,12 @@ Imports System.Reflection
 Imports System.Data.SQLite
 
 Partial Public Class DataSearchMc
-    Private _tableName As String
-    Private _dataGen As DataGen
 
     ''' <summary>
     ''' For mode 1, an empty list returns False, and equal neighbours still count as ascending, so
     ''' {1, 2, 2, 3} gives True. Any other mode returns True without reading the list.
     ''' </summary>
-    Private Function IsAscending(ByVal values As System.Collections.Generic.List(Of Integer), ByVal mode As Integer) As Boolean
+    Private Function CheckMcOrder(ByVal values As System.Collections.Generic.List(Of Integer), ByVal mode As Integer) As Boolean
         If mode = 1 Then
             If values.Count > 0 Then
                 Dim sorted As Boolean = True
@@ -31,11 +29,11 @@ Partial Public Class DataSearchMc
     End Function
 
     Public Function UpdateChange() As Integer
-        Return _dataGen.UpdateChange(_tableName)
+        Return dataGen.UpdateChange(dtName)
     End Function
 
     Public Function RejectChange() As Integer
-        Return _dataGen.RejectChange(_tableName)
+        Return dataGen.RejectChange(dtName)
     End Function
 
     Private Shared ReadOnly s_keyChars1 As Char()
@@ -83,4 +81,49 @@ Partial Public Class DataSearchMc
         s_keyChars3 = chars3
         s_strings3 = New String(620) {}
     End Sub
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function GetStringA(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function GetStringB(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function GetStringC(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function GetString1(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function GetString2(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function GetString3(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function Ⴅ(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function Ⴈ(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Hidden string of the first commit, not decoded.
+    Friend Shared Function Ⴗ(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
 End Class

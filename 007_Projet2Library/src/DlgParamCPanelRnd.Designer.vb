@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class DlgParamCPanelRnd
+Partial Class DlgParam
     Inherits System.Windows.Forms.Form
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.
@@ -21,7 +21,7 @@ Partial Class DlgParamCPanelRnd
     'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(DlgParamCPanelRnd))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(DlgParam))
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.OK_Button = New System.Windows.Forms.Button()
         Me.Cancel_Button = New System.Windows.Forms.Button()
@@ -487,7 +487,7 @@ Partial Class DlgParamCPanelRnd
         Me.chkRegular.Name = "chkRegular"
         Me.chkRegular.UseVisualStyleBackColor = True
         '
-        'DlgParamCPanelRnd
+        'DlgParam
         '
         Me.AcceptButton = Me.OK_Button
         resources.ApplyResources(Me, "$this")
@@ -497,7 +497,7 @@ Partial Class DlgParamCPanelRnd
         Me.Controls.Add(Me.btnWhat)
         Me.Controls.Add(Me.TableLayoutPanel1)
         Me.KeyPreview = True
-        Me.Name = "DlgParamCPanelRnd"
+        Me.Name = "DlgParam"
         Me.ShowInTaskbar = False
         Me.TableLayoutPanel1.ResumeLayout(False)
         Me.tpgCouleur.ResumeLayout(False)

@@ -2,7 +2,7 @@
 ''' Live editor for the control held in cc. Every change is written straight to the control; Cancel
 ''' puts back the values saved in Load, and OK saves only the back and gradient colours.
 ''' </summary>
-Public Class DlgParamCPanelRnd
+Public Class DlgParam
 
     'Champ public de la fiche
     Public cc As Object

@@ -26,7 +26,7 @@ Public Class DocFile
     Private convertResult() As Byte
     Private convertFileName As String
     Private convertAction As Object
-    Private coo As Projet2LibPdf.COO
+    Private coo As Projet2LibPdf.OfficeToPdfConverter
     ''' <summary>
     ''' runConvertThread builds a new Thread from this delegate on every run.
     ''' </summary>
@@ -1699,7 +1699,7 @@ Public Class DocFile
                     ' must exist before the thread starts. It is built once against the temp
                     ' folder and kept until dispose().
                     If IsNothing(coo) Then
-                        coo = New Projet2LibPdf.COO(Path.GetDirectoryName(pdfFileName))
+                        coo = New Projet2LibPdf.OfficeToPdfConverter(Path.GetDirectoryName(pdfFileName))
                     End If
             End Select
             runConvertThread(1, importTempo, pdfFileName, sender, recipient, bFile, bPdf)
@@ -1710,7 +1710,7 @@ Public Class DocFile
                 Select Case fileTypeNum
                     Case 10, 11, 12, 14, 15
                         If IsNothing(coo) Then
-                            coo = New Projet2LibPdf.COO(Path.GetDirectoryName(pdfFileName))
+                            coo = New Projet2LibPdf.OfficeToPdfConverter(Path.GetDirectoryName(pdfFileName))
                         End If
                         runConvertThread(2, importTempo, pdfFileName, sender, recipient, bFile, bPdf)
                         If Not IsNothing(bPdf) Then
