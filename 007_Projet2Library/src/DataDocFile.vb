@@ -157,7 +157,7 @@ Public Class DataDocFile
             sqlBuild.Append("INSERT INTO TDocImage (idTDocFile, Content)")
             sqlBuild.Append(" VALUES")
             sqlBuild.Append("(" + CStr(newId))
-            sqlBuild.Append(", @File)")
+            sqlBuild.Append(", ?)")
             Dim res1 As Integer = Me.oDataG.insertWithFile(sqlBuild.ToString, bFile)
 
             ' The PDF is optional. With bFilePdf Nothing, no TDocFilePdf row is created.
@@ -166,7 +166,7 @@ Public Class DataDocFile
                 sqlBuild.Append("INSERT INTO TDocFilePdf (idTDocFile, PdfContent)")
                 sqlBuild.Append(" VALUES")
                 sqlBuild.Append("(" + CStr(newId))
-                sqlBuild.Append(", @File)")
+                sqlBuild.Append(", ?)")
                 Dim res2 As Integer = Me.oDataG.insertWithFile(sqlBuild.ToString, bFilePdf)
             End If
         End If
@@ -179,7 +179,7 @@ Public Class DataDocFile
         sqlBuild.Append("INSERT INTO TDocFilePdf (idTDocFile, PdfContent)")
         sqlBuild.Append(" VALUES")
         sqlBuild.Append("(" + CStr(idTDocFile))
-        sqlBuild.Append(", @File)")
+        sqlBuild.Append(", ?)")
         Dim sql As String = sqlBuild.ToString
         Dim res2 As Integer = Me.oDataG.insertWithFile(sql, bFilePdf)
         sqlBuild = Nothing
@@ -188,9 +188,9 @@ Public Class DataDocFile
 
     Function updateDocFilePdf(ByVal idTDocFile As Integer, ByVal bFilePdf() As Byte) As Boolean
         Dim sqlBuild As New System.Text.StringBuilder()
-        ' Both statements go into one command sharing @File. The PDF content is replaced and bPdf
-        ' is set to 1 together.
-        sqlBuild.Append("UPDATE TDocFilePdf SET PdfContent = @File")
+        ' Both statements go into one command sharing the "?" blob. The PDF content is replaced
+        ' and bPdf is set to 1 together.
+        sqlBuild.Append("UPDATE TDocFilePdf SET PdfContent = ?")
         sqlBuild.Append(" WHERE idTDocFile = " + CStr(idTDocFile))
         sqlBuild.Append("; ")
         sqlBuild.Append("UPDATE TDocFile SET bPdf = 1 WHERE idTDocFile = " + CStr(idTDocFile) + ";")

@@ -163,7 +163,7 @@ Public Class DataDocFileTemp
         Dim idText As Integer = aq.insert(sql.ToString())
         ' bFile is stored only when the text insert did not report -1.
         If idText <> -1 Then
-            sqlReturnCode = aq.updateFile(DataConst.dbBase64, "docFileTemp", "idTDocFileTemp=" & CStr(idText), bFile)
+            sqlReturnCode = aq.updateFile("docFileTemp", DataConst.dbBase64, "idTDocFileTemp=" & CStr(idText), bFile)
         End If
 
         'Insérer bFirstPageImg
@@ -336,7 +336,7 @@ Public Class DataDocFileTemp
         End If
 
         If bFirstPageImg.Length > 0 Then
-            sqlReturnCode = aq.updateFile("bFirstPageImg", "docFileTemp", "idTDocFileTemp=" & idTDocFileTemp, bFirstPageImg)
+            sqlReturnCode = aq.updateFile("docFileTemp", "bFirstPageImg", "idTDocFileTemp=" & idTDocFileTemp, bFirstPageImg)
         Else
             Return False
         End If
@@ -372,7 +372,7 @@ Public Class DataDocFileTemp
 
         ' Empty content is refused, so an existing file is never overwritten with zero bytes.
         If DocFile.Length > 0 Then
-            sqlReturnCode = aq.updateFile(DataConst.dbBase64, "docFileTemp", "sql:SELECT bDocFile FROM docFileTemp WHERE idTDocFileTemp=" & idTDocFileTemp, DocFile)
+            sqlReturnCode = aq.updateFile("docFileTemp", DataConst.dbBase64, "idTDocFileTemp=" & idTDocFileTemp, DocFile)
         Else
             Return False
         End If
@@ -392,7 +392,7 @@ Public Class DataDocFileTemp
         End If
 
         If DocFilePdf.Length > 0 Then
-            sqlReturnCode = aq.updateFile("bDocFilePdf", "docFileTemp", "idTDocFileTemp=" & idTDocFileTemp, DocFilePdf)
+            sqlReturnCode = aq.updateFile("docFileTemp", "bDocFilePdf", "idTDocFileTemp=" & idTDocFileTemp, DocFilePdf)
         Else
             Return False
         End If

@@ -82,13 +82,13 @@ Public Class DataDocImg
         ' existing row is replaced.
         If myData.getInt(mySQL.ToString) = 0 Then
             mySQL.Append("INSERT INTO " & dbTableName & " (__THumbnail, CINSERTKEY")
-            ' The image bytes go in through the @file parameter, never as SQL text; only the
+            ' The image bytes go in through the file parameter (?), never as SQL text; only the
             ' Integer key is concatenated.
-            mySQL.Append(") VALUES (@file")
+            mySQL.Append(") VALUES (?")
             mySQL.Append(", " & idTDoc & ")")
         Else
             mySQL.Append("UPDATE " & dbTableName)
-            mySQL.Append(" SET __THumbnail = @file")
+            mySQL.Append(" SET __THumbnail = ?")
             mySQL.Append(" WHERE ")
             mySQL.Append("CINSERTKEY=" & idTDoc)
             mySQL.Append(";")
@@ -118,5 +118,18 @@ Public Class DataDocImg
         ' CkeyName names the checksum column, CCheckSum.
         Return myData.UpdateChange(CkeyName)
     End Function
+
+    Friend Shared Function Ⴅ(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return String.IsNullOrEmpty(value)
+    End Function
+
+    ' dispose's release helpers: empty the loaded table, then dispose it.
+    Private Shared Sub MyDBNull(ByVal table As DataTable)
+        table.Clear()
+    End Sub
+
+    Private Shared Sub MyNothing(ByVal table As DataTable)
+        table.Dispose()
+    End Sub
 
 End Class

@@ -123,4 +123,12 @@ Public Class DataEntityType
         Return "NULL"
     End Function
 
+    Friend Shared Function Ⴓ(ByVal settings As System.Configuration.SettingsBase, ByVal key1 As Integer, ByVal key2 As Integer) As System.Configuration.SettingsBase
+        Return System.Configuration.SettingsBase.Synchronized(settings)
+    End Function
+
+    Friend Shared Function Ⴐ(ByVal value As Double, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return CInt(value)
+    End Function
+
 End Class

@@ -324,4 +324,8 @@ Public Class DataLogin
         Return final_decOutput
     End Function
 
+    Friend Shared Function Ⴓ(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return Str(value)
+    End Function
+
 End Class

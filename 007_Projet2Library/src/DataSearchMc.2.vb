@@ -82,6 +82,53 @@ Partial Public Class DataSearchMc
         s_strings3 = New String(620) {}
     End Sub
 
+    ' Column names of the keyword criteria table; cId_DataMc and cLibelleMc are also DataMc.dtMc's.
+    Private Const cId_DataMc As String = "id_Mc"
+    Private Const cLibelleMc As String = "Mc"
+    Private Const cNext As String = "Next"
+    Private Const cIsNext As String = "IsNext"
+    Private Const cRelativeProximity As String = "RelativeProximity"
+    Private Const cId_DBSearch As String = "id_DBSearch"
+
+    ''' <summary>
+    ''' Name of the DataTable that getSearchMc loads.
+    ''' </summary>
+    Private Shared Function GetTableName() As String
+        Return "SearchMc"
+    End Function
+
+    ' Keyword text rules of McImporter. A token is a keyword when it holds no more than the allowed
+    ' count of each symbol that McTool keeps (regular expressions, in McTool's order) and matches
+    ' sepAlphNum.
+    Public Const sepBegin As String = " "
+    Public Const sepEnd As String = ChrW(&HC2A0)
+    Public Const sepReplace As String = ChrW(&HC2A0)
+    Public Const sepPlural As String = "s"
+    Public Const sepPlural2 As String = "s"
+    Public Const sep As String = "&"
+    Public Const Sep2 As String = "#"
+    Public Const Sep3 As String = "\\"
+    Public Const sep4 As String = "\+"
+    Public Const Sep5 As String = "@"
+    Public Const sep6 As String = "£"
+    Public Const Sep7 As String = "\$"
+    Public Const Sep8 As String = "€"
+    Public Const Sep9 As String = "%"
+    Public Const Sep10 As String = "µ"
+    Public Const Sep11 As String = "§"
+    Public Const Sep12 As String = "\*"
+    Public Const sepAlphNum As String = "[a-z0-9]"
+    ' DataMc.dtMc filters on the keyword text, and the column that holds the keyword's index.
+    Public Const ProLocMcDs As String = "Mc='"
+    Public Const filterMcEnd As String = "'"
+    Public Const ProLocMcCol As String = "id_Mc"
+    Public Const filterMc2Begin As String = "Mc='"
+    Public Const filterMc2End As String = "'"
+    Public Const ProLocMcCol2 As String = "id_Mc"
+    Public Const filterMc3Begin As String = "Mc='"
+    Public Const filterMc3End As String = "'"
+    Public Const ProLocMcCol3 As String = "id_Mc"
+
     ' Hidden string of the first commit, not decoded.
     Friend Shared Function GetStringA(ByVal id As Integer) As String
         Return String.Empty

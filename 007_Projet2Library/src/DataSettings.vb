@@ -197,7 +197,7 @@ suivant:
          DirFileCreate(folderXml, fileXml, True)
          '
          cnxXml = New DataXml(fileXml)
-         tempTable = CType(cnxXml.ReadObjectFromXml(tempTable), DataTable)
+         tempTable = CType(cnxXml.ReadObjectFromXml(tempTable.GetType), DataTable)
          Dim vForm, vControl, vProperty As String
          vForm = Nothing : vControl = Nothing : vProperty = Nothing
          For Each settingsRow In tempTable.Rows

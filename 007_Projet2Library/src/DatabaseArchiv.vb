@@ -547,4 +547,18 @@ Public Class DataBaseArchiv
     End Function
 
 
+    ' Table and column names of the grid column layouts (DataTypeParam).
+    Public Const tblnameDbParamType As String = "TDocTypeParam"
+    Public Const columNameDbTypeDoc As String = "TypeParam"
+    Public Const columNameDbLabelCol As String = "LabelCol"
+    Public Const columNameDbLabelName As String = "LabelName"
+    Public Const columNameDbToolTip As String = "ToolTip"
+    Public Const columNameDbDisplayIndex As String = "DisplayIndex"
+    Public Const columNameDbWidthColumn As String = "WidthColumn"
+    Public Const columNameDbVisibleColumn As String = "Visible"
+    Public Const columNameDbDatatype As String = "DataType"
+    Public Const columnNameFrozen As String = "Frozen"
+    Public Const columNameFolderIndex As String = "FolderIndex"
+    Public Const CommonName As String = "Common"
+
 End Class

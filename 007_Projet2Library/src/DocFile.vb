@@ -444,7 +444,7 @@ Public Class DocFile
     ''' </summary>
     Public Function convertUnZipBytesToZipBytes(blobFile() As Byte, ByRef bZip() As Byte) As Boolean
         Dim oZip As New Projet2LibZip.FileZip(zipLx, zipPwd)
-        oZip.compressBytesFromBytes(zipPwd, blobFile, bZip)
+        oZip.ZipBytesToBytes(zipPwd, blobFile, bZip)
         oZip.Dispose()
         oZip = Nothing
         Return True
@@ -452,7 +452,7 @@ Public Class DocFile
 
     Private Function convertZipBytesToUnZipBytes(bZip() As Byte, ByRef bFile() As Byte) As Boolean
         Dim oZip As New Projet2LibZip.FileZip(zipLx, zipPwd)
-        oZip.unCompressBytesToBytes(zipPwd, bZip, bFile)
+        oZip.UnZipBytesToBytes(zipPwd, bZip, bFile)
         oZip.Dispose()
         oZip = Nothing
         Return True
@@ -461,7 +461,7 @@ Public Class DocFile
     Private Function convertZipBytesToFile(bZip() As Byte, ByVal filename As String) As Boolean
         Dim oZip As New Projet2LibZip.FileZip(zipLx, zipPwd)
         Dim result As Boolean
-        result = oZip.unCompressBytesToFile(zipPwd, bZip, filename)
+        result = oZip.UnZipBytesToFile(zipPwd, bZip, filename)
         oZip.Dispose()
         oZip = Nothing
         Return result
@@ -501,12 +501,12 @@ Public Class DocFile
                         convertUnZipBytesToZipBytes(bpdf, bZipPdf)
                     End If
                 Else
-                    ' errCode -2 from thumbnail rendering shows the file name, then End stops the
+                    ' errCode -2 from thumbnail rendering shows the file name, then Environment.Exit stops the
                     ' whole application at once. No row is inserted and no disposal or Finally
                     ' block runs.
                     If errCode = -2 Then
                         MsgBox("" & docFilename, MsgBoxStyle.OkOnly, "")
-                        End
+                        Environment.Exit(0)
                     End If
                     importState = -2
                 End If
@@ -562,7 +562,7 @@ Public Class DocFile
                 Else
                     If errCode = -2 Then
                         MsgBox("" & docFilename, MsgBoxStyle.OkOnly, "")
-                        End
+                        Environment.Exit(0)
                     End If
                     importState = -2
                 End If
@@ -759,7 +759,7 @@ Public Class DocFile
                 Else
                     If errCode = -2 Then
                         MsgBox("" & docFilename, MsgBoxStyle.OkOnly, "")
-                        End
+                        Environment.Exit(0)
                     End If
                     importState = -2
                 End If
@@ -1047,7 +1047,7 @@ Public Class DocFile
     Public Function getFirstPageJpegBytes(ByRef errCode As Integer, ByVal bFilePdf() As Byte, ByVal ww As Integer, ByVal hh As Integer, ByRef bFirstPageImg() As Byte) As Boolean
         Dim fileImgDoc As ImgDoc
         fileImgDoc = New ImgDoc(Me.GdLn1, Me.GdLn2)
-        fileImgDoc.firstPageToBytes(errCode, bFilePdf, ww, hh, bFirstPageImg)
+        fileImgDoc.getBytesJpeg(errCode, bFilePdf, ww, hh, bFirstPageImg)
         If IsNothing(bFirstPageImg) Then
             fileImgDoc.dispose()
             fileImgDoc = Nothing
@@ -1085,7 +1085,7 @@ Public Class DocFile
     Public Function getFirstPageResized(ByVal bFirstPageImg() As Byte, ByVal ww As Integer, ByVal hh As Integer, ByVal angle As Integer, ByRef img As System.Drawing.Bitmap) As Boolean
         Dim imgDoc As ImgDoc
         imgDoc = New ImgDoc(Me.GdLn1, Me.GdLn2)
-        imgDoc.descriptionWidth(bFirstPageImg, ww, hh, angle, img)
+        imgDoc.resizeImg(bFirstPageImg, ww, hh, angle, img)
         If Not img Is Nothing Then
             imgDoc.dispose()
             imgDoc = Nothing
@@ -1109,7 +1109,7 @@ Public Class DocFile
 
         bFirstPageImg = Nothing
         fileImgDoc = New ImgDoc(Me.GdLn1, Me.GdLn2)
-        fileImgDoc.rotateFileFirstPage(CType(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("firstPageImg"), Byte()), angle, ww, hh, bFirstPageImg)
+        fileImgDoc.rotateImg(CType(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("firstPageImg"), Byte()), angle, ww, hh, bFirstPageImg)
         oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("firstPageImg") = bFirstPageImg
         fileImgDoc.dispose()
         fileImgDoc = Nothing
@@ -1144,7 +1144,7 @@ Public Class DocFile
         convertZipBytesToUnZipBytes(bFileZip, bFile)
         oFile = New ImgDoc(Me.GdLn1, Me.GdLn2)
 
-        oFile.descriptionRotateDoc(bFile, angle, vLabel, vPG, btnStopProcess, bFilePdf)
+        oFile.rotatePdf(bFile, angle, vLabel, vPG, btnStopProcess, bFilePdf)
         oFile.dispose()
         oFile = Nothing
         If IsNothing(bFilePdf) Or Not btnStopProcess.Enabled Then
@@ -1196,7 +1196,7 @@ Public Class DocFile
         convertZipBytesToUnZipBytes(bFileZip, bFile)
         oFile = New ImgDoc(Me.GdLn1, Me.GdLn2)
 
-        oFile.OcrFile(bFile, dictShortName, PathDictionary, vLabel, vPG, btnStopProcess, msg1, tempoOcr, bFilePdf)
+        oFile.getPdfaFromPdf(bFile, dictShortName, PathDictionary, vLabel, vPG, btnStopProcess, msg1, tempoOcr, bFilePdf)
 
         If IsNothing(bFilePdf) Or Not (IsNothing(btnStopProcess) OrElse btnStopProcess.Enabled) Then
             okprocess = False
@@ -1205,7 +1205,7 @@ Public Class DocFile
             ' through McTool.getAscii before it is stored.
             textFile = convertPdfToAscii(bFilePdf)
             bFile = Nothing
-            oFile.recompressPdf(factor, tempoOcrFirstPage, tempoConvert, bFilePdf, bFile)
+            oFile.reducePdf(factor, tempoOcrFirstPage, tempoConvert, bFilePdf, bFile)
 
             convertUnZipBytesToZipBytes(bFile, bFilePdfZip)
             oTool = New McTool()
@@ -1904,7 +1904,7 @@ Public Class DocFile
         If Not IsNothing(notes) AndAlso notes > "" Then
             textToPdfBytes(notes, bNotes)
             If Not IsNothing(bPdf) Then
-                pdf1.appendPdf(bPdf, bNotes, bPdfNotes)
+                pdf1.concatene(bPdf, bNotes, bPdfNotes)
             Else
                 bPdfNotes = bNotes
             End If
@@ -1920,7 +1920,7 @@ Public Class DocFile
     Public Function convertPdfToAscii(ByVal bFile() As Byte) As String
         Dim pdfToText As ImgDoc
         pdfToText = New ImgDoc(Me.GdLn1, Me.GdLn2)
-        convertPdfToAscii = pdfToText.pdfToAscii(bFile)
+        convertPdfToAscii = pdfToText.getPdfText(bFile)
         pdfToText.dispose()
         pdfToText = Nothing
     End Function
@@ -1942,8 +1942,8 @@ Public Class DocFile
         Dim pdf1 As Projet2LibPdf.PdfFile
         pdf1 = New Projet2LibPdf.PdfFile
         img = Nothing
-        pdf1.getBmpFromPdfByte(bFile, img)
-        pdf1.unAllocGhostscriptMemory()
+        pdf1.getImageFromPdf(bFile, img)
+        pdf1.Dispose()
         pdf1 = Nothing
         Return img
     End Function
@@ -1992,7 +1992,7 @@ Public Class DocFile
                 textFile = convertPdfToAscii(bPdf)
             ElseIf errCode = -2 Then
                 MsgBox("" & docFilename, MsgBoxStyle.OkOnly, "")
-                End
+                Environment.Exit(0)
             End If
             ' The update goes ahead even when no PDF or thumbnail was produced, so bPdf and
             ' bFirstPageImg may be Nothing.
@@ -2019,6 +2019,53 @@ Public Class DocFile
         Return okTranspose
     End Function
 
+#End Region
+
+#Region "Conversions through Projet2LibPdf"
+    ' The converters that convertWorker, addNotesToPdf and convertWordToImg call, each handing on
+    ' to the matching CAspose conversion.
+    Private Function convertPptToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertPptToPdf(bFile, bPdf)
+    End Function
+    Private Function convertPresentationToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertPptxToPdf(bFile, bPdf)
+    End Function
+    Private Function convertPptxToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertPptxToPdf(bFile, bPdf)
+    End Function
+    Private Function convertDocToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertWordToPdf(bFile, bPdf)
+    End Function
+    Private Function convertDocxToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertWordToPdf(bFile, bPdf)
+    End Function
+    Private Function convertWordToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertWordToPdf(bFile, bPdf)
+    End Function
+    Private Function convertXlsToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertXlsToPdf(bFile, bPdf)
+    End Function
+    Private Function convertXlsxToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertXlsxToPdf(bFile, bPdf)
+    End Function
+    Private Function convertTextToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertTextToPdf(bFile, bPdf)
+    End Function
+    Private Function convertMailToPdf(ByVal bFile() As Byte, ByVal mailSender As String, ByVal mailRecipient As String, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertMsgToPdf(bFile, mailSender, mailRecipient, bPdf)
+    End Function
+    Private Function convertTbeToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertEmlToPdf(bFile, bPdf)
+    End Function
+    Private Function convertTbpToPdf(ByVal bFile() As Byte, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertMsgToPdf(bFile, sender, recipient, bPdf)
+    End Function
+    Private Function textToPdfBytes(ByVal text As String, ByRef bPdf() As Byte) As Boolean
+        Return Projet2LibPdf.CAspose.ConvertStringToPdf(text, bPdf)
+    End Function
+    Private Function converWordtoImgByte(ByVal bFile() As Byte, ByRef img As System.Drawing.Bitmap) As Boolean
+        Return Projet2LibPdf.CAspose.convertWordBytesToImg(bFile, img)
+    End Function
 #End Region
 
 End Class

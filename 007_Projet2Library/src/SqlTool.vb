@@ -257,9 +257,9 @@ Public Class SqlTool
             ' Table and column names are concatenated, not bound, so they must be valid bare SQL
             ' identifiers. Only the file content is a parameter.
             sb.Append("Update " & DbTableName & " Set " & DbColumnName & " = @BmsTag")
-            ' whereCommand is appended verbatim and must carry its own WHERE keyword, for example
-            ' "WHERE id = 3". An empty whereCommand writes bFile into every row of the table.
-            sb.Append(" " & whereCommand & " ")
+            ' whereCommand is the condition after WHERE, for example "id = 3", as every caller
+            ' passes it.
+            sb.Append(" WHERE " & whereCommand & " ")
 
             vMyCommand = New SQLiteCommand(sb.ToString, myConnection)
             vReturnParam = vMyCommand.CreateParameter()

@@ -34,5 +34,42 @@ Friend Module Resources
             resourceCulture = value
         End Set
     End Property
+    Friend ReadOnly Property calque() As System.Drawing.Bitmap
+        Get
+            Return CType(ResourceManager.GetObject("calque", resourceCulture), System.Drawing.Bitmap)
+        End Get
+    End Property
+
+    Friend ReadOnly Property Painting() As System.Drawing.Bitmap
+        Get
+            Return CType(ResourceManager.GetObject("Painting", resourceCulture), System.Drawing.Bitmap)
+        End Get
+    End Property
+
+    Friend ReadOnly Property Painting1() As System.Drawing.Bitmap
+        Get
+            Return CType(ResourceManager.GetObject("Painting1", resourceCulture), System.Drawing.Bitmap)
+        End Get
+    End Property
+
+    Friend ReadOnly Property pointer() As Byte()
+        Get
+            Return CType(ResourceManager.GetObject("pointer", resourceCulture), Byte())
+        End Get
+    End Property
+
+    Friend NotInheritable Class ResDocument
+        Friend Shared ReadOnly Property TxtWarning() As String
+            Get
+                Return ResourceManager.GetString("TxtWarning", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property TxtDateHHMMSS() As String
+            Get
+                Return ResourceManager.GetString("TxtDateHHMMSS", resourceCulture)
+            End Get
+        End Property
+    End Class
 End Module
 End Namespace

@@ -70,3 +70,13 @@ Friend NotInheritable Class Ⴅ
 
 End Class
 End Namespace
+
+Namespace Global.Ⴈ
+Friend NotInheritable Class Ⴐ
+
+  Friend Shared Function Ⴓ(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Char
+    Return CChar(value)
+  End Function
+
+End Class
+End Namespace

@@ -1,0 +1,42 @@
+''' <summary>
+''' Table and column names of the document versions, for DataDocVer: each column name is its
+''' Col member's name.
+''' </summary>
+Public NotInheritable Class OrmDocVer
+    Public Const TableName As String = "docVer"
+    Public Enum Col
+        IdTDoc
+        IdTDocFile
+        LabelVersion
+        VersionDate
+        VersionNum
+        VerAuteur
+        VerDesc
+        FileName
+    End Enum
+End Class
+
+Public NotInheritable Class OrmDocFile
+    Public Const TableName As String = "docFile"
+    Public Enum Col
+        FirstVerIdTDocFile
+        IdTDoc
+        IdTDocFile
+    End Enum
+End Class
+
+Public NotInheritable Class OrmDocFileVer
+    Public Const TableName As String = "docFileVer"
+    Public Enum Col
+        IdTDocFile
+        IndexDocVer
+    End Enum
+End Class
+
+''' <summary>
+''' Columns of DataDocFileMc's keyword rows that McImporter fills.
+''' </summary>
+Public NotInheritable Class DataColBaseMc
+    Public Const Id As String = DataConst.TB_DOCFILE_ID
+    Public Const TextOri As String = DataConst.TB_CONLIMITVALUE
+End Class
