@@ -77,7 +77,7 @@ Partial Public Class DataSearchMc
 
         Dim stb As New StringBuilder
 
-        If IsNothing(dt.Rows(idDt)(4)) Then Return ""
+        If IsDBNull(dt.Rows(idDt)(4)) Then Return ""
 
         Dim mc As String = CStr(oDataMc.dtMc.Select(cId_DataMc & "=" & dt.Rows(idDt)(4))(0)(cLibelleMc))
         stb.Append(mc)
@@ -114,7 +114,7 @@ Partial Public Class DataSearchMc
             inScope = False
             For i As Integer = 5 To 8
 
-                If Not IsNothing(dt.Rows(idDt)(i)) Then
+                If Not IsDBNull(dt.Rows(idDt)(i)) Then
 
                     inScope = True
 
@@ -210,7 +210,7 @@ Partial Public Class DataSearchMc
 
         ' Columns 4 to 13 hold the criterion's keyword ids.
         For k = 4 To 13
-            If Not IsNothing(rw(k)) Then
+            If Not IsDBNull(rw(k)) Then
                 listFind.Add(CInt(rw(k)))
             End If
         Next

@@ -51,12 +51,13 @@ Public Class SqlTool
         ' Supprimer la Connection ADO.Net - si elle existe - pour le sgbd Sqlite3
         disposeConnection(vcn)
 
-        ' Supprimer le Data Set Adapter
-        If Not (vda Is Nothing) Then
-            vda.Dispose()
-        End If
-
+        ' Supprimer le Data Set Adapter. The field is cleared first: clearing a WithEvents field
+        ' detaches RowUpdated, which a disposed adapter refuses.
+        Dim adapter As SQLiteDataAdapter = vda
         vda = Nothing
+        If Not (adapter Is Nothing) Then
+            adapter.Dispose()
+        End If
 
         ' Supprimer la Transaction
         If Not (vtransaction Is Nothing) Then

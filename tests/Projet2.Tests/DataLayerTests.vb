@@ -1,0 +1,216 @@
+Imports System.Configuration
+Imports System.Data.SQLite
+Imports Projet2Library
+Imports Xunit
+
+' The data layer (007) on a temporary SQLite file; each test creates the tables it needs.
+Public Class DataLayerTests
+    Implements IDisposable
+
+    Private ReadOnly dbFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2-" & Guid.NewGuid().ToString("N") & ".sqlite")
+    Private ReadOnly cs As String
+
+    Public Sub New()
+        cs = "Data Source=" & dbFile & ";Version=3;"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SQLiteConnection.ClearAllPools()
+        If IO.File.Exists(dbFile) Then IO.File.Delete(dbFile)
+    End Sub
+
+    Private Sub Exec(ParamArray sqls() As String)
+        Using cn As New SQLiteConnection(cs)
+            cn.Open()
+            For Each sql As String In sqls
+                Using cmd As New SQLiteCommand(sql, cn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    Private Function Scalar(sql As String) As Object
+        Using cn As New SQLiteConnection(cs)
+            cn.Open()
+            Using cmd As New SQLiteCommand(sql, cn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub DataGenFillsUpdatesAndGetsTheNewRowIdThroughRowUpdated()
+        Exec("CREATE TABLE TypeCo (id INTEGER PRIMARY KEY, Libelle TEXT)", "INSERT INTO TypeCo (Libelle) VALUES ('a')")
+        Dim gen As New DataGen(cs)
+        Dim dt As DataTable = gen.getTable("TypeCo", "SELECT * FROM TypeCo")
+        Assert.Equal(1, dt.Rows.Count)
+        dt.Rows(0)("Libelle") = "changed"
+        Dim added As DataRow = dt.NewRow()
+        added("Libelle") = "b"
+        dt.Rows.Add(added)
+
+        Assert.Equal(1, gen.UpdateChange("TypeCo"))
+
+        Assert.Equal(2L, CLng(added("id")))
+        Assert.Equal("changed", Scalar("SELECT Libelle FROM TypeCo WHERE id = 1"))
+        Assert.Equal("b", Scalar("SELECT Libelle FROM TypeCo WHERE id = 2"))
+        Assert.Equal(3, gen.insert("INSERT INTO TypeCo (Libelle) VALUES ('c')"))
+        gen.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub TransactionRollsBackEverythingOnTheFirstFailure()
+        Exec("CREATE TABLE T (id INTEGER PRIMARY KEY, v TEXT)")
+        Dim gen As New DataGen(cs)
+        gen.getTable("T", "SELECT * FROM T")
+        Dim cmds As New ArrayList From {"INSERT INTO T (v) VALUES ('x')", "INSERT INTO Missing (v) VALUES ('y')"}
+        Assert.Equal(-1, gen.exeInTransaction("T", cmds))
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM T")))
+        Assert.Equal(-1, gen.getInt("SELECT v FROM Missing"))
+        gen.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DocFileContentIsStoredAndReplacedForItsOwnRowOnly()
+        Exec("CREATE TABLE TDocFile (idTDocFile INTEGER PRIMARY KEY, idTDoc INTEGER, NameFile TEXT, creaDate TEXT, updateDate TEXT, idFileType INTEGER, DocFileState INTEGER, DocFileNiv INTEGER, bPdf INTEGER)",
+             "CREATE TABLE TDocImage (idTDocFile INTEGER, Content BLOB)",
+             "CREATE TABLE TDocFilePdf (idTDocFile INTEGER, PdfContent BLOB)")
+        Dim files As New DataDocFile(cs)
+        Dim first As Integer = files.insertDocFile(7, "l'offre.pdf", Now, Now, 10, 0, New Byte() {1, 2, 3}, New Byte() {9})
+        Dim second As Integer = files.insertDocFile(7, "b.pdf", Now, Now, 10, 0, New Byte() {5}, Nothing)
+        Assert.Equal(New Byte() {1, 2, 3}, files.getImage(first))
+        Assert.Equal(New Byte() {9}, files.getDocFilePdf(first))
+
+        Assert.True(files.updateFile(first, Now, New Byte() {4, 4}, New Byte() {8}))
+
+        Assert.Equal(New Byte() {4, 4}, files.getImage(first))
+        Assert.Equal(New Byte() {8}, files.getDocFilePdf(first))
+        Assert.Equal(New Byte() {5}, files.getImage(second))
+        Assert.True(files.getDocFile(first))
+        Assert.Equal("l'offre.pdf", files.dt.Rows(0)("NameFile"))
+        files.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DocClass2FiltersByIdListAndRejectsANonNumericList()
+        Exec("CREATE TABLE tDocClass2 (idTDocClass2 INTEGER PRIMARY KEY, idTDocType INTEGER, idTdocClass1 INTEGER, idTdoctype1 INTEGER)",
+             "INSERT INTO tDocClass2 VALUES (1, 2, 2, 2), (2, 2, 1, 2), (3, 2, 3, 1), (4, 3, 3, 3), (5, 3, 3, 3)")
+        Dim c2 As New DataDocClass2(cs, "dtClass2", "tDocClass2")
+
+        Assert.True(c2.getDocClass2(" 1, 2,3,4"))
+        Assert.Equal(New Long() {1, 4}, c2.dt.Rows.Cast(Of DataRow).Select(Function(r) CLng(r("idTDocClass2"))).ToArray())
+
+        Assert.False(c2.getDocClass2("1) OR (1=1"))
+        Assert.Equal(2, c2.dt.Rows.Count)
+        Assert.True(c2.containsId(4))
+        Assert.Null(c2.getIdDocClass2("2", "x"))
+        c2.dispose()
+    End Sub
+
+    ' Keyword criteria rows: column 4 and the next ones hold keyword ids of DataMc.dtMc.
+    Private Shared Function SearchMcTable() As DataTable
+        Dim dt As New DataTable()
+        For Each name As String In {"id", "id_DBSearch", "IsNext", "Next"}
+            dt.Columns.Add(name, GetType(Integer))
+        Next
+        dt.Columns.Add("id_Mc", GetType(Integer))
+        For i As Integer = 2 To 10
+            dt.Columns.Add("id_Mc" & i, GetType(Integer))
+        Next
+        For Each name As String In {"RelativeProximity", "McOrder", "McRange"}
+            dt.Columns.Add(name, GetType(Integer))
+        Next
+        Return dt
+    End Function
+
+    Private Function Keywords() As DataMc
+        Dim mc As New DataMc(1, cs)
+        mc.dtMc.Rows.Add(0, "alpha")
+        mc.dtMc.Rows.Add(1, "beta")
+        Return mc
+    End Function
+
+    <Fact>
+    Public Sub SearchMcLabelsJoinKeywordsWithTheirLinkWords()
+        Dim search As New DataSearchMc(cs)
+        search.dt = SearchMcTable()
+        Dim r As DataRow = search.dt.Rows.Add(1, 1, 0, 1, 0)
+        search.dt.Rows.Add(2, 1, 0, 0, 1)
+        r("id_Mc2") = 1
+        r("RelativeProximity") = 3
+        Dim mc As DataMc = Keywords()
+
+        Assert.Equal("alpha<span class=""MCnextlineOU"">ET</span>, beta", search.creaLabel(mc, "ET", "OU"))
+        Assert.Equal("<span class=""MCnextlineET"">GROUPE</span>beta<span class=""MCscopeline"">Proximité 3 MC ></span>",
+                     search.creaMcLongLabel(mc, "GROUPE", "OU", "Proximité", 0))
+        search.dt.Rows(1)("IsNext") = 1
+        search.dt.Rows(1)("Next") = 1
+        Assert.Equal("beta<span class=""MCnextlineOU"">GROUPE</span>", search.creaMcShortLabel(mc, "GROUPE", "OU", 1))
+    End Sub
+
+    <Fact>
+    Public Sub SearchMcCountsAGroupOnlyWithinItsProximity()
+        Dim search As New DataSearchMc(cs)
+        search.dt = SearchMcTable()
+        Dim r As DataRow = search.dt.Rows.Add(1, 1, 1, 1, 0)
+        r("id_Mc2") = 1
+        r("McOrder") = 1
+        Dim listMc As New List(Of Integer) From {0, 7, 7, 1}
+        Dim listPos As New List(Of Integer) From {1, 2, 3, 4}
+
+        r("RelativeProximity") = 2
+        Assert.Equal(0, search.getNbOccur(0, listMc, listPos))
+        r("RelativeProximity") = 3
+        Assert.Equal(1, search.getNbOccur(0, listMc, listPos))
+        r("IsNext") = 2
+        Assert.Equal(2, search.getNbOccur(0, listMc, listPos))
+    End Sub
+
+    Private Class TestSettings
+        Inherits ApplicationSettingsBase
+        <UserScopedSetting(), DefaultSettingValue("Documents")>
+        Public Property frmMain_fmPanel1_Text As String
+            Get
+                Return CStr(Me("frmMain_fmPanel1_Text"))
+            End Get
+            Set(value As String)
+                Me("frmMain_fmPanel1_Text") = value
+            End Set
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub SettingsAreReadByFormControlAndPropertyAndAMissingNameGivesNothing()
+        Dim ds As New DataSettings(New TestSettings())
+        Assert.Equal("Documents", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
+        Assert.Null(ds.getSettingsVal("frmMain", "fmPanel9", "Text"))
+        Assert.Equal(1, ds.setDataSettings("frmMain", "fmPanel1", "Text", "Archives"))
+        Assert.Equal("Archives", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
+        Assert.Equal(-1, ds.setDataSettings("frmMain", "fmPanel9", "Text", "x"))
+    End Sub
+
+    <Fact>
+    Public Sub DocFileListRemovesAndReplacesWholeIdsOnly()
+        Dim mc As New DataDocFileMc(cs)
+        mc.listIdTDoc.Append("12,3,45")
+        mc.remDocFromListDoc(2)
+        Assert.Equal("12,3,45", mc.listIdTDoc.ToString())
+        mc.replaceDocFromListDoc(45, 6)
+        Assert.Equal("12,3,6", mc.listIdTDoc.ToString())
+        mc.remDocFromListDoc(3)
+        Assert.Equal("12,6", mc.listIdTDoc.ToString())
+        mc.remDocFromListDoc(12)
+        mc.remDocFromListDoc(6)
+        Assert.Equal("0", mc.listIdTDoc.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub FileTypeComesFromTheExtension()
+        Dim cases As New Dictionary(Of String, Integer) From {{"a.docx", 15}, {"b.ODT", 22}, {"c.msg", 13}, {"d", 12}, {"e.xyz", 0}}
+        For Each c In cases
+            Dim f As New DocFile(cs, "", "", "", "", "C:\in\" & c.Key, "", "fr-FR", "")
+            Assert.Equal(c.Value, f.getFileType())
+        Next
+    End Sub
+End Class
