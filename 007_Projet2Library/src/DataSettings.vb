@@ -14,6 +14,17 @@ Public Class DataSettings
    ''' </summary>
    Dim settings As Object
 
+   ' Form and control parts of the settings that hold the database, version, backup and login
+   ' values (010's MSql reads them through its DataSettings object).
+   Public Const DbgenTdsqlId As String = "DbgenTdsql"
+   Public Const DbgenSettingId As String = "Dbgen"
+   Public Const AppVersionSettingId As String = "AppVersion"
+   Public Const DerniereSauvegardeSettingId As String = "DerniereSauvegarde"
+   Public Const LoginQlmDbId As String = "LoginQlmDb"
+   Public Const SysAdminPwdChangeSettingId As String = "SysAdminPwdChange"
+   Public Const DataBaseNameSettingId As String = "DataBaseName"
+   Public Const CallProcess As String = "CallProcess"
+
    Public Sub New(ByVal vSettings As Object)
 
       settings = vSettings
