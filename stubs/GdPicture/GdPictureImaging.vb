@@ -127,18 +127,18 @@ Namespace GdPicture
         End Function
 
         Public Function GetHorizontalResolution(ByVal id As Integer) As Single
-            Return ImageStore.Get(id).HorizontalResolution
+            Return ImageStore.Dpi(ImageStore.Get(id).HorizontalResolution)
         End Function
 
         Public Function SetHorizontalResolution(ByVal id As Integer, ByVal dpi As Single) As GdPictureStatus
             Dim b = ImageStore.Get(id)
-            b.SetResolution(dpi, b.VerticalResolution)
+            b.SetResolution(dpi, ImageStore.Dpi(b.VerticalResolution))
             Return GdPictureStatus.OK
         End Function
 
         Public Function SetVerticalResolution(ByVal id As Integer, ByVal dpi As Single) As GdPictureStatus
             Dim b = ImageStore.Get(id)
-            b.SetResolution(b.HorizontalResolution, dpi)
+            b.SetResolution(ImageStore.Dpi(b.HorizontalResolution), dpi)
             Return GdPictureStatus.OK
         End Function
 
@@ -179,7 +179,7 @@ Namespace GdPicture
             Dim w = CInt(Math.Abs(b.Width * Math.Cos(rad)) + Math.Abs(b.Height * Math.Sin(rad)))
             Dim h = CInt(Math.Abs(b.Width * Math.Sin(rad)) + Math.Abs(b.Height * Math.Cos(rad)))
             Dim r As New Bitmap(w, h, PixelFormat.Format32bppArgb)
-            r.SetResolution(b.HorizontalResolution, b.VerticalResolution)
+            r.SetResolution(ImageStore.Dpi(b.HorizontalResolution), ImageStore.Dpi(b.VerticalResolution))
             Using g = Graphics.FromImage(r)
                 g.Clear(Color.White)
                 g.TranslateTransform(w / 2.0F, h / 2.0F)
@@ -193,7 +193,7 @@ Namespace GdPicture
             Dim b = ImageStore.Get(id)
             If b Is Nothing OrElse width < 1 OrElse height < 1 Then Return GdPictureStatus.InvalidParameter
             Dim r As New Bitmap(width, height, PixelFormat.Format32bppArgb)
-            r.SetResolution(b.HorizontalResolution, b.VerticalResolution)
+            r.SetResolution(ImageStore.Dpi(b.HorizontalResolution), ImageStore.Dpi(b.VerticalResolution))
             Using g = Graphics.FromImage(r)
                 g.InterpolationMode = mode
                 g.DrawImage(b, 0, 0, width, height)

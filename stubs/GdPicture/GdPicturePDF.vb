@@ -252,7 +252,9 @@ Namespace GdPicture
                     For i As Integer = 0 To w * h - 1
                         px(i * 4 + 2) = raw(i * n) : px(i * 4 + 1) = raw(i * n + (n - 1) \ 2) : px(i * 4) = raw(i * n + n - 1) : px(i * 4 + 3) = 255
                     Next
-                    bmp = ImageStore.FromPixels(px, New Bitmap(w, h))
+                    Using model As New Bitmap(w, h)
+                        bmp = ImageStore.FromPixels(px, model)
+                    End Using
                 End If
                 Dim c = all(number - 1).Corners
                 Dim inches = Math.Sqrt((c(2) - c(0)) ^ 2 + (c(3) - c(1)) ^ 2) / 72

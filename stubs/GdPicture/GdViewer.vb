@@ -229,7 +229,8 @@ Namespace GdPicture
 
         Public Function DisplayPage(ByVal n As Integer) As GdPictureStatus
             If n < 1 OrElse n > PageCount Then Return GdPictureStatus.InvalidParameter
-            Dim changed = n <> page
+            ' Showing the first page of a new document is no change of page.
+            Dim changed = page <> 0 AndAlso n <> page
             page = n
             If changed Then scroll = Point.Empty : rect = Rectangle.Empty
             Invalidate()

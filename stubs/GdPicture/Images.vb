@@ -83,7 +83,7 @@ Namespace GdPicture
 
         Friend Function Copy(ByVal img As Image) As Bitmap
             Dim b As New Bitmap(img.Width, img.Height, PixelFormat.Format32bppArgb)
-            b.SetResolution(If(img.HorizontalResolution > 0, img.HorizontalResolution, 96), If(img.VerticalResolution > 0, img.VerticalResolution, 96))
+            b.SetResolution(Dpi(img.HorizontalResolution), Dpi(img.VerticalResolution))
             Using g = Graphics.FromImage(b)
                 g.DrawImage(img, 0, 0, img.Width, img.Height)
             End Using
@@ -91,9 +91,14 @@ Namespace GdPicture
         End Function
 
         ''' <summary>The page drawn on white, for the formats that have no transparency.</summary>
+        ''' <summary>A resolution, or 96 where the image has none (as libgdiplus leaves new bitmaps).</summary>
+        Friend Function Dpi(ByVal value As Single) As Single
+            Return If(value > 0, value, 96)
+        End Function
+
         Friend Function Opaque(ByVal img As Bitmap) As Bitmap
             Dim b As New Bitmap(img.Width, img.Height, PixelFormat.Format24bppRgb)
-            b.SetResolution(img.HorizontalResolution, img.VerticalResolution)
+            b.SetResolution(Dpi(img.HorizontalResolution), Dpi(img.VerticalResolution))
             Using g = Graphics.FromImage(b)
                 g.Clear(Color.White)
                 g.DrawImage(img, 0, 0, img.Width, img.Height)
@@ -135,8 +140,8 @@ Namespace GdPicture
                 w.Write(strip)
                 If stream.Position Mod 2 = 1 Then w.Write(CByte(0))
                 Dim resPos As Long = stream.Position
-                w.Write(CUInt(Math.Round(page.HorizontalResolution))) : w.Write(CUInt(1))
-                w.Write(CUInt(Math.Round(page.VerticalResolution))) : w.Write(CUInt(1))
+                w.Write(CUInt(Math.Round(Dpi(page.HorizontalResolution)))) : w.Write(CUInt(1))
+                w.Write(CUInt(Math.Round(Dpi(page.VerticalResolution)))) : w.Write(CUInt(1))
                 Dim bpsPos As Long = stream.Position
                 w.Write(New UShort() {8US, 8US, 8US}.SelectMany(Function(v) BitConverter.GetBytes(v)).ToArray())
                 Dim ifdPos As Long = stream.Position
@@ -203,7 +208,7 @@ Namespace GdPicture
         ''' <summary>A new 32-bit bitmap from BGRA bytes, with the resolution of the model.</summary>
         Friend Function FromPixels(ByVal buf() As Byte, ByVal model As Bitmap) As Bitmap
             Dim bmp As New Bitmap(model.Width, model.Height, PixelFormat.Format32bppArgb)
-            bmp.SetResolution(model.HorizontalResolution, model.VerticalResolution)
+            bmp.SetResolution(Dpi(model.HorizontalResolution), Dpi(model.VerticalResolution))
             Dim data = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.WriteOnly, PixelFormat.Format32bppArgb)
             For y As Integer = 0 To bmp.Height - 1
                 Runtime.InteropServices.Marshal.Copy(buf, y * bmp.Width * 4, data.Scan0 + y * data.Stride, bmp.Width * 4)
@@ -215,6 +220,7 @@ Namespace GdPicture
         ''' <summary>An image scaled to fit w x h, centred on a w x h canvas of the given colour.</summary>
         Friend Function Thumbnail(ByVal page As Image, ByVal w As Integer, ByVal h As Integer, ByVal back As Color) As Bitmap
             Dim t As New Bitmap(Math.Max(1, w), Math.Max(1, h), PixelFormat.Format32bppArgb)
+            t.SetResolution(96, 96)
             Dim r As Double = Math.Min(w / page.Width, h / page.Height)
             Dim tw As Integer = Math.Max(1, CInt(page.Width * r)), th As Integer = Math.Max(1, CInt(page.Height * r))
             Using g = Graphics.FromImage(t)
