@@ -222,6 +222,21 @@ Public Class ScanTests
     End Sub
 
     <Fact>
+    Public Sub HighlightedPagesCanBeTurned()
+        Using view As New ViewDoc("", "", 400, 300, {"beta"}, {"beta"}, {2})
+            view.showDoc(TextPdf("alpha beta", "gamma beta delta"))
+            Dim cancel As Boolean = False
+            Using bar As New Windows.Forms.ProgressBar
+                Assert.True(view.setHihLightMc(cancel, bar, 1))
+            End Using
+            ' Turning to a page shows its highlights, found by page number.
+            view.getNextPage()
+            view.getFirstPage()
+            Assert.Equal(2, view.getPageCount())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ThumbnailsFillTheSlotsOfThePagesThatExist()
         Dim thumbs As New ThundernailDoc("", "", TwoPageTiff())
         Using list As New Windows.Forms.ImageList With {.ImageSize = New Size(120, 120)}

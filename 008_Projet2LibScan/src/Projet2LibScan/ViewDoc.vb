@@ -704,7 +704,7 @@ Public Class ViewDoc
             Dim x, y, W_, H_ As Single
             Dim lList() As DataRow
             If ipage <= Me.oGdViewer.PageCount Then
-                lList = Me.dtHighLight.Select("NumPage=" & CStr(ipage))
+                lList = Me.dtHighLight.Select("NumMc='" & CStr(ipage) & "'")
                 Dim inIl As Integer
                 For inIl = 0 To (lList.Length - 1)
                     If Me.oGdViewer.PdfSearchText(CStr(lList(inIl).Item("NumPage")), CInt(lList(inIl).Item("pspWPage")), False) Then
