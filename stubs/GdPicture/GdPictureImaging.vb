@@ -17,6 +17,7 @@ Namespace GdPicture
         Private roi As Rectangle = Rectangle.Empty
         Private ReadOnly device As New ScanFolder()
 
+        ''' <summary>The option 008 sets before writing frames; kept, as every image here keeps its pages anyway.</summary>
         Public Property PreserveFrames As Boolean = True
 
         Public Sub Dispose() Implements IDisposable.Dispose
