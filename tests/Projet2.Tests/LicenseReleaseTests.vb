@@ -2,6 +2,7 @@ Imports AppForms
 Imports QlmLicenseLib
 Imports Xunit
 
+<Collection("Licence keys")>
 Public Class LicenseReleaseTests
     Public Sub New()
         QlmLicense.KeyStorePath = IO.Path.Combine(IO.Path.GetTempPath(), "projet2-tests-" & Guid.NewGuid().ToString("N"), "keys.txt")
