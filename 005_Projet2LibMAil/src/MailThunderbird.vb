@@ -15,7 +15,7 @@ Public Class MailThunderbird
     Public RecDate As DateTime
 
     Private listFileName_ As String()
-    Private w As MailMessage
+    Protected w As MailMessage
 
     Public Sub New(ByVal listFileName As String())
         listFileName_ = listFileName

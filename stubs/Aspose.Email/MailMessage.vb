@@ -61,9 +61,12 @@ Namespace Aspose.Email.Mail
         Public Shared Widening Operator CType(ByVal addresses As String) As MailAddressCollection
             Dim list As New MailAddressCollection()
             If String.IsNullOrWhiteSpace(addresses) Then Return list
-            For Each a As MimeKit.MailboxAddress In MimeKit.InternetAddressList.Parse(addresses.Replace(";", ",")).Mailboxes
-                list.Add(New MailAddress(a.Address, a.Name))
-            Next
+            Dim parsed As MimeKit.InternetAddressList = Nothing
+            If MimeKit.InternetAddressList.TryParse(addresses.Replace(";", ","), parsed) Then
+                list.AddRange(parsed.Mailboxes.Select(Function(a) New MailAddress(a.Address, a.Name)))
+            Else
+                list.Add(New MailAddress(addresses.Trim()))
+            End If
             Return list
         End Operator
 
