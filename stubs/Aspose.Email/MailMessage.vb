@@ -256,7 +256,7 @@ Namespace Aspose.Email.Mail
         Private Function MHtml() As MimeKit.MimeMessage
             Dim sb As New System.Text.StringBuilder("<html><body><p>")
             For Each line As String() In {New String() {"From", If(From Is Nothing, "", From.ToString())}, New String() {"To", [To].ToString()},
-                                          New String() {"Cc", CC.ToString()}, New String() {"Subject", Subject}, New String() {"Date", [Date].ToString()}}
+                                          New String() {"Cc", CC.ToString()}, New String() {"Subject", Subject}, New String() {"Date", [Date].ToLocalTime().ToString()}}
                 sb.Append("<b>").Append(line(0)).Append(":</b> ").Append(WebUtility.HtmlEncode(If(line(1), ""))).Append("<br>")
             Next
             sb.Append("</p>")

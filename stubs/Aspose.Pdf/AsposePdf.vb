@@ -113,9 +113,10 @@ Namespace Aspose.Pdf
                             End Try
                         Next
                         For Each w In page.GetWords()
-                            Dim size As Single = CSng(Math.Max(1, w.BoundingBox.Height) * k)
+                            Dim size As Single = CSng(Math.Max(1, w.Letters(0).PointSize) * k)
                             Using f As New Font("Arial", size, FontStyle.Regular, GraphicsUnit.Pixel)
-                                g.DrawString(w.Text, f, Brushes.Black, CSng(w.BoundingBox.Left * k), CSng((page.Height - w.BoundingBox.Top) * k))
+                                ' Placed on its baseline: the line box of the font starts about one size above it.
+                                g.DrawString(w.Text, f, Brushes.Black, CSng(w.BoundingBox.Left * k), CSng((page.Height - w.Letters(0).StartBaseLine.Y) * k - size))
                             End Using
                         Next
                     End Using
