@@ -17,7 +17,7 @@ Public Class PdfTests
                 g.Clear(Color.SteelBlue)
             End Using
             Dim ms As New MemoryStream()
-            bmp.Save(ms, Imaging.ImageFormat.Png)
+            bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
             Return ms.ToArray()
         End Using
     End Function
