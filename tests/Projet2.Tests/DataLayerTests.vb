@@ -213,4 +213,21 @@ Public Class DataLayerTests
             Assert.Equal(c.Value, f.getFileType())
         Next
     End Sub
+    <Fact>
+    Public Sub DocFileTurnsNotesIntoPdfPagesAndZipsThroughFileZip()
+        Dim key As String = Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("key-for-tests"))
+        Dim f As New DocFile(cs, "", "", key, IO.Path.GetTempPath(), "C:\in\a.pdf", "12345678", "fr-FR", "")
+        Dim notesPdf As Byte() = f.addNotesToPdf(Nothing, "Premiere note")
+        Dim both As Byte() = f.addNotesToPdf(notesPdf, "Seconde note")
+        Dim pdfText As String = f.convertPdfToAscii(both)
+        Assert.Contains("Premiere", pdfText)
+        Assert.Contains("Seconde", pdfText)
+        Assert.Same(notesPdf, f.addNotesToPdf(notesPdf, ""))
+
+        Dim zipped As Byte() = Nothing
+        Dim unzipped As Byte() = Nothing
+        Assert.True(f.convertUnZipBytesToZipBytes(both, zipped))
+        Assert.True(New Projet2LibZip.FileZip(key, "12345678").UnZipBytesToBytes("", zipped, unzipped))
+        Assert.Equal(both, unzipped)
+    End Sub
 End Class
