@@ -3,6 +3,8 @@ Imports System.Data.SQLite
 Imports System.Windows.Forms
 
 Public Class DataDoc
+    ' The document type column that 010's frmDocSearchResult names for the sub-tables.
+    Public Const F_DTYID As String = "DTYID"
 
     Public dt As DataTable
     Public dbTableName As String = DataSearchMc.GetStringC(907187987)

@@ -3,6 +3,17 @@
 ''' constructor; the query methods need them set.
 ''' </summary>
 Public Class DataDocSub
+    ' Table and column names of the document sub-tables that 010's frmDocSearchResult opens.
+    Public Const T_WEBDOCSRV As String = "WEBDOCSRV"
+    Public Const F_WEBDOCSRV As String = "WEBDOCSRV"
+    Public Const T_DOCSRV As String = "DOCSRV"
+    Public Const F_DTYSRVID As String = "DTYSRVID"
+    Public Const F_DOCSRV As String = "DOCSRV"
+    Public Const T_DOCSRVMFIELDS As String = "DOCSRVMFIELDS"
+    Public Const F_MFDTYID As String = "MFDTYID"
+    Public Const F_DOCSRVMFIELDS As String = "DOCSRVMFIELDS"
+    Public Const T_DOCMFIELDS As String = "DOCMFIELDS"
+    Public Const F_DOCMFIELDS As String = "DOCMFIELDS"
     Public dt As DataTable
     Public dbTableName As String
     Private dbTypeColName As String

@@ -1,6 +1,17 @@
 Imports System.Reflection
 
 Public Class DataRsx
+    ' Resource keys of the search result menu that 010's frmDocSearchResult reads on this class.
+    Public Const R_VIEWPDF As String = "VIEWPDF"
+    Public Const R_VIEWFILE As String = "VIEWFILE"
+    Public Const R_VIEWEXCEL As String = "VIEWEXCEL"
+    Public Const R_MOVEDOC As String = "MOVEDOC"
+    Public Const R_VIEWPDFMODEL As String = "VIEWPDFMODEL"
+    Public Const R_VIEWFILEMODEL As String = "VIEWFILEMODEL"
+    Public Const R_VIEWEXCELMODEL As String = "VIEWEXCELMODEL"
+    Public Const R_MOVEMODEL As String = "MOVEMODEL"
+    Public Const R_IMPEXPDOC As String = "IMPEXPDOC"
+    Public Const R_LISTDOC As String = "LISTDOC"
     Private msrm As System.Resources.ResourceManager
     Private baseName As String
     Private assembly As Reflection.Assembly

@@ -6,6 +6,10 @@ Imports System.Windows.Forms
 ''' <remarks>Permet de creation et retourner à la BD et le DataGrid les parametrages d'affichage.
 ''' </remarks>
 Public Class DataTypeParam
+    ' Table and column names of the column layouts that 010's frmDocSearchResult opens.
+    Public Const T_TYPEPARAM As String = "TYPEPARAM"
+    Public Const F_DTYID As String = "DTYID"
+    Public Const F_PARAM As String = "PARAM"
     Public dt As DataTable
     Public dbTableName As String
     Private m_dbParamTypeColName As String

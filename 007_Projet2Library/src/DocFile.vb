@@ -501,9 +501,9 @@ Public Class DocFile
                         convertUnZipBytesToZipBytes(bpdf, bZipPdf)
                     End If
                 Else
-                    ' errCode -2 from thumbnail rendering shows the file name, then Environment.Exit stops the
-                    ' whole application at once. No row is inserted and no disposal or Finally
-                    ' block runs.
+                    ' errCode -2 from thumbnail rendering shows the file name, then Environment.Exit
+                    ' stops the whole application at once. No row is inserted and no disposal or
+                    ' Finally block runs.
                     If errCode = -2 Then
                         MsgBox("" & docFilename, MsgBoxStyle.OkOnly, "")
                         Environment.Exit(0)
