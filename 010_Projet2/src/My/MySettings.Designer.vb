@@ -7,16 +7,43 @@ Namespace My
         
         Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()),MySettings)
         
+#Region "Fonction de sauvegarde automatique My.Settings"
+#If _MyType = "WindowsForms" Then
         Private Shared addedHandler As Boolean
         
         Private Shared addedHandlerLockObject As New Object
         
+        <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Private Shared Sub AutoSaveSettings(ByVal sender As Global.System.Object, ByVal e As Global.System.EventArgs)
+            If My.Application.SaveMySettingsOnExit Then
+                My.Settings.Save()
+            End If
+        End Sub
+#End If
+#End Region
+        
+        Public Shared ReadOnly Property [Default]() As MySettings
+            Get
+#If _MyType = "WindowsForms" Then
+                If Not addedHandler Then
+                    SyncLock addedHandlerLockObject
+                        If Not addedHandler Then
+                            AddHandler My.Application.Shutdown, AddressOf AutoSaveSettings
+                            addedHandler = True
+                        End If
+                    End SyncLock
+                End If
+#End If
+                Return defaultInstance
+            End Get
+        End Property
+        
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("800, 600")>  _
-        Public Property App_Screen_Size() As String
+        Public Property App_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("App_Screen_Size"),String)
+                Return CType(Me("App_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("App_Screen_Size") = value
@@ -26,9 +53,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property App_Screen_Location() As String
+        Public Property App_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("App_Screen_Location"),String)
+                Return CType(Me("App_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("App_Screen_Location") = value
@@ -110,9 +137,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
-        Public Property App_Ocr_ScannerParam() As String
+        Public Property App_Ocr_ScannerParam() As Boolean
             Get
-                Return CType(Me("App_Ocr_ScannerParam"),String)
+                Return CType(Me("App_Ocr_ScannerParam"),Boolean)
             End Get
             Set
                 Me("App_Ocr_ScannerParam") = value
@@ -122,9 +149,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("150")>  _
-        Public Property App_Ocr_Resolution() As String
+        Public Property App_Ocr_Resolution() As Integer
             Get
-                Return CType(Me("App_Ocr_Resolution"),String)
+                Return CType(Me("App_Ocr_Resolution"),Integer)
             End Get
             Set
                 Me("App_Ocr_Resolution") = value
@@ -134,9 +161,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("24")>  _
-        Public Property App_Ocr_BitDepth() As String
+        Public Property App_Ocr_BitDepth() As Integer
             Get
-                Return CType(Me("App_Ocr_BitDepth"),String)
+                Return CType(Me("App_Ocr_BitDepth"),Integer)
             End Get
             Set
                 Me("App_Ocr_BitDepth") = value
@@ -146,9 +173,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("3")>  _
-        Public Property App_Ocr_PixelTypeColor() As String
+        Public Property App_Ocr_PixelTypeColor() As Integer
             Get
-                Return CType(Me("App_Ocr_PixelTypeColor"),String)
+                Return CType(Me("App_Ocr_PixelTypeColor"),Integer)
             End Get
             Set
                 Me("App_Ocr_PixelTypeColor") = value
@@ -254,9 +281,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("666")>  _
-        Public Property frmDocList_Splitter_SplitterDistance() As String
+        Public Property frmDocList_Splitter_SplitterDistance() As Integer
             Get
-                Return CType(Me("frmDocList_Splitter_SplitterDistance"),String)
+                Return CType(Me("frmDocList_Splitter_SplitterDistance"),Integer)
             End Get
             Set
                 Me("frmDocList_Splitter_SplitterDistance") = value
@@ -314,9 +341,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("553")>  _
-        Public Property frmImport_Splitter_SplitterDistance() As String
+        Public Property frmImport_Splitter_SplitterDistance() As Integer
             Get
-                Return CType(Me("frmImport_Splitter_SplitterDistance"),String)
+                Return CType(Me("frmImport_Splitter_SplitterDistance"),Integer)
             End Get
             Set
                 Me("frmImport_Splitter_SplitterDistance") = value
@@ -326,9 +353,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("500")>  _
-        Public Property frmDocSearchResult_Splitter_SplitterDistance() As String
+        Public Property frmDocSearchResult_Splitter_SplitterDistance() As Integer
             Get
-                Return CType(Me("frmDocSearchResult_Splitter_SplitterDistance"),String)
+                Return CType(Me("frmDocSearchResult_Splitter_SplitterDistance"),Integer)
             End Get
             Set
                 Me("frmDocSearchResult_Splitter_SplitterDistance") = value
@@ -338,9 +365,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property frmDocSearchResult_Screen_Location() As String
+        Public Property frmDocSearchResult_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("frmDocSearchResult_Screen_Location"),String)
+                Return CType(Me("frmDocSearchResult_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("frmDocSearchResult_Screen_Location") = value
@@ -350,9 +377,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("800, 600")>  _
-        Public Property frmDocSearchResult_Screen_Size() As String
+        Public Property frmDocSearchResult_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("frmDocSearchResult_Screen_Size"),String)
+                Return CType(Me("frmDocSearchResult_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("frmDocSearchResult_Screen_Size") = value
@@ -362,9 +389,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property frmSearchResult_Screen_Location() As String
+        Public Property frmSearchResult_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("frmSearchResult_Screen_Location"),String)
+                Return CType(Me("frmSearchResult_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("frmSearchResult_Screen_Location") = value
@@ -373,10 +400,10 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("900, 700")>  _
-        Public Property frmSearchResult_Screen_Size() As String
+         Global.System.Configuration.DefaultSettingValueAttribute("800, 600")>  _
+        Public Property frmSearchResult_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("frmSearchResult_Screen_Size"),String)
+                Return CType(Me("frmSearchResult_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("frmSearchResult_Screen_Size") = value
@@ -410,9 +437,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("500")>  _
-        Public Property frmSearchResult_Splitter_SplitterDistance() As String
+        Public Property frmSearchResult_Splitter_SplitterDistance() As Integer
             Get
-                Return CType(Me("frmSearchResult_Splitter_SplitterDistance"),String)
+                Return CType(Me("frmSearchResult_Splitter_SplitterDistance"),Integer)
             End Get
             Set
                 Me("frmSearchResult_Splitter_SplitterDistance") = value
@@ -670,9 +697,9 @@ Namespace My
             "                        <string>opera</string>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                    </ArrayOfString>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                ")>  _
-        Public Property frmImport_SourceWeb_WebBrowsers() As String
+        Public Property frmImport_SourceWeb_WebBrowsers() As Global.System.Collections.Specialized.StringCollection
             Get
-                Return CType(Me("frmImport_SourceWeb_WebBrowsers"),String)
+                Return CType(Me("frmImport_SourceWeb_WebBrowsers"),Global.System.Collections.Specialized.StringCollection)
             End Get
             Set
                 Me("frmImport_SourceWeb_WebBrowsers") = value
@@ -706,9 +733,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
-        Public Property frmLogin_BdChoice_Display() As String
+        Public Property frmLogin_BdChoice_Display() As Boolean
             Get
-                Return CType(Me("frmLogin_BdChoice_Display"),String)
+                Return CType(Me("frmLogin_BdChoice_Display"),Boolean)
             End Get
             Set
                 Me("frmLogin_BdChoice_Display") = value
@@ -718,9 +745,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("200, 100")>  _
-        Public Property DlgSourceWeb_Screen_Size() As String
+        Public Property DlgSourceWeb_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("DlgSourceWeb_Screen_Size"),String)
+                Return CType(Me("DlgSourceWeb_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("DlgSourceWeb_Screen_Size") = value
@@ -730,9 +757,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("100, 100, 255")>  _
-        Public Property App_Ellipse_Backcolor1() As String
+        Public Property App_Ellipse_Backcolor1() As Global.System.Drawing.Color
             Get
-                Return CType(Me("App_Ellipse_Backcolor1"),String)
+                Return CType(Me("App_Ellipse_Backcolor1"),Global.System.Drawing.Color)
             End Get
             Set
                 Me("App_Ellipse_Backcolor1") = value
@@ -742,9 +769,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("White")>  _
-        Public Property App_Ellipse_Backcolor2() As String
+        Public Property App_Ellipse_Backcolor2() As Global.System.Drawing.Color
             Get
-                Return CType(Me("App_Ellipse_Backcolor2"),String)
+                Return CType(Me("App_Ellipse_Backcolor2"),Global.System.Drawing.Color)
             End Get
             Set
                 Me("App_Ellipse_Backcolor2") = value
@@ -754,9 +781,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
-        Public Property dlgSourceScanner_ScanChoice_Display() As String
+        Public Property dlgSourceScanner_ScanChoice_Display() As Boolean
             Get
-                Return CType(Me("dlgSourceScanner_ScanChoice_Display"),String)
+                Return CType(Me("dlgSourceScanner_ScanChoice_Display"),Boolean)
             End Get
             Set
                 Me("dlgSourceScanner_ScanChoice_Display") = value
@@ -784,9 +811,9 @@ Namespace My
             "                        <string>Thunderbird</string>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                    </ArrayOfString>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                ")>  _
-        Public Property App_Mail_EmailClients() As String
+        Public Property App_Mail_EmailClients() As Global.System.Collections.Specialized.StringCollection
             Get
-                Return CType(Me("App_Mail_EmailClients"),String)
+                Return CType(Me("App_Mail_EmailClients"),Global.System.Collections.Specialized.StringCollection)
             End Get
             Set
                 Me("App_Mail_EmailClients") = value
@@ -808,9 +835,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("591, 836")>  _
-        Public Property App_FirstImg_Size() As String
+        Public Property App_FirstImg_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("App_FirstImg_Size"),String)
+                Return CType(Me("App_FirstImg_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("App_FirstImg_Size") = value
@@ -820,9 +847,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property DlgViewDoc_Screen_Size() As String
+        Public Property DlgViewDoc_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("DlgViewDoc_Screen_Size"),String)
+                Return CType(Me("DlgViewDoc_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("DlgViewDoc_Screen_Size") = value
@@ -904,9 +931,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
-        Public Property App_Mail_EmailClientPrefered() As String
+        Public Property App_Mail_EmailClientPrefered() As Integer
             Get
-                Return CType(Me("App_Mail_EmailClientPrefered"),String)
+                Return CType(Me("App_Mail_EmailClientPrefered"),Integer)
             End Get
             Set
                 Me("App_Mail_EmailClientPrefered") = value
@@ -916,9 +943,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property DlgSourceWeb_Screen_Location() As String
+        Public Property DlgSourceWeb_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("DlgSourceWeb_Screen_Location"),String)
+                Return CType(Me("DlgSourceWeb_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("DlgSourceWeb_Screen_Location") = value
@@ -928,9 +955,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
-        Public Property App_First_Run() As String
+        Public Property App_First_Run() As Boolean
             Get
-                Return CType(Me("App_First_Run"),String)
+                Return CType(Me("App_First_Run"),Boolean)
             End Get
             Set
                 Me("App_First_Run") = value
@@ -940,9 +967,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property DlgSourceScanner_Screen_Location() As String
+        Public Property DlgSourceScanner_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("DlgSourceScanner_Screen_Location"),String)
+                Return CType(Me("DlgSourceScanner_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("DlgSourceScanner_Screen_Location") = value
@@ -951,10 +978,10 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("840, 740")>  _
-        Public Property DlgSourceScanner_Screen_Size() As String
+         Global.System.Configuration.DefaultSettingValueAttribute("800, 600")>  _
+        Public Property DlgSourceScanner_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("DlgSourceScanner_Screen_Size"),String)
+                Return CType(Me("DlgSourceScanner_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("DlgSourceScanner_Screen_Size") = value
@@ -964,9 +991,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property DlgViewDoc_Screen_Location() As String
+        Public Property DlgViewDoc_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("DlgViewDoc_Screen_Location"),String)
+                Return CType(Me("DlgViewDoc_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("DlgViewDoc_Screen_Location") = value
@@ -1000,9 +1027,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
-        Public Property App_Mail_EmailType() As String
+        Public Property App_Mail_EmailType() As Integer
             Get
-                Return CType(Me("App_Mail_EmailType"),String)
+                Return CType(Me("App_Mail_EmailType"),Integer)
             End Get
             Set
                 Me("App_Mail_EmailType") = value
@@ -1024,9 +1051,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
-        Public Property App_Mail_ImapPort() As String
+        Public Property App_Mail_ImapPort() As Integer
             Get
-                Return CType(Me("App_Mail_ImapPort"),String)
+                Return CType(Me("App_Mail_ImapPort"),Integer)
             End Get
             Set
                 Me("App_Mail_ImapPort") = value
@@ -1048,9 +1075,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("200")>  _
-        Public Property frmMail_Splitter_SplitterDistance() As String
+        Public Property frmMail_Splitter_SplitterDistance() As Integer
             Get
-                Return CType(Me("frmMail_Splitter_SplitterDistance"),String)
+                Return CType(Me("frmMail_Splitter_SplitterDistance"),Integer)
             End Get
             Set
                 Me("frmMail_Splitter_SplitterDistance") = value
@@ -1060,9 +1087,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1, 255, 1")>  _
-        Public Property App_Color_Trans() As String
+        Public Property App_Color_Trans() As Global.System.Drawing.Color
             Get
-                Return CType(Me("App_Color_Trans"),String)
+                Return CType(Me("App_Color_Trans"),Global.System.Drawing.Color)
             End Get
             Set
                 Me("App_Color_Trans") = value
@@ -1072,9 +1099,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("White")>  _
-        Public Property App_Color_ToolStrip3Label1() As String
+        Public Property App_Color_ToolStrip3Label1() As Global.System.Drawing.Color
             Get
-                Return CType(Me("App_Color_ToolStrip3Label1"),String)
+                Return CType(Me("App_Color_ToolStrip3Label1"),Global.System.Drawing.Color)
             End Get
             Set
                 Me("App_Color_ToolStrip3Label1") = value
@@ -1084,9 +1111,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("100")>  _
-        Public Property App_Screen_Zoom() As String
+        Public Property App_Screen_Zoom() As Integer
             Get
-                Return CType(Me("App_Screen_Zoom"),String)
+                Return CType(Me("App_Screen_Zoom"),Integer)
             End Get
             Set
                 Me("App_Screen_Zoom") = value
@@ -1168,9 +1195,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1")>  _
-        Public Property App_Exch_ExchProtocol() As String
+        Public Property App_Exch_ExchProtocol() As Integer
             Get
-                Return CType(Me("App_Exch_ExchProtocol"),String)
+                Return CType(Me("App_Exch_ExchProtocol"),Integer)
             End Get
             Set
                 Me("App_Exch_ExchProtocol") = value
@@ -1191,10 +1218,10 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("923, 540")>  _
-        Public Property DlgDoc_Screen_Size() As String
+         Global.System.Configuration.DefaultSettingValueAttribute("800, 540")>  _
+        Public Property DlgDoc_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("DlgDoc_Screen_Size"),String)
+                Return CType(Me("DlgDoc_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("DlgDoc_Screen_Size") = value
@@ -1204,9 +1231,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property DlgDoc_Screen_Location() As String
+        Public Property DlgDoc_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("DlgDoc_Screen_Location"),String)
+                Return CType(Me("DlgDoc_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("DlgDoc_Screen_Location") = value
@@ -1216,9 +1243,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property frmArchive_Screen_Location() As String
+        Public Property frmArchive_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("frmArchive_Screen_Location"),String)
+                Return CType(Me("frmArchive_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("frmArchive_Screen_Location") = value
@@ -1240,9 +1267,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
-        Public Property frmDocChoice_UnusedDocTypes_Hide() As String
+        Public Property frmDocChoice_UnusedDocTypes_Hide() As Boolean
             Get
-                Return CType(Me("frmDocChoice_UnusedDocTypes_Hide"),String)
+                Return CType(Me("frmDocChoice_UnusedDocTypes_Hide"),Boolean)
             End Get
             Set
                 Me("frmDocChoice_UnusedDocTypes_Hide") = value
@@ -1264,9 +1291,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("600, 800")>  _
-        Public Property DlgViewDocLight_FileScreen_Size() As String
+        Public Property DlgViewDocLight_FileScreen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("DlgViewDocLight_FileScreen_Size"),String)
+                Return CType(Me("DlgViewDocLight_FileScreen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("DlgViewDocLight_FileScreen_Size") = value
@@ -1276,9 +1303,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
-        Public Property DlgViewDocLight_FileScreen_Locked() As String
+        Public Property DlgViewDocLight_FileScreen_Locked() As Boolean
             Get
-                Return CType(Me("DlgViewDocLight_FileScreen_Locked"),String)
+                Return CType(Me("DlgViewDocLight_FileScreen_Locked"),Boolean)
             End Get
             Set
                 Me("DlgViewDocLight_FileScreen_Locked") = value
@@ -1288,9 +1315,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property DlgViewDocLight_Screen_Location() As String
+        Public Property DlgViewDocLight_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("DlgViewDocLight_Screen_Location"),String)
+                Return CType(Me("DlgViewDocLight_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("DlgViewDocLight_Screen_Location") = value
@@ -1300,9 +1327,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property DlgViewDocLight_Screen_Size() As String
+        Public Property DlgViewDocLight_Screen_Size() As Global.System.Drawing.Size
             Get
-                Return CType(Me("DlgViewDocLight_Screen_Size"),String)
+                Return CType(Me("DlgViewDocLight_Screen_Size"),Global.System.Drawing.Size)
             End Get
             Set
                 Me("DlgViewDocLight_Screen_Size") = value
@@ -1312,9 +1339,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1")>  _
-        Public Property DlgViewDocLight_Screen_Zoom() As String
+        Public Property DlgViewDocLight_Screen_Zoom() As Integer
             Get
-                Return CType(Me("DlgViewDocLight_Screen_Zoom"),String)
+                Return CType(Me("DlgViewDocLight_Screen_Zoom"),Integer)
             End Get
             Set
                 Me("DlgViewDocLight_Screen_Zoom") = value
@@ -1324,9 +1351,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("1")>  _
-        Public Property DlgViewDoc_Screen_Zoom() As String
+        Public Property DlgViewDoc_Screen_Zoom() As Integer
             Get
-                Return CType(Me("DlgViewDoc_Screen_Zoom"),String)
+                Return CType(Me("DlgViewDoc_Screen_Zoom"),Integer)
             End Get
             Set
                 Me("DlgViewDoc_Screen_Zoom") = value
@@ -1353,9 +1380,9 @@ Namespace My
             "                        <string>2010</string>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                    </ArrayOfString>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                ")>  _
-        Public Property App_Exch_Version() As String
+        Public Property App_Exch_Version() As Global.System.Collections.Specialized.StringCollection
             Get
-                Return CType(Me("App_Exch_Version"),String)
+                Return CType(Me("App_Exch_Version"),Global.System.Collections.Specialized.StringCollection)
             End Get
             Set
                 Me("App_Exch_Version") = value
@@ -1365,9 +1392,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property frmImport_Screen_Location() As String
+        Public Property frmImport_Screen_Location() As Global.System.Drawing.Point
             Get
-                Return CType(Me("frmImport_Screen_Location"),String)
+                Return CType(Me("frmImport_Screen_Location"),Global.System.Drawing.Point)
             End Get
             Set
                 Me("frmImport_Screen_Location") = value
@@ -1425,9 +1452,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
-        Public Property App_Ocr_ScanProtocol() As String
+        Public Property App_Ocr_ScanProtocol() As Integer
             Get
-                Return CType(Me("App_Ocr_ScanProtocol"),String)
+                Return CType(Me("App_Ocr_ScanProtocol"),Integer)
             End Get
             Set
                 Me("App_Ocr_ScanProtocol") = value
@@ -1461,9 +1488,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
-        Public Property App_Ocr_WiaFeederOffsetAuto() As String
+        Public Property App_Ocr_WiaFeederOffsetAuto() As Boolean
             Get
-                Return CType(Me("App_Ocr_WiaFeederOffsetAuto"),String)
+                Return CType(Me("App_Ocr_WiaFeederOffsetAuto"),Boolean)
             End Get
             Set
                 Me("App_Ocr_WiaFeederOffsetAuto") = value
@@ -1515,6 +1542,53 @@ Namespace My
             End Get
             Set
                 Me("App_Screen_Type") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Navy")>  _
+        Public Property LabelSelectColor() As Global.System.Drawing.Color
+            Get
+                Return CType(Me("LabelSelectColor"),Global.System.Drawing.Color)
+            End Get
+            Set
+                Me("LabelSelectColor") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("255, 192, 203")>  _
+        Public Property myPinkOne() As Global.System.Drawing.Color
+            Get
+                Return CType(Me("myPinkOne"),Global.System.Drawing.Color)
+            End Get
+            Set
+                Me("myPinkOne") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property myDoc3DLicenseID() As String
+            Get
+                Return CType(Me("myDoc3DLicenseID"),String)
+            End Get
+            Set
+                Me("myDoc3DLicenseID") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public Property App_DataBase_List() As Global.System.Collections.Specialized.StringCollection
+            Get
+                Return CType(Me("App_DataBase_List"),Global.System.Collections.Specialized.StringCollection)
+            End Get
+            Set
+                Me("App_DataBase_List") = value
             End Set
         End Property
         
