@@ -1,7 +1,7 @@
 Namespace My
 <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"), _
  Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
-Friend Module Resources
+Public Module Resources
 
     Private resourceMan As Global.System.Resources.ResourceManager
 
