@@ -51,12 +51,13 @@ Public Class SqlTool
         ' Supprimer la Connection ADO.Net - si elle existe - pour le sgbd Sqlite3
         disposeConnection(vcn)
 
-        ' Supprimer le Data Set Adapter
-        If Not (vda Is Nothing) Then
-            vda.Dispose()
-        End If
-
+        ' Supprimer le Data Set Adapter. The field is cleared first: clearing a WithEvents field
+        ' detaches RowUpdated, which a disposed adapter refuses.
+        Dim adapter As SQLiteDataAdapter = vda
         vda = Nothing
+        If Not (adapter Is Nothing) Then
+            adapter.Dispose()
+        End If
 
         ' Supprimer la Transaction
         If Not (vtransaction Is Nothing) Then
@@ -257,9 +258,9 @@ Public Class SqlTool
             ' Table and column names are concatenated, not bound, so they must be valid bare SQL
             ' identifiers. Only the file content is a parameter.
             sb.Append("Update " & DbTableName & " Set " & DbColumnName & " = @BmsTag")
-            ' whereCommand is appended verbatim and must carry its own WHERE keyword, for example
-            ' "WHERE id = 3". An empty whereCommand writes bFile into every row of the table.
-            sb.Append(" " & whereCommand & " ")
+            ' whereCommand is the condition after WHERE, for example "id = 3", as every caller
+            ' passes it.
+            sb.Append(" WHERE " & whereCommand & " ")
 
             vMyCommand = New SQLiteCommand(sb.ToString, myConnection)
             vReturnParam = vMyCommand.CreateParameter()
