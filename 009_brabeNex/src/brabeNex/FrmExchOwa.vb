@@ -76,6 +76,9 @@ Public Class frmExchOwa
     Private Sub frmExchOwa_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim ls As String
 
+        ' Mono raises Shown even when Load closed the window after a failed connection.
+        If Not chdone Then Exit Sub
+
         ' DoEvents lets the form paint before the folder tree is filled from the server.
         Application.DoEvents()
         ApplicationHelpers.LoadFolders(exchOwa, Me.FolderTree, 996, 992)

@@ -325,6 +325,9 @@ Namespace brabeNex
 
             Dim szFile As String
 
+            ' Mono raises Shown even when Load closed the window after a failed login.
+            If Not bIsReadyForFilter Then Exit Sub
+
             Application.DoEvents()
 
             TaggedTextCell.LoadFolders(iMail, tv1, 941, 930)
