@@ -443,3 +443,13 @@ Public Class CPanelRnd
 
 
 End Class
+
+''' <summary>Corners of a CPanelRnd that are rounded (bit flags, tested with And).</summary>
+<Flags()> Public Enum CornerCurveMode
+    None = 0
+    TopLeft = 1
+    TopRight = 2
+    BottomLeft = 4
+    BottomRight = 8
+    All = TopLeft Or TopRight Or BottomLeft Or BottomRight
+End Enum
