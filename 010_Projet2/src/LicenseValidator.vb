@@ -1,0 +1,14 @@
+''' <summary>The licence helper 010 names LicenseValidator: CValQ (011), with the two members under the names 010 calls.</summary>
+Public Class LicenseValidator
+    Inherits Projet2LibUtil.CValQ
+
+    Public ReadOnly Property QlmLicense() As QlmLicenseLib.QlmLicense
+        Get
+            Return QlmL
+        End Get
+    End Property
+
+    Public Function ValidateLicenseAtStartup(ByVal computerID As String, ByRef needsActivation As Boolean, ByRef message As String) As Boolean
+        Return vlasu(computerID, needsActivation, message)
+    End Function
+End Class
