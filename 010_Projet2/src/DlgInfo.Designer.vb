@@ -43,7 +43,7 @@ Partial Class DlgInfo
         '
         Me.btnOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnOk.BackColor = System.Drawing.Color.White
-        Me.btnOk.FlatAppearance.BorderColor = System.Drawing.Color.Transparent
+        Me.btnOk.FlatAppearance.BorderColor = System.Drawing.Color.Empty
         Me.btnOk.Font = New System.Drawing.Font("Comic Sans MS", 8.25!)
         Me.btnOk.ForeColor = System.Drawing.Color.Black
         Me.btnOk.ImeMode = System.Windows.Forms.ImeMode.NoControl

@@ -38,7 +38,7 @@ Partial Class frmLic
         resources.ApplyResources(Me.btnCancel, "btnCancel")
         Me.btnCancel.BackColor = System.Drawing.Color.Transparent
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnCancel.FlatAppearance.BorderColor = System.Drawing.Color.Transparent
+        Me.btnCancel.FlatAppearance.BorderColor = System.Drawing.Color.Empty
         Me.btnCancel.ForeColor = System.Drawing.Color.White
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.UseVisualStyleBackColor = False
@@ -47,7 +47,7 @@ Partial Class frmLic
         '
         resources.ApplyResources(Me.btnOK, "btnOK")
         Me.btnOK.BackColor = System.Drawing.Color.Transparent
-        Me.btnOK.FlatAppearance.BorderColor = System.Drawing.Color.Transparent
+        Me.btnOK.FlatAppearance.BorderColor = System.Drawing.Color.Empty
         Me.btnOK.ForeColor = System.Drawing.Color.White
         Me.btnOK.Name = "btnOK"
         Me.btnOK.UseVisualStyleBackColor = False
