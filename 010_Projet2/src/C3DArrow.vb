@@ -85,4 +85,9 @@ Public Class C3DArrow
         selected = False
     End Sub
 
+
+    ' Proxy (key1 Xor key2 = 42): loads a new database-information object.
+    Friend Shared Sub InitDbGen(ByVal oDataDbGen As Projet2Library.DataDbGen, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataDbGen.getDbGen()
+    End Sub
 End Class

@@ -45,7 +45,7 @@ Public Class CDgrGen
         Dim labelName As String = Nothing
         Dim display As Integer
         Dim valueParam As String
-        oDataTypeParam = New DataTypeParam(CStr(MData.oDataSettings.getDataSettings(My.Settings.dbTable, "docFileParam", My.Settings.dbDocParamType)), m_dbParamTableName, m_dbParamTypeColName, m_dsParamTableName)
+        oDataTypeParam = New DataTypeParam(CStr(MData.oDataSettings.getSettingsVal(My.Settings.dbTable, "docFileParam", My.Settings.dbDocParamType)), m_dbParamTableName, m_dbParamTypeColName, m_dsParamTableName)
         ' Stored parameters for this type are reused and flagged for saving on close. Otherwise
         ' type 0 is copied as a template. If neither exists, defaults are built from the current
         ' columns.
@@ -92,7 +92,7 @@ Public Class CDgrGen
         Dim res As String
         Dim r As Boolean = False
 
-        res = oDataRsx.read(dbTable & "docFileParam" & dbColumn)
+        res = oDataRsx.GetDataRsx(dbTable & "docFileParam" & dbColumn)
 
         ' With no entry, the method returns False and the ByRef arguments keep the values the
         ' caller passed.
@@ -386,4 +386,14 @@ nodefined:
 
 #End Region
 
+
+    ' Proxy (key1 Xor key2 = 36): the name of a file without its folder.
+    Friend Shared Function Ⴀ(ByVal path As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return System.IO.Path.GetFileName(path)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 40): repaints a form.
+    Friend Shared Sub Ⴄ(ByVal form As Form, ByVal key1 As Integer, ByVal key2 As Integer)
+        form.Refresh()
+    End Sub
 End Class

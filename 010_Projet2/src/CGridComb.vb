@@ -106,4 +106,9 @@ Partial Public Class CGridComb
         Me.calculSommetsFaces(valpha, offsetX)
     End Sub
 
+
+    ' Proxy (key1 Xor key2 = 64): an integer as text.
+    Friend Shared Function Ⴐ(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return CStr(value)
+    End Function
 End Class

@@ -172,4 +172,9 @@ Public Class CSearchHeader : Implements IDisposable
 
 #End Region
 
+
+    ' Proxy (key1 Xor key2 = 121): the value of a grid cell.
+    Friend Shared Function Ⴓ(ByVal cell As DataGridViewCell, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return cell.Value
+    End Function
 End Class

@@ -470,4 +470,28 @@ Public Class CSearchTComb
         Return retvalue
     End Function
 
+
+    ' Proxy: sets a switch of a file dialog (key1 Xor key2 = 67 Multiselect, 68 CheckFileExists).
+    Friend Shared Sub Ⴀ(ByVal dlg As OpenFileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        If (key1 Xor key2) = 67 Then
+            dlg.Multiselect = value
+        Else
+            dlg.CheckFileExists = value
+        End If
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 116): the item of a list at an index.
+    Friend Shared Function Ⴍ(ByVal list As ArrayList, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return list(index)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 29): sets the window style of a process to start.
+    Friend Shared Sub ႭႥ(ByVal info As ProcessStartInfo, ByVal style As ProcessWindowStyle, ByVal key1 As Integer, ByVal key2 As Integer)
+        info.WindowStyle = style
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 5): removes the searches' keywords that no file holds any more.
+    Friend Shared Function PurgeSearchMc(ByVal oDataSearch As Projet2Library.DataSearch, ByVal oDataMc As Projet2Library.DataMc, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return oDataSearch.purgeMc(oDataMc)
+    End Function
 End Class

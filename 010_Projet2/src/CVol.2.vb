@@ -168,4 +168,91 @@ Partial Public Class CVol
     End Function
 #End Region
 
+#Region "Hidden strings and named constants"
+
+    ' The string is hidden in the first commit and is not decoded here.
+    Public Shared Function Ⴈ(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' The string is hidden in the first commit and is not decoded here.
+    Public Shared Function Ⴃ(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' The string is hidden in the first commit and is not decoded here.
+    Public Shared Function GetString1(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' The string is hidden in the first commit and is not decoded here.
+    Public Shared Function GetString2(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ' Named stand-ins for lost constants (DlgBdChoice): settings section, key and property of the
+    ' database list, no path chosen yet, the first-start message.
+    Public Const constDbSettings As String = "App"
+    Public Const defaultConnectFields As String = "List"
+    Public Const constFileToScan As String = "Database"
+    Public Const constDbDispVisu As String = "frmLogin"
+    Public Const constDBPath As String = ""
+    Public Const constMyDoc3dDBFilename As String = ""
+    Public Const constFirstTime As String = "FirstTime"
+
+    ' Named stand-ins for lost constants (DlgDoc): control property names, the document row's
+    ' column names, its settings keys and its message keys.
+    Public Const IPROP_TEXT As String = "Text"
+    Public Const IPROP_VALUE As String = "Value"
+    Public Const IPROP_SELECTEDVALUE As String = "SelectedValue"
+    Public Const ICTRL_LABEL As String = "Label"
+    Public Const IMIDT_DOCDATE1 As String = "Value"
+    Public Const IMIDT_DOCCHANGEDATE As String = "Value"
+    Public Const INUM_ID As String = "id"
+    Public Const ILABEL As String = "label"
+    Public Const IENTITY_TYPE As String = "idTEntityDocType"
+    Public Const IENTITY As String = "idTEntityDoc"
+    Public Const ICONTACT As String = "idTContactDoc"
+    Public Const ID_TYPE_DOC As String = "idTDocType"
+    Public Const ITYPE_DOCCLASS1 As String = "idTDocClass1"
+    Public Const IDOC_CLASS2 As String = "idTDocClass2"
+    Public Const IDOC_CLASS_SUB1 As String = "idTDocSubType1"
+    Public Const IDOC_CLASS_SUB2 As String = "idTDocSubType2"
+    Public Const IDOC_CLASS_SUB3 As String = "idTDocSubType3"
+    Public Const IDOC_CLASS_SUB4 As String = "idTDocSubType4"
+    Public Const ITYPE_DOCTERMDATE As String = "termDate"
+    Public Const ITYPE_DOCDATE1 As String = "date1"
+    Public Const ITYPE_DOCDATE2 As String = "date2"
+    Public Const INUM_ID_DOC As String = "idDoc"
+    Public Const INUM_REAL1 As String = "numReal1"
+    Public Const INUM_REAL2 As String = "numReal2"
+    Public Const INUM_REAL3 As String = "numReal3"
+    Public Const INUM_MOBILE As String = "mobile"
+    Public Const IDOC_URL As String = "url"
+    Public Const IDOC_TEXT1 As String = "notes"
+    Public Const IDOC_DATE1 As String = "creaDate"
+    Public Const IMIDOC_DATE1 As String = IDOC_DATE1
+    Public Const IDOC_CHANGEDATE As String = "majDate"
+    Public Const IMIDOC_CHANGEDATE As String = IDOC_CHANGEDATE
+    Public Const IDT_DOC_TEXT1 As String = "text1"
+    Public Const IDT_DOC_TEXT2 As String = "text2"
+    Public Const ITYPE_DOCLIST1 As String = "text3"
+    Public Const IDT_DOCUMENT As String = "DlgDoc"
+    Public Const IDIALOG_POSITION As String = "Dialog"
+    Public Const IPROFDIALOG_POSITION As String = "Location"
+    Public Const DEFAULT_PROFDIALOG_POSITION As String = "Location"
+    Public Const DIT_PROFDIALOG_SIZE As String = "Dialog"
+    Public Const IPROFDIALOG_SIZE As String = "Size"
+    Public Const IQ_DATE_TITLE As String = "DlgDoc_DateTitle"
+    Public Const IQ_DATE_MSG As String = "DlgDoc_DateMsg"
+    Public Const IERR_DATE As String = "DlgDoc_ErrDate"
+    Public Const IERR_DATE_ORDER As String = "DlgDoc_ErrDateOrder"
+    Public Const IERR_ID_LENGTH As String = "DlgDoc_ErrIdLength"
+    Public Const IERR_MOBILE_LENGTH As String = "DlgDoc_ErrMobileLength"
+    Public Const IERR_URL_LENGTH As String = "DlgDoc_ErrUrlLength"
+    Public Const IMC_V As String = "DlgDoc_ErrCreaDate"
+    Public Const IMC_OK As String = "DlgDoc_ErrMajDate"
+
+#End Region
+
 End Class

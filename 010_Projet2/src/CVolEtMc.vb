@@ -134,4 +134,9 @@ Public Class CVolEtMc
         origine3D.z = initial3dZ
     End Sub
 
+
+    ' Proxy (key1 Xor key2 = 61): the path of a special folder.
+    Friend Shared Function Ⴓ(ByVal folder As Environment.SpecialFolder, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return Environment.GetFolderPath(folder)
+    End Function
 End Class

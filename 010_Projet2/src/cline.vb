@@ -1,5 +1,10 @@
 Public Class CMcTrouv
     Public NbMaxMc As Integer
+
+    ' Proxy (key1 Xor key2 = 99): sets the title of a form.
+    Friend Shared Sub Ⴄ(ByVal form As Form, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        form.Text = text
+    End Sub
 End Class
 
 Public Class CDocFileTrouv
@@ -40,4 +45,9 @@ Public Class CDocFileTrouv
         End If
     End Function
 
+
+    ' Proxy (key1 Xor key2 = 109): sets the result of a dialog.
+    Friend Shared Sub Ⴅ(ByVal form As Form, ByVal result As DialogResult, ByVal key1 As Integer, ByVal key2 As Integer)
+        form.DialogResult = result
+    End Sub
 End Class

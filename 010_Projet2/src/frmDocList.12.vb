@@ -14,7 +14,7 @@ Partial Public Class frmDocList
     Inherits System.Windows.Forms.Form
 
     Private Sub bw_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
-        dlgi = New dlgInfoProgress(2, Me.oDataRsx.getMessage("wait"), Me.oDataRsx.getMessage("s1509_#00003"))
+        dlgi = New dlgInfoProgress(2, Me.oDataRsx.GetDataRsx("wait"), Me.oDataRsx.GetDataRsx("s1509_#00003"))
         dlgi.Height = 150
         dlgi.btnOk.Text = "Arrêter"
         dlgi.StartPosition = FormStartPosition.Manual
@@ -77,7 +77,7 @@ Partial Public Class frmDocList
     End Sub
 
     Private Sub DataGridView1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles oCDgeGen.DataError
-        Me.oDlgQuestion = New DlgQuestion(Me.oDataRsx.getMessage("query"), Me.oDataRsx.getMessage("s909_#00002"), False)
+        Me.oDlgQuestion = New DlgQuestion(Me.oDataRsx.GetDataRsx("query"), Me.oDataRsx.GetDataRsx("s909_#00002"), False)
         Me.oDlgQuestion.StartPosition = FormStartPosition.CenterScreen
         Me.oDlgQuestion.ShowDialog()
         ' The grid's own exception is suppressed because the application is closed right after the
@@ -85,5 +85,15 @@ Partial Public Class frmDocList
         e.ThrowException = False
         Application.Exit()
         Exit Sub
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 55): closes a file being written.
+    Friend Shared Sub ႥႣ(ByVal writer As System.IO.StreamWriter, ByVal key1 As Integer, ByVal key2 As Integer)
+        writer.Close()
+    End Sub
+
+    ''' <summary>Called once by MData's module constructor before any data is read; nothing of the
+    ''' list needs setting up that early.</summary>
+    Public Shared Sub Initialize()
     End Sub
 End Class

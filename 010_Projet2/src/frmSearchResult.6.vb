@@ -253,7 +253,7 @@ Partial Public Class frmSearchResult
             isOk = False
         End If
         If isOk Then
-            Dim oDocFile As New DocFile(CStr(MData.oDataSettings.GetDataColDisplay(oDataRsx.GetDataRsx(1709634523), oDataRsx.GetDataRsx(1378148928), oDataRsx.GetDataRsx(512233619))), GdLicense, GdLicenseTessera, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.GetDataColDisplay(oDataRsx.GetDataRsx(303915106), oDataRsx.GetDataRsx(1062258338), oDataRsx.GetDataRsx(63152631))))
+            Dim oDocFile As New DocFile(CStr(MData.oDataSettings.getSettingsVal(oDataRsx.GetDataRsx(1709634523), oDataRsx.GetDataRsx(1378148928), oDataRsx.GetDataRsx(512233619))), GdLicense, GdLicenseTessera, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal(oDataRsx.GetDataRsx(303915106), oDataRsx.GetDataRsx(1062258338), oDataRsx.GetDataRsx(63152631))))
             oDocFile.getFirstPageResized(MData.bFirstPage, firstImgSize.Width, firstImgSize.Height, pb2.Image)
             pb2.Refresh()
             oDocFile.dispose()
@@ -285,5 +285,10 @@ Partial Public Class frmSearchResult
         If Me.splitterEvtEnable Then
             initGraphiques()
         End If
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 99): stores a setting.
+    Friend Shared Sub Ⴅ(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataSettings.setDataSettings(formName, controlName, propertyName, value)
     End Sub
 End Class
