@@ -550,4 +550,9 @@ Public Class DlgListeChoix
         Me.BtnRem.Left = Dgr1.Width + 15
     End Sub
 
+
+    ' Proxy (key1 Xor key2 = 127): the row at an index.
+    Friend Shared Function Ⴃ(ByVal rows As DataGridViewRowCollection, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRow
+        Return rows(index)
+    End Function
 End Class

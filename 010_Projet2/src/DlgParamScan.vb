@@ -484,4 +484,9 @@ Partial Public Class DlgParamScan
 
     End Sub
 
+
+    ' Proxy (key1 Xor key2 = 71): copies a document choice into another.
+    Friend Shared Sub Ⴈ(ByVal target As DocChoice, ByVal source As DocChoice, ByVal key1 As Integer, ByVal key2 As Integer)
+        target.copyFrom(source)
+    End Sub
 End Class

@@ -112,4 +112,9 @@ Public Class DlgRotateView
         PictureBox1.Refresh()
     End Sub
 
+
+    ' Proxy (key1 Xor key2 = 27): a = b, compared as Visual Basic compares objects.
+    Friend Shared Function Ⴅ(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(a, b, textCompare)
+    End Function
 End Class

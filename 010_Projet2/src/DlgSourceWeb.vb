@@ -332,4 +332,9 @@ Public Class DlgSourceWeb
         ' The bounds are set first so that setNewSize works with the new size.
         Me.oViewDoc.setNewSize()
     End Sub
+
+    ' Proxy (key1 Xor key2 = 41): the type of a type handle.
+    Friend Shared Function Ⴄ(ByVal handle As RuntimeTypeHandle, ByVal key1 As Integer, ByVal key2 As Integer) As Type
+        Return Type.GetTypeFromHandle(handle)
+    End Function
 End Class

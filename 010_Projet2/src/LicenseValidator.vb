@@ -11,4 +11,9 @@ Public Class LicenseValidator
     Public Function ValidateLicenseAtStartup(ByVal computerID As String, ByRef needsActivation As Boolean, ByRef message As String) As Boolean
         Return vlasu(computerID, needsActivation, message)
     End Function
+
+    ' Proxy (key1 Xor key2 = 28): the cells of a grid row.
+    Friend Shared Function Ⴓ(ByVal row As DataGridViewRow, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewCellCollection
+        Return row.Cells
+    End Function
 End Class

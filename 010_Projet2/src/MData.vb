@@ -521,3 +521,11 @@ Module MData
     End Sub
 #End Region
 End Module
+
+    ' Proxy: key1 Xor key2 = 46 subtracts b from a, 45 joins a and b as text.
+    Friend Function Ⴅ(ByVal a As Object, ByVal b As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        If (key1 Xor key2) = 46 Then
+            Return Microsoft.VisualBasic.CompilerServices.Operators.SubtractObject(a, b)
+        End If
+        Return Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(a, b)
+    End Function

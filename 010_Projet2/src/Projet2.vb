@@ -35,4 +35,9 @@ Public Class MyRenderer
     End Sub
 
 
+
+    ' Proxy (key1 Xor key2 = 63): the value of a boxed object.
+    Friend Shared Function Ⴓ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(value)
+    End Function
 End Class

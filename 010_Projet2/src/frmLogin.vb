@@ -478,4 +478,9 @@ Partial Public Class frmLogin
 
     End Function
 
+
+    ' Proxy (key1 Xor key2 = 100): whether a check box is checked.
+    Friend Shared Function Ⴅ(ByVal box As CheckBox, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return box.Checked
+    End Function
 End Class

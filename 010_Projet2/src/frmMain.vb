@@ -390,4 +390,9 @@ Public Class frmMain
         CmssettingsParametrageLabel.Text = oDataRsx.GetDataRsx(My.Resources.Resources.Coordoonnate_frmMainCmssettingsParametrageLabel_Text)
         CmssettingsParametragePanel.Text = oDataRsx.GetDataRsx(My.Resources.Resources.Coordoonnate_frmMainCmssettingsParametragePanel_Text)
     End Sub
+
+    ' Proxy (key1 Xor key2 = 42): late-bound read of a member of an object.
+    Friend Shared Function Ⴗ(ByVal instance As Object, ByVal type As Type, ByVal memberName As String, ByVal arguments As Object(), ByVal argumentNames As String(), ByVal typeArguments As Type(), ByVal copyBack As Boolean(), ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateGet(instance, type, memberName, arguments, argumentNames, typeArguments, copyBack)
+    End Function
 End Class

@@ -1340,4 +1340,9 @@ Friend NotInheritable Class frmSettings
             Me("frmSearch_frmSearch_Text") = value
         End Set
     End Property
+
+    ' Proxy (key1 Xor key2 = 35): an object converted to the given type.
+    Friend Shared Function Ⴍ(ByVal value As Object, ByVal targetType As Type, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return Microsoft.VisualBasic.CompilerServices.Conversions.ChangeType(value, targetType)
+    End Function
 End Class
