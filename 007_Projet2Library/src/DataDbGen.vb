@@ -278,6 +278,16 @@ Public Class DataDbGen
 		End Try
 	End Function
 
+	''' <summary>
+	''' Applies the schema script shipped beside the program (Base\schema.sql) to the database:
+	''' its statements create only the tables that are missing. False when the script is missing
+	''' or fails, e.g. on a file that is not a SQLite database.
+	''' </summary>
+	Public Function CreateDb() As Boolean
+		Dim script As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Base", "schema.sql")
+		Return IO.File.Exists(script) AndAlso dbGen.update(IO.File.ReadAllText(script)) >= 0
+	End Function
+
 	Public Function UpdateChange() As Integer
 		Return dbGen.UpdateChange(tableName)
 	End Function

@@ -1,0 +1,122 @@
+Imports System.Data.SQLite
+Imports Projet2Library
+Imports Xunit
+
+' The schema shipped with 010 (Base\schema.sql beside the program, applied by DataDbGen.CreateDb)
+' on a copy of the empty template database (Base\myDoc3D.sqlite).
+Public Class DatabaseTests
+    Implements IDisposable
+
+    Private ReadOnly dbFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2db-" & Guid.NewGuid().ToString("N") & ".sqlite")
+    Private ReadOnly cs As String = "Data Source=" & dbFile & ";Version=3;"
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SQLiteConnection.ClearAllPools()
+        If IO.File.Exists(dbFile) Then IO.File.Delete(dbFile)
+    End Sub
+
+    ''' <summary>
+    ''' A new database: the template copied as DlgBdNew copies it, then the schema applied.
+    ''' </summary>
+    Friend Shared Function NewDatabase(file As String) As String
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Base", "myDoc3D.sqlite"), file, True)
+        Dim cs As String = "Data Source=" & file & ";Version=3;"
+        Dim gen As New DataDbGen(cs)
+        Assert.True(gen.CreateDb())
+        gen.dispose()
+        Return cs
+    End Function
+
+    <Fact>
+    Public Sub ANewDatabaseHoldsTheTablesTheDataLayerReads()
+        NewDatabase(dbFile)
+        Dim tool As New SqlTool(cs)
+        For Each table As String In {"TDoc", "TDocFile", "TDocImage", "TDocFilePdf", "TMcFile",
+                                     "TDocClass1", "TDocClass2", "doc_type", "doc_typesub", "x_doc_type_f", "v_doc_count",
+                                     "typeEntite", "entite", "ContactDoc", "LinksContacts", "EntityDoc", "TDocTypeParam",
+                                     "TYPEPARAM", "DOC", "DOCTYPE", "CONTACT", "docFileTemp", "docFileMain", "mail",
+                                     "puDocument", "tintegrationpu", "docVer", "docFile", "docFileVer", "t_docfile"}
+            Assert.Equal(0L, CLng(tool.getDataObj("SELECT COUNT(*) FROM " & table)))
+        Next
+        tool.dispose()
+
+        ' The one counter row DataDbGen reads, and the version the upgrade ladder starts from.
+        Dim dbGen As New DataDbGen(cs)
+        dbGen.getDbGen()
+        Assert.Equal(0, dbGen.getNbTDocRows())
+        Assert.True(dbGen.setLastDateDatabase("dateArchive", New Date(2024, 5, 1)))
+        dbGen.getDbGen()
+        Assert.Equal(New Date(2024, 5, 1), dbGen.getLastDateDatabase("dateArchive"))
+        dbGen.dispose()
+        Dim upd As New DataBaseUpdate(cs)
+        Dim v1, v2 As Integer
+        Dim comment As String = Nothing
+        Assert.True(upd.getVersion(v1, v2, comment))
+        Assert.Equal(31, v2)
+        upd.dispose()
+
+        ' Applying the schema again keeps what is there.
+        Dim again As New DataDbGen(cs)
+        Assert.True(again.CreateDb())
+        again.getDbGen()
+        Assert.Equal(1, again.dt.Rows.Count)
+        again.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DocClassesReadAndWriteRows()
+        NewDatabase(dbFile)
+        Dim c1 As New DataDocClass1(cs, "dc1", "TDocClass1")
+        Assert.True(c1.getDocClass1())
+        Dim r As DataRow = c1.dt.NewRow()
+        r("idTDocType") = 3
+        r("libelle") = "Factures"
+        c1.dt.Rows.Add(r)
+        Assert.True(c1.UpdateChange() >= 0)
+        c1.getDocClass1()
+        Assert.Equal("Factures", c1.dt.Rows(0)("libelle"))
+        Assert.True(c1.containsId(c1.dt.Rows(0)("id")))
+        c1.dispose()
+
+        Dim c2 As New DataDocClass2(cs, "dc2", "TDocClass2")
+        Assert.True(c2.getDocClass2(3))
+        r = c2.dt.NewRow()
+        r("idTDocType") = 3
+        r("idTDocClass1") = 7
+        r("libelle") = "2024"
+        c2.dt.Rows.Add(r)
+        Assert.True(c2.UpdateChange() >= 0)
+        Assert.True(c2.getDocClass2(3, 7))
+        Assert.Equal(1, c2.dt.Rows.Count)
+        Assert.True(c2.getDocClass2(3, 8))
+        Assert.Equal(0, c2.dt.Rows.Count)
+        c2.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub TypeParamFallsBackToTheSharedColumnsOfType0()
+        NewDatabase(dbFile)
+        Dim tp As New DataTypeParam(cs, "TDocTypeParam", "TypeParam", "tp")
+        Assert.False(tp.getDataTypeParam(1, 0))
+        Assert.True(tp.addRow("TypeParam", "0", "NameFile", "Nom", 0, 120, 1, "String"))
+        Assert.True(tp.UpdateChange() >= 0)
+        tp.dispose()
+
+        tp = New DataTypeParam(cs, "TDocTypeParam", "TypeParam", "tp")
+        ' A type with no rows of its own: code 3 takes the type 0 rows, code 1 does not.
+        Assert.False(tp.getDataTypeParam(1, 5))
+        Assert.True(tp.getDataTypeParam(3, 5))
+        Assert.Equal("Nom", tp.getHearderText(0))
+        Assert.Equal(120, tp.getDisplayWidth(0))
+        Assert.True(tp.getVisible(0))
+        tp.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub AFileThatIsNotADatabaseIsRefused()
+        IO.File.WriteAllText(dbFile, "not a database, just some text that is long enough to fill a header block of a file")
+        Dim gen As New DataDbGen(cs)
+        Assert.False(gen.CreateDb())
+        gen.dispose()
+    End Sub
+End Class
