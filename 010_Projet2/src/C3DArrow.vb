@@ -78,6 +78,31 @@ Public Class C3DArrow
         End If
     End Function
 
+    ''' <summary>
+    ''' Places the arrow in the box (x, y, w, h): selectedPath is the box, vpath the triangle
+    ''' inside it, pointing right for code 1 and left for code 2.
+    ''' </summary>
+    Public Sub Init(ByVal code As Integer, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
+        m_code = code
+        m_ww = w
+        m_hh = h
+        ' box corners
+        x1 = x : y1 = y
+        x2 = x + w : y2 = y + h
+        ' triangle: base at x3, tip at x4, a quarter of the box in from each side
+        If code = 1 Then
+            x3 = x + w \ 4 : x4 = x + w - w \ 4
+        Else
+            x3 = x + w - w \ 4 : x4 = x + w \ 4
+        End If
+        y3 = y + h \ 5 : y4 = y + h - h \ 5
+        Dispose(True)
+        selectedPath = New System.Drawing.Drawing2D.GraphicsPath()
+        selectedPath.AddRectangle(New System.Drawing.Rectangle(x1, y1, w, h))
+        vpath = New System.Drawing.Drawing2D.GraphicsPath()
+        vpath.AddPolygon(New System.Drawing.Point() {New System.Drawing.Point(x3, y3), New System.Drawing.Point(x4, (y3 + y4) \ 2), New System.Drawing.Point(x3, y4)})
+    End Sub
+
     Public Sub showSelected()
         selected = True
     End Sub

@@ -42,6 +42,31 @@ Public Class C3DBar
         GC.SuppressFinalize(Me)
     End Sub
 
+    ''' <summary>
+    ''' Places the bar in the box (x, y, w, h): containerPath is the box, cursorPath the part that
+    ''' stands for the nbShowed combinations shown from iFirstComb (0-based) of the nbTot.
+    ''' </summary>
+    Public Sub Init(ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal iFirstComb As Integer)
+        m_ww = w
+        m_hh = h
+        x1 = x : y1 = y
+        x2 = x + w : y2 = y + h
+        If m_nbTot > 0 Then
+            wwComb = w \ m_nbTot
+            x3 = x + CInt(w * iFirstComb / m_nbTot)
+            x4 = x + CInt(w * Math.Min(m_nbTot, iFirstComb + m_nbShowed) / m_nbTot)
+        Else
+            wwComb = 0
+            x3 = x : x4 = x2
+        End If
+        y3 = y + 2 : y4 = y2 - 2
+        Dispose(True)
+        containerPath = New GraphicsPath()
+        containerPath.AddRectangle(New Rectangle(x1, y1, w, h))
+        cursorPath = New GraphicsPath()
+        cursorPath.AddRectangle(New Rectangle(x3, y3, Math.Max(1, x4 - x3), Math.Max(1, y4 - y3)))
+    End Sub
+
     Public Sub drawVol(ByVal g As Graphics)
         ' The container is filled first so the cursor fill stays on top of it; outlines are drawn
         ' last so no fill covers them.

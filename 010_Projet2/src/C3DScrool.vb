@@ -74,8 +74,8 @@ Public Class C3DScrool
         m_nbComb = nbComb
         m_nbShowedComb = nbShowedComb
 
-        rightArrow = New C3DArrow(New Point(0, 0), color1)
-        leftArrow = New C3DArrow(New Point(0, 0), color1)
+        rightArrow = New C3DArrow(color1, color2)
+        leftArrow = New C3DArrow(color1, color2)
         scrollBar = New C3DBar(nbComb, m_nbShowedComb, color1, color2)
 
         selectedArrow = 0

@@ -111,4 +111,27 @@ Partial Public Class CGridComb
     Friend Shared Function Ⴐ(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return CStr(value)
     End Function
+
+    ''' <summary>
+    ''' Draws the floor under the shown combinations: one column per combination from the first
+    ''' shown, one line per document depth, and the grid's title under its front edge.
+    ''' </summary>
+    Public Sub draw(ByVal g As Graphics)
+        Dim nCol As Integer = Math.Max(1, m_nbComb - m_firstIndTComb)
+        Dim p As Point()
+        For k As Integer = 0 To nCol - 1
+            drawFaceColor(g, bandPoints(1, k, nCol, False), m_BackColor, m_gridWidth, m_gridColor)
+        Next
+        For k As Integer = 1 To nbDoc - 1
+            p = bandPoints(1, k, nbDoc)
+            Using pen As New Pen(m_gridColor, m_gridWidth)
+                g.DrawLine(pen, p(0), p(1))
+            End Using
+        Next
+        p = facePoints(1)
+        Using pen As New Pen(m_gridTitleColor, m_gridTitleWidth), br As New SolidBrush(m_foreColor)
+            g.DrawPolygon(pen, p)
+            g.DrawString(m_titleLabel, m_titleFont, br, New RectangleF(p(3).X, p(3).Y, Math.Max(1, p(2).X - p(3).X), m_titleHeight))
+        End Using
+    End Sub
 End Class

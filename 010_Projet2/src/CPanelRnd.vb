@@ -442,6 +442,16 @@ Public Class CPanelRnd
     End Property
 
 
+
+    ''' <summary>Gradient direction of the panel: the four of Drawing2D (same values, as Paint casts
+    ''' to them) and None for a solid fill.</summary>
+    Public Enum LinearGradientMode
+        Horizontal = 0
+        Vertical = 1
+        ForwardDiagonal = 2
+        BackwardDiagonal = 3
+        None = 4
+    End Enum
 End Class
 
 ''' <summary>Corners of a CPanelRnd that are rounded (bit flags, tested with And).</summary>

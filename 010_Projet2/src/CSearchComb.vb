@@ -115,7 +115,7 @@ Public Class CSearchComb
 
     Public Function getIdDocFile() As Integer
         ' Only face 3 yields a file id; every other face, or no hit, returns -1.
-        If currentFace = 3 Then Return CInt(TCDocFileTrouv.Item(currentVol).FileField)
+        If currentFace = 3 Then Return CInt(TCDocFileTrouv.Item(currentVol).idTDocFile)
         Return -1
     End Function
 
@@ -149,7 +149,7 @@ Public Class CSearchComb
                 Else
                     ' The same array first held the shelf's maximum counts and is now refilled
                     ' with this document's counts. A missing document gets all zeros.
-                    tNbMaxMc(im) = CInt(TCDocFileTrouv.Item(iDoc).IndexField(im))
+                    tNbMaxMc(im) = CInt(TCDocFileTrouv.Item(iDoc).TNbMcTrouv(im))
                 End If
             Next
             ' Each document volume sits one shelf depth behind the header and one document depth
@@ -257,7 +257,7 @@ Public Class CSearchComb
         End If
         VolEt.selected = selected
         For i = 0 To TCDocFileTrouv.Count - 1
-            TCDocFileTrouv.Item(i).SelectedDocFile = value
+            TCDocFileTrouv.Item(i).selected = value
             Vol(i).selected = selected
         Next
         Return True
@@ -267,10 +267,10 @@ Public Class CSearchComb
         ' A single document is toggled only from face 4 of a volume. The shelf state is then
         ' recomputed from all documents.
         If currentVol >= 0 And currentFace = 4 Then
-            If CBool(TCDocFileTrouv.Item(currentVol).SelectedDocFile) Then
-                TCDocFileTrouv.Item(currentVol).SelectedDocFile = False
+            If CBool(TCDocFileTrouv.Item(currentVol).selected) Then
+                TCDocFileTrouv.Item(currentVol).selected = False
             Else
-                TCDocFileTrouv.Item(currentVol).SelectedDocFile = True
+                TCDocFileTrouv.Item(currentVol).selected = True
             End If
             majSelectedComb()
             Return True
@@ -284,7 +284,7 @@ Public Class CSearchComb
         Dim nbUnselectedDoc As Integer
         Dim i As Integer
         For i = 0 To TCDocFileTrouv.Count - 1
-            If CBool(TCDocFileTrouv.Item(i).SelectedDocFile) Then
+            If CBool(TCDocFileTrouv.Item(i).selected) Then
                 nbSelectedDoc += 1
             Else
                 nbUnselectedDoc += 1
@@ -303,7 +303,7 @@ Public Class CSearchComb
         End If
         VolEt.selected = selected
         For i = 0 To TCDocFileTrouv.Count - 1
-            If CBool(TCDocFileTrouv.Item(i).SelectedDocFile) Then
+            If CBool(TCDocFileTrouv.Item(i).selected) Then
                 Vol(i).selected = 1
             Else
                 Vol(i).selected = 0

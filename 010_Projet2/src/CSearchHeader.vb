@@ -154,16 +154,16 @@ Public Class CSearchHeader : Implements IDisposable
             If Vol.faces(0).sommets(0).p2d.x > 0 And Vol.faces(0).sommets(2).p2d.y < m_gHeight Then
                 translateEntete = True
                 dy = newY - oldY
-                ' The pixel drag dy is divided by d2dTo3DCoef(alpha) before being added to the Z
+                ' The pixel drag dy is divided by CDrawControl.scalePixelsToMm(alpha) before being added to the Z
                 ' origin.
-                Vol.incOriZ(dy / (d2dTo3DCoef(alpha)))
+                Vol.incOriZ(dy / (CDrawControl.scalePixelsToMm(alpha)))
                 Vol.calculPos(alpha, offsetX)
             End If
         Else
             If Vol.faces(0).sommets(0).p3d.z > zTComb Then
                 translateEntete = True
                 dy = newY - oldY
-                Vol.incOriZ(dy / (d2dTo3DCoef(alpha)))
+                Vol.incOriZ(dy / (CDrawControl.scalePixelsToMm(alpha)))
                 Vol.calculPos(alpha, offsetX)
             End If
         End If

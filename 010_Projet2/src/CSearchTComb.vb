@@ -201,7 +201,7 @@ Public Class CSearchTComb
         ' A CurrentComb of -1 means the mouse is over no combination. Every query then returns its
         ' neutral value.
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).getCurrentIdDocFile
+            Return TCombTrouv(CurrentComb).getIdDocFile
         End If
         Return -1
     End Function
@@ -238,7 +238,7 @@ Public Class CSearchTComb
         For i = 0 To TCombTrouv.Count - 1
             ' Each combination is shifted right by one keyword width per index. For example, index
             ' 3 starts at x3DHeader + 3 * m_mcWidth, so volumes run left to right in index order.
-            TCombTrouv(i).initTCombVolFrontFaceMax( _
+            TCombTrouv(i).initVol( _
             i, x0, y0, x3DHeader + m_mcWidth * i, y3DHeader, z3DHeader, camX, camY, camZ, _
             tMcNbMinChoix, tMcNbMaxChoix, idxTMcMaxTrouv)
         Next
@@ -250,14 +250,14 @@ Public Class CSearchTComb
         alpha = valpha
 
         For i = firstIndTComb To TCombTrouv.Count - 1
-            TCombTrouv(i).calculPosGraphicVol(valpha, offsetX)
+            TCombTrouv(i).calculPos(valpha, offsetX)
             ' The loop stops at the first volume whose left point lies past the view width. A
             ' volume counts as shown only when its right point fits. With firstIndTComb 2 and
             ' index 5 the last to fit, nbShowedComb is 4.
-            If TCombTrouv(i).Vol.TFaces(0).TPoints(0).Pt2D.X > m_gWidth Then
+            If TCombTrouv(i).VolEt.faces(0).sommets(0).p2d.x > m_gWidth Then
                 Exit For
             End If
-            If TCombTrouv(i).Vol.TFaces(0).TPoints(1).Pt2D.X <= m_gWidth Then
+            If TCombTrouv(i).VolEt.faces(0).sommets(1).p2d.x <= m_gWidth Then
                 nbShowedComb = i - firstIndTComb + 1
             End If
         Next
@@ -270,8 +270,8 @@ Public Class CSearchTComb
         For i = firstIndTComb To TCombTrouv.Count - 1
             ' Only face 0 is drawn here. Drawing stops at the first volume starting at or beyond
             ' the view width, because later indexes lie further right.
-            If TCombTrouv(i).Vol.TFaces(0).TPoints(0).Pt2D.X < m_gWidth Then
-                TCombTrouv(i).affichCombVolFace0(g, DisplayCode, zPosHeaderMin, zPosHeaderMax)
+            If TCombTrouv(i).VolEt.faces(0).sommets(0).p2d.x < m_gWidth Then
+                TCombTrouv(i).affichGraphic(g, DisplayCode, zPosHeaderMin, zPosHeaderMax)
             Else
                 Exit For
             End If
@@ -283,10 +283,10 @@ Public Class CSearchTComb
         Dim i As Integer, iStart As Integer
 
         ' The search restarts from the last combination when none is current or when the current
-        ' one reports FaceMax 0 with ElemFaceMax 3. Otherwise it starts one above the current one.
+        ' one reports face 0 with element 3. Otherwise it starts one above the current one.
         If CurrentComb = -1 Then
             iStart = TCombTrouv.Count - 1
-        ElseIf TCombTrouv(CurrentComb).FaceMax = 0 And TCombTrouv(CurrentComb).ElemFaceMax = 3 Then
+        ElseIf TCombTrouv(CurrentComb).currentFace = 0 And TCombTrouv(CurrentComb).currentElemFAce = 3 Then
             iStart = TCombTrouv.Count - 1
         ElseIf CurrentComb < TCombTrouv.Count - 1 Then
             iStart = CurrentComb + 1
@@ -301,12 +301,12 @@ Public Class CSearchTComb
             If IsNothing(TCombTrouv(i).Vol) Then
                 Continue For
             End If
-            If IsNothing(TCombTrouv(i).Vol.TFaces) Then
+            If IsNothing(TCombTrouv(i).VolEt.faces) Then
                 Continue For
             End If
-            If TCombTrouv(i).Vol.TFaces(0).TPoints(0).Pt2D.X < m_gWidth Then
+            If TCombTrouv(i).VolEt.faces(0).sommets(0).p2d.x < m_gWidth Then
                 'chercher le premier connu grâce à son index
-                If TCombTrouv(i).isMouseInVol(xMouse, yMouse) Then
+                If TCombTrouv(i).setCurrentVolFace(xMouse, yMouse) Then
                     CurrentComb = i
                     Exit For
                 End If
@@ -335,7 +335,7 @@ Public Class CSearchTComb
         ' With no current combination, the function ends without a value, so it returns an empty
         ' Point (0,0).
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).getRectTopRightPoint
+            Return TCombTrouv(CurrentComb).getRectTopRight
         End If
     End Function
     Public Function incTCombIndex() As Boolean
@@ -372,26 +372,26 @@ Public Class CSearchTComb
 
     Public Function getCurrentFace() As Integer
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).FaceMax
+            Return TCombTrouv(CurrentComb).currentFace
         End If
         Return -1
     End Function
 
     Public Function getCurrentElemFace() As Integer
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).ElemFace
+            Return TCombTrouv(CurrentComb).currentElemFAce
         End If
         Return -1
     End Function
     Public Function selectCombAllDocFiles() As Boolean
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).selectCombAllDocFiles
+            Return TCombTrouv(CurrentComb).selectAllDocFiles
         End If
         Return False
     End Function
     Public Function selectCombDocFile() As Boolean
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).selectCombDocFile
+            Return TCombTrouv(CurrentComb).selectDocFile
         End If
         Return False
     End Function
@@ -399,7 +399,7 @@ Public Class CSearchTComb
     Public Sub moveCurrentComb(pb1 As PictureBox, ByVal oSearchHeader As CSearchHeader, ByVal offsetX As Integer)
         If CurrentComb >= 0 Then
 
-            TCombTrouv(CurrentComb).calculPosGraphicVolCurrent(0, pb1, alpha, oSearchHeader, offsetX)
+            TCombTrouv(CurrentComb).pushpull(0, pb1, alpha, oSearchHeader, offsetX)
         End If
     End Sub
     Public Sub resetPushPull(pb1 As PictureBox, ByVal oSearchHeader As CSearchHeader, ByVal offsetX As Integer)
@@ -412,10 +412,10 @@ Public Class CSearchTComb
         Dim i As Integer
         For i = firstIndTComb To TCombTrouv.Count - 1
 
-            If IsNothing(TCombTrouv(i).Vol.TFaces) Then
+            If IsNothing(TCombTrouv(i).VolEt.faces) Then
                 Continue For
             End If
-            If TCombTrouv(i).Vol.TFaces(0).TPoints(0).Pt2D.X > m_gWidth Then
+            If TCombTrouv(i).VolEt.faces(0).sommets(0).p2d.x > m_gWidth Then
                 Exit For
             End If
             If i = CurrentComb Then
@@ -423,9 +423,9 @@ Public Class CSearchTComb
             End If
             ' Only combinations whose face 3 depth lies beyond the header depth m_ori3Dz set in
             ' initTCombVol are sent back. The current one is skipped and keeps its position.
-            If TCombTrouv(i).Vol.TFaces(3).TPoints(3).Pt3D.Z > m_ori3Dz Then
+            If TCombTrouv(i).VolEt.faces(3).sommets(3).p3d.z > m_ori3Dz Then
                 'push the polygon to the back
-                TCombTrouv(i).calculPosGraphicVolCurrent(2, pb1, alpha, oSearchHeader, offsetX)
+                TCombTrouv(i).pushpull(2, pb1, alpha, oSearchHeader, offsetX)
             End If
 
         Next
@@ -434,16 +434,16 @@ Public Class CSearchTComb
 
     Public Function translateComb(newY As Integer, oldY As Integer, oSearchHeader As CSearchHeader, offsetX As Integer) As Boolean
         If CurrentComb >= 0 Then
-            TCombTrouv(CurrentComb).translateComb(newY, oldY, alpha, oSearchHeader, offsetX)
+            TCombTrouv(CurrentComb).translate(newY, oldY, alpha, oSearchHeader, offsetX)
             Return True
         End If
         Return False
     End Function
 
     Public Function ischangedface() As Boolean
-        ' Or works on the integer values, so any nonzero FaceMax or ElemFace counts as a change.
+        ' A change of combination, face, element or volume under the mouse counts as a change.
         ' It must only run with CurrentComb at 0 or above.
-        If changedCurrentCombXY Or TCombTrouv(CurrentComb).FaceMax Or TCombTrouv(CurrentComb).ElemFace Or TCombTrouv(CurrentComb).changedBackFromAtStart Then
+        If changedCurrentCombXY Or TCombTrouv(CurrentComb).ischangedFace Or TCombTrouv(CurrentComb).ischangedElemFace Or TCombTrouv(CurrentComb).ischangedVol Then
             Return True
         End If
         Return False
@@ -451,13 +451,13 @@ Public Class CSearchTComb
 
     Public Function getInfo(m_Mc As Object) As Integer
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).getInfo(m_Mc)
+            Return TCombTrouv(CurrentComb).getinfo(m_Mc)
         End If
         Return 0
     End Function
     Public Function getInfoTitle(m_Mc As Object) As Integer
         If CurrentComb >= 0 Then
-            Return TCombTrouv(CurrentComb).getInfoTitle(m_Mc)
+            Return TCombTrouv(CurrentComb).getinfoTitle(m_Mc)
         End If
         Return 0
     End Function

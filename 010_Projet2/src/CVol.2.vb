@@ -168,6 +168,70 @@ Partial Public Class CVol
     End Function
 #End Region
 
+#Region "Faces in 2D"
+
+    ''' <summary>The four 2D corners of face i, in the order calculSommetsFaces lists them.</summary>
+    Public Function facePoints(ByVal i As Integer) As Point()
+        Dim pts(3) As Point
+        For k As Integer = 0 To 3
+            pts(k) = New Point(faces(i).sommets(k).p2d.x, faces(i).sommets(k).p2d.y)
+        Next
+        Return pts
+    End Function
+
+    ''' <summary>
+    ''' Band k of n of face i, cut across the edges 0-3 and 1-2 (rows, for n rows from the
+    ''' top) or, with across False, across the edges 0-1 and 3-2 (columns). A face at one depth
+    ''' is drawn to scale, so cutting its 2D edges evenly cuts it evenly in 3D.
+    ''' </summary>
+    Public Function bandPoints(ByVal i As Integer, ByVal k As Integer, ByVal n As Integer, Optional ByVal across As Boolean = True) As Point()
+        Dim p As Point() = facePoints(i)
+        Dim a0, a1, b0, b1 As Point
+        If across Then
+            a0 = p(0) : a1 = p(3) : b0 = p(1) : b1 = p(2)
+        Else
+            a0 = p(0) : a1 = p(1) : b0 = p(3) : b1 = p(2)
+        End If
+        Dim t1 As Single = CSng(k / n), t2 As Single = CSng((k + 1) / n)
+        If across Then
+            Return New Point() {lerp(a0, a1, t1), lerp(b0, b1, t1), lerp(b0, b1, t2), lerp(a0, a1, t2)}
+        End If
+        Return New Point() {lerp(a0, a1, t1), lerp(a0, a1, t2), lerp(b0, b1, t2), lerp(b0, b1, t1)}
+    End Function
+
+    Private Shared Function lerp(ByVal a As Point, ByVal b As Point, ByVal t As Single) As Point
+        Return New Point(CInt(a.X + (b.X - a.X) * t), CInt(a.Y + (b.Y - a.Y) * t))
+    End Function
+
+    ''' <summary>Whether the point (x, y) lies inside the polygon.</summary>
+    Public Shared Function isInPolygon(ByVal pts As Point(), ByVal x As Integer, ByVal y As Integer) As Boolean
+        Using path As New System.Drawing.Drawing2D.GraphicsPath()
+            path.AddPolygon(pts)
+            Return path.IsVisible(x, y)
+        End Using
+    End Function
+
+    ''' <summary>The first of the given faces that holds (x, y), or -1.</summary>
+    Public Function hitFace(ByVal x As Integer, ByVal y As Integer, ByVal ParamArray faceOrder() As Integer) As Integer
+        If faces Is Nothing Then Return -1
+        For Each i As Integer In faceOrder
+            If isInPolygon(facePoints(i), x, y) Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' Colour of a count v of keyword i: noneColor when 0, else blended from white at the least
+    ''' wanted count to maxColor at the most wanted one (the search's min and max lists).
+    ''' </summary>
+    Public Function countColor(ByVal v As Integer, ByVal i As Integer, ByVal tMin As List(Of Integer), ByVal tMax As List(Of Integer), ByVal noneColor As Color, ByVal maxColor As Color) As Color
+        If v <= 0 Then Return noneColor
+        If tMin Is Nothing OrElse tMax Is Nothing OrElse i >= tMin.Count OrElse i >= tMax.Count OrElse tMax(i) <= tMin(i) Then Return maxColor
+        Return getNbMcColor(tMin(i), tMax(i), Math.Max(tMin(i), Math.Min(tMax(i), v)), Color.White, maxColor)
+    End Function
+
+#End Region
+
 #Region "Hidden strings and named constants"
 
     ' The string is hidden in the first commit and is not decoded here.

@@ -146,4 +146,36 @@ Public Class CVolEtComb
         Return Me.initial3dZ
     End Function
 
+
+    ''' <summary>
+    ''' Draws the shelf: its top and side in the depth colour, and its front as one title row
+    ''' (in the selection colour when documents are selected) above one row per keyword, coloured
+    ''' from the keyword's least to its most wanted count; DisplayCode 1 also writes the counts.
+    ''' </summary>
+    Public Sub draw(ByVal g As Graphics, ByVal DisplayCode As Integer, ByVal zPosHeaderMin As Integer, ByVal zPosHeaderMax As Integer)
+        Dim n As Integer = If(m_tnbMc Is Nothing, 0, m_tnbMc.Length)
+        drawFaceColor(g, facePoints(3), m_depthBackColor, m_gridWidth, m_gridColor)
+        drawFaceColor(g, facePoints(4), m_depthBackColor, m_gridWidth, m_gridColor)
+        drawFaceColor(g, bandPoints(0, 0, n + 1), If(selected = 0, m_mcBackColor, m_selectBackColor), m_gridWidth, m_gridColor)
+        For i As Integer = 0 To n - 1
+            drawFaceColor(g, bandPoints(0, i + 1, n + 1), countColor(m_tnbMc(i), i, m_tMcNbMin, m_tMcNbMAx, m_mcBackColor, m_depthBackColor), m_gridWidth, m_gridColor)
+            If DisplayCode = 1 Then
+                drawFaceTexte(g, bandPoints(0, i + 1, n + 1), m_mcWidth, m_mcHeight, CStr(m_tnbMc(i)), m_mcFont, m_mcforeColor)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The face under (x, y): 0 front, 3 top, 4 side, or -1.</summary>
+    Public Function isPathF(ByVal x As Integer, ByVal y As Integer) As Integer
+        Return hitFace(x, y, 0, 3, 4)
+    End Function
+
+    ''' <summary>The front row under (x, y): 1 for the first keyword, 0 for the title row or none.</summary>
+    Public Function getCurrentElemFace(ByVal x As Integer, ByVal y As Integer) As Integer
+        Dim n As Integer = If(m_tnbMc Is Nothing, 0, m_tnbMc.Length)
+        For k As Integer = 1 To n
+            If isInPolygon(bandPoints(0, k, n + 1), x, y) Then Return k
+        Next
+        Return 0
+    End Function
 End Class

@@ -139,4 +139,32 @@ Public Class CVolEtMc
     Friend Shared Function Ⴓ(ByVal folder As Environment.SpecialFolder, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Environment.GetFolderPath(folder)
     End Function
+
+    ''' <summary>
+    ''' Draws the keyword header: the main title above it, its top and side in the depth colour,
+    ''' its front as a title row and one row per keyword label; DisplayCode 1 adds to each label
+    ''' the least and most wanted counts.
+    ''' </summary>
+    Public Sub draw(ByVal g As Graphics, ByVal DisplayCode As Integer)
+        Dim n As Integer = m_tMcLabel.Length
+        Dim p As Point() = facePoints(0)
+        Dim txt As String
+        Using br As New SolidBrush(m_mainTitleBackColor), fr As New SolidBrush(m_mainTitleForeColor)
+            Dim rt As New Rectangle(p(0).X, p(0).Y - m_mainTitleHeight, Math.Max(1, p(1).X - p(0).X), m_mainTitleHeight)
+            g.FillRectangle(br, rt)
+            g.DrawString(m_labelTitle, m_mainTitleFont, fr, rt)
+        End Using
+        drawFaceColor(g, facePoints(3), m_depthBackColor, m_gridWidth, m_titleGridColor)
+        drawFaceColor(g, facePoints(4), m_depthBackColor, m_gridWidth, m_titleGridColor)
+        drawFaceColor(g, bandPoints(0, 0, n + 1), m_secondTitleBackColor, m_gridWidth, m_titleGridColor)
+        drawFaceTexte(g, bandPoints(0, 0, n + 1), m_totalWidth, m_mcHeight, m_labelMc & " " & m_labelNbMc, m_secondTitleFont, m_mcforeColor)
+        For i As Integer = 0 To n - 1
+            drawFaceColor(g, bandPoints(0, i + 1, n + 1), m_mcBackColor, m_gridWidth, m_gridColor)
+            txt = CStr(m_tMcLabel(i))
+            If DisplayCode = 1 AndAlso m_tMcNbMin IsNot Nothing AndAlso i < m_tMcNbMin.Count AndAlso i < m_tMcNbMAx.Count Then
+                txt &= " (" & m_tMcNbMin(i) & "-" & m_tMcNbMAx(i) & ")"
+            End If
+            drawFaceTexte(g, bandPoints(0, i + 1, n + 1), m_totalWidth, m_mcHeight, txt, m_mcFont, m_mcforeColor, 0)
+        Next
+    End Sub
 End Class
