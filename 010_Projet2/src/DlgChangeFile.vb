@@ -28,12 +28,12 @@ Public Class DlgChangeFile
         _lvmd3d = lvmd3d
         'création de ressources
 
-        oDataRsx = New DataRsx(My.Resources.ResourceManager, Me.GetType,
-                               frmDocChoice.s_codeVersion, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
+        oDataRsx = New DataRsx(My.Resources.ResourceManager.BaseName, Me.Name,
+                               GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
 
         ' A negative row index means no document row, so the title keeps its designer text.
         If m_irowDtDoc >= 0 Then
-            Me.Text = Me.Text & LNG_CHANGING_DOC & oDataDoc.dt.Rows(m_irowDtDoc).Item("DocName") 'Gestion des documents / 01/03/2011
+            Me.Text = Me.Text & " : " & oDataDoc.dt.Rows(m_irowDtDoc).Item("DocName") 'Gestion des documents / 01/03/2011
         End If
 
         Dim oDocChoice As New DocChoice(oDataRsx)
@@ -78,10 +78,19 @@ Public Class DlgChangeFile
 
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         ' Drops this login's temporary file data so a cancelled change leaves nothing behind.
-        oDataDocFileTemp.remove(idTLogin)
+        oDataDocFileTemp.clearDocFilesMain(idTLogin, 1)
         frmProjet2.AllowDrop = True
         Me.Close()
     End Sub
 
 
+    ' Proxy (key1 Xor key2 = 47): the grid's selected rows.
+    Friend Shared Function Ⴓ(ByVal dgr As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewSelectedRowCollection
+        Return dgr.SelectedRows
+    End Function
+
+    ' Proxy (key1 Xor key2 = 115): the files chosen in the dialog.
+    Friend Shared Function ႥႣ(ByVal dlg As OpenFileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As String()
+        Return dlg.FileNames
+    End Function
 End Class

@@ -145,30 +145,30 @@ Public Class DlgDoc
     ' When the type parameter table is empty, the designer labels and enabled states stay as they
     ' are.
     If m_oDataTypeParam.dt.Rows.Count > 0 Then
-      m_oDataTypeParam.getLabel(CVol.ITYPE_DOCTERMDATE, Me.LbTermDate.Text, Me.LbTermDate.Enabled, Me.tbTermDate.Enabled)
-      m_oDataTypeParam.getLabel(CVol.ITYPE_DOCDATE1, Me.LbDate1.Text, Me.LbDate1.Enabled, Me.tbDate1.Enabled)
-      m_oDataTypeParam.getLabel(CVol.ITYPE_DOCDATE2, Me.LbDate2.Text, Me.LbDate2.Enabled, Me.tbDate2.Enabled)
-      m_oDataTypeParam.getLabel(CVol.INUM_ID_DOC, Me.LbId.Text, Me.LbId.Enabled, Me.TbId.Enabled)
-      m_oDataTypeParam.getLabel(CVol.INUM_REAL1, Me.LbNumReal1.Text, Me.LbNumReal1.Enabled, Me.TbNumReal1.Enabled)
-      m_oDataTypeParam.getLabel(CVol.INUM_REAL2, Me.LbNumReal2.Text, Me.LbNumReal2.Enabled, Me.TbNumReal2.Enabled)
-      m_oDataTypeParam.getLabel(CVol.INUM_REAL3, Me.LbNumReal3.Text, Me.LbNumReal3.Enabled, Me.TbNumReal3.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IENTITY, Me.LbEntity.Text, Me.LbEntity.Enabled, Me.TbEntity.Enabled)
-      m_oDataTypeParam.getLabel(CVol.ICONTACT, Me.LbContact.Text, Me.LbContact.Enabled, Me.TbContact.Enabled)
-      m_oDataTypeParam.getLabel(CVol.ID_TYPE_DOC, Me.LbDocType.Text, Me.LbDocType.Enabled, Me.TbDocType.Enabled)
-      m_oDataTypeParam.getLabel(CVol.ITYPE_DOCCLASS1, Me.LbDocClass1.Text, Me.LbDocClass1.Enabled, Me.CbDocClass1.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_CLASS2, Me.LbDocClass2.Text, Me.LbDocClass2.Enabled, Me.CbDocClass2.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_CLASS_SUB1, Me.LbDocSubType1.Text, Me.LbDocSubType1.Enabled, Me.CbDocSubType1.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_CLASS_SUB2, Me.LbDocSubType2.Text, Me.LbDocSubType2.Enabled, Me.CbDocSubType2.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_CLASS_SUB3, Me.LbDocSubType3.Text, Me.LbDocSubType3.Enabled, Me.CbDocSubType3.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_CLASS_SUB4, Me.LbDocSubType4.Text, Me.LbDocSubType4.Enabled, Me.CbDocSubType4.Enabled)
-      m_oDataTypeParam.getLabel(CVol.INUM_MOBILE, Me.LbMobile.Text, Me.LbMobile.Enabled, Me.TbMobile.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_URL, Me.LbUrl.Text, Me.LbUrl.Enabled, Me.TbUrl.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_TEXT1, Me.LbNotes.Text, Me.LbNotes.Enabled, Me.TbNotes.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_DATE1, Me.LbCreaDate.Text, Me.LbCreaDate.Enabled, Me.DtpCreaDate.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDOC_CHANGEDATE, Me.LbMajDate.Text, Me.LbMajDate.Enabled, Me.DtpMajDate.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDT_DOC_TEXT1, Me.lbText1.Text, Me.lbText1.Enabled, Me.tbText1.Enabled)
-      m_oDataTypeParam.getLabel(CVol.IDT_DOC_TEXT2, Me.lbText2.Text, Me.lbText2.Enabled, Me.tbText2.Enabled)
-      m_oDataTypeParam.getLabel(CVol.ITYPE_DOCLIST1, Me.lbText3.Text, Me.lbText3.Enabled, Me.tbText3.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.ITYPE_DOCTERMDATE, Me.LbTermDate.Text, Me.LbTermDate.Enabled, Me.tbTermDate.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.ITYPE_DOCDATE1, Me.LbDate1.Text, Me.LbDate1.Enabled, Me.tbDate1.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.ITYPE_DOCDATE2, Me.LbDate2.Text, Me.LbDate2.Enabled, Me.tbDate2.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.INUM_ID_DOC, Me.LbId.Text, Me.LbId.Enabled, Me.TbId.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.INUM_REAL1, Me.LbNumReal1.Text, Me.LbNumReal1.Enabled, Me.TbNumReal1.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.INUM_REAL2, Me.LbNumReal2.Text, Me.LbNumReal2.Enabled, Me.TbNumReal2.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.INUM_REAL3, Me.LbNumReal3.Text, Me.LbNumReal3.Enabled, Me.TbNumReal3.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IENTITY, Me.LbEntity.Text, Me.LbEntity.Enabled, Me.TbEntity.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.ICONTACT, Me.LbContact.Text, Me.LbContact.Enabled, Me.TbContact.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.ID_TYPE_DOC, Me.LbDocType.Text, Me.LbDocType.Enabled, Me.TbDocType.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.ITYPE_DOCCLASS1, Me.LbDocClass1.Text, Me.LbDocClass1.Enabled, Me.CbDocClass1.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_CLASS2, Me.LbDocClass2.Text, Me.LbDocClass2.Enabled, Me.CbDocClass2.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_CLASS_SUB1, Me.LbDocSubType1.Text, Me.LbDocSubType1.Enabled, Me.CbDocSubType1.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_CLASS_SUB2, Me.LbDocSubType2.Text, Me.LbDocSubType2.Enabled, Me.CbDocSubType2.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_CLASS_SUB3, Me.LbDocSubType3.Text, Me.LbDocSubType3.Enabled, Me.CbDocSubType3.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_CLASS_SUB4, Me.LbDocSubType4.Text, Me.LbDocSubType4.Enabled, Me.CbDocSubType4.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.INUM_MOBILE, Me.LbMobile.Text, Me.LbMobile.Enabled, Me.TbMobile.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_URL, Me.LbUrl.Text, Me.LbUrl.Enabled, Me.TbUrl.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_TEXT1, Me.LbNotes.Text, Me.LbNotes.Enabled, Me.TbNotes.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_DATE1, Me.LbCreaDate.Text, Me.LbCreaDate.Enabled, Me.DtpCreaDate.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDOC_CHANGEDATE, Me.LbMajDate.Text, Me.LbMajDate.Enabled, Me.DtpMajDate.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDT_DOC_TEXT1, Me.lbText1.Text, Me.lbText1.Enabled, Me.tbText1.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.IDT_DOC_TEXT2, Me.lbText2.Text, Me.lbText2.Enabled, Me.tbText2.Enabled)
+      m_oDataTypeParam.getControlParam(CVol.ITYPE_DOCLIST1, Me.lbText3.Text, Me.lbText3.Enabled, Me.tbText3.Enabled)
     End If
 
     ' Entity, contact and type are display only. They are disabled after getLabel so that
@@ -696,4 +696,9 @@ Public Class DlgDoc
   Private Sub mcTermDate_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles mcTermDate.LostFocus, Me.Click
     Me.mcTermDate.Visible = False
   End Sub
+
+  ' Proxy (key1 Xor key2 = 47): shows the dialog and gives its result.
+  Friend Shared Function Ⴍ(ByVal dlg As OpenFileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As DialogResult
+    Return dlg.ShowDialog()
+  End Function
 End Class

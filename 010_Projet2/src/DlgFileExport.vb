@@ -155,10 +155,8 @@ Public Class DlgFileExport
             dlg.ShowDialog()
         Else
 
-            ' Sets the current file name filter string, which determines 
-            ' the choices that appear in the "Save as file type" or
-            ' "Files of type" box in the dialog box.
-            saveFileDialog1.Filter = CStr(oDataSettings.getSettingsVal(SETTINGS_IMPORT, SETTINGS_CONVERSION_ROOT_DIR, IMPORT_OUTPUT_DIR))
+            ' Opens in the folder the last export was saved to (the filter is set below).
+            saveFileDialog1.InitialDirectory = CStr(oDataSettings.getSettingsVal(SETTINGS_IMPORT, SETTINGS_CONVERSION_ROOT_DIR, IMPORT_OUTPUT_DIR))
 
             saveFileDialog1.FileName = fileName
 
@@ -170,7 +168,7 @@ Public Class DlgFileExport
                 ' The leading dot is dropped because the filter pattern adds its own "*.". For
                 ' example, ".docx" becomes "docx".
                 ext = Strings.Right(ext, ext.Length - 1)
-                saveFileDialog1.Filter = oDocFile.getFileType(oDocFile.fileName) & " (*." & ext & ")|*." & ext
+                saveFileDialog1.Filter = oDocFile.getFileTypeProg(oDocFile.getFileType()) & " (*." & ext & ")|*." & ext
             End If
 
             saveFileDialog1.DefaultExt = ext
@@ -237,7 +235,7 @@ Public Class DlgFileExport
                     ' checked radio button.
                     If Not IsNothing(fileBytes) Then
 
-                        oDocFile.saveFileBytes(fileBytes, LbExportPathValue.Text)
+                        oDocFile.convertBytesToFile(fileBytes, LbExportPathValue.Text)
 
                     ElseIf rbPdfFormat.Checked Then
 
@@ -292,9 +290,9 @@ Public Class DlgFileExport
             If m_idTDoc > -1 Then
                 ' A non-negative m_idTDoc means the first constructor was used. The second
                 ' constructor stores -1 and uses m_idTDocFile instead.
-                fileBytes = oDocFile.getConvBytes(m_idTDoc, m_index, Nothing, False)
+                fileBytes = oDocFile.getPdfBytes(m_idTDoc, m_index, Nothing, False)
             Else
-                fileBytes = oDocFile.getConvBytes(m_idTDocFile, Nothing, True, False)
+                fileBytes = oDocFile.getPdfBytes2(m_idTDocFile, Nothing, True, False)
             End If
 
             ' When no converted bytes come back, a message is shown but the file name is still
@@ -304,7 +302,7 @@ Public Class DlgFileExport
                 dlg.ShowDialog()
             End If
 
-            fileName = oDocFile.getFileName()
+            fileName = oDocFile.getFileName(m_idTDocFile)
             ext = IO.Path.GetExtension(fileName)
 
             If Not IsNothing(m_labelVersion) AndAlso String.Compare(m_labelVersion, NO_FILE_PATH, False) > 0 Then
@@ -341,4 +339,9 @@ Public Class DlgFileExport
 
     End Sub
 
+
+    ' Proxy (key1 Xor key2 = 98): appends the text to the builder.
+    Friend Shared Sub Ⴃ(ByVal sb As System.Text.StringBuilder, ByVal s As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        sb.Append(s)
+    End Sub
 End Class

@@ -21,7 +21,7 @@ Public Class DlgNotes
         InitializeComponent()
 
         ' Set the formof the dialog, ie. add some buttons to the title bar specific to the dialog
-        SetDefaultDlgButton(Me, True)
+        setForm(Me, True)
 
         Me.Icon = My.Resources.myDoc3D_icon
 
@@ -121,7 +121,7 @@ Public Class DlgNotes
             ' The loop does not stop at the first match, so the message names the last invalid
             ' character found.
             If InStr(Me.tbFilename.Text, ch, CompareMethod.Binary) > 0 Then
-                ep1.SetError(Me.tbFilename, oDataRsx.GetString("DB79") & ch & oDataRsx.GetString("DB08"))
+                ep1.SetError(Me.tbFilename, oDataRsx.GetDataRsx("DB79") & ch & oDataRsx.GetDataRsx("DB08"))
                 _verifDb = False
             End If
 

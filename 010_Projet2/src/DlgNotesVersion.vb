@@ -54,17 +54,17 @@ Public Class DlgNotesVersion
         st = My.Resources.ResourceManager.BaseName
         oDataRsx = New DataRsx(System.IO.Path.GetFileNameWithoutExtension(st), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))
 
-        oDataDocVer = New DataDocVer(CStr(MData.oDataSettings.getValue("BD", "BDDOCVER", "")))
+        oDataDocVer = New DataDocVer(CStr(MData.oDataSettings.getSettingsVal("App", "DataBase", "Connection")))
         'Remplit la table
-        oDataDocVer.SelectCommand(m_idTDoc)
+        oDataDocVer.getDocVer(m_idTDoc)
 
         If code = 1 Then
             'ajout d'une version
             'titre de la fenetre
             Me.Text = oDataRsx.GetDataRsx("IDS_BDADDIDTVER") + fileName
             If Not IsNothing(oDataDocVer.dt) AndAlso oDataDocVer.dt.Rows.Count > 0 Then
-                ' Only the first row whose IdDocParIdTD equals m_idTDoc is used.
-                fileNameVer = CStr(oDataDocVer.dt.Select("IdDocParIdTD=" + m_idTDoc.ToString)(0).Item("FileName"))
+                ' Only the first row whose IdTDoc equals m_idTDoc is used.
+                fileNameVer = CStr(oDataDocVer.dt.Select("IdTDoc=" + m_idTDoc.ToString)(0).Item("FileName"))
 
                 If Not IsNothing(fileNameVer) Then
                     ' The "X" in the resource text is replaced by that row's file name.
@@ -84,18 +84,18 @@ Public Class DlgNotesVersion
 
             'rechercher l'index de la table  pour la Version
             Dim row0() As DataRow
-            row0 = oDataDocVer.dt.Select("IdDocParIdTD=" + m_idTDoc.ToString)
+            row0 = oDataDocVer.dt.Select("IdTDoc=" + m_idTDoc.ToString)
 
             If Not IsNothing(row0) AndAlso row0.Length > 0 Then
-                m_labelVersion = row0(0).Item("LabelVer")
-                ' DateVer may be DBNull in the table; today's date is shown instead.
-                If Not IsDBNull(row0(0).Item("DateVer")) Then
-                    m_verDate = row0(0).Item("DateVer")
+                m_labelVersion = row0(0).Item("LabelVersion")
+                ' VersionDate may be DBNull in the table; today's date is shown instead.
+                If Not IsDBNull(row0(0).Item("VersionDate")) Then
+                    m_verDate = row0(0).Item("VersionDate")
                 Else
                     m_verDate = Date.Today
                 End If
-                m_verAuteur = row0(0).Item("AuteurVer")
-                m_verDesc = row0(0).Item("DescVer")
+                m_verAuteur = row0(0).Item("VerAuteur")
+                m_verDesc = row0(0).Item("VerDesc")
                 Me.Text = Replace(oDataRsx.GetDataRsx("IDS_BDMODIDTVER"), "X", m_labelVersion) + " : " + m_fileName
             Else
                 'sortie anormale

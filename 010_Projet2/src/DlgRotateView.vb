@@ -20,8 +20,8 @@ Public Class DlgRotateView
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        MSize(Me, True)
-        MIcon(Me, My.Resources.myDoc3D_icon)
+        setForm(Me, True)
+        Me.Icon = My.Resources.myDoc3D_icon
 
         MForm.setButton(BtnOk)
         MForm.setButton(BtnCancel)
@@ -117,4 +117,9 @@ Public Class DlgRotateView
     Friend Shared Function Ⴅ(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Return Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(a, b, textCompare)
     End Function
+
+    ' Proxy (key1 Xor key2 = 18): sets the form's cursor.
+    Friend Shared Sub Ⴄ(ByVal frm As Form, ByVal c As Cursor, ByVal key1 As Integer, ByVal key2 As Integer)
+        frm.Cursor = c
+    End Sub
 End Class

@@ -537,8 +537,8 @@ Public Class DlgVersions
             oDlgQuestion.ShowDialog()
         Else
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            viewWidth = CInt(MData.oDataSettings.getSettingsVal(SettingsName.objs.ToString, SettingsName.viewDoc.ToString, SettingsName.width.ToString).Value)
-            viewHeight = CInt(MData.oDataSettings.getSettingsVal(SettingsName.objs.ToString, SettingsName.viewDoc.ToString, SettingsName.height.ToString).Value)
+            viewWidth = CInt(MData.oDataSettings.getSettingsVal(SettingsName.objs.ToString, SettingsName.viewDoc.ToString, SettingsName.width.ToString).Width)
+            viewHeight = CInt(MData.oDataSettings.getSettingsVal(SettingsName.objs.ToString, SettingsName.viewDoc.ToString, SettingsName.height.ToString).Height)
             ' A stored width or height of 0 means "use the primary screen's working area less 30
             ' px". For example, a 1920 x 1040 area gives a 1890 x 1010 viewer. Each dimension
             ' falls back independently.
@@ -637,4 +637,13 @@ Public Class DlgVersions
         oDocFile = Nothing
     End Sub
 #End Region 'Viewing documents
+
+    ' Proxy: key1 Xor key2 = 57 sets the dialog's filter, 56 its initial folder.
+    Friend Shared Sub Ⴈ(ByVal dlg As OpenFileDialog, ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        If (key1 Xor key2) = 57 Then
+            dlg.Filter = value
+        Else
+            dlg.InitialDirectory = value
+        End If
+    End Sub
 End Class

@@ -119,7 +119,7 @@ Public Class DlgViewDoc
 
         ' A setting value of 1 forces touch mode, which always uses view option 2 without the
         ' thumbnail grid, whatever the caller passed.
-        If MData.oDataSettings.getDataSettings(My.Settings.LGCONV_CONFIG_FORMTYPE, "LANGUE", My.Settings.bfEnglish) = 1 Then
+        If MData.oDataSettings.getSettingsVal(My.Settings.LGCONV_CONFIG_FORMTYPE, "LANGUE", My.Settings.bfEnglish) = 1 Then
             m_viewOption = 2
             targetTouch = True
         Else
@@ -145,7 +145,7 @@ Public Class DlgViewDoc
             Me.Invalidate(True)
         End If
 
-        formPosition = MData.oDataSettings.getDataSettings(formSettingName, My.Settings.LGCONV_CONFIG_FORMPOSITION, My.Settings.lbFormPosition)
+        formPosition = MData.oDataSettings.getSettingsVal(formSettingName, My.Settings.LGCONV_CONFIG_FORMPOSITION, My.Settings.lbFormPosition)
         ' When no position is stored, the window is centred on its caller; otherwise the stored
         ' point is used.
         If IsNothing(formPosition) Then
@@ -250,7 +250,7 @@ Public Class DlgViewDoc
             .Width = Me.getViewDocWidth(Me.Width)
             .Height = Me.getViewDocHeight(Me.Height)
             ' The zoom type must be set before setNewSize so the first layout uses it.
-            .zoomType = CInt(MData.oDataSettings.getDataSettings(formSettingName, "LANGUE", My.Settings.bfZoom))
+            .zoomType = CInt(MData.oDataSettings.getSettingsVal(formSettingName, "LANGUE", My.Settings.bfZoom))
             .setNewSize()
 
             If targetTouch Then
@@ -915,7 +915,7 @@ Public Class DlgViewDoc
             i = 1
             ' Build the thumbnails one by one until the end or until the form closes
             While Not th1End
-                If myDoc.getThumbnail(Me.ImageList1, i) Then
+                If myDoc.getThundernail(Me.ImageList1, i) Then
                     ' The grid must be updated on the UI thread, so the row refresh is posted with
                     ' BeginInvoke rather than called here. Row indexes are 0-based and pages
                     ' 1-based, so page 3 refreshes row 2.
@@ -1080,7 +1080,7 @@ Public Class DlgViewDoc
         Dim yon As Boolean
         ' The keyword search runs only when the selected term differs from My.Settings.lbWord1.
         If Me.cbSearchMC.SelectedItem <> My.Settings.lbWord1 Then
-            If oViewDoc.searchMCNext() Then
+            If oViewDoc.nextSearchMC() Then
                 searchNextEnd = False
             Else
                 yon = False
@@ -1090,7 +1090,7 @@ Public Class DlgViewDoc
                 If searchNextEnd Then
                     ' End already reached once: restart from the beginning
                     searchNextEnd = False
-                    yon = oViewDoc.searchMCFirst(CStr(Me.cbSearchMC.SelectedItem))
+                    yon = oViewDoc.restartSearchMC(CStr(Me.cbSearchMC.SelectedItem))
                 End If
                 If Not yon Then
                     searchNextEnd = True
@@ -1112,7 +1112,7 @@ Public Class DlgViewDoc
                                       ByVal e As System.EventArgs) Handles btnSearchPrevMC.Click
         If Me.cbSearchMC.SelectedItem <> My.Settings.lbWord1 Then
             ' Backward search never wraps; reaching the start only shows the message.
-            If Not oViewDoc.searchMCPrev() Then
+            If Not oViewDoc.previousSearchMC() Then
                 If Not IsNothing(odlginfo) Then
                     odlginfo.Dispose()
                 End If
@@ -1145,7 +1145,7 @@ Public Class DlgViewDoc
         Dim yon As Boolean
 
         Me.Cursor = Cursors.WaitCursor
-        If oViewDoc.searchTextNext(Me.chkEntireW.Checked, Me.tbSearchText.Text) Then
+        If oViewDoc.nextSearchText(Me.chkEntireW.Checked, Me.tbSearchText.Text) Then
             searchNextEnd = False
         Else
             yon = False
@@ -1154,7 +1154,7 @@ Public Class DlgViewDoc
             If searchNextEnd Then
                 ' End already reached once: restart from the beginning
                 searchNextEnd = False
-                yon = oViewDoc.searchTextFirst(Me.chkEntireW.Checked, Me.tbSearchText.Text)
+                yon = oViewDoc.reStartSearchText(Me.chkEntireW.Checked, Me.tbSearchText.Text)
             End If
             If Not yon Then
                 searchNextEnd = True
@@ -1173,7 +1173,7 @@ Public Class DlgViewDoc
                                         ByVal e As System.EventArgs) Handles btnSearchPrevText.Click
         If Me.tbSearchText.Text > My.Settings.lbWord1 Then
             Me.Cursor = Cursors.WaitCursor
-            If Not oViewDoc.searchTextPrev(Me.chkEntireW.Checked, Me.tbSearchText.Text) Then
+            If Not oViewDoc.previousSearchText(Me.chkEntireW.Checked, Me.tbSearchText.Text) Then
                 If Not IsNothing(odlginfo) Then
                     odlginfo.Dispose()
                 End If
@@ -1187,7 +1187,7 @@ Public Class DlgViewDoc
 
     Private Sub btnSetupPrint_Click(ByVal sender As System.Object, _
                                     ByVal e As System.EventArgs) Handles btnSetupPrint.Click, cms1Item8.Click
-        oViewDoc.pageSetup()
+        oViewDoc.printWithSetup()
     End Sub
 
 #End Region

@@ -7,7 +7,7 @@ Imports myDoc3DLibrary
 Public Class DlgViewDocHL
 
     ''' <summary>
-    ''' Set to True only by Cancel_Button_Click, and handed to ShowHLDocList with the progress bar.
+    ''' Set to True only by Cancel_Button_Click, and handed to setHihLightMc with the progress bar.
     ''' </summary>
     Public stopHighLight As Boolean
     Dim m_oViewDoc As Projet2LibScan.ViewDoc
@@ -32,8 +32,8 @@ Public Class DlgViewDocHL
         ' 2) Custom icon for this form
         ' ------------------------------------------------------
 
-        [Redim](Me, True)
-        setMyAppIcon(Me, My.Resources.myDoc3D_icon)
+        setForm(Me, True)
+        Me.Icon = My.Resources.myDoc3D_icon
         setButton(Cancel_Button)
 
 
@@ -52,11 +52,11 @@ Public Class DlgViewDocHL
         'si nous sommes à l'initialisation
         If init = 1 Then
             Me.Visible = False 'rend la fenetre invisible
-            ' Cleared before the long ShowHLDocList call, so a later activation cannot start the
+            ' Cleared before the long setHihLightMc call, so a later activation cannot start the
             ' highlighting again.
             init = 0 'aucune possibilité de revenir à l'initialisation
             '----si nous avons trouvé des mots -------------------------------------------
-            If frmSearchResult.ShowHLDocList(m_oViewDoc, stopHighLight, Me.PBarImport, m_nbMc) Then
+            If m_oViewDoc.setHihLightMc(stopHighLight, Me.PBarImport, m_nbMc) Then
                 'ouvre le dlg
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             Else
@@ -64,7 +64,7 @@ Public Class DlgViewDocHL
                 ' tell the two apart.
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
             End If
-            ' The dialog always closes once ShowHLDocList returns, whatever the result.
+            ' The dialog always closes once setHihLightMc returns, whatever the result.
             Me.Close() 'on ferme
         End If
     End Sub

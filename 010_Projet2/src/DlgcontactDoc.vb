@@ -29,7 +29,7 @@ Public Class DlgcontactDoc
 
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
-        DlgTool.TransParency(Me, True)
+        setForm(Me, True)
 
         Me.Icon = My.Resources.myDoc3D_icon
         MForm.setButton(OK_Button)
@@ -43,8 +43,8 @@ Public Class DlgcontactDoc
 
         ' 28/04/2011 pour la gestion des messages 
         oDataRsx = New DataRsx(resxNameVersion, _
-                                    Me.GetType, _
-                                    New System.Resources.ResourceManager(GetType(frmLogin)), _
+                                    Me.Name, _
+                                    GetType(frmLogin).Assembly, _
                                     New CultureInfo(My.Application.UICulture.Name))
 
         '----------------------------

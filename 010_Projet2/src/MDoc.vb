@@ -13,6 +13,9 @@ Module MDoc
     ''' This dialog is shared by several methods, and each use replaces the previous instance.
     ''' </summary>
     Private oDlgQuestion As DlgQuestion
+    ' Named stand-ins for the lost form-name part of MDoc's resource names.
+    Private Const APPLICATION_CULTURE_STR As String = "MDoc"
+    Private Const _gds_chaine1_connection As String = "MDoc"
 
     Friend Function updateDoc(ByVal owner As System.Windows.Forms.Control, ByVal irow As Integer, ByVal irowDataDoc As Integer, ByVal idTDoc As Integer, ByVal oDataTypeParam As DataTypeParam, ByVal oDataDoc As DataDoc, ByVal oDataDocSub1 As DataDocSub, _
           ByVal oDataDocSub2 As DataDocSub, ByVal oDataDocSub3 As DataDocSub, ByVal oDataDocSub4 As DataDocSub, _
@@ -188,7 +191,7 @@ Module MDoc
         Dim sIdTDoc As String
 
         If alIdTDoc.Count > 0 Then
-            sIdTDoc = oDataDoc.getListIdTDoc(alIdTDoc)
+            sIdTDoc = oDataDoc.getListIdFromDoc(alIdTDoc)
             ' The result of deplacDoc is ignored, so True only means the list was not empty, not
             ' that documents were moved.
             deplacDoc(sIdTDoc, alIdTDoc.Count, vDocChoice, _lvmd3d)
@@ -200,7 +203,7 @@ Module MDoc
         Dim sIdTDoc As String
 
         If alIdTDocFile.Count > 0 Then
-            sIdTDoc = oDataDoc.getIdTDocByIdTDocFile(alIdTDocFile)
+            sIdTDoc = oDataDoc.getListIdFromDocFile(alIdTDocFile)
             deplacDoc(sIdTDoc, alIdTDocFile.Count, vDocChoice, _lvmd3d)
             Return True
         End If
@@ -241,7 +244,7 @@ Module MDoc
                 ' The chooser edits a copy. The caller's vDocChoice is only overwritten after a
                 ' successful move, so a cancel leaves it unchanged.
                 docChoice.copyFrom(vDocChoice)
-                irowDoc = oDataDoc.getIrowByIdTDoc(idTDoc)
+                irowDoc = oDataDoc.getFirstDocFile(idTDoc)
                 oDocChoiceLocal = New frmDocChoice(False, True, True, False, True, True, True, False, False, docChoice, _
                                                       False, _lvmd3d, irowDoc, Nothing)
 
@@ -321,8 +324,8 @@ Module MDoc
         ' Action 1 replaces the file of the existing doc-file row and re-indexes it. Action 2
         ' creates a new document version. Any other value returns False.
         If action = 1 Then
-            If odocfile.updateFile(idtdoc, idtdocFile, filename, Now) Then
-                buffererMc = omctool.getAscii(odocfile.pdfText)
+            If odocfile.replaceFile(idtdoc, idtdocFile, filename, Now) Then
+                buffererMc = omctool.getAscii(odocfile.getDocFileText())
                 oImportMc.majFile(idtdocFile, buffererMc)
                 oImportMc.endInsertFiles()
                 r = True
@@ -338,29 +341,29 @@ Module MDoc
             ' The update date is read from the source row before copyDoc runs and is stored with
             ' the version row.
             dateMaj = CDate(oDataDoc.DT.Rows(irowdatadoc).Item(""))
-            odocfile.getFile(filename)
+            odocfile.setFileDoc(filename)
             ' The size limit setting is in megabytes. A setting of 10 allows files up to 10 * 1024
             ' * 1024 = 10,485,760 bytes. A larger file shows a message and returns False without
             ' creating a version.
-            If odocfile.fileLength <= oDataSettings.getSettingsVal("", "", "") * 1024 * 1024 Then
+            If odocfile.getFileSize() <= oDataSettings.getSettingsVal("", "", "") * 1024 * 1024 Then
                 ' r becomes True as soon as the original bytes are read, even if PDF conversion or
                 ' the image step fails. Only a failed copyDoc turns it back to False.
-                If odocfile.getBytes(pdfBufferOrigine) Then
+                If odocfile.convertFileToBytes(pdfBufferOrigine) Then
                     r = True
-                    odocfile.initConvert()
+                    odocfile.getFileType()
                     odocfile.convertToPdf(pdfState, pdfBufferOrigine, odocfile.fileName, pdfBuffer)
                     If Not IsNothing(pdfBuffer) Then
-                        If odocfile.getImage(numPageOCR, pdfBuffer, 591, 836, pdfBufferDim) Then
+                        If odocfile.getFirstPageJpegBytes(numPageOCR, pdfBuffer, 591, 836, pdfBufferDim) Then
                             pdfText = odocfile.getDocFileText(pdfBuffer)
                             ' A type-1 file whose PDF yields no text is marked with pdfState 2.
-                            If Val(odocfile.typeFile) = 1 And Len(pdfText) = 0 Then
+                            If Val(odocfile.fileType) = 1 And Len(pdfText) = 0 Then
                                 pdfState = 2
                             End If
                             ' A compressed copy of the PDF is kept only for these file types. For
                             ' every other type pdfBufferMc stays Nothing and insertDocFile
                             ' receives Nothing.
-                            If Val(odocfile.typeFile) = 12 Or Val(odocfile.typeFile) = 15 Or Val(odocfile.typeFile) = 22 Then
-                                odocfile.compressBytes(pdfBuffer, pdfBufferMc)
+                            If Val(odocfile.fileType) = 12 Or Val(odocfile.fileType) = 15 Or Val(odocfile.fileType) = 22 Then
+                                odocfile.convertUnZipBytesToZipBytes(pdfBuffer, pdfBufferMc)
                             End If
                         Else
                             ' Any getImage failure sets pdfState to -2. Only a numPageOCR of -2
@@ -374,10 +377,10 @@ Module MDoc
                     End If
                     ' The original bytes are compressed and stored in every case, whatever the
                     ' outcome of the PDF conversion.
-                    odocfile.compressBytes(pdfBufferOrigine, pdfBufferOCR)
+                    odocfile.convertUnZipBytesToZipBytes(pdfBufferOrigine, pdfBufferOCR)
                     ' From here idtdoc holds the id of the copied document record. idTDocOri keeps
                     ' the source id so the version row can link both.
-                    idtdoc = oDataDoc.copyDoc(idTDocOri)
+                    idtdoc = oDataDoc.insertFromExistDoc(idTDocOri)
                     If idtdoc <> -1 Then
                         MGen.alReturnIdTDoc.Add(idtdoc.ToString)
                         odoccver = New DataDocVer(CStr(oDataSettings.getSettingsVal("", "", "")))
@@ -510,9 +513,9 @@ Module MDoc
                             pdfBufferOri = odocfile.getOriginBytes(idtdocFile)
                             listDocFile = odocfile.fileName
                         End If
-                        objSendMailOutlook.addAttachment(pdfBufferOri, listDocFile)
+                        objSendMailOutlook.addMsgAttachment(pdfBufferOri, listDocFile)
                     Next SendMailSt
-                    objSendMailOutlook.saveMail()
+                    objSendMailOutlook.getMsg()
                     odocfile.dispose()
                     odocfile = Nothing
                     oProcess = New System.Diagnostics.Process()
@@ -636,8 +639,8 @@ Module MDoc
         tempDirPdf = CStr(oDataSettings.getSettingsVal("", "", ""))
         pwdZipFile = CStr(oDataSettings.getSettingsVal("", "", ""))
         stringCol = CStr(oDataSettings.getSettingsVal("", "", ""))
-        If oDataDoc.findIdTDocFile(idTDocFile) Then
-            cIdTDocFile = CStr(oDataDoc.currentIdTDocFile)
+        If oDataDoc.getDocumentFromDocFile(idTDocFile) Then
+            cIdTDocFile = CStr(idTDocFile)
             vFile = New DocFile(CStr(oDataSettings.getSettingsVal("", "", "")), CStr(oDataSettings.getSettingsVal("", "", "")), CStr(oDataSettings.getSettingsVal("", "", "")), CStr(oDataSettings.getSettingsVal("", "", "")), tempDirPdf, pwdZipFile, My.Application.Culture.EnglishName, CStr(oDataSettings.getSettingsVal("", "", "")))
             If vFile.getFile(CInt(cIdTDocFile), 0) Then
                 FileId = vFile.getFileType()
@@ -818,11 +821,11 @@ Module MDoc
 
         ' getMasterLineOccur must run first, because its masterLineOccur and listMcCount outputs
         ' feed getCollFromPdfText.
-        oDataDocFileMc.getMasterLineOccur(idTDocFile, bufFilterMc, pdfTextAsciiOri, masterLineOccur, listMcCount)
+        oDataDocFileMc.getListeMc(idTDocFile, bufFilterMc, pdfTextAsciiOri, masterLineOccur, listMcCount)
 
         ' determine listMcBalise les listes de balise
         Dim ocMcImport As McImporter = New McImporter(oDataMc, oDataDocFileMc)
-        ocMcImport.getCollFromPdfText(pdfTextAsciiOri, masterLineOccur, listMcCount, listMcText, listMcTextOri, listMcOccur)
+        ocMcImport.getHighLighMc(pdfTextAsciiOri, masterLineOccur, listMcCount, listMcText, listMcTextOri, listMcOccur)
 
         ocMcImport.dispose()
     End Sub
@@ -1129,10 +1132,10 @@ Module MDoc
         End If
 
         odocfile = New DocFile(DbConnection, GdLic, GdLicT, My.Application.Culture.EnglishName, OcrPath)
-        odocfile.getFile(filename)
+        odocfile.setFileDoc(filename)
         ' When the file bytes cannot be read, a message naming the file is shown instead of the
         ' viewer.
-        If odocfile.getBytes(buffer) Then
+        If odocfile.convertFileToBytes(buffer) Then
             oViewDocPdf = New DlgViewDoc(1, GdLic, GdLicT, _lvmd3d, buffer, MaxWidthF, MaxHeightF, IO.Path.GetFileName(filename))
 
             oViewDocPdf.Width = MaxWidthF

@@ -604,12 +604,12 @@ Public Class frmArchive
                 newFileName = MSql.majConnectionString(tempDbChoosen, destination)
                 ' The files are searched before the archive database is created. The result is
                 ' passed to despatchFiles.
-                versionFileName = oDataDocArchiv.getSearchedFiles(categ_sort, groupID_sort, group_comment_sort, ldate_sort, onlyVersions, numVersion)
+                versionFileName = oDataDocArchiv.dbGetListIdTdoc(categ_sort, groupID_sort, group_comment_sort, ldate_sort, onlyVersions, numVersion)
 
-                If oDataDocArchiv.createArchiveDb(tempDbChoosen) Then
+                If oDataDocArchiv.createEmptyDb(tempDbChoosen, Nothing) Then
                     ' AndAlso: files are dispatched only after a successful attach. Archiving
                     ' counts as done only if both succeed.
-                    If oDataDocArchiv.dbAttach() AndAlso oDataDocArchiv.despatchFiles(categ_sort, groupID_sort, group_comment_sort, ldate_sort, versionFileName) Then
+                    If oDataDocArchiv.dbAttach() AndAlso oDataDocArchiv.dbArchiv(categ_sort, groupID_sort, group_comment_sort, ldate_sort, versionFileName) Then
                         archiv_ok = True
 
                         ' The local database question appears only when a local directory is

@@ -23,12 +23,12 @@ Public Class frmExport
         oDataFrmSettings = New DataSettings(ofrmSettings)
         Dim baseName As String = My.Resources.Resources.ResourceManager.BaseName
         oDataRsx = New DataRsx(Trim(baseName), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
-        GdLicense = CType(oDataSettings.GetData(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(LICENSES.ValueMember)), String)
-        tempDirPdf = CType(oDataSettings.GetData(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(SPRT_MD3D_DOCDIRTMP.ValueMember)), String)
-        pwdZipFile = CType(oDataSettings.GetData(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(SPRT_MD3D_PWD_ARC.ValueMember)), String)
+        GdLicense = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(LICENSES.ValueMember)), String)
+        tempDirPdf = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(SPRT_MD3D_DOCDIRTMP.ValueMember)), String)
+        pwdZipFile = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(SPRT_MD3D_PWD_ARC.ValueMember)), String)
         If (m_UseDlg) Then
-            IniDlg(Me, True)
-            IniFormStyle(Me, FormBorderStyle.FixedDialog)
+            setForm(Me, True)
+            Me.FormBorderStyle = FormBorderStyle.FixedDialog
         End If
         updateZoom(True)
         pb11.Image = My.Resources.Resources.ResourceManager.GetObject(oDataRsx.GetDataRsx(fExport.pb11.Name))
@@ -95,7 +95,7 @@ Public Class frmExport
 
     Sub updateSettings()
         Dim oDrawControl As New DrawControl
-        Dim lC As String = CType(oDataSettings.GetData(RTRIM(SETTINGS.BoundColumn), RTRIM(CBB_COLOR_CTRL.ValueMember), RTRIM(GLB_COLOR_CTRL.ValueMember)), String)
+        Dim lC As String = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(CBB_COLOR_CTRL.ValueMember), RTRIM(GLB_COLOR_CTRL.ValueMember)), String)
         If Not IsNothing(oDataFrmSettings) Then
             Me.BackgroundImageLayout = ofrmSettings.frmMain_fmPanel1_BackgroundImageLayout
             oDrawControl.libDrawControl(fExport.Name, PCT_BCK_FRM.ValueMember, Me, oDataFrmSettings, lC, True)
@@ -107,7 +107,7 @@ Public Class frmExport
     Sub IniToolStrip3()
         ToolStrip3Label1.Name = oDataRsx.GetDataRsx(fMain.pb22.Name)
         ToolStrip3Label1.Font = New Font(My.Settings.ICON_FONT, 12.0!, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
-        ToolStrip3Label1.ForeColor = CType(oDataSettings.GetData(RTRIM(SETTINGS.BoundColumn), RTRIM(SOCIETE.ValueMember), RTRIM(_3D_SOC_COLOR.BoundColumn)), Color)
+        ToolStrip3Label1.ForeColor = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(SOCIETE.ValueMember), RTRIM(_3D_SOC_COLOR.BoundColumn)), Color)
         ToolStrip3Label1.BackColor = Color.Transparent
         ToolStrip3Label1.MergeAction = Windows.Forms.MergeAction.Append
         ToolStrip3.Items.Add(ToolStrip3Label1)

@@ -199,7 +199,7 @@ Public Class frmProfils
     Private Sub cms1Item2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cms1Item2.Click
         Dim i As Integer
         Dim idProfil As Integer
-        Dim odataLogin As New DataLogin(CStr(MData.oDataSettings.getValue(My.Resources.frmListUsers_colIdUsers, "Database", "Connection")))
+        Dim odataLogin As New DataLogin(CStr(MData.oDataSettings.getSettingsVal(My.Resources.frmListUsers_colIdUsers, "Database", "Connection")))
         Dim drow As DataGridViewRow
 
 
@@ -294,7 +294,7 @@ Public Class frmProfils
         dlgProf.Top = Me.Top + 20
         If dlgProf.ShowDialog = DialogResult.OK Then
             ''fermer et ouvrir nouveau : l'ajout est fait dans la classe DlgProfFunc
-            m_odataPU.update()
+            m_odataPU.UpdateChange()
             ' The new profile is expected to be the last row.
             dgr1.Rows(dgr1.Rows.Count - 1).Selected = True
         Else
@@ -330,4 +330,11 @@ Public Class frmProfils
             dlgProf.Dispose()
         End If
     End Sub
+
+    ' The login's user id (DataLogin.tryConnectDbUser), or -1 when the login or password is refused.
+    Public Shared Function moduleControl(ByVal oDbAdmin As DbAdmin, ByVal cs As String, ByVal login As String, ByVal pwd As String) As Integer
+        Dim oDataLogin As New DataLogin(cs)
+        moduleControl = oDataLogin.tryConnectDbUser(login, pwd)
+        oDataLogin.dispose()
+    End Function
 End Class

@@ -1345,4 +1345,9 @@ Friend NotInheritable Class frmSettings
     Friend Shared Function Ⴍ(ByVal value As Object, ByVal targetType As Type, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return Microsoft.VisualBasic.CompilerServices.Conversions.ChangeType(value, targetType)
     End Function
+
+    ' Proxy (key1 Xor key2 = 11): whether the dialog uses the current system look.
+    Friend Shared Sub Ⴓ(ByVal dlg As OpenFileDialog, ByVal b As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        dlg.AutoUpgradeEnabled = b
+    End Sub
 End Class

@@ -28,8 +28,8 @@ Public Class frmUsers
     Public Sub New(ByVal lvmd3d As LicenseValidator)
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        activModeNav(Me, True)
-        formIcon(Me, My.Resources.myDoc3D_icon)
+        setForm(Me, True)
+        Me.Icon = My.Resources.myDoc3D_icon
         setButton(btnClose)
         setButton(BtnProfils)
         setButton(btnAdd)
@@ -54,9 +54,9 @@ Public Class frmUsers
     ''' </summary>
     Private Sub frmUsers_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' gestion du PW
-        odataLogin = New Projet2Library.DataLogin(oDataSettings.getAttributValueS(sTService, sPwSansPw))
+        odataLogin = New Projet2Library.DataLogin(oDataSettings.getSettingsVal(sTService, sPwSansPw, ""))
         odataLogin.getLogin()
-        odataPU = New Projet2Library.DataPU(oDataSettings.getAttributValueS(sTService, sProfileUsers))
+        odataPU = New Projet2Library.DataPU(oDataSettings.getSettingsVal(sTService, sProfileUsers, ""))
         odataPU.getPU()
         initDgr1()
         ' lockShowDoc stays True from the constructor until the grid has been built.
@@ -339,7 +339,7 @@ Public Class frmUsers
 
     End Sub
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        closeModal(Me)
+        Me.Close()
     End Sub
 
     'les procédures
