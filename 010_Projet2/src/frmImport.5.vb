@@ -43,8 +43,8 @@ Partial Public Class frmImport
         indx1 = MData.oDataDocFileTemp.dt.Rows.IndexOf(dr)
 
         dlg = New DlgNotes(CStr(MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DName)),
-                           CStr(MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DNotes)),
-                           CDate(MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DCreation)))
+                           CDate(MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DCreation)),
+                           CStr(MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DNotes)))
 
         dlg.ShowDialog()
         If (dlg.DialogResult = Windows.Forms.DialogResult.OK) Then
