@@ -492,6 +492,14 @@ Public Class DataDoc
         Return result
     End Function
 
+    ''' <summary>
+    ''' The volume number (column NumVol, as 010's 3D result view names it) of the first row that
+    ''' getDocument loaded.
+    ''' </summary>
+    Public Function getNumVol() As Integer
+        Return CInt(dt.Rows(0)("NumVol"))
+    End Function
+
     Public Function getMainFileType(idTDoc As Object) As Integer
         Dim result As Integer = 0
         Dim dg As New DataGen(strConnection)

@@ -273,6 +273,23 @@ Public Class DataMc
 
 #End Region
 
+#Region "Libellés"
+    ''' <summary>
+    ''' The text of keyword idMc, as 010's 3D search view labels its rows: from dtMc, or at that
+    ''' index of alMc when the list form is loaded, between prefix and suffix (Nothing adds
+    ''' nothing). The face and format arguments the view passes change nothing here.
+    ''' </summary>
+    Public Function getMcCustomString(ByVal idMc As Integer, ByVal face As Object, ByVal format As Object, ByVal prefix As String, ByVal suffix As String) As String
+        Dim mc As String
+        If dtMc Is Nothing Then
+            mc = CStr(alMc(idMc))
+        Else
+            mc = CStr(dtMc.Select("id_Mc=" & idMc)(0)("Mc"))
+        End If
+        Return prefix & mc & suffix
+    End Function
+#End Region
+
 #Region "Reject queMc changer"
     ''' <summary>
     ''' Vide la Data Table Mc

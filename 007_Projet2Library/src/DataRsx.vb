@@ -12,6 +12,25 @@ Public Class DataRsx
     Public Const R_MOVEMODEL As String = "MOVEMODEL"
     Public Const R_IMPEXPDOC As String = "IMPEXPDOC"
     Public Const R_LISTDOC As String = "LISTDOC"
+    ' Message keys of 010's mail settings dialog, which passes them to GetDataRsx.
+    Public Enum StringTable
+        outlook_MessagId
+        thunderbird_MessagId
+        eudora_MessagId
+        imap_MessagId
+        msWebExch_MessagId
+        thunderbird_profilPath
+        msWebInbox
+        mailAdress
+        mailModelEr
+        mailPort
+        msImapServer
+        mailPwd
+        msWebMbxUri
+        msWebUsername
+        msWebServer
+        msWebDomain
+    End Enum
     Private msrm As System.Resources.ResourceManager
     Private baseName As String
     Private assembly As Reflection.Assembly

@@ -9,6 +9,7 @@ Public Class DataBaseArchiv
     Private listIdGrIt As String
     Private listIdSgIt As String
     Private cs As String
+    Private archivDb As String
 
     Public Sub New(ByVal ConnectionString As String)
         MyBase.New()
@@ -91,6 +92,18 @@ Public Class DataBaseArchiv
 
     End Function
 
+
+    ''' <summary>
+    ''' Names the archive database that dbAttach() then attaches. SQLite's ATTACH takes no
+    ''' password, so pp is not used.
+    ''' </summary>
+    Public Sub changeConnectionString(ByVal DBName As String, ByVal pp As String)
+        archivDb = DBName
+    End Sub
+
+    Public Function dbAttach() As Boolean
+        Return dbAttach(archivDb)
+    End Function
 
     Public Function dbAttach(ByVal archivDbFile As String) As Boolean
 

@@ -27,6 +27,9 @@ Public Class DocChoice
     Public versionsCurrent As Boolean
     Public versionsLast As Integer
 
+    ' Set by 010's profile dialog for its own choice; nothing reads it yet.
+    Public NxNChoice As Boolean
+
     Dim oData As DataRsx
 
 #End Region

@@ -11,6 +11,7 @@ Public Class DocFile
     Private DirFile As String
     Private docFilename As String
     Private fileTypeNum As Integer
+    Private docIdTDoc As Integer
     Private zipPwd As String
     Private DirTemp As String
     Private fileCreaDate As Date
@@ -1597,6 +1598,42 @@ Public Class DocFile
         ofile.dispose()
         ofile = Nothing
         Return FileName
+    End Function
+
+    ''' <summary>
+    ''' The label of the version row whose document is idTDoc, among the versions of that
+    ''' document; idTDocFile, when not -1, picks the row of that file instead. Nothing when no row
+    ''' matches.
+    ''' </summary>
+    Public Function getVersionLabel(ByVal idTDoc As Integer, ByVal idTDocFile As Integer) As String
+        Dim oDataDocVer As New DataDocVer(Db)
+        Dim label As String = Nothing
+        If oDataDocVer.getDocVer(idTDoc) Then
+            For Each row As DataRow In oDataDocVer.dt.Rows
+                If (idTDocFile = -1 AndAlso CInt(row(OrmDocVer.Col.IdTDoc.ToString())) = idTDoc) OrElse
+                   (idTDocFile <> -1 AndAlso CInt(row(OrmDocVer.Col.IdTDocFile.ToString())) = idTDocFile) Then
+                    label = CStr(row(OrmDocVer.Col.LabelVersion.ToString()))
+                    Exit For
+                End If
+            Next
+        End If
+        oDataDocVer.dispose()
+        Return label
+    End Function
+
+    ''' <summary>
+    ''' The document that an import into an existing document adds this file to.
+    ''' </summary>
+    Public Sub setIdTDoc(ByVal idTDoc As Integer)
+        docIdTDoc = idTDoc
+    End Sub
+
+    ''' <summary>
+    ''' A stored file title as the import grid shows it: its name without the folder. A title that
+    ''' is not a valid path throws.
+    ''' </summary>
+    Public Function TitreFormate(ByVal titre As String) As String
+        Return Path.GetFileName(titre)
     End Function
 
     ''' <summary>

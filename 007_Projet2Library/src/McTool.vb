@@ -556,4 +556,17 @@ Public Class McTool
 
         getAsciiChar = retour
     End Function
+
+    ''' <summary>
+    ''' True refuses a typed keyword character: only letters, digits, control keys such as
+    ''' Backspace, and the symbols getAscii keeps may go into a keyword.
+    ''' </summary>
+    Public Function validationMotCle(ByVal keyText As String) As Boolean
+        For Each c As Char In keyText
+            If Not (Char.IsLetterOrDigit(c) OrElse Char.IsControl(c) OrElse "&#\+@£$€%µ§*_".IndexOf(c) >= 0) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
 End Class

@@ -49,9 +49,9 @@ Public Class CDgrGen
         ' Stored parameters for this type are reused and flagged for saving on close. Otherwise
         ' type 0 is copied as a template. If neither exists, defaults are built from the current
         ' columns.
-        If oDataTypeParam.getColDataParam(1, idTentityDocType) AndAlso oDataTypeParam.dt.Rows.Count > 0 Then
+        If oDataTypeParam.getDataTypeParam(1, idTentityDocType) AndAlso oDataTypeParam.dt.Rows.Count > 0 Then
             redo = True
-        ElseIf oDataTypeParam.isDataTypeParam(0) Then
+        ElseIf oDataTypeParam.existDocType(0) Then
             oDataTypeParam.copyDataTypeParam(m_dbParamTypeColName, 0, idTentityDocType)
         Else
             For i = 0 To Me.Columns.Count - 1
@@ -78,11 +78,11 @@ Public Class CDgrGen
         Me.AutoGenerateColumns = False
     End Sub
     Public Sub setDataParam()
-        Me.oDataTypeParam.setDataValue(Me.Columns)
+        Me.oDataTypeParam.setParamColumn(Me.Columns)
         oDataTypeParam.UpdateChange()
     End Sub
     Public Function resetDataParam(ByVal idTentityDocType As Integer) As Boolean
-        If oDataTypeParam.resetInstValue(idTentityDocType) > 0 Then
+        If oDataTypeParam.deleteDataTypeParam(idTentityDocType) > 0 Then
             Return True
         End If
 

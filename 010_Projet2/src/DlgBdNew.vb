@@ -167,7 +167,7 @@ Public Class DlgBdNew
         If id >= 0 Then
             '*acces
             source = lv1.Items(id).SubItems(1).Text
-            ddpath = CStr(MData.oDataSettings.getDataSettings("ProjectName", "DatabaseFile", "defaultDdPath"))
+            ddpath = CStr(MData.oDataSettings.getSettingsVal("ProjectName", "DatabaseFile", "defaultDdPath"))
             If ddpath > "none/null" Then
                 ddpath = GetDirectoryNameFromPath(ddpath)
             End If
@@ -224,7 +224,7 @@ Public Class DlgBdNew
         Me.newDataBaseFile = Replace(Me.newDataBaseFile, ":", "")
         Me.newDataBaseFile = "BkLocal" & Me.newDataBaseFile & "_3DDOC.mdb"
 
-        SaveFileDialog_dd.InitialDirectory = CStr(MData.oDataSettings.getDataSettings("BdPath", "CBdNew_DLG1", "CSETTINGS_BDDIR"))
+        SaveFileDialog_dd.InitialDirectory = CStr(MData.oDataSettings.getSettingsVal("BdPath", "CBdNew_DLG1", "CSETTINGS_BDDIR"))
         SaveFileDialog_dd.FileName = Me.newDataBaseFile
         SaveFileDialog_dd.CheckPathExists = True
         SaveFileDialog_dd.DereferenceLinks = True
@@ -309,7 +309,7 @@ Public Class DlgBdNew
 
         ' dirBdName is the mandatory file name for the new database. It is also the suggested name
         ' and the filter pattern below.
-        dirBdName = CStr(MData.oDataSettings.getDataSettings("DATABASE/CBDDIR", "CBR9RED", "CBDNEW_DLG40"))
+        dirBdName = CStr(MData.oDataSettings.getSettingsVal("DATABASE/CBDDIR", "CBR9RED", "CBDNEW_DLG40"))
 
         If lv1.SelectedIndices.Count <> 0 Then
             idModel = lv1.SelectedIndices(0)
@@ -322,7 +322,7 @@ Public Class DlgBdNew
             source = lv1.Items(idModel).SubItems(1).Text
 
 
-            ddModel = CStr(MData.oDataSettings.getDataSettings("DATABASE/MODELDIR", "BdModelBasePath", "_myDoc3DLibrary_dir"))
+            ddModel = CStr(MData.oDataSettings.getSettingsVal("DATABASE/MODELDIR", "BdModelBasePath", "_myDoc3DLibrary_dir"))
             If ddModel > "" Then
                 ddModel = GetDirectoryNameFromPath(ddModel)
             End If
@@ -448,8 +448,8 @@ Public Class DlgBdNew
     Private Function getIdDefaultBdModel(ByVal lv As ListView) As Integer
         '*acces'
         Dim idef As Integer = 0
-        Dim sc As String = CStr(MData.oDataSettings.getDataSettings("DATABASE/MODELDIR", "BdModelBasePath", "CBdNew_DLG12"))
-        Dim sc2 As String = CStr(MData.oDataSettings.getDataSettings("DATABASE/MODELDIR", "BdModelBasePath", "default"))
+        Dim sc As String = CStr(MData.oDataSettings.getSettingsVal("DATABASE/MODELDIR", "BdModelBasePath", "CBdNew_DLG12"))
+        Dim sc2 As String = CStr(MData.oDataSettings.getSettingsVal("DATABASE/MODELDIR", "BdModelBasePath", "default"))
         For i As Integer = 0 To lv.Items.Count - 1 'checkListidDefaultBd
             If InStr(lv.Items(i).SubItems(1).Text, sc, CompareMethod.Text) > 0 Or
                     InStr(lv.Items(i).SubItems(1).Text, sc2, CompareMethod.Text) Then

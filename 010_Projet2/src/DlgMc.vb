@@ -146,7 +146,7 @@ Public Class DlgMc
         Dim stringSearch As String
         ' The character is converted first, so both the box and the search use the converted
         ' character.
-        e.KeyChar = oMcTool.convertChar(Asc(e.KeyChar))
+        e.KeyChar = oMcTool.getAsciiChar(e.KeyChar)
         If lastKeycode = Keys.Up Or lastKeycode = Keys.Down Or lastKeycode = Keys.Enter Then Exit Sub
 
         ' KeyPress fires before the text changes, so the search is built ahead of time. For

@@ -467,7 +467,7 @@ Public Class DlgProfClass
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
 
         ' Cancel reverts m_odatapudoc through rejAll before closing.
-        Me.m_odatapudoc.rejAll()
+        Me.m_odatapudoc.RejectChange()
         Me.Close()
 
     End Sub

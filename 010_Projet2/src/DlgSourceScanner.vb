@@ -107,15 +107,15 @@ Public Class DlgSourceScanner
 
         ' Init pour Se connecter  DataConnexion 
 
-        tempDirPdf = CStr(MData.oDataSettings.getDataSettings("", "", ""))
-        pwdZipFile = CStr(MData.oDataSettings.getDataSettings("", "", ""))
-        GdLicense = CStr(MData.oDataSettings.getDataSettings("", "", ""))
-        GdTessaraLicense = CStr(MData.oDataSettings.getDataSettings("", "", ""))
-        liZipFile = CStr(MData.oDataSettings.getDataSettings("", "", ""))
+        tempDirPdf = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
+        pwdZipFile = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
+        GdLicense = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
+        GdTessaraLicense = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
+        liZipFile = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
         ' The viewer is sized from the panel. A 600 x 800 panel gives a viewer 470 high and
         ' 790 wide.
         oScanViewDoc = New Projet2LibScan.ScanViewDoc(GdLicense, GdTessaraLicense, hwndParent, PanelScan.Height - 130, PanelScan.Width - 10, tempDirPdf)
-        oScanViewDoc.setOcrOptions(CBool(MData.oDataSettings.getDataSettings("", "", "")), CDbl(MData.oDataSettings.getDataSettings("", "", "")))
+        oScanViewDoc.setOcrOptions(CBool(MData.oDataSettings.getSettingsVal("", "", "")), CDbl(MData.oDataSettings.getSettingsVal("", "", "")))
         PanelScan.Controls.Add(oScanViewDoc)
         oScanViewDoc.BorderStyle = BorderStyle.None
         ' Anchored on all sides so it follows the panel. Its internal layout is refreshed by
@@ -145,13 +145,13 @@ Public Class DlgSourceScanner
     Private Sub setScanner()
         ' Verification du mode scan (NTWAIN ou ISIS ou ...)
         ' fonction paramétré
-        Dim giIconSize As Integer = CInt(MData.oDataSettings.getDataSettings("", "paramScan", ""))
-        Dim gsScanMessage As String = CStr(MData.oDataSettings.getDataSettings("", "Projet2_Source", ""))
-        Dim gsDefaultScanner As String = CStr(MData.oDataSettings.getDataSettings("", "", ""))
-        Dim idAutomatique As Boolean = CBool(MData.oDataSettings.getDataSettings("", "paramScan", ""))
-        Dim giOcrLanguage As Integer = CInt(MData.oDataSettings.getDataSettings("POCRL", "", ""))
-        Dim iRes As Integer = CInt(MData.oDataSettings.getDataSettings("", "", ""))
-        Dim gsIcons As String = CStr(MData.oDataSettings.getDataSettings("", "", ""))
+        Dim giIconSize As Integer = CInt(MData.oDataSettings.getSettingsVal("", "paramScan", ""))
+        Dim gsScanMessage As String = CStr(MData.oDataSettings.getSettingsVal("", "Projet2_Source", ""))
+        Dim gsDefaultScanner As String = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
+        Dim idAutomatique As Boolean = CBool(MData.oDataSettings.getSettingsVal("", "paramScan", ""))
+        Dim giOcrLanguage As Integer = CInt(MData.oDataSettings.getSettingsVal("POCRL", "", ""))
+        Dim iRes As Integer = CInt(MData.oDataSettings.getSettingsVal("", "", ""))
+        Dim gsIcons As String = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
         Dim sScanDesc As String
 
         sScanDesc = oScanViewDoc.defScanner(giIconSize, gsScanMessage, gsDefaultScanner, idAutomatique, giOcrLanguage, iRes, gsIcons)
@@ -278,7 +278,7 @@ Public Class DlgSourceScanner
         If iR = 1 Or iR = 2 Then
             btnSavePage.Visible = True
             btnLanguage.Visible = True
-            btnLanguage.Text = CStr(oDataRsx.GetDataRsx("") & "" & MData.oDataSettings.getDataSettings("", "", ""))
+            btnLanguage.Text = CStr(oDataRsx.GetDataRsx("") & "" & MData.oDataSettings.getSettingsVal("", "", ""))
             ' Multi-page content can be split into a new document with btnSavePageNextDoc.
             If oScanViewDoc.isMultiPage Then
                 btnSavePage.Text = oDataRsx.GetDataRsx("")
@@ -321,7 +321,7 @@ Public Class DlgSourceScanner
         Me.btnLanguage.Visible = False
         di = New DlgMessage(450, 150, oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
         ' handle error 
-        iR = oScanViewDoc.multiScan(CStr(MData.oDataSettings.getDataSettings("", "paramScan", "")), CStr(MData.oDataSettings.getDataSettings("", "paramScan", "")), di, oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
+        iR = oScanViewDoc.multiScan(CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")), CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")), di, oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
         ' Both scan buttons stay hidden whatever multiScan returns.
         btnScan.Visible = False
         btnMultiScan.Visible = False
@@ -399,7 +399,7 @@ Public Class DlgSourceScanner
         ' input can also run here.
         My.Application.DoEvents()
         Me.Cursor = Cursors.AppStarting
-        savePage = oScanViewDoc.SavePageDoc(CStr(MData.oDataSettings.getDataSettings("", "paramScan", "")), CStr(MData.oDataSettings.getDataSettings("", "paramScan", "")))
+        savePage = oScanViewDoc.SavePageDoc(CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")), CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")))
 
         If savePage = 1 Then
             oScanViewDoc.resetShowDoc()
@@ -433,18 +433,18 @@ Public Class DlgSourceScanner
         Me.Cursor = Cursors.AppStarting
         If oScanViewDoc.checkFileSize = 1 Then
             If Not IsNothing(Me.oScanViewDoc.bmpImage) Then
-                oDocFile = New DocFile(CStr(MData.oDataSettings.getDataSettings("", "Projet2_Source", "")), GdLicense, GdTessaraLicense,
-                                       liZipFile, tempDirPdf, Me.oScanViewDoc.nbPages, pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getDataSettings("", "", "")))
+                oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal("", "Projet2_Source", "")), GdLicense, GdTessaraLicense,
+                                       liZipFile, tempDirPdf, Me.oScanViewDoc.nbPages, pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getSettingsVal("", "", "")))
                 ' Both stamps take the time of this save.
-                oDocFile.sStamp = Now
-                oDocFile.SstampOptionPage = Now
+                oDocFile.setCreaDate(Now)
+                oDocFile.setMajDate(Now)
 
                 ' The bitmap is passed as is, whereas EndScan converts to PDF before adding.
                 iAddDoc = oDocFile.addNewDocFileTemp(MGen.idTLogin, m_changeUsed, m_oDataDocFileTemp, Me.oScanViewDoc.bmpImage, 0, 0, "", -1)
             End If
         End If
 
-        savePageThisDoc = oScanViewDoc.SavePageDoc(CStr(MData.oDataSettings.getDataSettings("", "", "")), CStr(MData.oDataSettings.getSettingsVal("", "", "")))
+        savePageThisDoc = oScanViewDoc.SavePageDoc(CStr(MData.oDataSettings.getSettingsVal("", "", "")), CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 
         If savePageThisDoc = 1 Then
             oScanViewDoc.resetShowDoc()
@@ -474,11 +474,11 @@ Public Class DlgSourceScanner
         tempPdf = Nothing
         If oScanViewDoc.checkFileSize = 1 Then
             If Not IsNothing(Me.oScanViewDoc.bmpImage) Then
-                docFileTemp = New DocFile(CStr(MData.oDataSettings.getDataSettings("POCRL", "", "")), GdLicense, GdTessaraLicense,
-                                          liZipFile, tempDirPdf, Me.oScanViewDoc.nbPages, pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getDataSettings("", "", "")))
+                docFileTemp = New DocFile(CStr(MData.oDataSettings.getSettingsVal("POCRL", "", "")), GdLicense, GdTessaraLicense,
+                                          liZipFile, tempDirPdf, Me.oScanViewDoc.nbPages, pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 
-                docFileTemp.sStamp = Now
-                docFileTemp.SstampOptionPage = Now
+                docFileTemp.setCreaDate(Now)
+                docFileTemp.setMajDate(Now)
                 ' tempPdf enters as Nothing. addNewDocFileTemp receives whatever getPdf leaves
                 ' in it, using scale 1, JPEG quality 20 for colour and 50 for grey.
                 oScanViewDoc.getPdf(scaleFactor, jpegQualColor, jpegQualGray, Me.oScanViewDoc.bmpImage, tempPdf)

@@ -130,7 +130,7 @@ Public Class DlgTool
                 'applique langue ui pour menu
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo(LangueUI.Name, True)
                 'applique langue de saisie au datarsx
-                oDataRsx.Culture = LangueUI
+                oDataRsx.setCi(LangueUI)
                 ' Stops at the first name that compareString accepts.
                 Exit For
             End If

@@ -564,8 +564,8 @@ Module MForm
             System.Threading.Thread.CurrentThread.CurrentCulture = ci
             System.Threading.Thread.CurrentThread.CurrentUICulture = ci
 
-            oDataRsx.changeCulture(ci)
-            oDataSettings.changeSettingsCulture(oDataRsx)
+            oDataRsx.setCi(ci)
+            oDataSettings.RsxToSettings(oDataRsx)
 
             oDataSettings.setSettingsVal(My.Settings.Lg, My.Settings.Version, "lg", cultureName)
         Catch ex As System.Exception
@@ -586,8 +586,8 @@ Module MForm
             System.Threading.Thread.CurrentThread.CurrentCulture = ci
             System.Threading.Thread.CurrentThread.CurrentUICulture = ci
 
-            oDataRsx.changeCulture(ci)
-            oDataSettings.changeSettingsCulture(oDataRsx)
+            oDataRsx.setCi(ci)
+            oDataSettings.RsxToSettings(oDataRsx)
 
             oDataSettings.setSettingsVal(My.Settings.Lg, My.Settings.Version, "lg", cultureName)
 
@@ -662,14 +662,14 @@ Module MForm
         Dim oDataRsx As DataRsx = New DataRsx(Trim(rsxBaseName), DataGridViewColumnColor2.DgrColSource.Column, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))
 
         ' load DictShortNames
-        Dim dictionnaires As ArrayList = MGen.getDictionaryList(CStr(oDataSettings.getSettings(My.Settings.KeyDlgMediaPath(), My.Settings.DictShortName(), "")))
-        currentOcr = CStr(oDataSettings.getSettings(My.Settings.LgOcr(), "Français", ""))
+        Dim dictionnaires As ArrayList = MGen.getDictionaryList(CStr(oDataSettings.getSettingsVal(My.Settings.KeyDlgMediaPath(), My.Settings.DictShortName(), "")))
+        currentOcr = CStr(oDataSettings.getSettingsVal(My.Settings.LgOcr(), "Français", ""))
 
         Dim dlgChoice = New DlgListeValues(1, dictionnaires, currentOcr)
-        dlgChoice.Text = oDataRsx.getRsx("dlgOcrTitle")
-        dlgChoice.lbListe.Text = oDataRsx.getRsx("dlgOcrList")
+        dlgChoice.Text = oDataRsx.GetDataRsx("dlgOcrTitle")
+        dlgChoice.lbListe.Text = oDataRsx.GetDataRsx("dlgOcrList")
 
-        OcrEnCoursMessage = oDataRsx.getRsx("ocrInProgress")
+        OcrEnCoursMessage = oDataRsx.GetDataRsx("ocrInProgress")
 
         dlgChoice.ShowDialog()
         If dlgChoice.DialogResult = Windows.Forms.DialogResult.OK Then

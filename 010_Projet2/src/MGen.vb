@@ -57,7 +57,7 @@ CloseWait:
         Try
             If CBool(MData.oDataSettings.getSettingsVal("", "", "")) Then
                 oSettings = New Projet2Library.DataSettings(ofrmSettings)
-                oSettings.initDataSettings(1, 3)
+                oSettings.XmlToSettings(1, 3)
                 MData.oDataSettings.setDataSettings("", "", "", False)
                 MData.oDataSettings.setDataSettings("", "", "", oDataRsx.GetDataRsx(""))
             End If
@@ -828,7 +828,7 @@ Ret0:
             Dim oDataPu As New Projet2Library.DataPU(CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 Init_dr:
             Try
-                dr = oDataPu.getDataRowPu(m_idTPU)
+                dr = oDataPu.getPU(m_idTPU)
             Catch ex As Exception
             End Try
 Start:
@@ -838,7 +838,7 @@ Start:
 Init_fileDoc:
             oDataPuDoc = New Projet2Library.DataPUDoc(CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 Fill_fieldDoc:
-            oDataPuDoc.FillDTPuDoc(m_idTPU)
+            oDataPuDoc.getPUDoc(m_idTPU)
 RetDate:
             liET = oDataPuDoc.getLiET()
 retListCombo:
@@ -862,7 +862,7 @@ SetliD:
                     GoTo Ret0
             End Select
 Valider:
-            liD = oDataPuDoc.addDocuments(liD, alistNewDoc)
+            liD = oDataPuDoc.addNewDocument(liD, alistNewDoc)
 Ret0:
         End Sub
 
@@ -914,7 +914,7 @@ Init:
                 GoTo EndAssign
             End If
 getDTDst:
-            Return oDataPuDoc.getLiDocType(oDataDocType, idTEntityDocType, idTEntityDoc, idTContactDoc, liDT)
+            Return oDataPuDoc.getLiDocTypeFilter(oDataDocType, idTEntityDocType, idTEntityDoc, idTContactDoc, liDT)
 EndAssign:
             Return Nothing
         End Function

@@ -696,7 +696,7 @@ Exitsub:
     End Sub
 
     Public Sub saveNbTableRows(ByVal ConnectionString As String)
-        MData.oDataDbGen.loadNbTableRows()
+        MData.oDataDbGen.getDbGen()
         MData.oDataDbGen.setNbTableRows()
     End Sub
 

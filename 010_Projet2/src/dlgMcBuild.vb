@@ -130,7 +130,7 @@ Public Class dlgMcBuild
 
         mcImporter = New Projet2Library.McImporter(CType(MData.oDataSettings.getSettingsVal(My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233957), My.MySettingsProperty.Ⴜ(303915218)), String))
         mcTool = New Projet2Library.McTool
-        mcImporter.beginInsertFiles()
+        mcImporter.resetAllfileMc()
         oDataDoc = MData.oDataDoc.dt
         idParent = -1
 
@@ -151,10 +151,10 @@ Public Class dlgMcBuild
                     dcDocFile = New Projet2Library.DocFile(CType(MData.oDataSettings.getSettingsVal(My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233957), My.MySettingsProperty.Ⴜ(303915218)), String), GdLicense, GdLicenseTessera, _
                                             CType(MData.oDataSettings.getSettingsVal(My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233804), My.MySettingsProperty.Ⴜ(303915220)), String), tempDirPdf, CStr(MData.oDataDocFile.dt.Rows(i)(My.MySettingsProperty.Ⴜ(303915221))), pwdZipFile, My.Application.UICulture.ThreeLetterISOLanguageName, CType(MData.oDataSettings.getSettingsVal("License", My.MySettingsProperty.Ⴓ(63152287), CVol.Ⴈ(1709634365)), String))
                 Else
-                    dcDocFile.setFilePath(CType(MData.oDataDocFile.dt.Rows(i)(My.MySettingsProperty.Ⴗ(1378149081)), String))
+                    dcDocFile.setFileDoc(CType(MData.oDataDocFile.dt.Rows(i)(My.MySettingsProperty.Ⴗ(1378149081)), String))
                 End If
 
-                dcDocFile.openFile()
+                dcDocFile.getFileType()
                 idDoc = CInt(MData.oDataDocFile.dt.Rows(i)(CVol.Ⴈ(1709634364)))
 
                 If oDataDoc IsNot Nothing Then

@@ -97,7 +97,7 @@ Public Class dlgSearchMc
     ''' </summary>
     Public Function initMc() As Boolean
         initMc = True
-        m_oDataSearch.idTSearch = idTSearch
+        m_oDataSearch.setIdTSearch(idTSearch)
         m_oDataSearchMc.getSearchMc(idTSearch)
         For i As Integer = 0 To mcMax - 1
             If i <= m_oDataSearchMc.dt.Rows.Count - 1 Then

@@ -399,7 +399,7 @@ Partial Public Class frmDocChoice
 
 
             If Not (m_useAsDlg) And Not (m_useAsCtrl) Then
-                mySetting = CStr(MData.oDataSettings.getSettingValue("frmMain", "fmPanel1", "displayStyle"))
+                mySetting = CStr(MData.oDataSettings.getSettingsVal("frmMain", "fmPanel1", "displayStyle"))
                 Me.BackgroundImageLayout = ofrmSettings.frmMain_fmPanel1_BackgroundImageLayout
                 Call .libDrawControl("frmMain", "fmPanel1", Me, oDataFrmSettings, mySetting, True)
             ElseIf m_useAsCtrl Then

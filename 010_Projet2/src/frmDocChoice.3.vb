@@ -39,7 +39,7 @@ Partial Public Class frmDocChoice
     Public Sub IniToolStrip3()
         ToolStrip3Label1.Text = oDataRsx.GetDataRsx(My.Settings.duFont2)
         ToolStrip3Label1.Font = New Font(My.Settings.duFont, 12.0!, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
-        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.ColorGetSet(My.Settings.docChoiseExplBackColor, "", ""), Color)
+        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getSettingsVal(My.Settings.docChoiseExplBackColor, "", ""), Color)
         ToolStrip3Label1.BackColor = Color.Transparent
         ' Append places the label after the items already in the target strip rather than
         ' replacing any of them.

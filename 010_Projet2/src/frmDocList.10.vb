@@ -236,8 +236,8 @@ Partial Public Class frmDocList
         Dim oDlgViewDoc As DlgViewDoc
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        pageImgWIdth = CInt(MData.oDataSettings.getDataSettings("", "", "").Width)
-        pageImgHeight = CInt(MData.oDataSettings.getDataSettings("", "", "").Height)
+        pageImgWIdth = CInt(MData.oDataSettings.getSettingsVal("", "", "").Width)
+        pageImgHeight = CInt(MData.oDataSettings.getSettingsVal("", "", "").Height)
         ' A saved size of 0 means none was set, so the primary screen's working area less 30 is
         ' used, e.g. a 1920 x 1040 area gives 1890 x 1010.
         If pageImgWIdth = 0 Then
@@ -247,7 +247,7 @@ Partial Public Class frmDocList
             pageImgHeight = Screen.PrimaryScreen.WorkingArea.Height - 30
         End If
 
-        oDocFile = New DocFile(CStr(MData.oDataSettings.getDataSettings("", "", "")), GdLn1, GdLn2, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getDataSettings("", "", "")))
+        oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal("", "", "")), GdLn1, GdLn2, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 
         ' An empty password cell passes Nothing, not an empty string, to getPdfBytes.
         If String.IsNullOrEmpty(oCDgeGen.CurrentRow.Cells("").Value.ToString) Then

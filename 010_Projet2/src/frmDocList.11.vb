@@ -77,10 +77,10 @@ Partial Public Class frmDocList
         ' A value of -1 means the document comes from the grid's current row and not from the
         ' caller.
         If idTDocFile = -1 Then
-            extractResult = oDocFile.initOriginDoc(sCurrentLoadedImgFile, CInt(oCDgeGen.CurrentRow.Cells(DocListColumn.iIdTDocFile).Value), 0, TempDirFile)
-            idTDocFile = MData.oDataDoc.getIdTDocFile(idTDoc)
+            extractResult = oDocFile.getOriginFile(sCurrentLoadedImgFile, CInt(oCDgeGen.CurrentRow.Cells(DocListColumn.iIdTDocFile).Value), 0, TempDirFile)
+            idTDocFile = MData.oDataDoc.getFirstDocFile(idTDoc)
         Else
-            extractResult = oDocFile.initOriginDoc(sCurrentLoadedImgFile, idTDocFile, TempDirFile)
+            extractResult = oDocFile.getOriginFile(sCurrentLoadedImgFile, idTDocFile, TempDirFile)
         End If
 
         ' Any value above 0 means success, -1 means the file was not found, and anything else is

@@ -41,7 +41,7 @@ returnNow:
     End Sub
 
     Public Sub resetDataImg()
-        oDataDocImg = New DataDocImg(CStr(oDataSettings.GetDataParam("", "", "")))
+        oDataDocImg = New DataDocImg(CStr(oDataSettings.getSettingsVal("", "", "")))
 
     End Sub
 
@@ -69,7 +69,7 @@ returnNow:
 
         End If
 
-        oDataDbGen.DbConnect()
+        oDataDbGen.getDbGen()
 
         ' If readDataDoc fails, the indexes and the grid keep their previous content.
         If Not readDataDoc(True, oDocChoice, False) Then
@@ -80,14 +80,14 @@ returnNow:
 
         ' All four index sets are read for the same document type before the grid gets its
         ' parameters and new rows.
-        oDataDocSub1.readIndex(oDocChoice.idTDocType)
+        oDataDocSub1.getDocSubType(oDocChoice.idTDocType)
 
-        oDataDocSub2.readIndex(oDocChoice.idTDocType)
+        oDataDocSub2.getDocSubType(oDocChoice.idTDocType)
 
-        oDataDocSub3.readIndex(oDocChoice.idTDocType)
+        oDataDocSub3.getDocSubType(oDocChoice.idTDocType)
 
 
-        oDataDocSub4.readIndex(oDocChoice.idTDocType)
+        oDataDocSub4.getDocSubType(oDocChoice.idTDocType)
 
         oCDgeGen.getDataParam(oDocChoice.idTDocType, 2)
         oCDgeGen.actualize(oDataDoc.dt)
@@ -101,7 +101,7 @@ returnNow:
         Dim oDrawControl As DrawControl
         Dim property2Value As String
         oDrawControl = New DrawControl
-        property2Value = CStr(oDataSettings.GetDataParam("", "frmDocList", "property2"))
+        property2Value = CStr(oDataSettings.getSettingsVal("", "frmDocList", "property2"))
 
         ' Without form settings, nothing is applied, although property2Value has already been
         ' read.
@@ -119,7 +119,7 @@ returnNow:
         ToolStrip3Label1.Font = New Font("", 12.0!, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
 
         ' The stored property2 value must convert to a Color, or the cast throws.
-        ToolStrip3Label1.ForeColor = CType(oDataSettings.GetDataParam("", "frmDocList", "property2"), Color)
+        ToolStrip3Label1.ForeColor = CType(oDataSettings.getSettingsVal("", "frmDocList", "property2"), Color)
         ToolStrip3Label1.BackColor = Color.Transparent
         ToolStrip3Label1.MergeAction = MergeAction.Append
         ToolStrip3.Items.Add(ToolStrip3Label1)

@@ -13,7 +13,7 @@ Partial Public Class frmDocList
         Dim dts As DataTable
         Dim i As Integer
         If oCDgeGen.CurrentRow IsNot Nothing Then
-            dts = MData.oDataDoc.getDocFiles(oCDgeGen.CurrentRow.Cells.Item(MySettings.SDOCCI_ID).Value)
+            dts = MData.oDataDoc.getDocFileList(oCDgeGen.CurrentRow.Cells.Item(MySettings.SDOCCI_ID).Value)
 
             cms2Item5.DropDownItems.Clear()
             cms2Item6.DropDownItems.Clear()
@@ -172,7 +172,7 @@ Partial Public Class frmDocList
 
         Dim oChoice As DocChoice = New DocChoice((New DataRsx(igen.trGet(traC), MySettings.CChangeVersion, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))))
 
-        oChoice.setFrom(MData.oDocChoice)
+        oChoice.copyFrom(MData.oDocChoice)
 
         ' Every selected row is moved, not only the current one, and no selection count check is
         ' made.

@@ -49,7 +49,7 @@ Partial Public Class frmDocList
             If MData.oDocChoice.idTDocType = -1 Then
                 oDataTypeParam2 = New DataTypeParam(CStr(MData.oDataSettings.getSettingsVal(CVol.Ⴃ(1062258248), My.MySettingsProperty.Ⴓ(63152198), CVol.Ⴈ(1709634527))), dbParamTableName, dbParamTypeColName, dsParamTableName)
 
-                oDataTypeParam2.getTypeParam(3, CInt(r(My.MySettingsProperty.Ⴜ(303915015))))
+                oDataTypeParam2.getDataTypeParam(3, CInt(r(My.MySettingsProperty.Ⴜ(303915015))))
 
                 oDataDocSub1.getDocSubType(CInt(r(CVol.Ⴃ(1062258226))))
                 oDataDocSub2.getDocSubType(CInt(r(My.MySettingsProperty.Ⴓ(63152162))))
@@ -118,7 +118,7 @@ Partial Public Class frmDocList
 
             oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal(My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233957), My.MySettingsProperty.Ⴜ(303915218))), GdLn1, GdLn2, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal(CVol.Ⴃ(1062258248), My.MySettingsProperty.Ⴓ(63152287), CVol.Ⴈ(1709634365))))
 
-            bReference = oDocFile.getDocFile(CInt(oCDgeGen.CurrentRow.Cells(My.MySettingsProperty.Ⴃ(512233734)).Value))
+            bReference = oDocFile.getOriginBytes(CInt(oCDgeGen.CurrentRow.Cells(My.MySettingsProperty.Ⴃ(512233734)).Value))
 
             oCDgeGen.SuspendLayout()
             lockShowDoc = True
@@ -213,9 +213,9 @@ Partial Public Class frmDocList
         If oCDgeGen.CurrentRow IsNot Nothing Then
             ' A non-negative id is used as given; otherwise the id comes from the current row.
             If idTDoc > -1 Then
-                MData.bFirstPage = oDataDocImg.getFirstPage(idTDoc)
+                MData.bFirstPage = oDataDocImg.getImage(idTDoc)
             Else
-                MData.bFirstPage = oDataDocImg.getFirstPage(oCDgeGen.CurrentRow.Cells(CVol.Ⴃ(1062258285)).Value)
+                MData.bFirstPage = oDataDocImg.getImage(oCDgeGen.CurrentRow.Cells(CVol.Ⴃ(1062258285)).Value)
             End If
 
             If MData.bFirstPage IsNot Nothing Then
@@ -275,7 +275,7 @@ Partial Public Class frmDocList
 
         p = CInt(oCDgeGen.CurrentRow.Cells(My.MySettingsProperty.Ⴓ(63152499)).Value)
 
-        typeBase = MData.oDataDoc.GetTypeBase(p)
+        typeBase = MData.oDataDoc.getMainFileType(p)
 
         ' Documents of base type 13 or 31 get a message instead of the versions dialog.
         If typeBase <> 13 And typeBase <> 31 Then

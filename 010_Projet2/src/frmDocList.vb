@@ -168,7 +168,7 @@ Partial Public Class frmDocList
 #Region "Load Form"
     Private Sub frmLoad()
         'Pour faciliter la refresh de la form
-        oDataDbGen.refreshData()
+        oDataDbGen.getDbGen()
         ' refreshData and readDataDoc must run before initcc, which builds the grid on
         ' oDataDoc.dt.
         readDataDoc(True, oDocChoice, False)
@@ -306,7 +306,7 @@ Partial Public Class frmDocList
     Public Sub updateForm()
         ' The duplicate filter is reset on every show, and the menu text is reset to match.
         filtreDoublons = False
-        Me.cms1Item7.Text = oDataRsx.getRsxByName(filtreDocDblSup)
+        Me.cms1Item7.Text = oDataRsx.GetDataRsx(filtreDocDblSup)
 
         updateData()
 

@@ -52,16 +52,16 @@ Partial Public Class frmDocSearchResult
         Me.oDataDocSub1 = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal("", "", "")), Me.dbDocSub1TableName, Me.dbDocSub1ColName, Me.dsDocSub1TableName)
         ' All four sub-type sets are filtered by the document type currently chosen in
         ' MData.oDocChoice.
-        Me.oDataDocSub1.initData(MData.oDocChoice.idTDocType)
+        Me.oDataDocSub1.getDocSubType(MData.oDocChoice.idTDocType)
 
         Me.oDataDocSub2 = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal("", "", "")), Me.dbDocSub2TableName, Me.dbDocSub2ColName, Me.dsDocSub2TableName)
-        Me.oDataDocSub2.initData(MData.oDocChoice.idTDocType)
+        Me.oDataDocSub2.getDocSubType(MData.oDocChoice.idTDocType)
 
         Me.oDataDocSub3 = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal("", "", "")), Me.dbDocSub3TableName, Me.dbDocSub3ColName, Me.dsDocSub3TableName)
-        Me.oDataDocSub3.initData(MData.oDocChoice.idTDocType)
+        Me.oDataDocSub3.getDocSubType(MData.oDocChoice.idTDocType)
 
         Me.oDataDocSub4 = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal("", "", "")), Me.dbDocSub4TableName, Me.dbDocSub4ColName, Me.dsDocSub4TableName)
-        Me.oDataDocSub4.initData(MData.oDocChoice.idTDocType)
+        Me.oDataDocSub4.getDocSubType(MData.oDocChoice.idTDocType)
 
 
         'creation tri temporaire

@@ -235,38 +235,38 @@ Partial Public Class frmDocSearchResult
                 oDocExp.init(True)
 
                 ' Nothing is loaded or updated unless the searched row can be made current.
-                If MData.oDataDoc.SetCurrentDataRow(iSearchDocId) Then
-                    oDocExp.idTentityDocType = MData.oDataDoc.TabId
-                    oDocExp.idTentityDoc = MData.oDataDoc.IdDoc
-                    oDocExp.idTContactDoc = MData.oDataDoc.IdPerson
+                If MData.oDataDoc.getDocumentFromDocFile(iSearchDocId) Then
+                    oDocExp.idTentityDocType = MData.oDataDoc.getCurrentidTentityDocType
+                    oDocExp.idTentityDoc = MData.oDataDoc.getCurrentidTentityDoc
+                    oDocExp.idTContactDoc = MData.oDataDoc.getCurrentidTContactDoc
 
-                    oDocExp.idTDocType = MData.oDataDoc.DtyId
-                    oDocExp.idTDocClass1 = MData.oDataDoc.Cl1Id
-                    oDocExp.idTDocClass2 = MData.oDataDoc.Cl2Id
+                    oDocExp.idTDocType = MData.oDataDoc.getCurrentidTDocType
+                    oDocExp.idTDocClass1 = MData.oDataDoc.getCurrentidTDocClass1
+                    oDocExp.idTDocClass2 = MData.oDataDoc.getCurrentidTDocClass2
 
                     oDataTypeParam = New DataTypeParam(CStr(MData.oDataSettings.getSettingsVal(DataVueUtilisateur.S_DATABASE, DataVueUtilisateur.S_CONNECTION, DataVueUtilisateur.S_PARAM)),
                                     DataTypeParam.T_TYPEPARAM, DataTypeParam.F_DTYID, DataTypeParam.F_PARAM)
 
-                    oDataTypeParam.loadData(1, oDocExp.idTDocType)
+                    oDataTypeParam.getDataTypeParam(1, oDocExp.idTDocType)
                     WebDataDocSRV = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal(DataVueUtilisateur.S_GENERAL, DataVueUtilisateur.S_PATHS, DataVueUtilisateur.S_IMPORTDOC)),
                                     DataDocSub.T_WEBDOCSRV, DataDoc.F_DTYID, DataDocSub.F_WEBDOCSRV)
 
-                    WebDataDocSRV.loadData(oDocExp.idTDocType)
+                    WebDataDocSRV.getDocSubType(oDocExp.idTDocType)
                     MyDataDocSRV = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal(DataVueUtilisateur.S_SERVER, DataVueUtilisateur.S_CONNECTION, DataVueUtilisateur.S_DOCSRV)),
                                     DataDocSub.T_DOCSRV, DataDocSub.F_DTYSRVID, DataDocSub.F_DOCSRV)
 
-                    MyDataDocSRV.loadData(oDocExp.idTDocType)
+                    MyDataDocSRV.getDocSubType(oDocExp.idTDocType)
                     MyDataDocSRVMfields = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal(DataVueUtilisateur.S_WEB, DataVueUtilisateur.S_MFIELDS, DataVueUtilisateur.S_DOCSRVMFIELDS)),
                                     DataDocSub.T_DOCSRVMFIELDS, DataDocSub.F_MFDTYID, DataDocSub.F_DOCSRVMFIELDS)
 
-                    MyDataDocSRVMfields.loadData(oDocExp.idTDocType)
+                    MyDataDocSRVMfields.getDocSubType(oDocExp.idTDocType)
                     MyDataDocMfields = New DataDocSub(CStr(MData.oDataSettings.getSettingsVal(DataVueUtilisateur.S_SERVER, DataVueUtilisateur.S_CONNECTION, DataVueUtilisateur.S_DOCSRV)),
                                     DataDocSub.T_DOCMFIELDS, DataDoc.F_DTYID, DataDocSub.F_DOCMFIELDS)
 
-                    MyDataDocMfields.loadData(oDocExp.idTDocType)
+                    MyDataDocMfields.getDocSubType(oDocExp.idTDocType)
                     ' The update targets the row whose ID equals Cl2Id, not the searched row
                     ' itself.
-                    filterDocId = MData.oDataDoc.Cl2Id
+                    filterDocId = MData.oDataDoc.getCurrentidTDocClass2
                     iRowDocId = iSearchDocId
 
                     ' A row with that ID must exist. Otherwise Select returns an empty array and

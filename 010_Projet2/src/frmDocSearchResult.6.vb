@@ -122,7 +122,7 @@ Partial Public Class frmDocSearchResult
 
         ' r2 > 0 means the file was fetched; -1 shows a message naming fileNameObj, and any other
         ' value shows a generic one.
-        r2 = oDocFile.getDocFromFileMc(fileNameObj, idTDoc, 0, TempDirFile)
+        r2 = oDocFile.getOriginFile(fileNameObj, idTDoc, 0, TempDirFile)
 
         If r2 > 0 Then
 
@@ -196,7 +196,7 @@ Partial Public Class frmDocSearchResult
         oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal(My.MySettingsProperty.Ⴜ(303915106), CVol.Ⴃ(1062258283), My.MySettingsProperty.Ⴓ(63152217))), GdLicense, GdLicenseTessera, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal(CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378149035), My.MySettingsProperty.Ⴃ(512233624))))
 
         ' This call passes idDoc, where the editing variant passes idTDoc and 0.
-        r2 = oDocFile.getDocFromFileMc(fileNameObj, idDoc, TempDirFile)
+        r2 = oDocFile.getOriginFile(fileNameObj, idDoc, TempDirFile)
 
         If r2 > 0 Then
 

@@ -12,9 +12,9 @@ Partial Public Class frmDocSearchResult
 
     Public Sub printDoc(ByVal Code As Integer, ByVal idTDocFile As Integer)
         Dim Size As Integer
-        If oDataDoc.getDataDoc(idTDocFile) Then
+        If oDataDoc.getDocumentFromDocFile(idTDocFile) Then
             ' Size holds the doc-file id loaded by getDataDoc, not a byte count.
-            Size = MData.oDataDoc.getIdTDocFile
+            Size = MData.oDataDoc.getFirstDocFile(MData.oDataDoc.getCurrentidTDoc)
             Me.PrintDialog1.AllowSomePages = False
             Me.PrintDialog1.UseEXDialog = True
             Dim result As DialogResult = Me.PrintDialog1.ShowDialog
@@ -79,9 +79,9 @@ Partial Public Class frmDocSearchResult
             idDRes = CInt(oCDgeGen.CurrentRow.Cells("").Value)
             If idDRes >= 0 Then
 
-                If oDataDoc.getDataDoc(idDRes) Then
+                If oDataDoc.getDocumentFromDocFile(idDRes) Then
 
-                    Dim idTdocFile As Integer = MData.oDataDoc.getIdTDocFile
+                    Dim idTdocFile As Integer = MData.oDataDoc.getFirstDocFile(MData.oDataDoc.getCurrentidTDoc)
                     ' Assumes getDataDoc loaded a row with this id; an empty Select result would
                     ' throw here.
                     Dim docFileRow As DataRow = MData.oDataDoc.dt.Select("IdTDocFile=" & idTdocFile)(0)
@@ -125,9 +125,9 @@ Partial Public Class frmDocSearchResult
         ' selected row.
         If isOnlyOneDocSelected(oCDgeGen.SelectedRows.Count) Then
 
-            If oDataDoc.getDataDoc(idTDocFile) Then
+            If oDataDoc.getDocumentFromDocFile(idTDocFile) Then
 
-                FileSize = MData.oDataDoc.getIdTDocFile
+                FileSize = MData.oDataDoc.getFirstDocFile(MData.oDataDoc.getCurrentidTDoc)
 
                 If code = 1 Then
                     ' And does not short-circuit, so _lvmd3d must be set even when the profile
@@ -224,7 +224,7 @@ Partial Public Class frmDocSearchResult
 
         If Not IsNothing(Me.oCDgeGen.CurrentRow) Then
 
-            MData.bFirstPage = oDataDocImg.getFirstPage(CInt(Me.oCDgeGen.CurrentRow.Cells("").Value))
+            MData.bFirstPage = oDataDocImg.getImage(CInt(Me.oCDgeGen.CurrentRow.Cells("").Value))
 
             If Not IsNothing(MData.bFirstPage) Then
                 ' An empty byte array is treated like no first page and shows the placeholder.

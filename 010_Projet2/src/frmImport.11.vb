@@ -147,7 +147,7 @@ Partial Public Class frmImport
     Public Sub majAftertDragDrop(ByVal lastFormName As String)
 
         'restaure la source donnees
-        MData.oDataDocFileTemp.loadDocFileTemp(MGen.idTLogin, m_changeUsed)
+        MData.oDataDocFileTemp.getDocFilesMain(MGen.idTLogin, m_changeUsed)
         ' False means only the values changed, not the list's structure.
         bs1.ResetBindings(False)
 

@@ -39,7 +39,7 @@ Partial Public Class frmImport
             ' The data object and the grid binding are created only once; later calls just reload
             ' through getDocFilesMain.
             If IsNothing(oDataDocFileTemp) Then
-                oDataDocFileTemp = New DataDocFileTemp(CStr(oDataSettings.GetSetting("UNREADABLE_1", "UNREADABLE_2", "UNREADABLE_3")))
+                oDataDocFileTemp = New DataDocFileTemp(CStr(oDataSettings.getSettingsVal("UNREADABLE_1", "UNREADABLE_2", "UNREADABLE_3")))
 
                 oDataDocFileTemp.getDocFilesMain(idTLogin, m_changeUsed)
                 bs1.DataSource = oDataDocFileTemp.dt
@@ -118,7 +118,7 @@ Partial Public Class frmImport
         ' other than 0.
         If m_changeUsed = 0 And Not m_useAsDlg Then
             oDrawControlLib = New DrawControl
-            cPath = CStr(oDataSettings.GetSetting("UNREADABLE_4", "UNREADABLE_5", "UNREADABLE_6"))
+            cPath = CStr(oDataSettings.getSettingsVal("UNREADABLE_4", "UNREADABLE_5", "UNREADABLE_6"))
 
             If Not IsNothing(oDataFrmSettings) Then
                 Me.BackgroundImageLayout = ofrmSettings.frmMain_fmPanel1_BackgroundImageLayout
@@ -133,7 +133,7 @@ Partial Public Class frmImport
     Public Sub saveSettings()
         ' The splitter position is stored; the form settings are saved only when ofrmSettings
         ' exists.
-        oDataSettings.SaveSetting("UNREADABLE_7", "UNREADABLE_8", "UNREADABLE_9", SplitContainer1.SplitterDistance)
+        oDataSettings.setDataSettings("UNREADABLE_7", "UNREADABLE_8", "UNREADABLE_9", SplitContainer1.SplitterDistance)
         If Not IsNothing(ofrmSettings) Then
             ofrmSettings.Save()
         End If
@@ -150,7 +150,7 @@ Partial Public Class frmImport
             With ToolStrip3Label1
                 .Text = oDataRsx.GetDataRsx("UNREADABLE_10")
                 .Font = New Font("UNREADABLE_11", 12.0!, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
-                .ForeColor = CType(oDataSettings.GetSetting("UNREADABLE_12", "UNREADABLE_13", "UNREADABLE_14"), Color)
+                .ForeColor = CType(oDataSettings.getSettingsVal("UNREADABLE_12", "UNREADABLE_13", "UNREADABLE_14"), Color)
                 .BackColor = Color.Transparent
                 ' Append puts the label at the end of the target strip's items.
                 .MergeAction = System.Windows.Forms.MergeAction.Append

@@ -105,7 +105,7 @@ Partial Public Class frmImport
                     Try
                         ' A new DocFile is built for every title cell formatted, from the current
                         ' Jobid and Service settings and GdLn1 and GdLn2.
-                        Dim docf As New DocFile(CStr(MData.oDataSettings.GetValue("Settings", "Jobid", "")), GdLn1, GdLn2, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.GetValue("Settings", "Service", "")))
+                        Dim docf As New DocFile(CStr(MData.oDataSettings.getSettingsVal("Settings", "Jobid", "")), GdLn1, GdLn2, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("Settings", "Service", "")))
                         e.Value = docf.TitreFormate(CStr(e.Value))
                         docf.Dispose()
                         docf = Nothing

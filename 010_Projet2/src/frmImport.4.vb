@@ -151,7 +151,7 @@ Partial Public Class frmImport
         If IsNothing(dgr1.CurrentRow) Then
             fctRet = -1
         Else
-            bFirstPage = oDataDocFileTemp.getFirstPage(CInt(dgr1.CurrentRow.Cells("").Value))
+            bFirstPage = oDataDocFileTemp.getFirstPageImg(CInt(dgr1.CurrentRow.Cells("").Value))
             If IsNothing(bFirstPage) Then
                 fctRet = 0
             ElseIf bFirstPage.Length > 0 Then
@@ -163,9 +163,9 @@ Partial Public Class frmImport
 
         If fctRet = 1 Then
             Dim infoDoc As New DocFile(
-             oDataSettings.getColDisplayName(gl_INDIVIDU, gl_colname_PRSN_LASTNAME, 255),
+             oDataSettings.getSettingsVal(gl_INDIVIDU, gl_colname_PRSN_LASTNAME, 255),
              GdLn1, GdLn2, liZipFile, tempDirPdf, pwdZipFile,
-            My.Application.Info.DirectoryPath, oDataSettings.getColDisplayName(gl_INDEX, gl_colname_DOCID, 255))
+            My.Application.Info.DirectoryPath, oDataSettings.getSettingsVal(gl_INDEX, gl_colname_DOCID, 255))
 
             infoDoc.getFirstPageResized(bFirstPage, firstImgSize.Width, firstImgSize.Height, PictureBox1.Image)
 

@@ -12,21 +12,21 @@ Partial Public Class frmImport
 
         rsp = Nothing
         With dataRessources
-            userActif = CInt(oDataSettings.getDataSettings(dataSetting.cst_SECTION_USER, dataSetting.cst_USER_ACTIF, dataSetting.cst_USER_ACTIF_DEFAULT))
-            attribution = CInt(oDataSettings.getDataSettings(dataSetting.cst_SECTION_USER, .cst_IDD_ATT_ACT, dataSetting.cst_USER_ACTIF_DEFAULT))
+            userActif = CInt(oDataSettings.getSettingsVal(dataSetting.cst_SECTION_USER, dataSetting.cst_USER_ACTIF, dataSetting.cst_USER_ACTIF_DEFAULT))
+            attribution = CInt(oDataSettings.getSettingsVal(dataSetting.cst_SECTION_USER, .cst_IDD_ATT_ACT, dataSetting.cst_USER_ACTIF_DEFAULT))
             ' Any nonzero active-user value starts the email process and shows the confirmation
             ' text; otherwise the message depends on the assignment state.
             If userActif <> 0 Then
                 startEmailProcess(_lvmd3d)
-                rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_CONFIRM_NEW3)
+                rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_CONFIRM_NEW3)
             Else
                 Select Case attribution
                     Case 0
-                        rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_NOT_LOGGED)
+                        rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_NOT_LOGGED)
                     Case 1
-                        rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_NOT_ATTRIB1) & .cst_IDD_ATT_ACT_NOT_ATTRIB2
+                        rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_NOT_ATTRIB1) & .cst_IDD_ATT_ACT_NOT_ATTRIB2
                     Case 2
-                        rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_NOT_ATTRIB3) & .cst_IDD_ATT_ACT_NOT_ATTRIB4
+                        rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_NOT_ATTRIB3) & .cst_IDD_ATT_ACT_NOT_ATTRIB4
                 End Select
             End If
             ' An assignment value other than 0, 1 or 2 leaves no message, so no dialog is shown.
@@ -35,7 +35,7 @@ Partial Public Class frmImport
             End If
 
             'affiche dlg
-            oDlgQuestion = New DlgQuestion(oDataRsx.traduction(.cst_IDD_ATT_ACT_HEAD2), rsp, False)
+            oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_HEAD2), rsp, False)
 
             oDlgQuestion.StartPosition = FormStartPosition.Manual
             ' The sender's Left and Top are read late-bound and treated as coordinates in this

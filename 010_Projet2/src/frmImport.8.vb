@@ -123,7 +123,7 @@ Partial Public Class frmImport
                         End If
                     Next
 
-                    mcGen = New McImporter(CStr(MData.oDataSettings.getSetting("dirGenRep", "dbMc", "fileMc")))
+                    mcGen = New McImporter(CStr(MData.oDataSettings.getSettingsVal("dirGenRep", "dbMc", "fileMc")))
 
                     'init import mots clé----------------------
                     oMcTool = New McTool
@@ -138,24 +138,24 @@ Partial Public Class frmImport
                     My.Application.DoEvents()
 
                     If m_changeUsed = 1 Then
-                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSetting("dirDocRep", "dbDoc", "fileDoc")), GdLn1, GdLn2, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSetting("dirGenRep", "dirPdf", "filePdf")))
+                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal("dirDocRep", "dbDoc", "fileDoc")), GdLn1, GdLn2, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("dirGenRep", "dirPdf", "filePdf")))
                         oDocFile.setIdTDoc(CInt(MData.oDataDoc.dt.Rows(irowDtDoc)("idTDoc")))
                     End If
 
-                    oDataDocVer = New DataDocVer(CStr(MData.oDataSettings.getSetting("dirDocRep", "dbDoc", "fileDoc")))
+                    oDataDocVer = New DataDocVer(CStr(MData.oDataSettings.getSettingsVal("dirDocRep", "dbDoc", "fileDoc")))
 
                     'debut de l'import -------------------------------------------------------------
                     For iTabIrow = 0 To tabIrowData.Length - 1
                         i = tabIrowData(iTabIrow)
                         idFileImport = CInt(MData.oDataDocFileTemp.dt.Rows(i)("idTDocFileTemp"))
-                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSetting("dirTemp", "dbTemp", "fileTemp")), GdLn1, GdLn2, liZipFile, tempDirPdf, CStr(MData.oDataDocFileTemp.dt.Rows(i)("pathFile")), pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSetting("dirDocPath", "dbDocPath", "fileDocPath")))
+                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal("dirTemp", "dbTemp", "fileTemp")), GdLn1, GdLn2, liZipFile, tempDirPdf, CStr(MData.oDataDocFileTemp.dt.Rows(i)("pathFile")), pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("dirDocPath", "dbDocPath", "fileDocPath")))
                         lbImport.Text = oDataRsx.GetDataRsx("rsxImportFile") & " : " & MData.oDataDocFileTemp.dt.Rows(i)("fileName") & " ..."
                         lbImport.Refresh()
                         My.Application.DoEvents()
 
                         If MData.oDataDocFileTemp.dt.Rows(i)("isImportPage") <> 0 Then
                             If m_changeUsed = 0 Then
-                                MData.oDataDoc = New DataDoc(CStr(MData.oDataSettings.getSetting("dirDocRep", "dbDoc", "fileDoc")))
+                                MData.oDataDoc = New DataDoc(CStr(MData.oDataSettings.getSettingsVal("dirDocRep", "dbDoc", "fileDoc")))
                                 ' typeDoc is 2 for idTypeFile 13 or idTypeFileSub 31, and 1
                                 ' otherwise. Only typeDoc 1 gets a version record under choice 4.
                                 If MData.oDataDocFileTemp.dt.Rows(i)("idTypeFile") = 13 Or MData.oDataDocFileTemp.dt.Rows(i)("idTypeFileSub") = 31 Then
@@ -165,8 +165,8 @@ Partial Public Class frmImport
                                 End If
 
                                 labelVersion = "versionInit"
-                                dtSaveImport = oDocFile.dateFile
-                                idTDocReturn = MData.oDataDoc.searchDocument(typeDoc, oDocFile.keyFile, MData.oDocChoice, dtSaveImport, dtImport, MData.oDataDocFileTemp.dt.Rows(i)("labelDoc"), MData.oDataDocFileTemp.dt.Rows(i)("labelRoot"), labelVersion)
+                                dtSaveImport = oDocFile.getCreaDate()
+                                idTDocReturn = MData.oDataDoc.existFile(typeDoc, oDocFile.fileName, MData.oDocChoice, dtSaveImport, dtImport, MData.oDataDocFileTemp.dt.Rows(i)("labelDoc"), MData.oDataDocFileTemp.dt.Rows(i)("labelRoot"), labelVersion)
                                 idOldDoc = idTDocReturn
                                 ' -1 means no matching document was found, so the page is imported
                                 ' as new (choice 3) without asking.

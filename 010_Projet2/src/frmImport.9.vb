@@ -169,7 +169,7 @@ Partial Public Class frmImport
         ' Drop handling follows the window handle. It is opened when a handle is created and
         ' closed when it is destroyed, so each recreated handle gets its own registration.
         oDropOutlook = New Projet2LibMAil.DropOutlook(Me, True, nbMaxFileToImport)
-        oDropOutlook.Open(Me)
+        oDropOutlook.EnsureRegistered(Me)
 
 
         MyBase.OnHandleCreated(e)
@@ -177,7 +177,7 @@ Partial Public Class frmImport
 
     Protected Overrides Sub OnHandleDestroyed(ByVal e As System.EventArgs)
 
-        oDropOutlook.Close(Me)
+        oDropOutlook.EnsureUnRegistered(Me)
         MyBase.OnHandleDestroyed(e)
     End Sub
 

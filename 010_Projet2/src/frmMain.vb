@@ -168,7 +168,7 @@ Public Class frmMain
         Dim title As String
         ' The merge runs before drawing. It needs MdiParent to be set.
         IniToolStrip3()
-        title = CStr(MData.oDataSettings.getDataValue(My.Settings.defaultColTitle1, My.Settings.defaultCol_X, My.Settings.defaultCol_Y))
+        title = CStr(MData.oDataSettings.getSettingsVal(My.Settings.defaultColTitle1, My.Settings.defaultCol_X, My.Settings.defaultCol_Y))
 
         ' oDataFrmSettings is Nothing only after FormClosed, so drawing is skipped then.
         If Not IsNothing(oDataFrmSettings) Then
@@ -237,7 +237,7 @@ Public Class frmMain
 
         ToolStrip3Label1.Name = ""
         ToolStrip3Label1.Font = New Font("", 12.0F, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
-        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getDataValue(My.Settings.defaultColTitle0,
+        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getSettingsVal(My.Settings.defaultColTitle0,
                                                                           My.Settings.DefaultForeColor,
                                                                           My.Settings.frmMainToolStrip3Color), Color)
         ToolStrip3Label1.BackColor = SystemColors.Control
@@ -322,12 +322,12 @@ Public Class frmMain
         Dim oParam As Projet2Library.DlgParam
         Dim screenHeight, posCut As Integer
         Dim posState As Point
-        If Not IsNothing(oDataFrmSettings.getCtrSetting(Me.Name, CStr(oTarget.Name), "")) Then
+        If Not IsNothing(oDataFrmSettings.getSettingsVal(Me.Name, CStr(oTarget.Name), "")) Then
             oParam = New Projet2Library.DlgParam(posCut, oTarget, Me.Name, oDataFrmSettings, My.Application.appTitle,
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")),
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")),
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")),
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")))
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")),
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")),
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")),
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 
             ' The dialog is pinned to the top of the screen. If it is taller than the primary
             ' screen, its height is cut to the screen height minus 10.

@@ -59,7 +59,7 @@ Partial Public Class frmProjet2
 		End If
 
 		MData.oDataDbGen = New DataDbGen(CStr(MData.oDataSettings.getSettingsVal("", "", "")))
-		MData.oDataDbGen.initDataDbGen()
+		MData.oDataDbGen.getDbGen()
 		MGen.alReturnIdTDoc = New ArrayList()
 
 		' bStarted is set False above and is not changed before here, so this block runs only when
@@ -293,7 +293,7 @@ Partial Public Class frmProjet2
 		MGen.thInit.Start()
 
 		MData.oDocChoice = New DocChoice(oDataRsx)
-		MData.oDocChoice.initDocChoice(True)
+		MData.oDocChoice.init(True)
 
 		tooltip1 = New System.Windows.Forms.ToolTip()
 		tooltip1.AutoPopDelay = 5000
@@ -329,7 +329,7 @@ Partial Public Class frmProjet2
 		' Wraps the embedded licence bytes in a stream. The stream is closed once setLicense
 		' returns.
 		licStream = New System.IO.MemoryStream(My.Resources.Aspose_Total)
-		oPdfFile.setLicense(licStream)
+		oPdfFile.setLicenses(licStream)
 		licStream.Close()
 
 		Projet2LibPdf.CAspose.initComponents()

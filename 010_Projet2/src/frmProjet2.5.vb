@@ -22,7 +22,7 @@ Partial Public Class frmProjet2
     ''' home state.
     ''' </summary>
     Private Sub majZoom()
-        MData.oDataSettings.Add(C_FILE_ZOOM, C_LIBELLE, C_NONE, MData.zoomScreen)
+        MData.oDataSettings.setDataSettings(C_FILE_ZOOM, C_LIBELLE, C_NONE, MData.zoomScreen)
         exitFromLastForm()
         showSelectedTSMain1Item(mySettings.Home)
         ' The first TSMain2 item is enabled only while a screen other than home is shown, and the

@@ -124,13 +124,13 @@ Partial Public Class frmProjet2
     ''' </summary>
     Protected Overrides Sub OnHandleCreated(ByVal e As System.EventArgs)
         oDropOutlook = New DropOutlook(Me, True, nbMaxFileToImport)
-        oDropOutlook.Register(Me)
+        oDropOutlook.EnsureRegistered(Me)
         MyBase.OnHandleCreated(e)
     End Sub
 
     Protected Overrides Sub OnHandleDestroyed(ByVal e As System.EventArgs)
         ' Revoke runs before the base call, while the handle still exists.
-        oDropOutlook.Revoke(Me)
+        oDropOutlook.EnsureUnRegistered(Me)
         MyBase.OnHandleDestroyed(e)
     End Sub
 

@@ -169,11 +169,11 @@ Partial Public Class frmProjet2
         ' Documents are added and saved before any window refreshes, so the updateData calls see
         ' them.
         MData.oCtrPrf.addDocuments(alReturnIdTDoc)
-        MData.oDataDbGen.saveData()
-        MData.oDataDbGen.setDateUpdate("", Now)
-        MData.oDataDbGen.setDateUpdate("", Now)
-        MData.oDataDbGen.setDateUpdate("", Now)
-        MData.oDataDbGen.setDateUpdate("", Now)
+        MData.oDataDbGen.UpdateChange()
+        MData.oDataDbGen.setLastDateDatabase("", Now)
+        MData.oDataDbGen.setLastDateDatabase("", Now)
+        MData.oDataDbGen.setLastDateDatabase("", Now)
+        MData.oDataDbGen.setLastDateDatabase("", Now)
         Application.DoEvents()
 
         If lastFormName <> "" Then

@@ -32,8 +32,8 @@ Public Class frmSearch
         ' -1 means no criteria set; setIhm treats any value of zero or less the same way.
         Me.idTSearch = -1
         ' These MData objects are replaced on each construction and disposed in FormClosed.
-        MData.oDataSearch = New DataSearch(CStr(MData.oDataSettings.GetData(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.ctSearch)))
-        MData.oDataSearchMc = New DataSearchMc(CStr(MData.oDataSettings.GetData(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.cNameSearch)))
+        MData.oDataSearch = New DataSearch(CStr(MData.oDataSettings.getSettingsVal(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.ctSearch)))
+        MData.oDataSearchMc = New DataSearchMc(CStr(MData.oDataSettings.getSettingsVal(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.cNameSearch)))
         MData.readDataMc(True, 1)
 
         Me.labelET = My.Settings.LabelEt
@@ -118,8 +118,8 @@ Public Class frmSearch
         Else
             ' oDataSearchMc is Nothing after FormClosed; it is rebuilt here and rebound to bs1.
             If IsNothing(MData.oDataSearchMc) Then
-                MData.oDataSearch = New DataSearch(CStr(MData.oDataSettings.GetData(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.ctDoc)))
-                MData.oDataSearchMc = New DataSearchMc(CStr(MData.oDataSettings.GetData(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.cNameDoc)))
+                MData.oDataSearch = New DataSearch(CStr(MData.oDataSettings.getSettingsVal(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.ctDoc)))
+                MData.oDataSearchMc = New DataSearchMc(CStr(MData.oDataSettings.getSettingsVal(My.Settings.Dim3, My.Settings.frmSearch_dgr1, My.Settings.cNameDoc)))
                 resetIhm()
                 Me.bs1.DataSource = MData.oDataSearchMc.dt
             Else
@@ -135,10 +135,10 @@ Public Class frmSearch
 
     Public Sub updateSettings()
         Dim oDrawControl As DrawControl = New DrawControl
-        Dim keys As String = CStr(MData.oDataSettings.GetData(My.Settings.Dim3, My.Settings.frmSearch_CSearchComb, My.Settings.CTypeCombo))
+        Dim keys As String = CStr(MData.oDataSettings.getSettingsVal(My.Settings.Dim3, My.Settings.frmSearch_CSearchComb, My.Settings.CTypeCombo))
         If Not IsNothing(Me.oDataFrmSettings) Then
             Me.BackgroundImageLayout = MGen.ofrmSettings.frmMain_fmPanel1_BackgroundImageLayout
-            oDrawControl.InitControls(My.Settings.GridColor, My.Settings.frmDocChoice_frmDocChoice_Text, Me, oDataFrmSettings, keys, True)
+            oDrawControl.libDrawControl(My.Settings.GridColor, My.Settings.frmDocChoice_frmDocChoice_Text, Me, oDataFrmSettings, keys, True)
         End If
         Me.PanelChoix1.BackColor = MGen.ofrmSettings.frmDocChoice_Panel1_BackColor
         Me.PanelChoix2.BackColor = MGen.ofrmSettings.frmDocChoice_Panel2_BackColor
@@ -190,7 +190,7 @@ Public Class frmSearch
     Public Sub IniToolStrip3()
         ToolStrip3Label1.Text = Me.oDataRsx.GetDataRsx(My.Settings.cChoice)
         ToolStrip3Label1.Font = New Font(My.Settings.dcmotclef, 12, CType((FontStyle.Bold + FontStyle.Italic), FontStyle), GraphicsUnit.Point, CType(0, Byte))
-        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.GetData(My.Settings.Dim3, My.Settings.frmMain_ManagePanel, My.Settings.BackColor), Color)
+        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getSettingsVal(My.Settings.Dim3, My.Settings.frmMain_ManagePanel, My.Settings.BackColor), Color)
         ToolStrip3Label1.BackColor = Color.White
         ToolStrip3Label1.MergeAction = MergeAction.Append
         Me.ToolStrip3.Items.Add(Me.ToolStrip3Label1)
@@ -460,7 +460,7 @@ Public Class frmSearch
                 m_oDocChoice.versionsLast = 100
             End If
             MData.readDataDoc(True, m_oDocChoice, True)
-            MData.oDataDocFileMc.getListDoc(m_oDocChoice.idTentityDocType, m_oDocChoice.idTentityDoc, _
+            MData.oDataDocFileMc.setlistDoc(m_oDocChoice.idTentityDocType, m_oDocChoice.idTentityDoc, _
                                             m_oDocChoice.idTContactDoc, _
                                             m_oDocChoice.idTDocType, m_oDocChoice.idTDocClass1, _
                                             m_oDocChoice.idTDocClass2, m_oDocChoice.codeWhen, _

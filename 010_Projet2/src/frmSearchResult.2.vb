@@ -66,7 +66,7 @@ Partial Public Class frmSearchResult
 
             'créer la bar de progression
             If pbarEnable Then
-                m_LbPbar.Text = oDataRsx.getRsx("Définition Mc traités")
+                m_LbPbar.Text = oDataRsx.GetDataRsx("Définition Mc traités")
                 m_pbar.Visible = True
                 ' This step count is used only by getDataDocFileMc. It is replaced further down
                 ' for the grouping loop.
@@ -100,7 +100,7 @@ Partial Public Class frmSearchResult
 
             'créer la bar de progression
             If pbarEnable Then
-                m_LbPbar.Text = oDataRsx.getRsx("Initialisation de la recherche")
+                m_LbPbar.Text = oDataRsx.GetDataRsx("Initialisation de la recherche")
                 m_pbar.Visible = True
                 nbStepPbar = initPBar(nbMcMaxTrouv, m_pbar)
             End If

@@ -225,7 +225,7 @@ Partial Public Class frmSearchResult
         ' The resource reader is built for the current UI culture, so the dialog labels follow the
         ' user's language.
         Dim oDocChoice As New Projet2Library.DocChoice(New Projet2Library.DataRsx(Gt1.ToString(), My.MySettingsProperty.Ⴓ(63152452), GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name)))
-        oDocChoice.initChoice(True)
+        oDocChoice.init(True)
 
         frmDocChoice1 = New frmDocChoice(False, True, False, False, True, False, False, False, True, oDocChoice, True, _lvmd3d, curId, Nothing)
 
@@ -305,21 +305,21 @@ Partial Public Class frmSearchResult
 
 
         oDocChoice = New Projet2Library.DocChoice(New Projet2Library.DataRsx(Gt1.ToString(), CVol.Ⴃ(1062257790), GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name)))
-        oDocChoice.initChoice(True)
+        oDocChoice.init(True)
 
         ' Everything below runs only if the document loads. Otherwise the handler falls through to
         ' cleanup with nothing changed.
-        If oDataDoc.getIdDoc(idDoc) Then
+        If oDataDoc.getDocumentFromDocFile(idDoc) Then
 
-            oDocChoice.idTentityDocType = oDataDoc.idTentityDocType
+            oDocChoice.idTentityDocType = oDataDoc.getCurrentidTentityDocType
 
-            oDocChoice.idTentityDoc = oDataDoc.idTentityDoc
+            oDocChoice.idTentityDoc = oDataDoc.getCurrentidTentityDoc
 
-            oDocChoice.idTContactDoc = oDataDoc.idTContactDoc
+            oDocChoice.idTContactDoc = oDataDoc.getCurrentidTContactDoc
 
-            oDocChoice.idTDocType = oDataDoc.idTDocType
-            oDocChoice.idTDocClass1 = oDataDoc.idTDocClass1
-            oDocChoice.idTDocClass2 = oDataDoc.idTDocClass2
+            oDocChoice.idTDocType = oDataDoc.getCurrentidTDocType
+            oDocChoice.idTDocClass1 = oDataDoc.getCurrentidTDocClass1
+            oDocChoice.idTDocClass2 = oDataDoc.getCurrentidTDocClass2
 
             Dim oDataDocSubContactFile As Projet2Library.DataDocSub
             Dim oDataDocSubClientFile As Projet2Library.DataDocSub
@@ -331,7 +331,7 @@ Partial Public Class frmSearchResult
 
             ' The type parameters are loaded for the document's own type, copied from oDataDoc
             ' just above.
-            oDataTypeParam.loadTypeParam(1, oDocChoice.idTDocType)
+            oDataTypeParam.getDataTypeParam(1, oDocChoice.idTDocType)
 
             oDataDocSubContactFile = New Projet2Library.DataDocSub(CStr(oDataSettings.getSettingsVal(My.MySettingsProperty.Ⴃ(512233968), My.MySettingsProperty.Ⴜ(303915132), CVol.Ⴃ(1062258251))), libelColmodeleDocTypeNonEtrait, libelColmodeleDocClasse2NonEtrait, libelColmodeleSignatureNonEtrait)
 
@@ -357,7 +357,7 @@ Partial Public Class frmSearchResult
 
             Dim tabSCAN() As DataRow
             Dim id_Scan As Integer
-            Dim id_ScanVide As Integer = oDataDoc.idDocFile
+            Dim id_ScanVide As Integer = idDoc
             Dim colsort As String
 
             ' The loaded document must be present in dt. If Select returns no row, tabSCAN(0)

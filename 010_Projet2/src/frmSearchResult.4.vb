@@ -21,7 +21,7 @@ Partial Public Class frmSearchResult
             Return
         End If
 
-        If MData.oDataDoc.getDocFromID(CodeDb) Then
+        If MData.oDataDoc.getDocument(CodeDb) Then
             NumVol = MData.oDataDoc.getNumVol()
             ' Takes the first row with this NumVol. The (0) index throws if getDocFromID succeeded
             ' but no row in dt matches.
@@ -32,7 +32,7 @@ Partial Public Class frmSearchResult
             ' below.
             MData.oDataDoc.dt.Rows(IndRow).Delete()
 
-            MData.oDataDoc.Update()
+            MData.oDataDoc.UpdateChange(False)
             ' The general record is loaded before the three last-change dates are written, so
             ' other views can see that documents and folders changed.
             MData.oDataDbGen.getDbGen()
@@ -79,7 +79,7 @@ Partial Public Class frmSearchResult
         Dim bResult As Integer, CodeDb As Integer
         CodeDb = MData.oSearchTComb.getCurrentIdDocFile
 
-        If MData.oDataDoc.getDocFromID(CodeDb) Then
+        If MData.oDataDoc.getDocument(CodeDb) Then
             NumVol = MData.oDataDoc.getNumVol()
             row = MData.oDataDoc.dt.Select("NumVol = " & NumVol)(0)
             ' IndRow is used again after the dialogs when bResult is 2, so dt must not be reloaded
@@ -109,7 +109,7 @@ Partial Public Class frmSearchResult
                 Select Case bResult
                     Case 2
                         MData.oDataDoc.dt.Rows(IndRow)("DateModif") = Now
-                        MData.oDataDoc.Update(True)
+                        MData.oDataDoc.UpdateChange(True)
                     Case 3
                         NewVersion = True
                     Case -1
@@ -190,7 +190,7 @@ Partial Public Class frmSearchResult
         Dim ArrayAttach As ArrayList = Nothing, sMailDocPwd As String = Nothing
         Dim NumVol As Integer, codeDB As Integer, DbSel As Integer
         codeDB = MData.oSearchTComb.getCurrentIdDocFile
-        If MData.oDataDoc.getDocFromID(codeDB) Then
+        If MData.oDataDoc.getDocument(codeDB) Then
             NumVol = MData.oDataDoc.getNumVol()
             ArrayAttach = New ArrayList()
             ' Mode 1 is given the NumVol found by getDocFromID; nothing is sent if that lookup
@@ -234,7 +234,7 @@ Partial Public Class frmSearchResult
         Dim bytesPdf As Byte() = Nothing, docFile As DocFile = Nothing, PdfFiles2 As PdfFile
         Dim indTableDoc As Integer
         Dim resultDlg As DialogResult
-        If MData.oDataDoc.getDocFromID(idTDocFile) Then
+        If MData.oDataDoc.getDocument(idTDocFile) Then
             indTableDoc = MData.oDataDoc.getNumVol()
             ' The print-to-file option is hidden. UseEXDialog selects the extended Windows print
             ' dialog.
@@ -289,7 +289,7 @@ Partial Public Class frmSearchResult
         CodeDB = MData.oSearchTComb.getCurrentIdDocFile  'recuperer l'Indice du dossier ds la listbox()
         ' Negative id: no current document, so there is nothing to rename.
         If CodeDB < 0 Then Return
-        If MData.oDataDoc.getDocFromID(CodeDB) Then
+        If MData.oDataDoc.getDocument(CodeDB) Then
             NumVol = MData.oDataDoc.getNumVol()
 
             dr = MData.oDataDoc.dt.Select("NumVol = " & NumVol)(0)
@@ -317,7 +317,7 @@ Partial Public Class frmSearchResult
 
     Public Sub exportDoc(ByVal code As Integer, ByVal idTDocFile As Integer)
         Dim oDlgFileExport As DlgFileExport, alt As Boolean, alp As Boolean, tocVol As Integer
-        If MData.oDataDoc.getDocFromID(idTDocFile) Then
+        If MData.oDataDoc.getDocument(idTDocFile) Then
             tocVol = MData.oDataDoc.getNumVol()
             ' Code 1 opens the dialog on the NumVol. Any other code opens it on the document id,
             ' with a different constructor and different rights.

@@ -154,20 +154,20 @@ Partial Public Class frmSearchResult
                     ' Types 13 and 31 get their own labels and show the four extra items. Every
                     ' other type hides them.
                     If typeDoc = 13 Or typeDoc = 31 Then
-                        Me.cms2Item6.Text = oDataRsx.getRsx(getTitre_ID(21))
-                        Me.cms2Item8.Text = oDataRsx.getRsx(getTitre_ID(22))
-                        Me.cms2Item9.Text = oDataRsx.getRsx(getTitre_ID(23))
-                        Me.cms2Item10.Text = oDataRsx.getRsx(getTitre_ID(25))
+                        Me.cms2Item6.Text = oDataRsx.GetDataRsx(getTitre_ID(21))
+                        Me.cms2Item8.Text = oDataRsx.GetDataRsx(getTitre_ID(22))
+                        Me.cms2Item9.Text = oDataRsx.GetDataRsx(getTitre_ID(23))
+                        Me.cms2Item10.Text = oDataRsx.GetDataRsx(getTitre_ID(25))
 
                         Me.cms2Item61.Visible = True
                         Me.cms2Item81.Visible = True
                         Me.cms2Item91.Visible = True
                         Me.cms2Item101.Visible = True
                     Else
-                        Me.cms2Item6.Text = oDataRsx.getRsx(getTitre_ID(26))
-                        Me.cms2Item8.Text = oDataRsx.getRsx(getTitre_ID(27))
-                        Me.cms2Item9.Text = oDataRsx.getRsx(getTitre_ID(28))
-                        Me.cms2Item10.Text = oDataRsx.getRsx(getTitre_ID(29))
+                        Me.cms2Item6.Text = oDataRsx.GetDataRsx(getTitre_ID(26))
+                        Me.cms2Item8.Text = oDataRsx.GetDataRsx(getTitre_ID(27))
+                        Me.cms2Item9.Text = oDataRsx.GetDataRsx(getTitre_ID(28))
+                        Me.cms2Item10.Text = oDataRsx.GetDataRsx(getTitre_ID(29))
 
                         Me.cms2Item61.Visible = False
                         Me.cms2Item81.Visible = False

@@ -239,7 +239,7 @@ Partial Public Class frmSearchResult
         ' -2 gives the empty placeholder. Any other negative id, a missing blob or a zero-length
         ' blob gives the unreadable image.
         If idTDocFile > -1 Then
-            MData.bFirstPage = oDataDocImg.selectBlobImg(idTDocFile)
+            MData.bFirstPage = oDataDocImg.getImageFile(idTDocFile)
             If Not IsNothing(MData.bFirstPage) Then
                 If MData.bFirstPage.Length > 0 Then
                     isOk = True

@@ -62,7 +62,7 @@ Partial Public Class frmSearchResult
         '==== header ====
         oSearchHeader = New CSearchHeader(alpha, ori2Dx, ori2Dy, ori3Dx, ori3Dy, ori3Dz, camx, camy, camz, etDepth, mcWidth, mcHeight, mcDepth,
                                           pb1.Width, pb1.Height, tMcNbMin, tMcNbMAx, tMcLabel,
-                                          oDataRsx.getColor(My.MySettings.Default.pref_COLOR3), oDataRsx.getColor(My.MySettings.Default.pref_COLOR1), oDataRsx.getColor(My.MySettings.Default.pref_COLOR5))
+                                          oDataRsx.GetDataRsx(My.MySettings.Default.pref_COLOR3), oDataRsx.GetDataRsx(My.MySettings.Default.pref_COLOR1), oDataRsx.GetDataRsx(My.MySettings.Default.pref_COLOR5))
         ' The header must be positioned first, because every later origin adds its totalWidth to
         ' ori3Dx.
         oSearchHeader.calculPosGraphic(alpha, 0)
@@ -80,7 +80,7 @@ Partial Public Class frmSearchResult
 
         '==== grille ====
         oSearchGrid = New CSearchGrid(alpha, ori2Dx, ori2Dy, ori3Dx + oSearchHeader.totalWidth(), ori3Dy, ori3Dz - etDepth, camx, camy, camz, etDepth,
-                                      mcWidth, mcHeight, mcDepth, tMcLabel.Length, MData.oSearchTComb.TCombTrouv.Count, oDataRsx.getColor(My.MySettings.Default.pref_COLOR2))
+                                      mcWidth, mcHeight, mcDepth, tMcLabel.Length, MData.oSearchTComb.TCombTrouv.Count, oDataRsx.GetDataRsx(My.MySettings.Default.pref_COLOR2))
         oSearchGrid.calculPosGraphic(alpha, 0, MData.oSearchTComb.getfirstIndTComb())
 
         '======================

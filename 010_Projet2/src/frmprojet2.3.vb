@@ -133,18 +133,18 @@ Partial Public Class frmProjet2
         If emailProcess <> 0 Then
             startEmailProcess(lvmd3d)
         ElseIf dbgImportOption = 0 Then
-            passwd = oDataRsx.getRsx("[63152712]")
+            passwd = oDataRsx.GetDataRsx("[63152712]")
         ElseIf dbgImportOption = 1 Then
-            passwd = oDataRsx.getRsx("[1709633996]") & oDataRsx.getRsx("[512234385]")
+            passwd = oDataRsx.GetDataRsx("[1709633996]") & oDataRsx.GetDataRsx("[512234385]")
         ElseIf dbgImportOption = 2 Then
-            passwd = oDataRsx.getRsx("[1062258562]") & oDataRsx.getRsx("[1709633995]")
+            passwd = oDataRsx.GetDataRsx("[1062258562]") & oDataRsx.GetDataRsx("[1709633995]")
         End If
 
         If String.IsNullOrEmpty(passwd) Then
             Exit Sub
         End If
 
-        Dim info As String = oDataRsx.getRsx("[1378149252]")
+        Dim info As String = oDataRsx.GetDataRsx("[1378149252]")
 
 
         ' passwd is known to be non-empty here, because of the check above.
@@ -277,7 +277,7 @@ Partial Public Class frmProjet2
 
             ' Str adds a leading space to a positive number, so Trim is needed. For example,
             ' Str(5) is " 5", which becomes "5" before it is put into the message.
-            msg = Replace(oDataRsx.getRsx("[63152378]"), "[1378149248]", Trim(Str(lvmd3d.EvaluationRemainingDays)))
+            msg = Replace(oDataRsx.GetDataRsx("[63152378]"), "[1378149248]", Trim(Str(lvmd3d.EvaluationRemainingDays)))
 
             ' A count of 1 day or fewer takes one replacement and anything larger takes the other.
             ' This also covers zero or negative counts.
@@ -287,21 +287,21 @@ Partial Public Class frmProjet2
                 msg = Replace(msg, "[1709634047]", "[1378149318]")
             End If
 
-            oDlgInfo = New DlgInfo(msg, oDataRsx.getRsx("[1709634510]"))
+            oDlgInfo = New DlgInfo(msg, oDataRsx.GetDataRsx("[1709634510]"))
 
         Else
 
             ' Shows only the first three and last three characters of the activation key. For a
             ' 10-character key, Len - 2 = 8, so the tail is characters 8 to 10. A key shorter than
             ' three characters gives Mid a start below 1, and Mid throws.
-            myInfo = New String() {oDataRsx.getRsx("[1709634520]"), "[63152716]", _
+            myInfo = New String() {oDataRsx.GetDataRsx("[1709634520]"), "[63152716]", _
                            Mid(lvmd3d.ActivationKey, 1, 3), "[1709633993]", _
                            Mid(lvmd3d.ActivationKey, Len(lvmd3d.ActivationKey) - 2, 3)}
 
             label = String.Concat(myInfo)
 
-            msg = oDataRsx.getRsx("[303915034]")
-            oDlgInfo = New DlgInfo(label & "[303915644]" & msg, oDataRsx.getRsx("[1062258294]"))
+            msg = oDataRsx.GetDataRsx("[303915034]")
+            oDlgInfo = New DlgInfo(label & "[303915644]" & msg, oDataRsx.GetDataRsx("[1062258294]"))
 
         End If
 
