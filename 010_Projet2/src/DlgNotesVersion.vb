@@ -133,7 +133,7 @@ Public Class DlgNotesVersion
         If Me.Verif = True Then
             If m_code = 1 Then
                 'ajout de la version
-                oDataDocVer.update(m_idTDocLast, m_verDateLast, m_idTDoc, tbLabelVersion.Text, _
+                oDataDocVer.insert(m_idTDocLast, m_verDateLast, m_idTDoc, tbLabelVersion.Text, _
                                    dtpVerDate.Value, tbVerAuteur.Text, tbVerDesc.Text)
             Else
                 'modif
