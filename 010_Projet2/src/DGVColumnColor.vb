@@ -64,7 +64,7 @@ Public Class DataGridViewCellColor2
    Function inversBrightness(ByVal vColor As Color, ByVal percent As Double) As Color
 
       Dim c2 As Color
-      Dim cHsl As HSL_T
+      Dim cHsl As HSL
       Dim r As Double
       'Brightness inversion
       If percent > 0 Then
@@ -98,4 +98,11 @@ Public Class DataGridViewColumnColor2
     Friend Shared Function Ⴗ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(value)
     End Function
+
+    ''' <summary>
+    ''' The form under which the OCR dictionary choice (MForm.getOcrInfo) reads its strings.
+    ''' </summary>
+    Public NotInheritable Class DgrColSource
+        Public Const Column As String = "DlgListeValues"
+    End Class
 End Class

@@ -19,8 +19,10 @@ Public Class DataGridViewCellColor
         graphics.FillRectangle(myBrush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height))
 
         'On réduit la zone de la cellule de la marge
-        marge = CInt(Me.DataGridView.Parent.Tag.Marge)
-        ' With Marge 3, a 100×20 cell is painted as 94×14, starting 3 pixels in.
+        ' The grids carry their MForm.DatagridViewTag in RowsDefaultCellStyle.Tag, or in
+        ' DefaultCellStyle.Tag. With CellMargin 3, a 100×20 cell is painted as 94×14, starting 3
+        ' pixels in.
+        marge = CInt(If(Me.DataGridView.RowsDefaultCellStyle.Tag, Me.DataGridView.DefaultCellStyle.Tag).CellMargin)
         cellBounds.X = cellBounds.X + marge
         cellBounds.Y = cellBounds.Y + marge
         cellBounds.Width = cellBounds.Width - 2 * marge
@@ -86,5 +88,8 @@ Public Class DataGridViewCellColor
         End If
     End Function
 
-
+    ' Proxy (key1 Xor key2 = 127): the wait cursor.
+    Friend Shared Function Ⴗ(ByVal key1 As Integer, ByVal key2 As Integer) As Cursor
+        Return Cursors.WaitCursor
+    End Function
 End Class

@@ -260,4 +260,69 @@ Public Class DlgColDisplay
             End If
         End If
     End Sub
+
+    ''' <summary>
+    ''' Binds bs to one row per column of the caller's collection. Each row reads and writes its
+    ''' column, so a change in this grid shows at once in the document list.
+    ''' </summary>
+    Private Sub CreateDataTable(ByVal bs As BindingSource, ByVal columns As DataGridViewColumnCollection)
+        Dim rows As New List(Of ColumnRow)
+        For Each col As DataGridViewColumn In columns
+            rows.Add(New ColumnRow(col))
+        Next
+        bs.DataSource = rows
+    End Sub
+
+    ''' <summary>
+    ''' One row of the dialog's grid: a column of the document list.
+    ''' </summary>
+    Public Class ColumnRow
+        Private ReadOnly m_column As DataGridViewColumn
+        Public Sub New(ByVal column As DataGridViewColumn)
+            m_column = column
+        End Sub
+        Public Property Visible As Boolean
+            Get
+                Return m_column.Visible
+            End Get
+            Set(ByVal value As Boolean)
+                m_column.Visible = value
+            End Set
+        End Property
+        Public Property Header As String
+            Get
+                Return m_column.HeaderText
+            End Get
+            Set(ByVal value As String)
+                m_column.HeaderText = value
+            End Set
+        End Property
+        Public ReadOnly Property Tag As Object
+            Get
+                Return m_column.Tag
+            End Get
+        End Property
+        Public ReadOnly Property EDMS_Order As Integer
+            Get
+                Return m_column.DisplayIndex
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' The setting (form, control, property) that says whether the default columns are shown.
+    ''' </summary>
+    Public Shared Function GetVisDefaultInBase(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String) As Object
+        Return oDataSettings.getSettingsVal(formName, controlName, propertyName)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 79): a setting's value.
+    Friend Shared Function SetStringItemFldCode(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return oDataSettings.getSettingsVal(formName, controlName, propertyName)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 79): SetStringItemFldCode under its other name.
+    Friend Shared Function Ⴗ(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return oDataSettings.getSettingsVal(formName, controlName, propertyName)
+    End Function
 End Class

@@ -15,7 +15,7 @@ Public Class DlgInput
         MForm.setButton(OK_Button)
         MForm.setButton(Cancel_Button)
         Dim rsxName As String = My.Resources.ResourceManager.getDataRsxName
-        oDataRsx = New Projet2Library.DataRsx(Rsx.GetDataRsx(rsxName), Me.Name, GetType(frmLogin).Name, New System.Globalization.CultureInfo(My.Application.Culture.Name))
+        oDataRsx = New Projet2Library.DataRsx(Rsx.GetDataRsx(rsxName), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         Me.Text = Title
         LbField.Text = Field

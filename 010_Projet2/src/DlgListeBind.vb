@@ -25,7 +25,7 @@ Public Class DlgListeBind
         InitializeComponent()
 
         ' Ajoutez une initialisation quelconque après l'appel d'InitializeComponent().
-        initForm(Me, True)
+        setForm(Me, True)
         Icon = My.Resources.myDoc3D_icon
         MForm.setButton(OK_Button)
         MForm.setButton(Cancel_Button)
@@ -119,5 +119,15 @@ Public Class DlgListeBind
                 m_dtSearch.Rows(k).Delete()
             Next
         End If
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 5): a choice set back to all documents.
+    Friend Shared Sub ResetDocChoice(ByVal oDocChoice As DocChoice, ByVal resetDates As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDocChoice.init(resetDates)
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 53): the keyword list loaded.
+    Friend Shared Sub LoadMcAl(ByVal oDataMc As DataMc, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataMc.getMcAl()
     End Sub
 End Class

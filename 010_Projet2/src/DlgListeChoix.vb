@@ -2,8 +2,8 @@ Imports Projet2Library
 
 ''' <summary>
 ''' Edits one pick-list held in the DataTable supplied by the data object. Added rows and label
-''' edits stay in that table. A Remove on a saved row goes to the data object at click time,
-''' whatever OK or Cancel does later.
+''' edits stay in that table. A Remove on a saved row is checked by the data object's
+''' CtrlRemoveRow at click time and then leaves the table too; the caller saves or rejects it.
 ''' </summary>
 Public Class DlgListeChoix
     Public lastAddedRow As Integer
@@ -26,7 +26,7 @@ Public Class DlgListeChoix
     Private oDlgQuestion As DlgQuestion
     ''' <summary>
     ''' Both this and the next constructor call oDataChoix late-bound, so it must expose
-    ''' getTableName, getDataTable and deleteChoix. IdTypeValue must convert with CInt or
+    ''' dbTableName, dt and CtrlRemoveRow. IdTypeValue must convert with CInt or
     ''' construction throws. No secondary key field is set, so BtnAdd leaves that column untouched.
     ''' </summary>
     Public Sub New(ByVal IdTypeField As String, ByVal IdTypeValue As String, ByVal oDataChoix As Object, ByVal lblTitre As String)
@@ -44,7 +44,7 @@ Public Class DlgListeChoix
         MForm.setButton5(BtnUp)
         Label1.Text = lblTitre
 
-        m_dbTableName = CStr(oDataChoix.getTableName())
+        m_dbTableName = CStr(oDataChoix.dbTableName)
 
         m_IdTypeField = IdTypeField
         m_IdTypeValue = CInt(IdTypeValue)
@@ -52,7 +52,7 @@ Public Class DlgListeChoix
         m_IdTypeFieldSec = ""
         m_IdTypeValueSec = 0
 
-        m_dtLChoix = CType(oDataChoix.getDataTable(), DataTable)
+        m_dtLChoix = CType(oDataChoix.dt, DataTable)
         m_oDataChoix = oDataChoix
 
         Dim rm As System.Resources.ResourceManager
@@ -75,7 +75,7 @@ Public Class DlgListeChoix
 
         Label1.Text = lblTitre
 
-        m_dbTableName = CStr(oDataChoix.getTableName())
+        m_dbTableName = CStr(oDataChoix.dbTableName)
 
         m_IdTypeField = IdTypeField
         m_IdTypeValue = CInt(IdTypeValue)
@@ -83,7 +83,7 @@ Public Class DlgListeChoix
         m_IdTypeFieldSec = IdTypeFieldSec
         m_IdTypeValueSec = CInt(IdTypeValueSec)
 
-        m_dtLChoix = CType(oDataChoix.getDataTable(), DataTable)
+        m_dtLChoix = CType(oDataChoix.dt, DataTable)
         m_oDataChoix = oDataChoix
 
         Dim rm As System.Resources.ResourceManager
@@ -311,7 +311,7 @@ Public Class DlgListeChoix
                 ' Only a positive result removes the row. Zero or a negative code keeps it. A
                 ' message is shown only for the tables and codes listed below, and other cases are
                 ' silent.
-                res = CInt(m_oDataChoix.deleteChoix(Dgr1.CurrentRow.Cells("id").Value))
+                res = CInt(m_oDataChoix.CtrlRemoveRow(Dgr1.CurrentRow.Cells("id").Value))
 
                 If res > 0 Then
 
@@ -554,5 +554,13 @@ Public Class DlgListeChoix
     ' Proxy (key1 Xor key2 = 127): the row at an index.
     Friend Shared Function Ⴃ(ByVal rows As DataGridViewRowCollection, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRow
         Return rows(index)
+    End Function
+
+    ''' <summary>
+    ''' A dialog position kept inside the working area of the form's screen.
+    ''' </summary>
+    Public Shared Function setDlgPos(ByVal frm As Form, ByVal pos As Point) As Point
+        Dim area As Rectangle = Screen.FromControl(frm).WorkingArea
+        Return New Point(Math.Max(area.Left, Math.Min(pos.X, area.Right - 1)), Math.Max(area.Top, Math.Min(pos.Y, area.Bottom - 1)))
     End Function
 End Class

@@ -87,4 +87,8 @@ Public Class DlgListeValues
         Me.Close()
     End Sub
 
+    ' Proxy (key1 Xor key2 = 68): the two choices select the same documents.
+    Friend Shared Function IsSameChoice(ByVal choice1 As Projet2Library.DocChoice, ByVal choice2 As Projet2Library.DocChoice, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+        Return choice1.isEqualTo(choice2)
+    End Function
 End Class

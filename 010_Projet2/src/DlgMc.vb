@@ -21,7 +21,7 @@ Public Class DlgMc
         ep1.BlinkRate = 200
 
         Dim frm As Object
-        oDataRsx = New DataRsx(My.Resources.ResourceManager.BaseName.ToString, Me.Controls, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
+        oDataRsx = New DataRsx(My.Resources.ResourceManager.BaseName.ToString, Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
 
         oMcTool = New McTool()
         frm = m_oDataSearchMc.dt.Rows(0)("Form")

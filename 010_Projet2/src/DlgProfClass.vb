@@ -529,4 +529,14 @@ Public Class DlgProfClass
         End If
 
     End Sub
+
+    ' Proxy (key1 Xor key2 = 112): the order of two dates, below 0 when the first is earlier.
+    Friend Shared Function CompareDates(ByVal date1 As Date, ByVal date2 As Date, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return Date.Compare(date1, date2)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 82): a control enabled or disabled.
+    Friend Shared Sub Ⴅ(ByVal ctl As Control, ByVal enabled As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        ctl.Enabled = enabled
+    End Sub
 End Class

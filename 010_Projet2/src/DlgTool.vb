@@ -47,7 +47,7 @@ Public Class DlgTool
         Next MyCultureInfo
 
     End Sub
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 #If DEBUG Then
         Trace.WriteLine("DlgTool : OK_Button_Click")
 #End If
@@ -74,21 +74,21 @@ Public Class DlgTool
 #End If
         ' Save and restore of the same kind take the same number pair: 2,3 here and in
         ' btnRestaurUserParam_Click, 1,2 for the default pair.
-        MDataSetting.SaveDocList(MData.oDataSettings, 2, 3)
+        MData.oDataSettings.SettingsToXml(2, 3)
         ok_End()
     End Sub
     Private Sub btnRestaurUserParam_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRestaurUserParam.Click
 #If DEBUG Then
         Trace.WriteLine("DlgTool : btnRestaurUserParam_Click")
 #End If
-        clsDataSetting.RestoreDocList(MData.oDataSettings, 2, 3)
+        MData.oDataSettings.XmlToSettings(2, 3)
         ok_End()
     End Sub
     Private Sub btnEnregDefaultParam_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnregDefaultParam.Click
 #If DEBUG Then
         Trace.WriteLine("DlgTool : btnEnregDefaultParam_Click")
 #End If
-        MDataSetting.SaveDocList(MData.oDataSettings, 1, 2)
+        MData.oDataSettings.SettingsToXml(1, 2)
         ok_End()
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -96,7 +96,7 @@ Public Class DlgTool
         Trace.WriteLine("DlgTool : Button1_Click")
 #End If
         ' The pair 1,3 has no matching restore call in this dialog.
-        MDataSetting.SaveDocList(MData.oDataSettings, 1, 3)
+        MData.oDataSettings.SettingsToXml(1, 3)
         ok_End()
     End Sub
     Private Sub btnRestaurDefaultParam_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRestaurDefaultParam.Click
@@ -105,9 +105,9 @@ Public Class DlgTool
 #End If
 
         'restaure liste du type par defaut
-        clsDataSetting.RestoreDocList(MData.oDataSettings, 1, 2)
+        MData.oDataSettings.XmlToSettings(1, 2)
         'applique les reglages par defaut
-        MSettings.InitMget(MData.oDataSettings, oDataRsx)
+        MData.oDataSettings.RsxToSettings(oDataRsx)
 
         ok_End()
     End Sub
@@ -142,7 +142,7 @@ Public Class DlgTool
 
         ' Runs after oDataRsx has the new culture, so the settings are rebuilt in that language
         ' before the forms are re-translated.
-        MSettings.InitMget(MData.oDataSettings, oDataRsx)
+        MData.oDataSettings.RsxToSettings(oDataRsx)
 
         Dim oFrm As Form
         ' OpenForms includes this dialog too, so it is re-translated before it closes.
@@ -237,4 +237,25 @@ Public Class DlgTool
         End If
     End Sub
 
+    ''' <summary>
+    ''' Lets the window show a little of what lies beneath it (True), or none.
+    ''' </summary>
+    Public Shared Sub TransParency(ByVal frm As Form, ByVal active As Boolean)
+        frm.Opacity = If(active, 0.95, 1.0)
+    End Sub
+
+    ''' <summary>
+    ''' The flat dark look of the document windows: dark background, white text.
+    ''' </summary>
+    Public Shared Sub setAcrobatLookAndFeel(ByVal frm As Form, ByVal active As Boolean)
+        If active Then
+            frm.BackColor = Color.FromArgb(64, 64, 64)
+            frm.ForeColor = Color.White
+        End If
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 17): the keyword list drops the keywords no document file uses.
+    Friend Shared Sub LinkDocFileMc(ByVal oDataDocFileMc As DataDocFileMc, ByVal oDataMc As DataMc, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataDocFileMc.purgeMc(oDataMc)
+    End Sub
 End Class

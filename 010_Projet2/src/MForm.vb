@@ -789,5 +789,97 @@ Module MForm
 
     End Sub
 
+    ' Window helpers the dialogs call by name.
+
+    ''' <summary>
+    ''' Shows (True) or hides the title bar buttons of the window.
+    ''' </summary>
+    Public Sub showToolbar(ByVal frm As Form, ByVal show As Boolean)
+        frm.ControlBox = show
+    End Sub
+
+    ''' <summary>
+    ''' The base name under which DataRsx looks up the dialog strings.
+    ''' </summary>
+    Public Function setString(ByVal rm As Resources.ResourceManager) As String
+        Return rm.BaseName
+    End Function
+
+    ''' <summary>
+    ''' The name under which DataRsx looks up a form's strings: the form's own name.
+    ''' </summary>
+    Public Function getPath(ByVal frm As Form) As String
+        Return frm.Name
+    End Function
+
+    Public Sub setTitle(ByVal frm As Form, ByVal title As String)
+        frm.Text = title
+    End Sub
+
+    Public Sub setCaption(ByVal frm As Form, ByVal caption As String)
+        frm.Text = caption
+    End Sub
+
+    Public Sub setIcon(ByVal frm As Form, ByVal icon As Icon)
+        frm.Icon = icon
+    End Sub
+
+    ''' <summary>
+    ''' With True, a fixed dialog frame: no resizing, no minimize or maximize box, not in the
+    ''' taskbar.
+    ''' </summary>
+    Public Sub setForm(ByVal frm As Form, ByVal isDialog As Boolean)
+        If isDialog Then
+            frm.FormBorderStyle = FormBorderStyle.FixedDialog
+            frm.MaximizeBox = False
+            frm.MinimizeBox = False
+            frm.ShowInTaskbar = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows (True) or hides the title bar icon and buttons.
+    ''' </summary>
+    Public Sub SetFormTitle(ByVal frm As Form, ByVal show As Boolean)
+        frm.ShowIcon = show
+        frm.ControlBox = show
+    End Sub
+
+    ''' <summary>
+    ''' Opens the form centred over the given control.
+    ''' </summary>
+    Public Sub SetParent(ByVal frm As Form, ByVal parent As Control)
+        Dim area As Rectangle = parent.RectangleToScreen(parent.ClientRectangle)
+        frm.StartPosition = FormStartPosition.Manual
+        frm.Location = New Point(area.Left + (area.Width - frm.Width) \ 2, area.Top + (area.Height - frm.Height) \ 2)
+    End Sub
+
+    Public Sub centerToParent(ByVal frm As Form, ByVal center As Boolean)
+        If center Then frm.StartPosition = FormStartPosition.CenterParent
+    End Sub
+
+    Public Sub ClearErrProv(ByVal ep As ErrorProvider)
+        ep.Clear()
+    End Sub
+
+    Public Sub setComboBoxDataSource(ByVal cb As ComboBox, ByVal dt As DataTable)
+        cb.DataSource = dt
+    End Sub
+
+    ''' <summary>
+    ''' The length of a text, 0 for Nothing.
+    ''' </summary>
+    Public Function getLength(ByVal text As String) As Integer
+        Return Len(text)
+    End Function
+
+    ''' <summary>
+    ''' Ends the edits still pending on the rows of the table, so the caller can save it.
+    ''' </summary>
+    Public Sub updateDataTable(ByVal dt As DataTable)
+        For Each row As DataRow In dt.Rows
+            If row.RowState <> DataRowState.Deleted Then row.EndEdit()
+        Next
+    End Sub
 
 End Module

@@ -8,6 +8,15 @@ Partial Public Class frmProjet2
 
 
 #Region "Declarations"
+    ' Named stand-ins for lost constants: the names of the toolbar items, the parts of the setting
+    ' App_Screen_Zoom, the right that DragOver reads as TxtImport, path separators, the resource
+    ' culture; the others keep their own names.
+    Private Const TS_IMPORT As String = "TS_IMPORT", TS_DOC As String = "TS_DOC", TS_SEARCH As String = "TS_SEARCH", TS_SEARCH1 As String = "TS_SEARCH"
+    Private Const TS_EXPORT As String = "TS_EXPORT", TS_CLOSE_LIST As String = "TS_CLOSE_LIST", TS_PANEL_TOOL As String = "TS_PANEL_TOOL"
+    Private Const C_FILE_ZOOM As String = "App", C_LIBELLE As String = "Screen", C_NONE As String = "Zoom", C_VIS_DEFAULT As String = "C_VIS_DEFAULT"
+    Private Const sImport As String = "TxtImport", sLicense As String = "sLicense", sDocFileRecu As String = "sDocFileRecu"
+    Private Const Backslash As String = "\", StartPage As String = "\"
+    Private Const VolPdvDefautId As String = "frmProjet2", BdLangue As String = "fr-FR", UserNom As String = "UserNom", GenLangueCulture As String = "GenLangueCulture"
 #End Region
 
 
@@ -39,5 +48,15 @@ Public Class MyRenderer
     ' Proxy (key1 Xor key2 = 63): the value of a boxed object.
     Friend Shared Function Ⴓ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(value)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 63): three texts joined.
+    Friend Shared Function Ⴃ(ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return s1 & s2 & s3
+    End Function
+
+    ' Proxy (key1 Xor key2 = 12): the order of two texts, ignoring case when asked.
+    Friend Shared Function Ⴄ(ByVal s1 As String, ByVal s2 As String, ByVal ignoreCase As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return String.Compare(s1, s2, ignoreCase)
     End Function
 End Class

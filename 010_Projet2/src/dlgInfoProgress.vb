@@ -20,7 +20,30 @@ Public Class dlgInfoProgress
         lbOut.Text = message
         arret = False
     End Sub
-    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         arret = True
+    End Sub
+
+    ''' <summary>
+    ''' With Temporize, the box stays invisible for the delay given to Display after it is shown, so
+    ''' a short task shows no box; without it, the box shows at once.
+    ''' </summary>
+    Public Temporize As Boolean = True
+    Private m_delay As Integer
+
+    Public Sub Display(ByVal delayMs As Integer)
+        m_delay = delayMs
+    End Sub
+
+    Private Sub dlgInfoProgress_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        If Temporize AndAlso m_delay > 0 Then
+            Opacity = 0
+            Dim t As New Timer With {.Interval = m_delay}
+            AddHandler t.Tick, Sub()
+                                   t.Dispose()
+                                   Opacity = 1
+                               End Sub
+            t.Start()
+        End If
     End Sub
 End Class

@@ -596,4 +596,23 @@ Public Class dlgSearchMc
             m_oDataSearchMc.dt.AcceptChanges()
         End If
     End Function
+
+    ' Text of a keyword box left empty, and of a row with no keyword.
+    Private Const BEGINTB As String = ""
+    Private Const NAME_DEFAULT As String = ""
+
+    ''' <summary>
+    ''' The licence check with the complementary key of frmMlv: the licence library validates the
+    ''' activation key against the computer key and id.
+    ''' </summary>
+    Public Shared Function ValidKeyMess(ByVal valQ As Projet2LibUtil.CValQ, ByVal activationKey As String, ByVal computerKey As String, ByVal computerID As String, ByRef needsActivation As Boolean, ByRef message As String) As Boolean
+        Return valQ.ackeol(activationKey, computerKey, computerID, needsActivation, message)
+    End Function
+
+    ''' <summary>
+    ''' True when the licence opens a session for more than one user.
+    ''' </summary>
+    Public Shared Function estMultiUtilisateur(ByVal valQ As Projet2LibUtil.CValQ) As Boolean
+        Return frmSettings.getNbUtilisateurs(valQ) > 1
+    End Function
 End Class

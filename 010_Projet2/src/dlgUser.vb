@@ -13,7 +13,7 @@ Public Class DlgUser
         InitializeComponent()
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
-        setBackGroundForm(Me, True)
+        setForm(Me, True)
         Me.Icon = My.Resources.myDoc3D_icon
         ' Il faut forcer la couleur du bouton Ok Cancel
         MForm.setButton(Me.OK_Button)
@@ -178,4 +178,16 @@ Public Class DlgUser
         End While
 
     End Sub
+
+    ' Columns of the user table (DataLogin.dt) this dialog binds, and the text of no error.
+    Private Const ID_TPU As String = "iPU"
+    Private Const BLOCAGE As String = "Blocage"
+    Private Const DATE_CREATE As String = "DateCrea"
+    Private Const DATE_MODIFY As String = "DateModif"
+    Private Const CLastName As String = "LastName"
+    Private Const CFirstName As String = "FirstName"
+    Private Const CFunction As String = "Function"
+    Private Const CLogin As String = "Login"
+    Private Const CEnCrypt As String = "Pwd"
+    Private Const MY_NO_ERROR As String = ""
 End Class

@@ -39,9 +39,10 @@ CREATE TABLE IF NOT EXISTS TDocFilePdf (idTDocFile int, PdfContent blob, pathimg
 CREATE TABLE IF NOT EXISTS TMcFile (idTDocFile int, Mc blob);
 CREATE TABLE IF NOT EXISTS t_docfile (CINSERTKEY int, CINSERTKEY__FILE int, __THumbnail blob, CCheckSum varchar);
 CREATE TABLE IF NOT EXISTS docFile (IdTDocFile int, IdTDoc int, FirstVerIdTDocFile int, DocType int);
-CREATE TABLE IF NOT EXISTS docVer (IdTDoc int, IdTDocFile int, LabelVersion varchar, VersionDate datetime,
-  VersionNum int, VerAuteur varchar, VerDesc varchar, FileName varchar);
-CREATE TABLE IF NOT EXISTS docFileVer (IdTDocFile int, IndexDocVer int, FileName varchar);
+CREATE TABLE IF NOT EXISTS docVer (IdTDoc int, IdTDocFile int, FirstVerIdTDocFile int, LabelVersion varchar,
+  VersionDate datetime, VersionNum int, VerAuteur varchar, VerDesc varchar, FileName varchar);
+CREATE TABLE IF NOT EXISTS docFileVer (IdTDocFile int, IndexDocVer int, FileName varchar, VersionDate datetime,
+  VerAuteur varchar, VerDesc varchar);
 CREATE TABLE IF NOT EXISTS TDocRes (id INTEGER PRIMARY KEY, idTEntity int, idTType int, idTDocFile int,
   idTDoc int, name varchar, docName varchar, externalId varchar, isPresent int, docFilePath varchar,
   isDocFileAnnotDirty int, isShown int, numType int, num int, idTypeParam int, freq int, qte int,
@@ -127,7 +128,7 @@ CREATE TABLE IF NOT EXISTS DOC_VERSION (ID int, IS_CURRENT int DEFAULT 1);
 
 -- Profiles (DataPU, DataPUDoc).
 CREATE TABLE IF NOT EXISTS tintegrationpu (iPU INTEGER PRIMARY KEY);
-CREATE TABLE IF NOT EXISTS puDocument (id INTEGER PRIMARY KEY, idPU int, idDocument int, idTEntity int,
+CREATE TABLE IF NOT EXISTS puDocument (id INTEGER PRIMARY KEY, idPU int, idTPU int, idDocument int, idTEntity int,
   idEntity int, idContact int, idDocType int, idDocClass1 int, idDocClass2 int, typeDoc varchar,
   typeDocument varchar);
 CREATE TABLE IF NOT EXISTS TPU (idtmp int, num varchar);
