@@ -16,13 +16,18 @@ Public NotInheritable Class OrmDocVer
     End Enum
 End Class
 
+''' <summary>
+''' The version chain of a document, for DataDocVer's look-ups: insert reads a document's chain
+''' from docVer (its IdTDocFile, the first version's id) in the query that getDocVer makes here,
+''' so both name the docVer table, and FirstVerIdTDocFile is its IdTDocFile column.
+''' </summary>
 Public NotInheritable Class OrmDocFile
-    Public Const TableName As String = "docFile"
-    Public Enum Col
-        FirstVerIdTDocFile
-        IdTDoc
-        IdTDocFile
-    End Enum
+    Public Const TableName As String = OrmDocVer.TableName
+    Public NotInheritable Class Col
+        Public Const FirstVerIdTDocFile As String = "IdTDocFile"
+        Public Const IdTDoc As String = "IdTDoc"
+        Public Const IdTDocFile As String = "IdTDocFile"
+    End Class
 End Class
 
 Public NotInheritable Class OrmDocFileVer

@@ -54,9 +54,9 @@ Public Class frmUsers
     ''' </summary>
     Private Sub frmUsers_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' gestion du PW
-        odataLogin = New Projet2Library.DataLogin(oDataSettings.getSettingsVal(sTService, sPwSansPw, ""))
+        odataLogin = New Projet2Library.DataLogin(oDataSettings.getSettingsVal(sTService, sPwSansPw, "Connection"))
         odataLogin.getLogin()
-        odataPU = New Projet2Library.DataPU(oDataSettings.getSettingsVal(sTService, sProfileUsers, ""))
+        odataPU = New Projet2Library.DataPU(oDataSettings.getSettingsVal(sTService, sProfileUsers, "Connection"))
         odataPU.getPU()
         initDgr1()
         ' lockShowDoc stays True from the constructor until the grid has been built.
