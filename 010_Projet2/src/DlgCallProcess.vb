@@ -173,4 +173,13 @@ Public Class DlgCallProcess
         End If
     End Sub
 
+
+    ' Named stand-ins for lost constants: where the registry keeps a file type's open command,
+    ' and the quote that splits the command's program path from its arguments.
+    Private Class Literal
+        Public Const ExtentionKey As String = "HKEY_CLASSES_ROOT\"
+        Public Const KeyDet As String = "\shell\open\command"
+        Public Const WrdSep As String = """"
+    End Class
+
 End Class

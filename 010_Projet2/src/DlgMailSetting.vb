@@ -625,4 +625,11 @@ Public Class DlgMailSetting
 
 #End Region
 
+
+    ' Named stand-ins for lost constants: the file filters of the mail client's file dialog.
+    Private Class DlgSetting
+        Public Const FileFilter_thunderbird As String = "Thunderbird (profiles.ini)|profiles.ini|*.*|*.*"
+        Public Const FileFilter_eudora As String = "Eudora (*.mbx)|*.mbx|*.*|*.*"
+    End Class
+
 End Class

@@ -20,6 +20,37 @@ Partial Public Class DlgParamScan
 
     Private ep1 As ErrorProvider
 
+    ' Named stand-ins for lost constants: the parts of the scanner settings' names (as My.Settings
+    ' spells them), and resource keys, a help id and a profile key, which keep their own names.
+    Private Const _DOCSCAN As String = "App"
+    Private Const _DOCWEB As String = "App"
+    Private Const _SCANSETTINGS As String = "Ocr"
+    Private Const _WIASCANNER As String = "Ocr"
+    Private Const _FEEDEROFFSET As String = "Ocr"
+    Private Const _DEFAULTPARAM As String = "DefaultParam"
+    Private Const _SCANNERPARAM As String = "ScannerParam"
+    Private Const _RESOLUTION As String = "Resolution"
+    Private Const _BWGRAYCOLOR As String = "PixelTypeColor"
+    Private Const _PAPERFORMAT As String = "PaperFormat"
+    Private Const _PROTOCOL As String = "ScanProtocol"
+    Private Const _WIASCANNER_PROTOCOL As String = "ScanProtocol"
+    Private Const _WIASCANNER_PROTOCOL_DFT As String = "ScanProtocol"
+    Private Const _WIASCANNER_NAME As String = "ScanSourceName"
+    Private Const _WIASCANNER_DEVICEID As String = "ScanWiaSourceId"
+    Private Const _FEEDEROFFSET_AUTO As String = "WiaFeederOffsetAuto"
+    Private Const _FEEDEROFFSET_AUTO_DFT As String = "WiaFeederOffsetAuto"
+    Private Const _FEEDEROFFSET_VALUE As String = "WiaFeederOffsetValue"
+    Private Const _FEEDEROFFSET_VALUE_DFT As String = "WiaFeederOffsetValue"
+    Private Const _FEEDEROFFSETMAX As String = "WiaFeederOffsetMax"
+    Private Const _FEEDEROFFSETMAX_DFT As String = "WiaFeederOffsetMax"
+    Private Const _SCAN_PAPERFORMAT As String = "SCAN_PAPERFORMAT"
+    Private Const _SCAN_VERIFVALRESOLUTION As String = "SCAN_VERIFVALRESOLUTION"
+    Private Const _SCAN_VERIFVALFEEDERTIME As String = "SCAN_VERIFVALFEEDERTIME"
+    Private Const _SCANCHOICE_NUMERIC As String = "SCANCHOICE_NUMERIC"
+    Private Const _SCANCHOICE_FEDDEROFFSET As String = "SCANCHOICE_FEDDEROFFSET"
+    Private Const _MSG_ATTENTION_TITRE As String = "MSG_ATTENTION_TITRE"
+    Private Const _FENETRE_AJUSTER As String = "FENETRE_AJUSTER"
+
 
     Private m_oScanViewDoc As ScanViewDoc
 
@@ -43,11 +74,11 @@ Partial Public Class DlgParamScan
         m_oScanViewDoc = oScanViewDoc
         ' The defaults are read once here; Load uses them when m_noScan is set, and
         ' btnDefaultParam restores them.
-        m_oScanViewDoc.getScanParam(CStr(oDataSettings.getSettingsVal(_DOCSCAN, _SCANSETTINGS, _DEFAULTPARAM)), initBwGrayColor, initResolution, initScannerParam, initPaperFormat)
+        m_oScanViewDoc.getDefaultParam(CStr(oDataSettings.getSettingsVal(_DOCSCAN, _SCANSETTINGS, _DEFAULTPARAM)), initBwGrayColor, initResolution, initScannerParam, initPaperFormat)
         _lvmd3d = lvmd3d
 
         m_noScan = noScan
-        m_oScanViewDoc.getListPaperFormat(cbPaperFormat)
+        m_oScanViewDoc.initPaperFormats(cbPaperFormat)
         cbPaperFormat.Enabled = oCtrPrf.gapu(_SCAN_PAPERFORMAT) And _lvmd3d.QlmLicense.IsFeatureEnabledEx(2, 128)
         ' The feeder checkbox sits 10 px right of lbFeeder (Left 20, Width 80 gives 110), the text
         ' box shares its Left, and the text box label ends 10 px before it.
@@ -113,7 +144,7 @@ Partial Public Class DlgParamScan
         Dim s As String
 
         s = My.Resources.ResourceManager.BaseName
-        oDataRsx = New DataRsx(Trim(s), MyBase.GetType(), GetType(frmLogin).Assembly, _
+        oDataRsx = New DataRsx(Trim(s), MyBase.GetType().Name, GetType(frmLogin).Assembly, _
                                 New System.Globalization.CultureInfo(My.Application.Culture.ToString))
 
 
@@ -131,7 +162,7 @@ Partial Public Class DlgParamScan
         Else
 
 
-            ScanParam = m_oScanViewDoc.GetScanParam
+            ScanParam = m_oScanViewDoc.GetSourceParam()
             ScanResolution = m_oScanViewDoc.GetScanResolution()
             ScanColor = m_oScanViewDoc.GetScanColor()
 
@@ -223,7 +254,7 @@ Partial Public Class DlgParamScan
             oDataSettings.setSettingsVal(_DOCSCAN, _SCANSETTINGS, _BWGRAYCOLOR, ScanColor)
             oDataSettings.setSettingsVal(_DOCSCAN, _SCANSETTINGS, _PAPERFORMAT, ScanPaperFormat)
 
-            sScanResult = m_oScanViewDoc.setScanParam(ScanParam, ScanResolution, ScanColor, ScanPaperFormat)
+            sScanResult = m_oScanViewDoc.StartScan(ScanParam, ScanResolution, ScanColor, ScanPaperFormat)
 
             ' A Nothing result shows a warning and keeps the dialog open; the scanner and delay
             ' settings are not saved.
@@ -435,7 +466,7 @@ Partial Public Class DlgParamScan
 
         list1 = New ArrayList
 
-        m_oScanViewDoc.selectScanSource()
+        m_oScanViewDoc.SelectScanner()
         l = m_oScanViewDoc.getListScanners(_DOCWEB, _WIASCANNER, _WIASCANNER_NAME)
 
         If Not IsNothing(l) Then
@@ -487,6 +518,15 @@ Partial Public Class DlgParamScan
 
     ' Proxy (key1 Xor key2 = 71): copies a document choice into another.
     Friend Shared Sub Ⴈ(ByVal target As DocChoice, ByVal source As DocChoice, ByVal key1 As Integer, ByVal key2 As Integer)
+        target.copyFrom(source)
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 71), the same copy as Ⴈ: a document choice copied into another.
+    Friend Shared Sub CopyDocChoice(ByVal target As DocChoice, ByVal source As DocChoice, ByVal key1 As Integer, ByVal key2 As Integer)
+        target.copyFrom(source)
+    End Sub
+    ' The saved choice of the program copied into a new one.
+    Friend Shared Sub SetParamProjet(ByVal target As DocChoice, ByVal source As DocChoice)
         target.copyFrom(source)
     End Sub
 End Class

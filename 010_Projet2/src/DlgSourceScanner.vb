@@ -58,7 +58,7 @@ Public Class DlgSourceScanner
         Dim _ci As String = My.Resources.ResourceManager.BaseName
         ' Init Objet Rsx
         oDataRsx = New DataRsx(_ci.ToString, Me.Name, GetType(frmLogin).Assembly, New Globalization.CultureInfo(My.Application.Culture.Name))
-        ' Load hides this button again, so after a scan its visibility comes from isMultiPage.
+        ' Load hides this button again, so after a scan its visibility comes from ScanAlreadyStarted.
         If m_multiImport Then
             btnSavePageNextDoc.Visible = True
         Else
@@ -115,7 +115,7 @@ Public Class DlgSourceScanner
         ' The viewer is sized from the panel. A 600 x 800 panel gives a viewer 470 high and
         ' 790 wide.
         oScanViewDoc = New Projet2LibScan.ScanViewDoc(GdLicense, GdTessaraLicense, hwndParent, PanelScan.Height - 130, PanelScan.Width - 10, tempDirPdf)
-        oScanViewDoc.setOcrOptions(CBool(MData.oDataSettings.getSettingsVal("", "", "")), CDbl(MData.oDataSettings.getSettingsVal("", "", "")))
+        oScanViewDoc.setWiaOffset(CBool(MData.oDataSettings.getSettingsVal("", "", "")), CDbl(MData.oDataSettings.getSettingsVal("", "", "")))
         PanelScan.Controls.Add(oScanViewDoc)
         oScanViewDoc.BorderStyle = BorderStyle.None
         ' Anchored on all sides so it follows the panel. Its internal layout is refreshed by
@@ -154,7 +154,7 @@ Public Class DlgSourceScanner
         Dim gsIcons As String = CStr(MData.oDataSettings.getSettingsVal("", "", ""))
         Dim sScanDesc As String
 
-        sScanDesc = oScanViewDoc.defScanner(giIconSize, gsScanMessage, gsDefaultScanner, idAutomatique, giOcrLanguage, iRes, gsIcons)
+        sScanDesc = oScanViewDoc.StartScan(giIconSize, gsScanMessage, gsDefaultScanner, idAutomatique, giOcrLanguage, iRes, gsIcons)
         ' Nothing from defScanner means no usable scanner. The user is told, then the dialog
         ' closes.
         If IsNothing(sScanDesc) Then
@@ -189,7 +189,7 @@ Public Class DlgSourceScanner
     End Sub
     Public Sub frmResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Called once at the end of a resize, not for every intermediate size.
-        oScanViewDoc.setFrmSize()
+        oScanViewDoc.setNewSize()
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
@@ -199,10 +199,10 @@ Public Class DlgSourceScanner
         If btnSavePage.Visible Then
             savePage()
         End If
-        ' EndScan must run before closeScan because it still reads bmpImage and nbPages from
-        ' the viewer.
+        ' The form's EndScan must run before the viewer's, because it still reads the scanned
+        ' bytes and file name from the viewer.
         EndScan()
-        oScanViewDoc.closeScan()
+        oScanViewDoc.EndScan()
         DialogResult = DialogResult.OK
         Close()
 
@@ -213,7 +213,7 @@ Public Class DlgSourceScanner
     ''' </summary>
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
 
-        oScanViewDoc.closeScan()
+        oScanViewDoc.EndScan()
         DialogResult = DialogResult.Cancel
 
     End Sub
@@ -245,7 +245,7 @@ Public Class DlgSourceScanner
         pform.chkDisplay.Checked = scanChoice
 
         If pform.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            lbCurrentScan.Text = oDataRsx.GetDataRsx("") & oScanViewDoc.getScanDesc
+            lbCurrentScan.Text = oDataRsx.GetDataRsx("") & oScanViewDoc.getDefaultSourceName()
             noScan = False
         End If
         ' The display choice is stored whether or not the settings dialog was confirmed.
@@ -271,7 +271,7 @@ Public Class DlgSourceScanner
         Me.btnLanguage.Visible = False
 
         ' handle error 
-        iR = oScanViewDoc.scan(oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
+        iR = oScanViewDoc.ScanPageDoc(oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
 
         ' 1 or 2 means a page is ready to save. 0, -1 and -2 each show their own message. Any
         ' other value only restores the scan buttons.
@@ -280,7 +280,7 @@ Public Class DlgSourceScanner
             btnLanguage.Visible = True
             btnLanguage.Text = CStr(oDataRsx.GetDataRsx("") & "" & MData.oDataSettings.getSettingsVal("", "", ""))
             ' Multi-page content can be split into a new document with btnSavePageNextDoc.
-            If oScanViewDoc.isMultiPage Then
+            If oScanViewDoc.ScanAlreadyStarted() Then
                 btnSavePage.Text = oDataRsx.GetDataRsx("")
                 btnSavePageNextDoc.Visible = True
             Else
@@ -321,7 +321,7 @@ Public Class DlgSourceScanner
         Me.btnLanguage.Visible = False
         di = New DlgMessage(450, 150, oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
         ' handle error 
-        iR = oScanViewDoc.multiScan(CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")), CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")), di, oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
+        iR = oScanViewDoc.ScanMultiPagesDoc(CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")), CStr(MData.oDataSettings.getSettingsVal("", "paramScan", "")), di, oDataRsx.GetDataRsx(""), oDataRsx.GetDataRsx(""))
         ' Both scan buttons stay hidden whatever multiScan returns.
         btnScan.Visible = False
         btnMultiScan.Visible = False
@@ -415,7 +415,7 @@ Public Class DlgSourceScanner
 
     End Function
     ''' <summary>
-    ''' When the viewer holds content and checkFileSize is 1, the current image is stored first
+    ''' When the viewer holds content and EndScanDoc gives 1, the current image is stored first
     ''' as a new temporary document. The page is then saved through SavePageDoc, whose result is
     ''' returned.
     ''' </summary>
@@ -431,16 +431,16 @@ Public Class DlgSourceScanner
         di.Show()
         My.Application.DoEvents()
         Me.Cursor = Cursors.AppStarting
-        If oScanViewDoc.checkFileSize = 1 Then
-            If Not IsNothing(Me.oScanViewDoc.bmpImage) Then
+        If oScanViewDoc.EndScanDoc() = 1 Then
+            If Not IsNothing(Me.oScanViewDoc.getScanBytes()) Then
                 oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal("", "Projet2_Source", "")), GdLicense, GdTessaraLicense,
-                                       liZipFile, tempDirPdf, Me.oScanViewDoc.nbPages, pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getSettingsVal("", "", "")))
+                                       liZipFile, tempDirPdf, Me.oScanViewDoc.getFileName(), pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getSettingsVal("", "", "")))
                 ' Both stamps take the time of this save.
                 oDocFile.setCreaDate(Now)
                 oDocFile.setMajDate(Now)
 
                 ' The bitmap is passed as is, whereas EndScan converts to PDF before adding.
-                iAddDoc = oDocFile.addNewDocFileTemp(MGen.idTLogin, m_changeUsed, m_oDataDocFileTemp, Me.oScanViewDoc.bmpImage, 0, 0, "", -1)
+                iAddDoc = oDocFile.addNewDocFileTemp(MGen.idTLogin, m_changeUsed, m_oDataDocFileTemp, Me.oScanViewDoc.getScanBytes(), 0, 0, "", -1)
             End If
         End If
 
@@ -472,16 +472,16 @@ Public Class DlgSourceScanner
         Dim iNewDocFile As Integer
 
         tempPdf = Nothing
-        If oScanViewDoc.checkFileSize = 1 Then
-            If Not IsNothing(Me.oScanViewDoc.bmpImage) Then
+        If oScanViewDoc.EndScanDoc() = 1 Then
+            If Not IsNothing(Me.oScanViewDoc.getScanBytes()) Then
                 docFileTemp = New DocFile(CStr(MData.oDataSettings.getSettingsVal("POCRL", "", "")), GdLicense, GdTessaraLicense,
-                                          liZipFile, tempDirPdf, Me.oScanViewDoc.nbPages, pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getSettingsVal("", "", "")))
+                                          liZipFile, tempDirPdf, Me.oScanViewDoc.getFileName(), pwdZipFile, My.Application.Culture.LCID, CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 
                 docFileTemp.setCreaDate(Now)
                 docFileTemp.setMajDate(Now)
                 ' tempPdf enters as Nothing. addNewDocFileTemp receives whatever getPdf leaves
                 ' in it, using scale 1, JPEG quality 20 for colour and 50 for grey.
-                oScanViewDoc.getPdf(scaleFactor, jpegQualColor, jpegQualGray, Me.oScanViewDoc.bmpImage, tempPdf)
+                oScanViewDoc.reducePdf(scaleFactor, jpegQualColor, jpegQualGray, Me.oScanViewDoc.getScanBytes(), tempPdf)
 
                 iNewDocFile = docFileTemp.addNewDocFileTemp(MGen.idTLogin, m_changeUsed, m_oDataDocFileTemp, tempPdf, 0, 0, "", -1)
 
@@ -504,17 +504,17 @@ Public Class DlgSourceScanner
 
     End Sub
     Private Sub btnZoomPlus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZoomPlus.Click
-        oScanViewDoc.zoomPlus()
+        oScanViewDoc.zoomIn()
 
     End Sub
 
     Private Sub btnZoomMoins_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZoomMoins.Click
-        oScanViewDoc.zoomMoins()
+        oScanViewDoc.zoomOUT()
 
     End Sub
 
     Private Sub btnZoom100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZoom100.Click
-        oScanViewDoc.zoom100()
+        oScanViewDoc.zoom100p100()
 
     End Sub
 
@@ -525,7 +525,20 @@ Public Class DlgSourceScanner
     End Sub
 
     Private Sub btnRotate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRotate.Click
-        oScanViewDoc.rotate()
+        oScanViewDoc.rotate90()
     End Sub
 
+
+    ' Proxies (key1 Xor key2 = 76): the rows of a table.
+    Friend Shared Function Ⴐ(ByVal dt As DataTable, ByVal key1 As Integer, ByVal key2 As Integer) As DataRowCollection
+        Return dt.Rows
+    End Function
+    Friend Shared Function GetRows(ByVal dt As DataTable, ByVal key1 As Integer, ByVal key2 As Integer) As DataRowCollection
+        Return dt.Rows
+    End Function
+
+    ' Proxy (key1 Xor key2 = 91): the result a form closed with.
+    Friend Shared Function Ⴈ(ByVal frm As Form, ByVal key1 As Integer, ByVal key2 As Integer) As DialogResult
+        Return frm.DialogResult
+    End Function
 End Class

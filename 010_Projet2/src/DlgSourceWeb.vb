@@ -43,7 +43,7 @@ Public Class DlgSourceWeb
         InitializeComponent()
 
         ' Ajoutez toutes les initialisations après l'appel InitializeComponent().
-        setDlgRender(Me, True)
+        SetFormTitle(Me, True)
         Me.Icon = My.Resources.pelvaVex_icon
         setButton(Me.OK_Button)
         setButton(Me.Cancel_Button)
@@ -54,7 +54,7 @@ Public Class DlgSourceWeb
         Dim baseName As String = My.Resources.ResourceManager.BaseName
 
         oDataRsx = New DataRsx(Trim(baseName),
-                           Me.GetType(),
+                           Me.GetType().Name,
                            GetType(frmLogin).Assembly,
                            New System.Globalization.CultureInfo(My.Application.Culture.Name))
         tempDirPdf = CStr(oDataSettings.getSettingsVal(My.Settings.SEC_CONFIG, My.Settings.tempPdfDir, My.Settings.DirectoryToDocPdf))
@@ -198,7 +198,7 @@ Public Class DlgSourceWeb
     Private Sub btnImage_Click(sender As System.Object, e As System.EventArgs) Handles btnImage.Click
         Dim oDlgSourceWebConfirm As DlgSourceWebConfirm
         Dim oFpickImage As FPickImage
-        oFpickImage = New FPickImage(My.Application.Info)
+        oFpickImage = New FPickImage(Application.OpenForms)
         ' The dialog is sent behind other windows, and pending messages are processed, before the
         ' picker opens. It is brought back to the front once the picker closes.
         Me.SendToBack()
@@ -274,7 +274,7 @@ Public Class DlgSourceWeb
         Me.ImageUrl = Nothing
         Me.ImageBitmapList = Nothing
         Me.ImageTitle = Nothing
-        Me.oViewDoc.changeFile()
+        Me.oViewDoc.resetShowDoc()
         If IsNothing(Me.oPdf) = False Then
             Me.oPdf.Dispose()
             Me.oPdf = Nothing
@@ -286,11 +286,11 @@ Public Class DlgSourceWeb
         ' A new PdfFile is used for each rebuild and disposed at the end, so oPdf is Nothing
         ' between calls.
         Me.oPdf = New PdfFile()
-        getImageByteDoc(Me.oPdf, Me.ImageUrl, Me.ImageBitmapList, Me.ImageTitle, oBuffer)
+        Me.oPdf.saveImagesInPdf(Me.ImageUrl, Me.ImageBitmapList, Me.ImageTitle, oBuffer)
         ' Without initial bytes, or with an empty array, the PDF consists only of the captures.
         If IsNothing(Me.m_fileBytesWeb) = False Then
             If Me.m_fileBytesWeb.Length > 0 Then
-                getImageAndPdfByteDoc(Me.oPdf, Me.m_fileBytesWeb, oBuffer, Me.pdfBytes)
+                Me.oPdf.concatene(Me.m_fileBytesWeb, oBuffer, Me.pdfBytes)
             Else
                 Me.pdfBytes = oBuffer
             End If
@@ -324,6 +324,52 @@ Public Class DlgSourceWeb
             oDocFile = Nothing
         End If
     End Sub
+    ' Named stand-ins for lost constants: parts of setting names, the default file extension and
+    ' the values this dialog gives a new pending file.
+    Private Class path
+        Public Const splitPath As String = "\"
+        Public Const Point As String = "Location"
+        Public Const Size As String = "Size"
+    End Class
+    Private Class ConstScan
+        Public Const maxImgToScan_def As String = "Value"
+    End Class
+    Private Enum TDOCUMENT
+        TEXT = 0
+    End Enum
+    Private Const defFileDocPdf As String = ".pdf"
+    Private Const Title_def As String = "Value"
+    Private Const Subject_def As String = "Value"
+    Private Const Author_def As String = "Value"
+    Private Const Keywords_def As String = "Value"
+    Private Const Copyright_def As String = "Value"
+    Private Const FichierZIP As Integer = 0
+    Private Const PDF As Integer = 0
+
+    ' Proxy (key1 Xor key2 = 41): the type of a type handle.
+    Friend Shared Function GetTypeFromHandle(ByVal handle As RuntimeTypeHandle, ByVal key1 As Integer, ByVal key2 As Integer) As Type
+        Return Type.GetTypeFromHandle(handle)
+    End Function
+
+    ' The text boxes inside a control: editable or not, selection kept or hidden without focus.
+    Private Shared Sub setEdit(ByVal ctrl As Control, ByVal edit As Boolean)
+        For Each tb As TextBoxBase In ctrl.Controls.OfType(Of TextBoxBase)()
+            tb.ReadOnly = Not edit
+        Next
+    End Sub
+    Private Shared Sub setHideSelection(ByVal ctrl As Control, ByVal hide As Boolean)
+        For Each tb As TextBoxBase In ctrl.Controls.OfType(Of TextBoxBase)()
+            tb.HideSelection = hide
+        Next
+    End Sub
+    ' The title of the question asked when the dialog is left with nothing captured, and a text
+    ' read from the resources.
+    Private Function confirmAnnuleSaisie(ByVal frm As Form) As String
+        Return frm.Text
+    End Function
+    Private Shared Function dialogTitleText(ByVal rsx As DataRsx, ByVal key As String) As String
+        Return rsx.GetDataRsx(key)
+    End Function
     Private Sub DlgSourceWeb_ResizeEnd(sender As System.Object, e As System.EventArgs) Handles MyBase.ResizeEnd
         Me.oViewDoc.Left = Me.gpVisu.Left + Me.gpVisu.Width + 10
         Me.oViewDoc.Top = Me.lbUrlValue.Width + Me.lbUrlValue.Top + 10

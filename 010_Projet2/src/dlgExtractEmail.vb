@@ -64,4 +64,16 @@ Public Class DlgExtractEmail
         Next
         ListBox1.EndUpdate()
     End Sub
+
+    ' Proxies (key1 Xor key2 = 1): the number of rows.
+    Friend Shared Function Ⴐ(ByVal rows As DataRowCollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return rows.Count
+    End Function
+    Friend Shared Function GetRowCount(ByVal rows As DataRowCollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+        Return rows.Count
+    End Function
+
+    ' Named stand-ins for lost constants: the columns never offered, the attachments and the sender.
+    Private Const dbAttach As String = "Attach"
+    Private Const COL_From As String = "From"
 End Class

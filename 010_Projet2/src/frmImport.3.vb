@@ -36,14 +36,16 @@ Partial Public Class frmImport
 
             col = New DataGridViewTextBoxColumn
             dgr1.Columns.Add(col)
-            col.DataPropertyName = "IdUser"
+            col.DataPropertyName = MData.CgCnIdFileTemp
+            col.Name = MData.CgIdFileName
             col.HeaderText = "User_Id"
             col.Width = 0
             col.Visible = False
 
             col = New DataGridViewTextBoxColumn
             dgr1.Columns.Add(col)
-            col.DataPropertyName = "Login"
+            col.DataPropertyName = MData.CgCnId3DName
+            col.Name = MData.CgColFileName
             col.HeaderText = oDataRsx.GetDataRsx("col_login")
             col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
@@ -51,24 +53,24 @@ Partial Public Class frmImport
 
             col = New DataGridViewTextBoxColumn
             dgr1.Columns.Add(col)
-            col.DataPropertyName = "titre"
-            col.Name = "titre"
+            col.DataPropertyName = MData.CgCnId3DNotes
+            col.Name = MData.CgColTitle
             col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             col.Width = 110
 
             col = New DataGridViewTextBoxColumn
             dgr1.Columns.Add(col)
-            col.DataPropertyName = "lot"
-            col.Name = "lot"
+            col.DataPropertyName = MData.CgCnId3DCreation
+            col.Name = MData.CgColBatch
             col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             col.Width = 100
 
             col = New DataGridViewTextBoxColumn
             dgr1.Columns.Add(col)
-            col.DataPropertyName = "StatusDoc"
-            col.Name = "statut"
+            col.DataPropertyName = MData.CgCnImportState
+            col.Name = MData.CgIdPdfOcr
             col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             col.HeaderText = ""
@@ -76,13 +78,19 @@ Partial Public Class frmImport
 
             col = New DataGridViewTextBoxColumn
             dgr1.Columns.Add(col)
-            col.DataPropertyName = "julian"
+            col.DataPropertyName = MData.CgCnNumPage
             ' This name is looked up in CellFormatting, so the column stays bound though hidden.
-            col.Name = "julian"
+            col.Name = MData.CgColNumPage
             col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             col.HeaderText = "julian"
             col.Width = 0
+            col.Visible = False
+
+            col = New DataGridViewTextBoxColumn
+            dgr1.Columns.Add(col)
+            col.DataPropertyName = MData.CgCnIdDocFileMain
+            col.Name = MData.CgColIdDocFile
             col.Visible = False
 
             dgr1.Columns(0).SortMode = DataGridViewColumnSortMode.NotSortable
@@ -100,7 +108,7 @@ Partial Public Class frmImport
 
     Private Sub dgr1_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgr1.CellFormatting
         With dgr1
-            If .Columns(e.ColumnIndex).Name = "titre" Then
+            If .Columns(e.ColumnIndex).Name = MData.CgColTitle Then
                 If Not IsDBNull(e.Value) Then
                     Try
                         ' A new DocFile is built for every title cell formatted, from the current
@@ -117,7 +125,7 @@ Partial Public Class frmImport
                 Else
                     e.Value = ""
                 End If
-            ElseIf .Columns(e.ColumnIndex).Name = "statut" Then
+            ElseIf .Columns(e.ColumnIndex).Name = MData.CgIdPdfOcr Then
                 If Not IsDBNull(e.Value) Then
                     ' Only -2, 0 and 2 get a status tooltip here; any other value leaves the
                     ' cell's tooltip as it was unless the julian override applies.
@@ -132,7 +140,7 @@ Partial Public Class frmImport
                     ' The julian check runs after the status mapping so that, when the hidden
                     ' julian value is above zero, it replaces that tooltip: a status above zero
                     ' then reads as "lu" and any other as "nonlu".
-                    If sender.Rows(e.RowIndex).Cells("julian").Value > 0 Then
+                    If sender.Rows(e.RowIndex).Cells(MData.CgColNumPage).Value > 0 Then
                         If e.Value > 0 Then
                             .Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText = oDataRsx.GetDataRsx("tip_statut_lu")
                         Else

@@ -23,7 +23,7 @@ Partial Public Class frmImport
         ' Header cells have a row or column index of -1, so only data cells are custom-painted.
         If e.RowIndex >= 0 And e.ColumnIndex >= 0 Then
             colName = dgr1.Columns(e.ColumnIndex).Name
-            If colName = "" Then
+            If colName = MData.CgIdPdfOcr Then
                 If Not IsDBNull(e.Value) Then
                     Try
                         ' A status of 1 keeps the grid's default painting. -2 paints red, 0 paints
@@ -58,9 +58,9 @@ Partial Public Class frmImport
 
                 ' A value above zero in this column draws the attachment icon over the status
                 ' background.
-                If Not IsDBNull(sender.Rows(e.RowIndex).Cells("").Value) Then
+                If Not IsDBNull(sender.Rows(e.RowIndex).Cells(MData.CgColNumPage).Value) Then
                     Try
-                        If sender.Rows(e.RowIndex).Cells("").Value > 0 Then
+                        If sender.Rows(e.RowIndex).Cells(MData.CgColNumPage).Value > 0 Then
                             If Not IsNothing(bmpTromb) Then
                                 bmpTromb.Dispose()
                                 bmpTromb = Nothing
@@ -151,7 +151,7 @@ Partial Public Class frmImport
         If IsNothing(dgr1.CurrentRow) Then
             fctRet = -1
         Else
-            bFirstPage = oDataDocFileTemp.getFirstPageImg(CInt(dgr1.CurrentRow.Cells("").Value))
+            bFirstPage = oDataDocFileTemp.getFirstPageImg(CInt(dgr1.CurrentRow.Cells(MData.CgIdFileName).Value))
             If IsNothing(bFirstPage) Then
                 fctRet = 0
             ElseIf bFirstPage.Length > 0 Then
@@ -234,5 +234,12 @@ Partial Public Class frmImport
             setFileNameNotes()
         End If
     End Sub
+
+
+    ' Named stand-ins for lost constants: parts of setting names, which keep their own names.
+    Private Const gl_INDIVIDU As String = "INDIVIDU"
+    Private Const gl_colname_PRSN_LASTNAME As String = "PRSN_LASTNAME"
+    Private Const gl_INDEX As String = "INDEX"
+    Private Const gl_colname_DOCID As String = "DOCID"
 
 End Class

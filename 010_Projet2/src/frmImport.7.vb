@@ -54,7 +54,7 @@ Partial Public Class frmImport
         oDlgSourceWeb.ShowDialog()
         If oDlgSourceWeb.DialogResult = Windows.Forms.DialogResult.OK Then
             ' The grid is updated only when the web source dialog returns OK.
-            DlgBdNew.effaceAddDB(oDataDocFileTemp, idTLogin, m_changeUsed)
+            oDataDocFileTemp.getDocFilesMain(idTLogin, m_changeUsed)
             ' Reset the bindings before refreshing, so the grid shows the rows added to the
             ' temporary data.
             bs1.ResetBindings(False)
@@ -114,4 +114,29 @@ Partial Public Class frmImport
         Me.cms2Item5.Dispose()
         Me.cms2Item5 = Nothing
     End Sub
+
+    ' Named stand-ins for lost constants: resource keys of the mail import's messages, and parts of
+    ' setting names (frmImport_Splitter_SplitterDistance as My.Settings spells it; the others keep
+    ' their own names).
+    ' pb13_Click reads the keys in a With block, so they stand on an object.
+    Private Shared ReadOnly dataRessources As New DataRessourcesKeys()
+    Private Class DataRessourcesKeys
+        Public Const cst_IDD_ATT_ACT As String = "IDD_ATT_ACT"
+        Public Const cst_IDD_ATT_ACT_CONFIRM_NEW3 As String = "IDD_ATT_ACT_CONFIRM_NEW3"
+        Public Const cst_IDD_ATT_ACT_NOT_LOGGED As String = "IDD_ATT_ACT_NOT_LOGGED"
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB1 As String = "IDD_ATT_ACT_NOT_ATTRIB1"
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB2 As String = ""
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB3 As String = "IDD_ATT_ACT_NOT_ATTRIB3"
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB4 As String = ""
+        Public Const cst_IDD_ATT_ACT_HEAD2 As String = "IDD_ATT_ACT_HEAD2"
+        Public Const cst_PANEL_NO_TEXT As String = "frmImport"
+    End Class
+    Private Class dataSetting
+        Public Const cst_SECTION_USER As String = "User"
+        Public Const cst_USER_ACTIF As String = "Actif"
+        Public Const cst_USER_ACTIF_DEFAULT As String = "Value"
+        Public Const cst_FRM_DOC_FILE_FOCUS_SEARCHTEXT As String = "Splitter"
+        Public Const cst_LAYOUT_DOC_FILE_VERTICAL As String = "frmImport"
+        Public Const cst_LAYOUT_DOC_FILE_HORIZONTAL As String = "Screen"
+    End Class
 End Class

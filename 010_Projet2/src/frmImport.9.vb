@@ -112,10 +112,10 @@ Partial Public Class frmImport
         Dim s As String
 
 
-        s = My.Resources.DirHomeApp
-        ' The resource table is rebuilt on every call from the file for the current language.
+        s = My.Resources.ResourceManager.BaseName
+        ' The resource table is rebuilt on every call for the current language.
         ' Every text and image lookup below depends on it, so it must come first.
-        oDataRsx = New DataRsx(s & ":Rsx\" & CI.IDioma & ".rsx", Me.Icon, frmProjet2.FLogin.User, New Globalization.CultureInfo(My.Application.Culture.Name))
+        oDataRsx = New DataRsx(s, Me.Name, GetType(frmLogin).Assembly, New Globalization.CultureInfo(My.Application.Culture.Name))
 
 
         ' The tool strip is built only when m_changeUsed is zero and the form is not used as a

@@ -355,4 +355,30 @@ Partial Public Class frmImport
 
     End Sub
 
+    ' The form scaled from the zoom it was last drawn at to the screen zoom, as the other screens do.
+    Sub updateZoom(ByVal init As Boolean)
+        If currentZoom <> zoomScreen Or init Then
+            Dim zm As Single = CType(CType(zoomScreen, Double) / CType(currentZoom, Double), Single)
+            Me.Scale(New SizeF(zm, zm))
+            currentZoom = zoomScreen
+        End If
+    End Sub
+
+    ' The picture buttons of the steps show the form's background through them.
+    Private Sub setTransparentControls()
+        For Each pb As PictureBox In SplitContainer1.Panel1.Controls.OfType(Of PictureBox)()
+            pb.BackColor = Color.Transparent
+        Next
+    End Sub
+
+    ' Shown inside the main window: no border of its own.
+    Public Sub MBorderNo()
+        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 51): a line written to a file.
+    Friend Shared Sub ႭႭ(ByVal stw As System.IO.StreamWriter, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        stw.WriteLine(text)
+    End Sub
+
 End Class
