@@ -1601,17 +1601,16 @@ Public Class DocFile
     End Function
 
     ''' <summary>
-    ''' The label of the version row whose document is idTDoc, among the versions of that
-    ''' document; idTDocFile, when not -1, picks the row of that file instead. Nothing when no row
-    ''' matches.
+    ''' The label of version idTDoc among the versions of its document (DataDocVer); every file
+    ''' of a version (indDoc, as getPdfBytes numbers them) shares it. Nothing when idTDoc has no
+    ''' version row.
     ''' </summary>
-    Public Function getVersionLabel(ByVal idTDoc As Integer, ByVal idTDocFile As Integer) As String
+    Public Function getVersionLabel(ByVal idTDoc As Integer, ByVal indDoc As Integer) As String
         Dim oDataDocVer As New DataDocVer(Db)
         Dim label As String = Nothing
         If oDataDocVer.getDocVer(idTDoc) Then
             For Each row As DataRow In oDataDocVer.dt.Rows
-                If (idTDocFile = -1 AndAlso CInt(row(OrmDocVer.Col.IdTDoc.ToString())) = idTDoc) OrElse
-                   (idTDocFile <> -1 AndAlso CInt(row(OrmDocVer.Col.IdTDocFile.ToString())) = idTDocFile) Then
+                If CInt(row(OrmDocVer.Col.IdTDoc.ToString())) = idTDoc Then
                     label = CStr(row(OrmDocVer.Col.LabelVersion.ToString()))
                     Exit For
                 End If

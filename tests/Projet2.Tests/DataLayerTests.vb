@@ -230,4 +230,39 @@ Public Class DataLayerTests
         Assert.True(New Projet2LibZip.FileZip(key, "12345678").UnZipBytesToBytes("", zipped, unzipped))
         Assert.Equal(both, unzipped)
     End Sub
+
+    <Fact>
+    Public Sub VersionsAddedToADocumentAreListedWithTheirLabels()
+        Dim dbCs As String = DatabaseTests.NewDatabase(dbFile)
+        Dim ver As New DataDocVer(dbCs)
+        Assert.True(ver.insert(-1, Date.MinValue, 5, "V1", New Date(2024, 1, 1), "ann", "first"))
+        Assert.True(ver.insert(5, New Date(2024, 1, 1), 6, "V2", New Date(2024, 2, 1), "bob", "second"))
+
+        Assert.True(ver.getDocVer(5))
+        Assert.Equal({"V1", "V2"}, ver.dt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("LabelVersion"))).OrderBy(Function(l) l).ToArray())
+        ver.dispose()
+        Dim f As New DocFile(dbCs, "", "", "fr-FR", "")
+        Assert.Equal("V2", f.getVersionLabel(6, -1))
+        Assert.Equal("V1", f.getVersionLabel(5, -1))
+        Assert.Null(f.getVersionLabel(7, -1))
+    End Sub
+
+    <Fact>
+    Public Sub AKeywordTakesLettersDigitsAndTheKeptSymbolsOnly()
+        Dim tool As New McTool()
+        For Each ok As String In {"a", "Z", "é", "7", "&", "€", "_", ChrW(8)}
+            Assert.False(tool.validationMotCle(ok), ok)
+        Next
+        For Each refused As String In {" ", "-", ".", "'", "/"}
+            Assert.True(tool.validationMotCle(refused), refused)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AKeywordLabelComesFromTheTableOrTheListByItsId()
+        Assert.Equal("[beta]", Keywords().getMcCustomString(1, 0, 0, "[", "]"))
+        Dim list As New DataMc(2, cs)
+        list.alMc.AddRange({"alpha", "beta", "gamma"})
+        Assert.Equal("gamma", list.getMcCustomString(2, 0, 0, Nothing, Nothing))
+    End Sub
 End Class
