@@ -68,13 +68,13 @@ Partial Public Class frmSearchResult
             If pbarEnable Then
                 m_LbPbar.Text = oDataRsx.GetDataRsx("Définition Mc traités")
                 m_pbar.Visible = True
-                ' This step count is used only by getDataDocFileMc. It is replaced further down
+                ' This step count is used only by getSearchedFilesMc. It is replaced further down
                 ' for the grouping loop.
                 nbStepPbar = initPBar(MData.oDataDocFileMc.listIdTDocCount, m_pbar)
             End If
 
             bufFilterMc = "" & sbTmp.ToString & ""
-            frmArchive.getDataDocFileMc(MData.oDataDocFileMc, bufListComb, m_pbar, nbStepPbar)
+            MData.oDataDocFileMc.getSearchedFilesMc(bufListComb, m_pbar, nbStepPbar)
 
             sSort = ""
             dtRechRes = MData.oDataDocFileMc.dtMC.Select("", sSort)
