@@ -174,16 +174,16 @@ Public Class DlgMailSetting
     'init cb type mes
     Private Sub initCbTypeMes()
         With cbTypeMes.Items
-            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.outlook_MessagId))
-            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.thunderbird_MessagId))
-            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.eudora_MessagId))
-            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.imap_MessagId))
+            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.outlook_MessagId.ToString()))
+            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.thunderbird_MessagId.ToString()))
+            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.eudora_MessagId.ToString()))
+            .Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.imap_MessagId.ToString()))
         End With
 
         ' The Exchange entry, index 4, exists only when exchangeEnable is True. Everything that
         ' tests index 4 relies on this order.
         If (Me.exchangeEnable = True) Then
-            Me.cbTypeMes.Items.Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.msWebExch_MessagId))
+            Me.cbTypeMes.Items.Add(Me.oDataRsx.GetDataRsx(DataRsx.StringTable.msWebExch_MessagId.ToString()))
         End If
     End Sub
 
@@ -362,7 +362,7 @@ Public Class DlgMailSetting
         If (cbTypeMesIdSelected = 1 Or cbTypeMesIdSelected = 2) Then
             cbExchVersions.Visible = False
             lbCbSec.Visible = False
-            lbCbSec.Text = oDataRsx.GetDataRsx(DataRsx.StringTable.thunderbird_profilPath)
+            lbCbSec.Text = oDataRsx.GetDataRsx(DataRsx.StringTable.thunderbird_profilPath.ToString())
 
             If (cbTypeMesIdSelected = 1) Then
                 Me.PanelThunderbird.Visible = False
@@ -422,7 +422,7 @@ Public Class DlgMailSetting
             ' Only Exchange shows the version combo and its label.
             cbExchVersions.Visible = True
             lbCbSec.Visible = True
-            lbCbSec.Text = oDataRsx.GetDataRsx(DataRsx.StringTable.msWebInbox)
+            lbCbSec.Text = oDataRsx.GetDataRsx(DataRsx.StringTable.msWebInbox.ToString())
 
             Me.PanelOutlook.Visible = False
             Me.PanelThunderbird.Visible = False
@@ -464,7 +464,7 @@ Public Class DlgMailSetting
                 If (String.IsNullOrEmpty(Me.tbMailAdress.Text) OrElse Check.IsMatch(Me.tbMailAdress.Text)) Then
                     ep1.SetError(Me.tbMailAdress, My.Resources.cst_empty)
                 Else
-                    ep1.SetError(Me.tbMailAdress, oDataRsx.GetDataRsx(DataRsx.StringTable.mailAdress))
+                    ep1.SetError(Me.tbMailAdress, oDataRsx.GetDataRsx(DataRsx.StringTable.mailAdress.ToString()))
                     verif = False
                 End If
                 'MAILMODEL
@@ -472,7 +472,7 @@ Public Class DlgMailSetting
                     If (System.IO.Path.GetExtension(Me.lbMailModel1.Text) = My.Resources.cst_mailModelExt) Then
                         ep1.SetError(Me.lbMailModel1, My.Resources.cst_nat)
                     Else
-                        ep1.SetError(Me.lbMailModel1, oDataRsx.GetDataRsx(DataRsx.StringTable.mailModelEr))
+                        ep1.SetError(Me.lbMailModel1, oDataRsx.GetDataRsx(DataRsx.StringTable.mailModelEr.ToString()))
                         verif = False
                     End If
                 End If
@@ -499,12 +499,12 @@ Public Class DlgMailSetting
             If (String.IsNullOrEmpty(Me.tbImapMailAdress.Text) OrElse Check.IsMatch(Me.tbImapMailAdress.Text)) Then
                 ep1.SetError(Me.tbImapMailAdress, My.Resources.cst_nat)
             Else
-                ep1.SetError(Me.tbImapMailAdress, oDataRsx.GetDataRsx(DataRsx.StringTable.mailAdress))
+                ep1.SetError(Me.tbImapMailAdress, oDataRsx.GetDataRsx(DataRsx.StringTable.mailAdress.ToString()))
                 verif = False
             End If
             'PORT
             If (Me.cbPort.SelectedIndex() = -1) Then
-                ep1.SetError(Me.cbPort, oDataRsx.GetDataRsx(DataRsx.StringTable.mailPort))
+                ep1.SetError(Me.cbPort, oDataRsx.GetDataRsx(DataRsx.StringTable.mailPort.ToString()))
                 verif = False
             Else
                 ep1.SetError(Me.cbPort, My.Resources.ok)
@@ -512,7 +512,7 @@ Public Class DlgMailSetting
             'SERVER
             Me.tbImapServer.Text = Trim(Me.tbImapServer.Text)
             If (Me.tbImapServer.Text = My.Resources.ok) Then
-                ep1.SetError(Me.tbImapServer, oDataRsx.GetDataRsx(DataRsx.StringTable.msImapServer))
+                ep1.SetError(Me.tbImapServer, oDataRsx.GetDataRsx(DataRsx.StringTable.msImapServer.ToString()))
                 verif = False
             Else
                 ep1.SetError(Me.tbImapServer, My.Resources.ok)
@@ -520,7 +520,7 @@ Public Class DlgMailSetting
             'PASSWORD
             Me.tbPwd.Text = Trim(Me.tbPwd.Text)
             If (Me.tbPwd.Text = My.Resources.ok) Then
-                ep1.SetError(Me.tbPwd, oDataRsx.GetDataRsx(DataRsx.StringTable.mailPwd))
+                ep1.SetError(Me.tbPwd, oDataRsx.GetDataRsx(DataRsx.StringTable.mailPwd.ToString()))
                 verif = False
             Else
                 ep1.SetError(Me.tbPwd, My.Resources.ok)
@@ -531,7 +531,7 @@ Public Class DlgMailSetting
             'MailboxUri
             Me.tbExchMailboxUri.Text = Trim(Me.tbExchMailboxUri.Text)
             If (Trim(Me.tbExchMailboxUri.Text) = My.Resources.ok) Then
-                ep1.SetError(Me.tbExchMailboxUri, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebMbxUri))
+                ep1.SetError(Me.tbExchMailboxUri, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebMbxUri.ToString()))
                 verif = False
             Else
                 ep1.SetError(Me.tbExchMailboxUri, My.Resources.cst_empty)
@@ -540,7 +540,7 @@ Public Class DlgMailSetting
             'USERNAME
             Me.tbExchUsername.Text = Trim(Me.tbExchUsername.Text)
             If (Me.tbExchUsername.Text = My.Resources.cst_empty) Then
-                ep1.SetError(Me.tbExchUsername, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebUsername))
+                ep1.SetError(Me.tbExchUsername, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebUsername.ToString()))
                 verif = False
             Else
                 ep1.SetError(Me.tbExchUsername, My.Resources.ok)
@@ -550,7 +550,7 @@ Public Class DlgMailSetting
             'SERVER
             Me.tbExchServer.Text = Trim(Me.tbExchServer.Text)
             If (Me.tbExchServer.Text = My.Resources.ok) Then
-                ep1.SetError(Me.tbExchServer, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebServer))
+                ep1.SetError(Me.tbExchServer, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebServer.ToString()))
                 verif = False
             Else
                 ep1.SetError(Me.tbExchServer, My.Resources.cst_empty)
@@ -559,7 +559,7 @@ Public Class DlgMailSetting
             'DOMAIN
             Me.tbExchDomain.Text = Trim(Me.tbExchDomain.Text)
             If (Me.tbExchDomain.Text = My.Resources.cst_empty) Then
-                ep1.SetError(Me.tbExchDomain, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebDomain))
+                ep1.SetError(Me.tbExchDomain, oDataRsx.GetDataRsx(DataRsx.StringTable.msWebDomain.ToString()))
                 verif = False
             Else
                 ep1.SetError(Me.tbExchDomain, My.Resources.ok)

@@ -182,7 +182,7 @@ Partial Public Class frmImport
 
     End Sub
 
-    Private Sub dgr1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dgr1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgr1.CellMouseClick
         Dim rectDgr As Rectangle
         If e.Button = Windows.Forms.MouseButtons.Right Then
             cms2IndexColumn = e.ColumnIndex

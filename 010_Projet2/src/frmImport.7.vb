@@ -73,7 +73,7 @@ Partial Public Class frmImport
     ''' The form's own drag-drop flag guards the reset, so a drag started elsewhere keeps the global
     ''' flag.
     ''' </summary>
-    Private Sub frmImport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmImport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If m_useAsDlg = False Then
             If dragDropEnCours = True Then
                 MGen.dragDropInEnCours = False
@@ -86,7 +86,7 @@ Partial Public Class frmImport
         End If
     End Sub
 
-    Private Sub frmImport_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmImport_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         dgr1.Dispose() 'mx
         openfiledialog1.Dispose() 'mx
         bs1.Dispose() 'mx

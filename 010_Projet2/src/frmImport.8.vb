@@ -57,7 +57,7 @@ Partial Public Class frmImport
                 ' For example, a selected root with an unselected page 2 is partial. Rows before
                 ' the first page-0 row are ignored.
                 For i = 0 To dgr1.Rows.Count - 1
-                    If dgr1.Rows(i).Cells("colNumPage").Value = 0 Then
+                    If dgr1.Rows(i).Cells(MData.CgColNumPage).Value = 0 Then
                         isFirstPage = True
                         If dgr1.Rows(i).Selected Then
                             isRootSelected = True
@@ -94,8 +94,8 @@ Partial Public Class frmImport
                     ReDim tabIrowData(dgr1.SelectedRows.Count - 1)
                     For i = 0 To dgr1.Rows.Count - 1
                         If dgr1.Rows(i).Selected Then
-                            idFileImport = CInt(dgr1.Rows(i).Cells("colIdDocFileTemp").Value)
-                            oDrsData = MData.oDataDocFileTemp.dt.Select("idDocFileTemp = " & idFileImport)(0)
+                            idFileImport = CInt(dgr1.Rows(i).Cells(MData.CgIdFileName).Value)
+                            oDrsData = MData.oDataDocFileTemp.dt.Select(MData.CgId3DName & idFileImport)(0)
                             tabIrowData(iTabIrow) = MData.oDataDocFileTemp.dt.Rows.IndexOf(oDrsData)
                             iTabIrow = iTabIrow + 1
                         End If
@@ -103,27 +103,26 @@ Partial Public Class frmImport
 
                     For iTabIrow = 0 To tabIrowData.Length - 1
                         i = tabIrowData(iTabIrow)
-                        idFileImport = CInt(MData.oDataDocFileTemp.dt.Rows(i)("idDocFileTemp"))
-                        oDrsData = MData.oDataDocFileTemp.dt.Select("idDocFileTemp=" & idFileImport)(0)
-                        idDocParent = CInt(oDrsData("idDocParent"))
-                        ' A page whose parent document is not among the selected rows gets
-                        ' isImport and isImportMc set to 0.
+                        idFileImport = CInt(MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnIdFileTemp))
+                        oDrsData = MData.oDataDocFileTemp.dt.Select(MData.CgId3DName & idFileImport)(0)
+                        idDocParent = CInt(oDrsData(MData.CgCnIdDocFileMain))
+                        ' A page whose parent document is not among the selected rows is marked
+                        ' as not to import (import state -1).
                         If idDocParent > 0 Then
                             isFound = False
                             For iSel = 0 To dgr1.SelectedRows.Count - 1
-                                If dgr1.SelectedRows(iSel).Cells("colIdDocFile").Value = idDocParent Then
+                                If dgr1.SelectedRows(iSel).Cells(MData.CgColIdDocFile).Value = idDocParent Then
                                     isFound = True
                                     Exit For
                                 End If
                             Next
                             If Not isFound Then
-                                oDrsData("isImport") = 0
-                                oDrsData("isImportMc") = 0
+                                oDrsData(MData.CgCnImportState) = -1
                             End If
                         End If
                     Next
 
-                    mcGen = New McImporter(CStr(MData.oDataSettings.getSettingsVal("dirGenRep", "dbMc", "fileMc")))
+                    mcGen = New McImporter(CStr(MData.oDataSettings.getSettingsVal(MDataCst.grpCnxString, MDataCst.varMainDB, MDataCst.dbSearchDb)))
 
                     'init import mots clé----------------------
                     oMcTool = New McTool
@@ -138,27 +137,27 @@ Partial Public Class frmImport
                     My.Application.DoEvents()
 
                     If m_changeUsed = 1 Then
-                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal("dirDocRep", "dbDoc", "fileDoc")), GdLn1, GdLn2, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("dirGenRep", "dirPdf", "filePdf")))
+                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal(MDataCst.grpCnxString, MDataCst.varMainDB, MDataCst.dbSearchDb)), GdLn1, GdLn2, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("App", "Ocr", "DictionaryPath")))
                         oDocFile.setIdTDoc(CInt(MData.oDataDoc.dt.Rows(irowDtDoc)("idTDoc")))
                     End If
 
-                    oDataDocVer = New DataDocVer(CStr(MData.oDataSettings.getSettingsVal("dirDocRep", "dbDoc", "fileDoc")))
+                    oDataDocVer = New DataDocVer(CStr(MData.oDataSettings.getSettingsVal(MDataCst.grpCnxString, MDataCst.varMainDB, MDataCst.dbSearchDb)))
 
                     'debut de l'import -------------------------------------------------------------
                     For iTabIrow = 0 To tabIrowData.Length - 1
                         i = tabIrowData(iTabIrow)
-                        idFileImport = CInt(MData.oDataDocFileTemp.dt.Rows(i)("idTDocFileTemp"))
-                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal("dirTemp", "dbTemp", "fileTemp")), GdLn1, GdLn2, liZipFile, tempDirPdf, CStr(MData.oDataDocFileTemp.dt.Rows(i)("pathFile")), pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("dirDocPath", "dbDocPath", "fileDocPath")))
-                        lbImport.Text = oDataRsx.GetDataRsx("rsxImportFile") & " : " & MData.oDataDocFileTemp.dt.Rows(i)("fileName") & " ..."
+                        idFileImport = CInt(MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnIdFileTemp))
+                        oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal(MDataCst.grpCnxString, MDataCst.varMainDB, MDataCst.dbSearchDb)), GdLn1, GdLn2, liZipFile, tempDirPdf, CStr(MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnId3DName)), pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("App", "Ocr", "DictionaryPath")))
+                        lbImport.Text = oDataRsx.GetDataRsx("rsxImportFile") & " : " & MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnId3DName) & " ..."
                         lbImport.Refresh()
                         My.Application.DoEvents()
 
-                        If MData.oDataDocFileTemp.dt.Rows(i)("isImportPage") <> 0 Then
+                        If MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnImportState) <> -1 Then
                             If m_changeUsed = 0 Then
-                                MData.oDataDoc = New DataDoc(CStr(MData.oDataSettings.getSettingsVal("dirDocRep", "dbDoc", "fileDoc")))
+                                MData.oDataDoc = New DataDoc(CStr(MData.oDataSettings.getSettingsVal(MDataCst.grpCnxString, MDataCst.varMainDB, MDataCst.dbSearchDb)))
                                 ' typeDoc is 2 for idTypeFile 13 or idTypeFileSub 31, and 1
                                 ' otherwise. Only typeDoc 1 gets a version record under choice 4.
-                                If MData.oDataDocFileTemp.dt.Rows(i)("idTypeFile") = 13 Or MData.oDataDocFileTemp.dt.Rows(i)("idTypeFileSub") = 31 Then
+                                If MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnFileType) = 13 Or MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnFileType) = 31 Then
                                     typeDoc = 2
                                 Else
                                     typeDoc = 1
@@ -166,7 +165,7 @@ Partial Public Class frmImport
 
                                 labelVersion = "versionInit"
                                 dtSaveImport = oDocFile.getCreaDate()
-                                idTDocReturn = MData.oDataDoc.existFile(typeDoc, oDocFile.fileName, MData.oDocChoice, dtSaveImport, dtImport, MData.oDataDocFileTemp.dt.Rows(i)("labelDoc"), MData.oDataDocFileTemp.dt.Rows(i)("labelRoot"), labelVersion)
+                                idTDocReturn = MData.oDataDoc.existFile(typeDoc, oDocFile.fileName, MData.oDocChoice, dtSaveImport, dtImport, MData.oDataDocFileTemp.dt.Rows(i)("Sender"), MData.oDataDocFileTemp.dt.Rows(i)("Recipient"), labelVersion)
                                 idOldDoc = idTDocReturn
                                 ' -1 means no matching document was found, so the page is imported
                                 ' as new (choice 3) without asking.
@@ -179,7 +178,7 @@ Partial Public Class frmImport
                                     Else
                                         dlgOptImport = New dlgImportOption(1, labelVersionPage)
                                         dlgOptImport.lbTitre.Text = Replace(dlgOptImport.lbTitre.Text, "%file%", oDocFile.fileName)
-                                        dlgOptImport.lbTitre.Text = Replace(dlgOptImport.lbTitre.Text, "%page%", CStr(MData.oDataDocFileTemp.dt.Rows(i)("numPage")))
+                                        dlgOptImport.lbTitre.Text = Replace(dlgOptImport.lbTitre.Text, "%page%", CStr(MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnNumPage)))
                                         If labelVersion > "versionMin" Then
                                             dlgOptImport.lbTitre.Text = Replace(dlgOptImport.lbTitre.Text, "%version%", labelVersion)
                                         Else
@@ -218,7 +217,7 @@ Partial Public Class frmImport
                             ElseIf idChoice = 4 Then
                                 idTDocImport = oDocFile.saveNewDocFileTemp(idTDocReturn, MData.oDataDocFileTemp, i, m_oDocChoice.idTentityDoc, m_oDocChoice.idTDocType, m_oDocChoice.idTContactDoc, m_oDocChoice.idTDocClass1, m_oDocChoice.idTDocClass2)
                                 If typeDoc = 1 And idOldDoc <> -1 Then
-                                    oDataDocVer.insert(idOldDoc, dtSaveImport, idTDocReturn, labelVersionPage, CDate(MData.oDataDocFileTemp.dt.Rows(i)("dtImport")), "versionMin", "versionRoot")
+                                    oDataDocVer.insert(idOldDoc, dtSaveImport, idTDocReturn, labelVersionPage, CDate(MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnId3DModif)), "versionMin", "versionRoot")
                                 End If
                             Else
                                 idTDocImport = oDocFile.saveChangeDocFileTemp(irowDtDoc, MData.oDataDoc, MData.oDataDocFileTemp, i)
@@ -230,10 +229,10 @@ Partial Public Class frmImport
                             ' Keywords are indexed only when the save returned an id other than
                             ' -1.
                             If idTDocImport <> -1 Then
-                                If Not IsDBNull(MData.oDataDocFileTemp.dt.Rows(i)("keywords")) Then
+                                If Not IsDBNull(MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnId3DNotes)) Then
                                     ' The indexed text is the page's ASCII text, followed by a
                                     ' space and the ASCII form of keywordsText.
-                                    strMc = MData.oDataDocFileTemp.getTextAscii(idFileImport) & " " & oMcTool.getAscii(CStr(MData.oDataDocFileTemp.dt.Rows(i)("keywordsText")))
+                                    strMc = MData.oDataDocFileTemp.getTextAscii(idFileImport) & " " & oMcTool.getAscii(CStr(MData.oDataDocFileTemp.dt.Rows(i)(MData.CgCnId3DNotes)))
                                 Else
                                     strMc = MData.oDataDocFileTemp.getTextAscii(idFileImport)
                                 End If

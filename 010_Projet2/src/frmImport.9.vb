@@ -181,7 +181,7 @@ Partial Public Class frmImport
         MyBase.OnHandleDestroyed(e)
     End Sub
 
-    Private Sub frmProjet2_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
 
         If Not dragDropInEnCours And oCtrPrf.gapu("95DropFileImportAllowed") Then
 
@@ -198,7 +198,7 @@ Partial Public Class frmImport
         End If
     End Sub
 
-    Private Sub frmProjet2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         If Not dragDropInEnCours And oCtrPrf.gapu(CI.IdApp & "_DropDocumentsAllowed") Then
 
             ' Reset first so a value from an earlier drag does not carry over.
@@ -257,7 +257,7 @@ Partial Public Class frmImport
 
     End Sub
 
-    Private Sub frmProjet2_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         If Not dragDropInEnCours Then
 
             ' Both flags are set before the worker starts, so drags arriving meanwhile are
