@@ -396,4 +396,18 @@ nodefined:
     Friend Shared Sub Ⴄ(ByVal form As Form, ByVal key1 As Integer, ByVal key2 As Integer)
         form.Refresh()
     End Sub
+
+    ''' <summary>The document id (idTDoc) of the current row, or -1 when no row is current.</summary>
+    Public ReadOnly Property docSelected() As Integer
+        Get
+            If Me.CurrentRow Is Nothing OrElse Not Me.Columns.Contains("idTDoc") Then Return -1
+            Return CInt(Me.CurrentRow.Cells("idTDoc").Value)
+        End Get
+    End Property
+
+    ''' <summary>Saves the grid's layout and sort (CDgrClose), then releases it.</summary>
+    Public Sub prepareToDispose()
+        CDgrClose()
+        Me.Dispose()
+    End Sub
 End Class

@@ -12,7 +12,7 @@ Imports System.Reflection
 Partial Public Class frmDocChoice
     Inherits System.Windows.Forms.Form
 
-    Private Sub frmDocChoice_Shown(sender As Object, e As System.EventArgs)
+    Private Sub frmDocChoice_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
         ' Settings are reapplied before the data refresh only when the shared flag asks for it.
         If MData.updateSettingsfDoc Then updateSettings()
         ' Dialog use passes 1 to refreshData, and every other use passes 0.

@@ -52,7 +52,7 @@ Partial Public Class frmDocChoice
         Dim oCtrl As Control
         Dim x As Integer
         Dim oCtrlParent As Control
-        Dim oDlgParam As DlgParamCPanelRnd
+        Dim oDlgParam As DlgParam
         Dim hMax, xForm As Integer
         Dim oDlgParamLoc As DlgParam
         Dim loc, loc2 As Point
@@ -78,7 +78,7 @@ Partial Public Class frmDocChoice
         End If
 
         If oCtrl.Name = "fmPanel1" Or oCtrl.Name = "fmPanel2" Or oCtrl.Name = "fmPanel3" Then
-            oDlgParam = New DlgParamCPanelRnd(x, oCtrl, Me.Name, oDataFrmSettings, My.Application.OpenForms, _
+            oDlgParam = New DlgParam(x, oCtrl, Me.Name, oDataFrmSettings, My.Application.OpenForms, _
                                               MData.oDataSettings.getSettingsVal("frmMain", My.Settings.dlgParam, My.Settings.colorName), _
                                               MData.oDataSettings.getSettingsVal("frmMain", My.Settings.dlgParam, My.Settings.colorParentName), _
                                               MData.oDataSettings.getSettingsVal("frmMain", My.Settings.ColSize, My.Settings.colorName), _
@@ -212,7 +212,7 @@ Partial Public Class frmDocChoice
 
         ' The document list is created once and reused; later calls only update it.
         If IsNothing(m_fDocList) Then
-            m_fDocList = New frmDocList(_lvmd3d, Me.ParentForm)
+            m_fDocList = New frmDocList(_lvmd3d, Me.Width)
             m_fDocList.MdiParent = Me.MdiParent
             m_fDocList.Refresh()
             m_fDocList.Dock = DockStyle.Fill

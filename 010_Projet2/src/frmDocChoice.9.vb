@@ -56,7 +56,7 @@ Partial Public Class frmDocChoice
     ''' panel. The list must sit directly inside a CPanelRnd, or the conversion of Parent fails at
     ''' run time.
     ''' </summary>
-    Private Sub dgr2_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub dgr2_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles dgr2.Paint
         Dim dgri As DataGridView = sender
         dgrx_paint_more(dgri, sender.Parent)
     End Sub
@@ -158,7 +158,7 @@ Partial Public Class frmDocChoice
     ''' Works only through late binding. The sender must be a DataGridView, and its Parent must be a
     ''' CPanelRnd.
     ''' </summary>
-    Private Sub dgr3_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub dgr3_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles dgr3.Paint
         dgrx_paint_more(sender, sender.Parent)
     End Sub
 

@@ -22,7 +22,7 @@ Partial Class frmDocChoice
         Me.ToolStrip3 = New System.Windows.Forms.ToolStrip
         Me.ToolStrip3Label1 = New System.Windows.Forms.ToolStripLabel
         Me.chkTDocTypeFilter = New System.Windows.Forms.CheckBox
-        Me.Panel1 = New pb.CPanelRnd
+        Me.Panel1 = New CPanelRnd
         Me.dgr21 = New System.Windows.Forms.DataGridView
         Me.LbGrd21 = New System.Windows.Forms.Label
         Me.dgr2 = New System.Windows.Forms.DataGridView
@@ -33,7 +33,7 @@ Partial Class frmDocChoice
         Me.LbGrd1 = New System.Windows.Forms.Label
         Me.Lb2 = New System.Windows.Forms.Label
         Me.Lb21 = New System.Windows.Forms.Label
-        Me.Panel2 = New pb.CPanelRnd
+        Me.Panel2 = New CPanelRnd
         Me.Label2 = New System.Windows.Forms.Label
         Me.dgr5 = New System.Windows.Forms.DataGridView
         Me.LbGrd5 = New System.Windows.Forms.Label
@@ -44,7 +44,7 @@ Partial Class frmDocChoice
         Me.Lb3 = New System.Windows.Forms.Label
         Me.LbGrd3 = New System.Windows.Forms.Label
         Me.dgr3 = New System.Windows.Forms.DataGridView
-        Me.Panel3 = New pb.CPanelRnd
+        Me.Panel3 = New CPanelRnd
         Me.lbWhenUntilVal = New System.Windows.Forms.Label
         Me.lbWhenSinceVal = New System.Windows.Forms.Label
         Me.lbWhenVal = New System.Windows.Forms.Label

@@ -64,14 +64,14 @@ Partial Public Class frmDocList
     ''' A resize only raises enableBGI, and only once beginDisplay is True, so the layout work waits
     ''' for ResizeEnd.
     ''' </summary>
-    Private Sub frmDocList_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmDocList_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         If beginDisplay = True Then
             enableBGI = True
         End If
 
     End Sub
-    Private Sub frmDocList_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmDocList_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
 
         If IsNothing(oCDgeGen) = False Then
             MDoc.setColSortMode(oCDgeGen, Me.SplitContainer1.Panel1.Width)
@@ -88,7 +88,7 @@ Partial Public Class frmDocList
     ''' Maximize and restore change the client size without raising ResizeEnd, so the grid layout is
     ''' repeated here, though without showDoc.
     ''' </summary>
-    Private Sub frmDocList_ClientSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmDocList_ClientSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ClientSizeChanged
 
         If IsNothing(oCDgeGen) = False Then
             MDoc.setColSortMode(oCDgeGen, Me.SplitContainer1.Panel1.Width)
@@ -104,14 +104,14 @@ Partial Public Class frmDocList
     ''' Temp files are purged and the splitter distance is saved here, while SplitContainer1 still
     ''' holds its live value.
     ''' </summary>
-    Private Sub frmDocList_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmDocList_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         MDoc.purgeTempFiles(Me.TempDirFile)
         MData.oDataSettings.setDataSettings(_splitDist, SETTING_USER, SETTING_USER, Me.SplitContainer1.SplitterDistance)
 
     End Sub
 
-    Private Sub frmDocList_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmDocList_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim i As Integer
 
         oCDgeGen.CDgrClose()

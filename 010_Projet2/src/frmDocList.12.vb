@@ -96,4 +96,65 @@ Partial Public Class frmDocList
     ''' list needs setting up that early.</summary>
     Public Shared Sub Initialize()
     End Sub
+
+    ' The string is hidden in the first commit and is not decoded here.
+    Private Shared Function CrStr(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ''' <summary>Scales the list to the screen zoom (MData.zoomScreen), as frmSearch does.</summary>
+    Public Sub updateZoom(ByVal init As Boolean)
+        Dim zoomFactor As Single
+        If currentZoom <> MData.zoomScreen Or init Then
+            zoomFactor = CSng(MData.zoomScreen / currentZoom)
+            Me.Scale(New SizeF(zoomFactor, zoomFactor))
+            currentZoom = MData.zoomScreen
+        End If
+    End Sub
+
+#Region "Named stand-ins for lost constants"
+    ' Columns of the document list: those sorted by code (tSpecialSort), the duplicate filter's,
+    ' the ids, the name and the dates' columns.
+    Private Const dbIndName As String = "dbIndName"
+    Private Const sFldrRelPath As String = "sFldrRelPath"
+    Private Const sSFldrRelPath As String = "sSFldrRelPath"
+    Private Const sBTilePdf As String = "sBTilePdf"
+    Private Const dbFilePath As String = "dbFilePath"
+    Private Const dbFileVer2 As String = "dbFileVer2"
+    Private Const sFiling As String = "sFiling"
+    Private Const sNextVersion As String = "sNextVersion"
+    Private Const sLastApprovedVersion As String = "sLastApprovedVersion"
+    Private Const sVersion As String = "sVersion"
+    Private Const dbfldRev As String = "numVersion"
+    Private Const dbfldIdTDoc As String = "idTDoc"
+    Private Const dbfldIdTDocType As String = "idTDocType"
+    Private Const DOC_ID As String = "idTDocFile"
+    Private Const DOC_NAME As String = "NameFile"
+    Private Const ColDocCDoc As String = "ColDocCDoc"
+    Private Const ColDocCCli As String = "ColDocCCli"
+    Private Const ColdocdDate As String = "ColdocdDate"
+    Private Const ColdocdDate2_2 As String = "ColdocdDate2_2"
+    Private Const ColdoccNum As String = "ColdoccNum"
+    Private Const ColdoccNum2 As String = "ColdoccNum2"
+    Private Const ColdoccNum3 As String = "ColdoccNum3"
+    Private Const ColdoccNumP As String = "ColdoccNumP"
+    ' Resource keys: the duplicate filter's menu text, the conversion notice.
+    Private Const filtreDocDblSup As String = "filtreDocDblSup"
+    Private Const CONVERT As String = "CONVERT"
+    Private Const WAIT As String = "WAIT"
+    ' Settings key of the splitter position; the change dates that MData's reads of the documents,
+    ' their counts and their files compare.
+    Private Const _splitDist As String = "frmDocList"
+    Private Const SETTING_USER As String = "SplitterDistance"
+    Private Const _lastDateDoc As String = MData.GSTR_APPNAME_NAME
+    Private Const _lastDateDatabase As String = MData.GSTR_CurrentUser
+    Private Const _lastDateDocFile As String = MData.GSTR_Version_User
+
+    ''' <summary>Columns of the document list read by the original-file and drag-out jobs.</summary>
+    Private Class DocListColumn
+        Public Const iIdTDocFile As String = "idTDocFile"
+        Public Const sFext As String = "vDLastName"
+        Public Const MHdtChd As String = "updateDate"
+    End Class
+#End Region
 End Class

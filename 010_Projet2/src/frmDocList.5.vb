@@ -83,7 +83,7 @@ Partial Public Class frmDocList
         End If
     End Sub
 
-    Private Sub oCDgeGen_CellMouseEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub oCDgeGen_CellMouseEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles oCDgeGen.CellMouseEnter
         If e.RowIndex <= -1 Then Return
         If oCDgeGen.Columns(e.ColumnIndex).DataPropertyName = My.Settings.ColIdTAttach Then
             If Not IsDBNull(oCDgeGen.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) Then
@@ -97,7 +97,7 @@ Partial Public Class frmDocList
     End Sub
 
     'ReInit le curseur
-    Private Sub oCDgeGen_CellMouseLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub oCDgeGen_CellMouseLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles oCDgeGen.CellMouseLeave
         If e.RowIndex <= -1 Then Return
         ' Same test as on enter, so the cursor is only reset on cells that set the hand.
         If oCDgeGen.Columns(e.ColumnIndex).DataPropertyName = My.Settings.ColIdTAttach Then

@@ -168,9 +168,9 @@ Partial Public Class frmDocList
     Private Sub cms2Item10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cms2Item10.Click
         Dim li As ArrayList = New ArrayList
         Dim NumChoix As Integer
-        Dim traC As String = igen.trGetLocal(My.Resources.ResourceManager)
+        Dim traC As String = My.Resources.ResourceManager.BaseName
 
-        Dim oChoice As DocChoice = New DocChoice((New DataRsx(igen.trGet(traC), MySettings.CChangeVersion, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))))
+        Dim oChoice As DocChoice = New DocChoice((New DataRsx(Trim(traC), MySettings.CChangeVersion, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))))
 
         oChoice.copyFrom(MData.oDocChoice)
 
@@ -207,9 +207,9 @@ Partial Public Class frmDocList
         MaxChoix = oCDgeGen.Rows.GetRowCount(DataGridViewElementStates.Selected) - 1
 
         For NumChoix = 0 To MaxChoix
-            ' Mode 1 receives DocFil cell values from every selected row. Mode 2 further down
+            ' Mode 1 receives the document id of every selected row. Mode 2 further down
             ' receives one id parsed from a submenu item name.
-            li.Add(oCDgeGen.SelectedRows(NumChoix).Cells.Item(FitResources.eDocDgColS.DocFil).Value)
+            li.Add(oCDgeGen.SelectedRows(NumChoix).Cells.Item(MySettings.SDOCCI_ID).Value)
         Next NumChoix
 
         sendbEmai = CInt(MData.oDataSettings.getSettingsVal(MySettings.SSENDB_EMAI, MySettings.CChangeVersion, MySettings.CEXTEND))
@@ -269,7 +269,7 @@ Partial Public Class frmDocList
 
                     ' Each selected document gets its own PdfFile, sent to the printer chosen in
                     ' the dialog and disposed before the next one.
-                    pdfBytes = DocFl.getPdfBytes(CInt(oCDgeGen.Rows(i).Cells(MySettings.SDOCCI_ID).Value), DocumentFormatView.Data, Nothing, False)
+                    pdfBytes = DocFl.getPdfBytes(CInt(oCDgeGen.Rows(i).Cells(MySettings.SDOCCI_ID).Value), 0, Nothing, False)
                     pdf = New PdfFile
                     pdf.printWithSetup(PrintDialog1.PrinterSettings, pdfBytes)
                     pdf.Dispose()

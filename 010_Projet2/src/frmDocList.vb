@@ -128,7 +128,7 @@ Partial Public Class frmDocList
         firstImgSize = CType(oDataSettings.getSettingsVal(Me.Name, MySettings.SettingsKey.firstImageSize, ""), Size)
 
         ' Any UI culture other than the French one gets the English placeholder.
-        If My.Application.UICulture.Name = mdlGen.CultureFr Then
+        If My.Application.UICulture.Name = "fr-FR" Then
             docIllisible = New Bitmap(My.Resources.DocIllisble1_Fr, firstImgSize.Width, firstImgSize.Height)
         Else
             docIllisible = New Bitmap(My.Resources.DocIllisble1_En, firstImgSize.Width, firstImgSize.Height)
@@ -334,7 +334,7 @@ Partial Public Class frmDocList
             updateAuto()
         End If
         IniToolStrip3()
-        valTitre = getTitle(oDocChoice)
+        valTitre = oDocChoice.getTitle()
         oCDgeGen.initTitleLabel(lbCdgeGen, Trim(valTitre))
 
 
