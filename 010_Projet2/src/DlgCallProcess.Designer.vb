@@ -67,7 +67,7 @@ Partial Class DlgCallProcess
         '
         resources.ApplyResources(Me.btnOk, "btnOk")
         Me.btnOk.BackColor = System.Drawing.Color.Gainsboro
-        Me.btnOk.FlatAppearance.BorderColor = System.Drawing.Color.Transparent
+        Me.btnOk.FlatAppearance.BorderColor = System.Drawing.Color.Empty
         Me.btnOk.ForeColor = System.Drawing.Color.Black
         Me.btnOk.Name = "btnOk"
         Me.btnOk.UseVisualStyleBackColor = False
