@@ -568,6 +568,13 @@ Module MDoc
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' Fits the document list's grid to its panel's width after a resize, as frmDocList's splitter
+    ''' handler does in place.
+    ''' </summary>
+    Public Sub setColSortMode(ByVal oCDgeGen As CDgrGen, ByVal panelWidth As Integer)
+        oCDgeGen.Width = panelWidth
+    End Sub
     Friend Sub purgeTempFiles(ByVal dirTemp As String)
         ' dirTemp must end with a path separator because the wildcard is appended directly. All
         ' matching PDFs are deleted, and errors are ignored.
