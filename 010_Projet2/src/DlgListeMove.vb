@@ -361,13 +361,13 @@ Public Class DlgListeMove
             'ou choix trop profond
             Case (Me.oldNiv = 1 And Me.newNiv = 2)
 
-                If Projet2Library.DataDocSearchRes.getDocRes(MData.oDataDoc, Me.old_oDocChoice.idTentityDocType, -1) Then
+                If getDocRes(MData.oDataDoc, Me.old_oDocChoice.idTentityDocType, -1) Then
                     bRes = False
                 End If
 
             Case (Me.oldNiv = 2 And Me.newNiv = 3)
 
-                If Projet2Library.DataDocSearchRes.getDocRes(MData.oDataDoc, -1, Me.old_oDocChoice.idTentityDoc) Then
+                If getDocRes(MData.oDataDoc, -1, Me.old_oDocChoice.idTentityDoc) Then
                     bRes = False
                 End If
 
@@ -765,4 +765,11 @@ Public Class DlgListeMove
         Me.MinimumSize = New Size(200, 400)
     End Sub
 
+    ''' <summary>
+    ''' True when documents are filed under the entity type or the entity (-1: any).
+    ''' </summary>
+    Private Shared Function getDocRes(ByVal oDataDoc As Projet2Library.DataDoc, ByVal idTentityDocType As Integer, ByVal idTentityDoc As Integer) As Boolean
+        Dim docs As DataTable = oDataDoc.getIdDocuments(idTentityDocType, idTentityDoc, -1, -1, -1, -1, True, 0, "")
+        Return docs IsNot Nothing AndAlso docs.Rows.Count > 0
+    End Function
 End Class

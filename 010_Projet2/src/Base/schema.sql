@@ -14,7 +14,8 @@ CREATE TABLE IF NOT EXISTS TDbGen (id INTEGER PRIMARY KEY, label varchar, value 
   DbGenDateMajDbFile datetime, DbGenDateMajDoc datetime, DbGenDateMajEndTraitDoc datetime,
   DbGenDateMajImportFile datetime, dateArchive datetime, datePurge datetime, dateModif datetime,
   dateVersion datetime, LAST_DOC datetime, LAST_FOLDER datetime, LAST_ENTITY datetime,
-  LAST_CONTACT datetime);
+  LAST_CONTACT datetime, tbqqq datetime, GSTR_CurrentUser datetime, GSTR_Version_User datetime,
+  GSTR_APPNAME_NAME datetime);
 INSERT INTO TDbGen (label, PP, "Version Number", "Build Number", "Revision Number", NbTDocRows,
   NbTDocFileRows, NbTDocFileTMcRows, MajDate) SELECT 'maj', '', 0, 0, 0, 0, 0, 0, datetime('now')
   WHERE NOT EXISTS (SELECT 1 FROM TDbGen);
@@ -38,9 +39,9 @@ CREATE TABLE IF NOT EXISTS TDocImage (idTDocFile int, Content blob);
 CREATE TABLE IF NOT EXISTS TDocFilePdf (idTDocFile int, PdfContent blob, pathimg varchar, NumImg int DEFAULT 1);
 CREATE TABLE IF NOT EXISTS TMcFile (idTDocFile int, Mc blob);
 CREATE TABLE IF NOT EXISTS t_docfile (CINSERTKEY int, CINSERTKEY__FILE int, __THumbnail blob, CCheckSum varchar);
-CREATE TABLE IF NOT EXISTS docFile (IdTDocFile int, IdTDoc int, FirstVerIdTDocFile int, DocType int);
-CREATE TABLE IF NOT EXISTS docVer (IdTDoc int, IdTDocFile int, FirstVerIdTDocFile int, LabelVersion varchar,
-  VersionDate datetime, VersionNum int, VerAuteur varchar, VerDesc varchar, FileName varchar);
+CREATE TABLE IF NOT EXISTS docFile (DocType int);
+CREATE TABLE IF NOT EXISTS docVer (IdTDoc int, IdTDocFile int, LabelVersion varchar, VersionDate datetime,
+  VersionNum int, VerAuteur varchar, VerDesc varchar, FileName varchar);
 CREATE TABLE IF NOT EXISTS docFileVer (IdTDocFile int, IndexDocVer int, FileName varchar, VersionDate datetime,
   VerAuteur varchar, VerDesc varchar);
 CREATE TABLE IF NOT EXISTS TDocRes (id INTEGER PRIMARY KEY, idTEntity int, idTType int, idTDocFile int,
