@@ -1,4 +1,4 @@
-Imports Projet2.Projet2Library
+Imports Projet2Library
 Imports System.Data
 Imports Projet2.myDoc3DLibWeb
 Imports Projet2.My.Resources

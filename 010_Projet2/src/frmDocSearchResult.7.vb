@@ -272,4 +272,40 @@ Partial Public Class frmDocSearchResult
             dlg.RestoreDirectory = value
         End If
     End Sub
+
+#Region "Named stand-ins for lost constants"
+    ' Settings tables and columns the result window reads its paths, licences and sizes from.
+    Friend Const dsParamTabTableName As String = "dsParamTabTableName"
+    Friend Const dsParamTabSettingsColCrit As String = "dsParamTabSettingsColCrit"
+    Friend Const dsParamTabSettingsColSize As String = "dsParamTabSettingsColSize"
+    Friend Const dsParamTabSettingsColDetails As String = "dsParamTabSettingsColDetails"
+    ' Column of the result table holding the id of a document's search entry.
+    Private Const GtsEmgpId As String = "GtsEmgpId"
+
+    ''' <summary>Columns of the result table (TDocRes, DataDocSearchRes).</summary>
+    Private Class DataGridFieldName
+        Public Const IDTAB As String = "idTDocFile"
+        Public Const IDDOC As String = "idTDoc"
+        Public Const FILENAME As String = "docFileName"
+        Public Const PERSO As String = "PERSO"
+    End Class
+
+    ''' <summary>Sections, keys and properties of the settings the property editor reads.</summary>
+    Private Class DataVueUtilisateur
+        Public Const S_DATABASE As String = "S_DATABASE"
+        Public Const S_CONNECTION As String = "S_CONNECTION"
+        Public Const S_PARAM As String = "S_PARAM"
+        Public Const S_GENERAL As String = "S_GENERAL"
+        Public Const S_PATHS As String = "S_PATHS"
+        Public Const S_IMPORTDOC As String = "S_IMPORTDOC"
+        Public Const S_SERVER As String = "S_SERVER"
+        Public Const S_DOCSRV As String = "S_DOCSRV"
+        Public Const S_WEB As String = "S_WEB"
+        Public Const S_MFIELDS As String = "S_MFIELDS"
+        Public Const S_DOCSRVMFIELDS As String = "S_DOCSRVMFIELDS"
+        Public Const S_PATHFILEMETHOD As String = "S_PATHFILEMETHOD"
+        Public Const S_GRAPHICS As String = "S_GRAPHICS"
+        Public Const S_DIRGRAPH As String = "S_DIRGRAPH"
+    End Class
+#End Region
 End Class

@@ -8,7 +8,7 @@ Partial Public Class frmSearchResult
     Private WithEvents timer1 As System.Windows.Forms.Timer
 
 
-    Private Sub frmSearchResult_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmSearchResult_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         showHelp(Me, "")
     End Sub
 

@@ -406,4 +406,9 @@ Partial Public Class frmSearchResult
 
 #End Region
 
+
+    ''' <summary>Loads the index list of a document type into an index table of the property editor.</summary>
+    Private Sub AddInfosBDDDocImg(ByVal oDataDocSub As Projet2Library.DataDocSub, ByVal idTDocType As Integer)
+        oDataDocSub.getDocSubType(idTDocType)
+    End Sub
 End Class

@@ -89,7 +89,7 @@ Partial Public Class frmSearchResult
             Dim DocFile As New DocFile(CStr(MData.oDataSettings.getSettingsVal("Dossiers", "Rep3Dfile", "")), GdLicense, GdLicenseTessera, liZipFile, TempDirPdf, pwdZipFile, _
                 My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("Pdf", "PdfVersion", "")))
 
-            Resultat = dlgUser.showDoc(DocFile, TitreDoc, NumVol, 0, TempDirFile)
+            Resultat = DocFile.getOriginFile(TitreDoc, NumVol, 0, TempDirFile)
             If Resultat > 0 Then
                 '----------------- Modification of the pdf document ------------
                 Dim bPasswordExist As Boolean
@@ -146,7 +146,7 @@ Partial Public Class frmSearchResult
         Dim DocFile1 As New DocFile(CStr(MData.oDataSettings.getSettingsVal("General", "NoSource", "")), GdLicense, GdLicenseTessera, liZipFile, TempDirPdf, pwdZipFile, _
             My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal("Pdf", "PdfVersion", "")))
 
-        Resultat = dlgUser.modifyDoc(DocFile1, Titre, CodeDB, TempDirFile)
+        Resultat = DocFile1.getOriginFile(Titre, CodeDB, TempDirFile)
 
         If Resultat > 0 Then
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor

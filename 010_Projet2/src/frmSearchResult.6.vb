@@ -5,7 +5,7 @@ Partial Public Class frmSearchResult
 
     Private tMcLabel() As Object
 
-    Private Sub pb1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub pb1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pb1.MouseMove
         Dim namePic As String
         Dim infoRet As Integer
         Dim infoRetTitle As Integer
@@ -143,7 +143,7 @@ Partial Public Class frmSearchResult
         ' Only documents whose flag property is true get a row; i numbers them 0, 1, 2 … and fills
         ' the primary-key column, so keys never repeat.
         For Each icomb In oSearchTComb.TCombTrouv
-            For j = 0 To icomb.TCDocFileTrouv.Length - 1
+            For j = 0 To icomb.TCDocFileTrouv.Count - 1
                 If CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1378148464), CallType.Get) Then
                     Dim res As New System.Text.StringBuilder
                     For k = 0 To CallByName(CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1062257779), CallType.Get), oDataRsx.GetDataRsx(512234423), CallType.Get) + 1
@@ -266,16 +266,16 @@ Partial Public Class frmSearchResult
             End If
         End If
     End Sub
-    Private Sub frmSearchResult_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSearchResult_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeBegin
         ' While the user drags the border, SizeChanged would redraw on every step; the layout is
         ' rebuilt once at ResizeEnd instead.
         splitterEvtEnable = False
     End Sub
-    Private Sub frmSearchResult_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSearchResult_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         initGraphiques()
         splitterEvtEnable = True
     End Sub
-    Private Sub frmSearchResult_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSearchResult_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' Size changes that skip ResizeBegin, such as maximizing, still rebuild the layout here.
         If splitterEvtEnable Then
             initGraphiques()

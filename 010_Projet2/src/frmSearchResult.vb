@@ -248,4 +248,71 @@ Partial Public Class frmSearchResult
     Dim rowDoc() As DataRow
     Dim rowDocFile() As DataRow
 
+
+    ''' <summary>
+    ''' The 3D view of a keyword search (frmSearch): keeps the search, its keywords, the choice it
+    ''' was filtered by and frmSearch's progress label and bar, reads the paths, licences and image
+    ''' size the result window also reads, sizes the keyword boxes to the screen zoom, then groups
+    ''' the files found by keyword combination (initCombinaisons sets foundedDoc). The view itself
+    ''' is built when the window is shown, once the picture box has its size.
+    ''' </summary>
+    Public Sub New(ByVal idTSearch As Integer, ByVal oDataSearch As DataSearch, ByVal oDataSearchMc As DataSearchMc,
+                   ByVal lbPbar As Label, ByVal pbar As ProgressBar, ByVal oDocChoice As DocChoice,
+                   ByVal searchFilterTitle As String, ByVal searchMcTitle As String, ByRef lvmd3d As LicenseValidator)
+        InitializeComponent()
+        m_idTSearch = idTSearch
+        m_oDataSearch = oDataSearch
+        m_oDataSearchMc = oDataSearchMc
+        m_LbPbar = lbPbar
+        m_pbar = pbar
+        m_oDocChoice = oDocChoice
+        m_searchFilterTitle = searchFilterTitle
+        m_searchMcTitle = searchMcTitle
+        _lvmd3d = lvmd3d
+
+        oDataRsx = New DataRsx(My.Resources.ResourceManager.BaseName.Trim, Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
+        oDataFrmSettings = New DataSettings(ofrmSettings)
+        ' The same settings as the result table (frmDocSearchResult) reads.
+        Const tb As String = frmDocSearchResult.dsParamTabTableName, crit As String = frmDocSearchResult.dsParamTabSettingsColCrit
+        TempDirPdf = CStr(oDataSettings.getSettingsVal(tb, crit, My.Settings.dsParamDoc3DCOLDOCDIRPDF))
+        pwdZipFile = CStr(oDataSettings.getSettingsVal(tb, crit, My.Settings.dsParamDoc3DCOLDOCPWDZIP))
+        TempDirFile = CStr(oDataSettings.getSettingsVal(tb, crit, My.Settings.dsParamDoc3DCOLDOCDIR))
+        GdLicense = CStr(oDataSettings.getSettingsVal(tb, My.Settings.dsParamLogin3DModePro, My.Settings.dsParamLogin3D))
+        GdLicenseTessera = CStr(oDataSettings.getSettingsVal(tb, My.Settings.dsParamLogin3DLocal, My.Settings.dsParamLogin3D))
+        liZipFile = CStr(oDataSettings.getSettingsVal(tb, crit, My.Settings.dsParamDoc3DSVGLIST))
+        firstImgSize = oDataSettings.getSettingsVal(tb, frmDocSearchResult.dsParamTabSettingsColSize, My.Settings.dsParamFenPosSize)
+
+        pi = 3.14
+        Dim zoomr As Single = CSng(MData.zoomScreen / 100)
+        mcWidth = CInt(zoomr * 50)
+        mcHeight = CInt(zoomr * 20)
+        mcDepth = CInt(zoomr * 5)
+        etDepth = CInt(zoomr * 20)
+        DisplayCode = 1
+        pbarEnable = True
+        tMcNbMAx = New List(Of Integer)
+        tMcNbMin = New List(Of Integer)
+        tMcNbMAxChoix = New List(Of Integer)
+        tMcNbMinChoix = New List(Of Integer)
+        tooltip1 = New ToolTip
+        initCMS2(My.Settings)
+
+        initCombinaisons()
+    End Sub
+
+    ''' <summary>
+    ''' Builds the 3D view once the window is shown and the picture box has its size (Shown
+    ''' handler in frmSearchResultScan).
+    ''' </summary>
+    Private Sub frmSearchResult_ShownView(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        If foundedDoc Then
+            initGraphiques()
+        End If
+    End Sub
+
+    ''' <summary>Where a message over the results opens: a third of the way into the working area.</summary>
+    Public Shared Function GetPtR() As Point
+        Dim wa As Rectangle = Screen.PrimaryScreen.WorkingArea
+        Return New Point(wa.Left + wa.Width \ 3, wa.Top + wa.Height \ 3)
+    End Function
 End Class

@@ -68,18 +68,18 @@ Partial Public Class frmSearchResult
         oSearchHeader.calculPosGraphic(alpha, 0)
 
         'init du searchTcomb avec le dernier calcul du header
-        MData.oSearchTComb.initTCombVol(alpha, ori2Dx, ori2Dy, ori3Dx + oSearchHeader.totalWidth(), ori3Dy, ori3Dz, camx, camy, camz,
+        MData.oSearchTComb.initTCombVol(alpha, ori2Dx, ori2Dy, ori3Dx + oSearchHeader.totalWidth, ori3Dy, ori3Dz, camx, camy, camz,
                                         tMcNbMin, tMcNbMAx, pb1.Width, pb1.Height)
         MData.oSearchTComb.calculPosGraphic(alpha, offsetX)
 
         '==== scrollbar ====
-        oScrollbar = New C3DScrool(alpha, ori2Dx, ori2Dy, ori3Dx + oSearchHeader.totalWidth(), ori3Dy + (tMcLabel.Length + 1) * mcHeight, ori3Dz,
+        oScrollbar = New C3DScrool(alpha, ori2Dx, ori2Dy, ori3Dx + oSearchHeader.totalWidth, ori3Dy + (tMcLabel.Length + 1) * mcHeight, ori3Dz,
                                    camx, camy, camz, mcWidth, mcHeight, pb1.Width, tMcLabel.Length, MData.oSearchTComb.TCombTrouv.Count,
                                    MData.oSearchTComb.getnbShowedComb())
         oScrollbar.calculPosGraphic(alpha, MData.oSearchTComb.getfirstIndTComb())
 
         '==== grille ====
-        oSearchGrid = New CSearchGrid(alpha, ori2Dx, ori2Dy, ori3Dx + oSearchHeader.totalWidth(), ori3Dy, ori3Dz - etDepth, camx, camy, camz, etDepth,
+        oSearchGrid = New CSearchGrid(alpha, ori2Dx, ori2Dy, ori3Dx + oSearchHeader.totalWidth, ori3Dy, ori3Dz - etDepth, camx, camy, camz, etDepth,
                                       mcWidth, mcHeight, mcDepth, tMcLabel.Length, MData.oSearchTComb.TCombTrouv.Count, oDataRsx.GetDataRsx(My.MySettings.Default.pref_COLOR2))
         oSearchGrid.calculPosGraphic(alpha, 0, MData.oSearchTComb.getfirstIndTComb())
 
@@ -93,15 +93,15 @@ Partial Public Class frmSearchResult
         moveMouse = False
 
         Dim ssQuery As New StringBuilder
-        ' Comma-separated docIds of every found combination; a document found in several
+        ' Comma-separated file ids of every found combination; a file found in several
         ' combinations is listed more than once.
         For lineJ = 0 To CInt(MData.oSearchTComb.TCombTrouv.Count) - 1
 
-            For lineI = 0 To CInt(MData.oSearchTComb.TCombTrouv(lineJ).tDoc.Count - 1)
+            For lineI = 0 To CInt(MData.oSearchTComb.TCombTrouv(lineJ).TCDocFileTrouv.Count - 1)
                 If ssQuery.Length > 0 Then
                     ssQuery.Append(",")
                 End If
-                ssQuery.Append(MData.oSearchTComb.TCombTrouv(lineJ).tDoc.Item(lineI).docId)
+                ssQuery.Append(MData.oSearchTComb.TCombTrouv(lineJ).TCDocFileTrouv.Item(lineI).idTDocFile)
             Next
         Next
 
@@ -120,7 +120,7 @@ Partial Public Class frmSearchResult
     End Sub
 
     'evenement d'affichage, le premier
-    Private Sub frmSearchResult_Shown(sender As System.Object, e As System.EventArgs)
+    Private Sub frmSearchResult_Shown(sender As System.Object, e As System.EventArgs) Handles Me.Shown
         splitterEvtEnable = True    ' évènement de modif de splitter activé
         lastOkAffich = True
         ' From here on initGraphiques no longer touches the progress bar.
@@ -128,16 +128,10 @@ Partial Public Class frmSearchResult
 
     End Sub
 
-    Private Sub frmSearchResult_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmSearchResult_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         timer1.Dispose()
         MDoc.purgeTempFiles(TempDirFile)
-
-        MData.oDataSettings.setSettingsVal(My.MySettings.Default.pref_SEE_STREET_INFOS, "global", My.MySettings.Default.pref_SEE_STREET_INFOS,
-                                            frmProjet2.chkViewStreetInfos.CheckState)
-
-        MData.oDataSettings.setSettingsVal(My.MySettings.Default.pref_VISU_MODE, "global", My.MySettings.Default.pref_VISU_MODE,
-                                            chkMode.Checked)
 
         MData.oDataSettings.setDataSettings(My.MySettings.Default.pref_SEARCHRESULT_SPLITTERX, "global", My.MySettings.Default.pref_SEARCHRESULT_SPLITTERX,
                                             SplitContainer1.SplitterDistance)
@@ -151,7 +145,7 @@ Partial Public Class frmSearchResult
         GC.Collect()
     End Sub
 
-    Private Sub frmSearchResult_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmSearchResult_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' FormClosed runs after FormClosing, so the shared search structure is released last. Code
         ' reading MData.oSearchTComb after this point finds Nothing.
         MData.oSearchTComb.Dispose()
