@@ -138,14 +138,14 @@ Partial Public Class frmDocSearchResult
 
 #Region "paintbg"
 
-    Private Sub frmDocSearchResult_Shown(sender As Object, e As System.EventArgs)
+    Private Sub frmDocSearchResult_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
 
         Me.enableBGI = True
 
     End Sub
 
 
-    Private Sub frmDocSearchResult_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmDocSearchResult_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
 
         showHelp(Me, My.Settings.hlp13)
 

@@ -159,7 +159,7 @@ Partial Public Class frmDocSearchResult
 
     End Sub
 
-    Private Sub oCDgrGen_ColumnDisplayIndexChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs)
+    Private Sub oCDgrGen_ColumnDisplayIndexChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs) Handles oCDgeGen.ColumnDisplayIndexChanged
 
         ' Flags the grid layout as changed.
         oCDgeGen.paramChange = True

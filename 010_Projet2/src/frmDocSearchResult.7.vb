@@ -172,10 +172,10 @@ Partial Public Class frmDocSearchResult
 
 #Region "Resize"
 
-    Private Sub frmDocSearchResult_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmDocSearchResult_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.enableBGI = True
     End Sub
-    Private Sub frmDocSearchResult_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmDocSearchResult_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Temporary files are removed before the layout is saved.
         MDoc.purgeTempFiles(Me.TempDirFile)
@@ -187,7 +187,7 @@ Partial Public Class frmDocSearchResult
 
     End Sub
 
-    Private Sub frmDocSearchResult_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmDocSearchResult_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' The grid is closed before the data objects it shows are disposed.
         oCDgeGen.CDgrClose()
