@@ -263,4 +263,8 @@ Public Class DlgBdAdmin
         Me.Cursor = Windows.Forms.Cursors.Default
     End Sub
 
+    ' Proxy (key1 Xor key2 = 113): whether a file dialog follows shortcuts.
+    Friend Shared Sub Ⴀ(ByVal dlg As FileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        dlg.DereferenceLinks = value
+    End Sub
 End Class

@@ -1,6 +1,13 @@
 Imports Projet2Library
 
 Public Class DlgBdChoice
+    ' Lets a form follow the system font size that screen magnifiers change.
+    Private NotInheritable Class Common
+        Public Shared Sub SupportScreenMagnifier(ByVal frm As Form, ByVal enable As Boolean)
+            If enable Then frm.AutoScaleMode = AutoScaleMode.Font
+        End Sub
+    End Class
+
     Dim oDataRsx As DataRsx
     Dim bs As BindingSource
     ''' <summary>
@@ -20,7 +27,7 @@ Public Class DlgBdChoice
         ' that modify the screen font size
         Common.SupportScreenMagnifier(Me, True)
 
-        setTitleImage(Me, My.Resources.myDoc3D_icon)
+        MForm.setIcon(Me, My.Resources.myDoc3D_icon)
         ' --------------------------------------------------------
         ' Initalisations      
         setButton2(Button1)
@@ -33,7 +40,7 @@ Public Class DlgBdChoice
         ' --------------------------------------------------------
         Dim baseName As String = My.Resources.ResourceManager.BaseName
         oDataRsx = New DataRsx(Trim(baseName), Me.Name, GetType(frmLogin).Assembly, New Globalization.CultureInfo(My.Application.Culture.Name))
-        Me.Text = TitleBar(oDataRsx, My.MySettings.Default.companyName)
+        Me.Text = oDataRsx.GetDataRsx(My.MySettings.Default.companyName)
 
         Dim oDBsetting As System.Collections.Specialized.StringCollection = CType(oDataSettings.getSettingsVal(CVol.constDbSettings, My.MySettings.Default.appSettingMyDocname, CVol.defaultConnectFields), System.Collections.Specialized.StringCollection)
         Dim path As String
@@ -293,4 +300,19 @@ Public Class DlgBdChoice
             oDataSettings.setDataSettings(My.MySettings.Default.appSettingUseDBDisp, My.MySettings.Default.propsNameUseDBDisp, My.MySettings.Default.constDbDispVisu, False)
         End If
     End Sub
+
+    ' Proxy (key1 Xor key2 = 119): the file name that matches a path, "" when none does.
+    Friend Shared Function Ⴃ(ByVal path As String, ByVal attributes As FileAttribute, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return Dir(path, attributes)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 50): releases a dialog.
+    Friend Shared Sub Ⴜ(ByVal dlg As IDisposable, ByVal key1 As Integer, ByVal key2 As Integer)
+        dlg.Dispose()
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 63): the name of a culture.
+    Friend Shared Function GetCultureName(ByVal name As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return name
+    End Function
 End Class

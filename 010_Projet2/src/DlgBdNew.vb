@@ -10,7 +10,7 @@ Public Class DlgBdNew
     Public Sub New(ByVal mb As Boolean)
         ' This call is required by the designer.
         InitializeComponent()
-        setStyleChildClient(Me)
+        MForm.setForm(Me, True)
 
         ' Add any initialization after the InitializeComponent() call.
         Me.Icon = My.Resources.myDoc3D_icon
@@ -21,10 +21,10 @@ Public Class DlgBdNew
 
         ' Strings are looked up under the type name of frmLogin, not this form, so its resource
         ' keys must exist there.
-        oDataRsx = New DataRsx(System.IO.Path.GetFileNameWithoutExtension(appPath), Me.Name, GetType(frmLogin).ToString, New System.Globalization.CultureInfo(My.Application.Culture.Name))
+        oDataRsx = New DataRsx(System.IO.Path.GetFileNameWithoutExtension(appPath), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))
         mainBdPath = My.Application.Info.DirectoryPath & "\" & oDataRsx.GetDataRsx("CSETTINGS_BDDIR")
-        ' Only .mdb files directly inside the folder are listed; subfolders are not searched.
-        Me.m_dbNames = System.IO.Directory.GetFiles(mainBdPath, "*.mdb", System.IO.SearchOption.TopDirectoryOnly)
+        ' Only .sqlite files directly inside the folder are listed; subfolders are not searched.
+        Me.m_dbNames = System.IO.Directory.GetFiles(mainBdPath, "*.sqlite", System.IO.SearchOption.TopDirectoryOnly)
         ' With no templates found, m_mb stays False, the list is not built and newDataBaseFile
         ' stays Nothing.
         If Not IsNothing(m_dbNames) AndAlso m_dbNames.Length > 0 Then
@@ -40,7 +40,7 @@ Public Class DlgBdNew
     Private Sub DlgBdNew_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Item images are released when the form closes, because the list is not reused
         ' afterwards.
-        removeListviewItemsImageAll(lv1)
+        lv1.Items.Clear()
     End Sub
 
     Sub initLv1()
@@ -72,10 +72,10 @@ Public Class DlgBdNew
             ' list without stopping the others.
             Try
 
-                bdFileNameShortUi = GetFileNameFromPathNoExtension(m_dbNames(ib))
+                bdFileNameShortUi = System.IO.Path.GetFileNameWithoutExtension(m_dbNames(ib))
                 ' The description file sits next to the template with the same base name. For
-                ' example, Base\Model.mdb pairs with Base\Model.txt.
-                dbFullPath = GetDirectoryNameFromPath(m_dbNames(ib)) & "\" & System.IO.Path.GetFileNameWithoutExtension(m_dbNames(ib)) & ".txt"
+                ' example, Base\Model.sqlite pairs with Base\Model.txt.
+                dbFullPath = System.IO.Path.GetDirectoryName(m_dbNames(ib)) & "\" & System.IO.Path.GetFileNameWithoutExtension(m_dbNames(ib)) & ".txt"
                 bdFileNameLongUi = readBdFileTxt(dbFullPath)
 
                 Item = New System.Windows.Forms.ListViewItem(bdFileNameShortUi, 0)
@@ -169,7 +169,7 @@ Public Class DlgBdNew
             source = lv1.Items(id).SubItems(1).Text
             ddpath = CStr(MData.oDataSettings.getSettingsVal("ProjectName", "DatabaseFile", "defaultDdPath"))
             If ddpath > "none/null" Then
-                ddpath = GetDirectoryNameFromPath(ddpath)
+                ddpath = System.IO.Path.GetDirectoryName(ddpath)
             End If
             '/*acces
 
@@ -218,11 +218,11 @@ Public Class DlgBdNew
 
         sDate = Now.ToShortDateString & "_" & Now.ToShortTimeString
         ' Slashes and colons are removed because they cannot appear in a file name. Under a
-        ' dd/MM/yyyy and HH:mm culture this gives BkLocalddMMyyyy_HHmm_3DDOC.mdb. Other separators
+        ' dd/MM/yyyy and HH:mm culture this gives BkLocalddMMyyyy_HHmm_3DDOC.sqlite. Other separators
         ' a culture may use stay in the name.
         Me.newDataBaseFile = Replace(sDate, "/", "")
         Me.newDataBaseFile = Replace(Me.newDataBaseFile, ":", "")
-        Me.newDataBaseFile = "BkLocal" & Me.newDataBaseFile & "_3DDOC.mdb"
+        Me.newDataBaseFile = "BkLocal" & Me.newDataBaseFile & "_3DDOC.sqlite"
 
         SaveFileDialog_dd.InitialDirectory = CStr(MData.oDataSettings.getSettingsVal("BdPath", "CBdNew_DLG1", "CSETTINGS_BDDIR"))
         SaveFileDialog_dd.FileName = Me.newDataBaseFile
@@ -233,7 +233,7 @@ Public Class DlgBdNew
         SaveFileDialog_dd.OverwritePrompt = False
         SaveFileDialog_dd.AddExtension = True
         SaveFileDialog_dd.RestoreDirectory = True
-        SaveFileDialog_dd.Filter = oDataRsx.GetDataRsx("CBdNew_DLG32") & "|*.mdb"
+        SaveFileDialog_dd.Filter = oDataRsx.GetDataRsx("CBdNew_DLG32") & "|*.sqlite"
         SaveFileDialog_dd.FilterIndex = 1
 
         If SaveFileDialog_dd.ShowDialog() <> Windows.Forms.DialogResult.OK Then
@@ -241,16 +241,16 @@ Public Class DlgBdNew
         Else
             Me.newDataBaseFile = SaveFileDialog_dd.FileName
 
-            ' This check is case-sensitive, so ".MDB" is also rewritten. For example, "Copy.bak"
-            ' becomes "Copy.mdb". The user is told before the name changes.
-            If System.IO.Path.GetExtension(Me.newDataBaseFile) <> ".mdb" Then
+            ' This check is case-sensitive, so ".SQLITE" is also rewritten. For example, "Copy.bak"
+            ' becomes "Copy.sqlite". The user is told before the name changes.
+            If System.IO.Path.GetExtension(Me.newDataBaseFile) <> ".sqlite" Then
                 oDataQuestion = New DlgQuestion(oDataRsx.GetDataRsx("CBdNew_DLG13"),
                                                 oDataRsx.GetDataRsx("CBdNew_DLG14"), False)
                 If Not choixBd Then
                     oDataQuestion.StartPosition = FormStartPosition.CenterScreen
                 End If
                 oDataQuestion.ShowDialog()
-                Me.newDataBaseFile = Path.Combine(Path.GetDirectoryName(Me.newDataBaseFile), Path.GetFileNameWithoutExtension(Me.newDataBaseFile) + ".mdb")
+                Me.newDataBaseFile = Path.Combine(Path.GetDirectoryName(Me.newDataBaseFile), Path.GetFileNameWithoutExtension(Me.newDataBaseFile) + ".sqlite")
             End If
 
             If Me.newDataBaseFile > "none/null" Then
@@ -324,7 +324,7 @@ Public Class DlgBdNew
 
             ddModel = CStr(MData.oDataSettings.getSettingsVal("DATABASE/MODELDIR", "BdModelBasePath", "_myDoc3DLibrary_dir"))
             If ddModel > "" Then
-                ddModel = GetDirectoryNameFromPath(ddModel)
+                ddModel = System.IO.Path.GetDirectoryName(ddModel)
             End If
 
 
@@ -380,7 +380,7 @@ Public Class DlgBdNew
 
         ' The user may browse to any folder but may not rename the file. Its base name must equal
         ' dirBdName, otherwise nothing is created.
-        If GetFileNameFromPathNoExtension(SaveFileDialog_dd.FileName) <> dirBdName Then
+        If System.IO.Path.GetFileNameWithoutExtension(SaveFileDialog_dd.FileName) <> dirBdName Then
             ''*DlgMcBuild********************
             oDataQuestion = New DlgQuestion(oDataRsx.GetDataRsx("CBdNew_DLG10"),
                     oDataRsx.GetDataRsx("CBdNew_DLG11"), False)
@@ -402,13 +402,13 @@ Public Class DlgBdNew
 
         Me.newDataBaseFile = SaveFileDialog_dd.FileName
 
-        If System.IO.Path.GetExtension(Me.newDataBaseFile) <> ".mdb" Then
+        If System.IO.Path.GetExtension(Me.newDataBaseFile) <> ".sqlite" Then
             oDataQuestion = New DlgQuestion(oDataRsx.GetDataRsx("CBdNew_DLG8"),
                     oDataRsx.GetDataRsx("CBdNew_DLG15"), False)
             oDataQuestion.ShowDialog()
-            ' Here a wrong extension is replaced by "_3DDOC.mdb", not just ".mdb" as in creaNewBd.
-            ' For example, "Base.dat" becomes "Base_3DDOC.mdb".
-            Me.newDataBaseFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Me.newDataBaseFile), System.IO.Path.GetFileNameWithoutExtension(Me.newDataBaseFile) + "_3DDOC.mdb")
+            ' Here a wrong extension is replaced by "_3DDOC.sqlite", not just ".sqlite" as in creaNewBd.
+            ' For example, "Base.dat" becomes "Base_3DDOC.sqlite".
+            Me.newDataBaseFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Me.newDataBaseFile), System.IO.Path.GetFileNameWithoutExtension(Me.newDataBaseFile) + "_3DDOC.sqlite")
         End If
 
         If Me.newDataBaseFile <= "none/null" Then
@@ -461,5 +461,8 @@ Public Class DlgBdNew
         '/*acces'
     End Function
 
-
+    ' Proxy (key1 Xor key2 = 61): loads the user's files being imported.
+    Friend Shared Sub ႥႣ(ByVal oDataDocFileTemp As DataDocFileTemp, ByVal idTLogin As Integer, ByVal changeUsed As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataDocFileTemp.getDocFilesMain(idTLogin, changeUsed)
+    End Sub
 End Class

@@ -24,7 +24,7 @@ Public Class DlgBdPwd
         _lvmd3d = lvmd3d
 
         Dim sBaseName As String = My.Resources.ResourceManager.BaseName
-        Me.oDataRsx = New DataRsx(sBaseName, Me.Name, GetType(frmLogin).Namespace, New CultureInfo(My.Application.Culture.Name))
+        Me.oDataRsx = New DataRsx(sBaseName, Me.Name, GetType(frmLogin).Assembly, New CultureInfo(My.Application.Culture.Name))
 
         Dim PasswordCrypt As String = CType(MData.oDataSettings.getSettingsVal("Connection", My.MySettings.Default.DataBaseName, My.MySettings.Default.DefaultRootPwd), String)
         Me.ConnectionString = MSql.majConnectionString(MSql.DataBaseName, PasswordCrypt)

@@ -93,4 +93,9 @@ Public Class DlgChangeFile
     Friend Shared Function ႥႣ(ByVal dlg As OpenFileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As String()
         Return dlg.FileNames
     End Function
+
+    ' Proxy (key1 Xor key2 = 65): waits, in milliseconds.
+    Friend Shared Sub ႥႷ(ByVal milliseconds As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        Threading.Thread.Sleep(milliseconds)
+    End Sub
 End Class

@@ -122,4 +122,13 @@ Public Class DlgClose
         Me.Close()
     End Sub
 
+    ' Proxy (key1 Xor key2 = 116): repaints a control.
+    Friend Shared Sub Ⴀ(ByVal ctl As Control, ByVal key1 As Integer, ByVal key2 As Integer)
+        ctl.Refresh()
+    End Sub
+
+    ' A screen opened inside the main window is left through its toolbar, not a close box.
+    Public Shared Sub InitForm(ByVal f As Form)
+        f.ControlBox = False
+    End Sub
 End Class

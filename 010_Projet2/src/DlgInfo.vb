@@ -11,7 +11,7 @@ Public Class DlgInfo
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         Me.TopMost = True
-        Me.BackgroundImage = My.Resources.myDoc3D_icon
+        Me.BackgroundImage = My.Resources.myDoc3D_icon.ToBitmap()
         MForm.setButton(Me.btnOk)
         m_Action = 0
         Me.Text = titre
@@ -43,7 +43,7 @@ Public Class DlgInfo
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         Me.TopMost = True
 
-        Me.BackgroundImage = My.Resources.myDoc3D_icon
+        Me.BackgroundImage = My.Resources.myDoc3D_icon.ToBitmap()
         MForm.setButton(Me.btnOk)
         m_Action = Action
         Me.Text = titre
@@ -75,7 +75,7 @@ Public Class DlgInfo
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         Me.TopMost = True
 
-        Me.BackgroundImage = My.Resources.myDoc3D_icon
+        Me.BackgroundImage = My.Resources.myDoc3D_icon.ToBitmap()
         MForm.setButton(Me.btnOk)
         ' Centering uses the designer size, because the resize below runs afterwards and keeps
         ' Left and Top.
@@ -113,4 +113,8 @@ Public Class DlgInfo
         End If
     End Sub
 
+    ' Proxy (key1 Xor key2 = 74): appends a text.
+    Friend Shared Sub Ⴗ(ByVal sb As System.Text.StringBuilder, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        sb.Append(text)
+    End Sub
 End Class

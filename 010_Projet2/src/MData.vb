@@ -90,7 +90,7 @@ Module MData
             lastUpdateQQQ = MSql.readLastUpdate(oDataDbGen, CTableName(CbkTable.tbqqq), 876, 893)
             ' Only oDataEntityType is probed for the whole group. The six objects below must
             ' therefore be created and cleared together, as resetAllData does.
-            WhattoDo = whatToDo(oDataEntityType, lastReadQQQ, lastUpdateQQQ)
+            WhattoDo = MData.whatToDo(oDataEntityType, lastReadQQQ, lastUpdateQQQ)
             ' The loop body runs once. A result of 0 means the cache is current, and the function
             ' returns without touching the oCtrPrf lists.
             If WhattoDo > 0 Then
@@ -131,7 +131,7 @@ Module MData
             ' get qlast update
             lastUpdateDocCount = MSql.readLastUpdate(oDataDbGen, GSTR_CurrentUser, 52, 37)
 
-            WhattoDo = whatToDo(oDataDocCount, lastReadDocCount, lastUpdateDocCount)
+            WhattoDo = MData.whatToDo(oDataDocCount, lastReadDocCount, lastUpdateDocCount)
             If WhattoDo > 0 Then
                 Exit Do
             Else
@@ -161,7 +161,7 @@ Module MData
             ' get qlast update
             lastUpdateDocCountFull = MSql.readLastUpdate(oDataDbGen, GSTR_Version_User, 636, 621)
 
-            WhattoDo = whatToDo(oDataDocCountFull, lastReadDocCountFull, lastUpdateDocCountFull)
+            WhattoDo = MData.whatToDo(oDataDocCountFull, lastReadDocCountFull, lastUpdateDocCountFull)
             If WhattoDo > 0 Then
                 Exit Do
             Else
@@ -209,7 +209,7 @@ Module MData
             '=================================================================
             ' get qlast update
             lastUpdateDoc = MSql.readLastUpdate(oDataDbGen, GSTR_APPNAME_NAME, 999, 1014)
-            WhattoDo = whatToDo(oDataDoc, lastReadDoc, lastUpdateDoc)
+            WhattoDo = MData.whatToDo(oDataDoc, lastReadDoc, lastUpdateDoc)
             ' Both branches leave after one pass. The decision happens after the loop.
             If WhattoDo > 0 Then
                 Exit Do
@@ -459,6 +459,43 @@ Module MData
         Return True
     End Function
 #End Region
+#Region "Named stand-ins"
+    ' Parts of setting names, table names and TDbGen date names the first commit lost: prfName is
+    ' the part of App_Screen_Zoom and App_Screen_Location; the names read as change dates are
+    ' TDbGen's date columns, GSTR_CurrentUser2 and GSTR_Machine_User DataDocClass1/2's tables; the
+    ' others keep their own names.
+    Public Const prfName As String = "Screen"
+    Public Const DataBaseNameKey As String = "DataBaseNameKey"
+    Public Const rootDataBasePwd As String = "rootDataBasePwd"
+    Public Const AppVersionKey As String = "AppVersionKey"
+    Public Const DbgenVersionKey As String = "DbgenVersionKey"
+    Public Const DbgenSubVersionKey As String = "DbgenSubVersionKey"
+    Public Const DerniereSauvegardeKey As String = "DerniereSauvegardeKey"
+    Public Const NbJoursSinceBackupKey As String = "NbJoursSinceBackupKey"
+    Public Const GSTR_APPNAME_NAME As String = "DbGenDateMajDoc"
+    Public Const GSTR_Version_User As String = "dateVersion"
+    Public Const GSTR_CurrentUser As String = "DbGenDateMajDbFile"
+    Public Const GSTR_CurrentUser2 As String = "TDocClass1"
+    Public Const GSTR_Machine_Version As String = "GSTR_Machine_Version"
+    Public Const GSTR_Machine_User As String = "TDocClass2"
+    Public Enum CbkTable
+        tbqqq
+    End Enum
+
+    ' The TDbGen date column of a group of tables.
+    Public Function CTableName(ByVal table As CbkTable) As String
+        Return "dateModif"
+    End Function
+
+    ' Hidden string: the text is not in the repository and is not decoded.
+    Public Function getTitre_ID(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    Public Sub saveBindList(ByVal settings As System.Configuration.ApplicationSettingsBase)
+        settings.Save()
+    End Sub
+#End Region
 #Region "Helpers"
     Friend Sub SetAnchor(ByVal ctl As Control, ByVal anchor As AnchorStyles, ByVal key1 As Integer, ByVal key2 As Integer)
         ' Callers must pass keys whose XOR is 47, for example 40 and 7. Any other pair spins here
@@ -520,7 +557,6 @@ Module MData
         table.PrimaryKey = columns
     End Sub
 #End Region
-End Module
 
     ' Proxy: key1 Xor key2 = 46 subtracts b from a, 45 joins a and b as text.
     Friend Function Ⴅ(ByVal a As Object, ByVal b As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
@@ -529,3 +565,4 @@ End Module
         End If
         Return Microsoft.VisualBasic.CompilerServices.Operators.ConcatenateObject(a, b)
     End Function
+End Module

@@ -7,6 +7,8 @@ Friend Module MGen
     Public thStartInit As Threading.ThreadStart
     Public thInit As Threading.Thread
     Public idTLogin As Integer
+    ' Named stand-in: the setting-name part frmImport saves its splitter under.
+    Public Const aucunFocus As String = "SplitterDistance"
     Public fisrtUseBdmyDoc3D As Boolean
     Public pEmailReader As Process
     Public lastFormNameDrop As String = ""

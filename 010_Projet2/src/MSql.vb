@@ -18,18 +18,22 @@ Module MSql
     Public thT3Ended As Boolean
 
     ''' <summary>
-    ''' Picks the authentication mode from pwd. Nothing, empty or whitespace-only gives Windows
-    ''' integrated security. Any other value gives a SQL login with a fixed user name and that
-    ''' password.
+    ''' The SQLite connection string of the database file DBName. Nothing, empty or
+    ''' whitespace-only pwd gives a plain database; any other value opens it with that password.
     ''' </summary>
     Public Function majConnectionString(ByVal DBName As String, ByVal pwd As String) As String
         If IsNothing(pwd) Then
-            Return "Data Source=(local);Initial Catalog=" & DBName & ";Integrated Security=True"
+            Return "Data Source=" & DBName & ";Version=3"
         ElseIf Trim(pwd) <> "" Then
-            Return "Data Source=(local);Initial Catalog=" & DBName & ";Integrated Security=False;User ID=myDoc3DSysAdmin;Password=" & pwd
+            Return "Data Source=" & DBName & ";Version=3;Password=" & pwd
         End If
 
-        Return "Data Source=(local);Initial Catalog=" & DBName & ";Integrated Security=True"
+        Return "Data Source=" & DBName & ";Version=3"
+    End Function
+
+    ' Proxy (key1 Xor key2 = 17): the last change time of a cache group, as TDbGen holds it.
+    Friend Function readLastUpdate(ByVal oDataDbGen As DataDbGen, ByVal dateName As String, ByVal key1 As Integer, ByVal key2 As Integer) As Date
+        Return oDataDbGen.getLastDateDatabase(dateName)
     End Function
 
     ''' <summary>
@@ -37,6 +41,8 @@ Module MSql
     ''' the exact version it expects. Each step records its new version with addVersion, so the next
     ''' block sees it. A database at 1.10 therefore climbs through every later block to 1.31 in one
     ''' call. A new step must go below its predecessor, or it will not run until the next call.
+    ''' The SQL Server parts of the steps (stored procedures, views, triggers, functions, blank
+    ''' scripts and column checks) are left out: the base is SQLite.
     ''' </summary>
     Public Sub updateDataBase(ByVal oDataSettings As DataSettings)
         Dim Version As Integer
@@ -47,7 +53,6 @@ Module MSql
         Dim connectionString As String
         Dim oDataBaseUpdate As DataBaseUpdate
         Dim ok As Boolean
-        Dim Message As DlgMessage
         Dim oDataLogin As DataLogin
         Dim pwd As String
 
@@ -68,29 +73,6 @@ Module MSql
             End If
         End If
 
-        ' Repair blocks for 1.4 and 1.5 that run before the step chain and do not change the
-        ' version number. The existField guards let them run again on a later call without redoing
-        ' their work.
-        If oDataBaseUpdate.existTableTVersion Then
-            oDataBaseUpdate.getVersion(Version, subVersion, revision)
-            If Version = 1 And (subVersion = 4 Or subVersion = 5) Then
-                If oDataBaseUpdate.existField("", "") And Not oDataBaseUpdate.existField("", "") Then
-                    oDataBaseUpdate.majTDocNumVersion("")
-                    oDataBaseUpdate.majTDocNumVersion("")
-                    oDataBaseUpdate.majProcedures()
-                    oDataBaseUpdate.majViews()
-                End If
-            End If
-            If Version = 1 And subVersion = 5 Then
-                If Not oDataBaseUpdate.existField("", "") Then
-                    oDataBaseUpdate.addColumn("")
-                End If
-                If Not oDataBaseUpdate.existField("", "") Then
-                    oDataBaseUpdate.execScript("")
-                End If
-            End If
-        End If
-
         ' Repair for 1.25 that does not bump the version. It runs before the 1.25 to 1.26 step
         ' further down.
         If oDataBaseUpdate.existTableTVersion Then
@@ -100,34 +82,16 @@ Module MSql
             End If
         End If
 
-        ' With no TVersion table, the database is treated as 1.1. If the scripts succeed, TVersion
-        ' is created and 1.1 is recorded, so the 1.1 to 1.2 block below starts from there. If they
-        ' fail, nothing is recorded and every block below is skipped.
+        ' With no TVersion table, the database is treated as 1.1. The scripts that built such a
+        ' base on SQL Server are left out (a base is a copy of the shipped template), so ok stays
+        ' False: nothing is recorded and every block below is skipped.
         If Not oDataBaseUpdate.existTableTVersion Then
             'Pas de table TVersion
             Version = 1
             subVersion = 1
-            ' Tries the script first and falls back to a query followed by a batch only when the
-            ' script fails.
-            If oDataBaseUpdate.execScript("") Then
-                ok = True
-            ElseIf oDataBaseUpdate.execQuery("") Then
-                If oDataBaseUpdate.execBatch("") Then
-                    ok = True
-                End If
-            End If
-            ' ok is reset here, so only this second script, query and batch attempt decides
-            ' whether TVersion gets created.
             ok = False
-            If oDataBaseUpdate.execScript("") Then
-                ok = True
-            ElseIf oDataBaseUpdate.execQuery("") Then
-                If oDataBaseUpdate.execBatch("") Then
-                    ok = True
-                End If
-            End If
             If ok Then
-                ' Checked again so TVersion is created only when the scripts above did not already
+                ' Checked again so TVersion is created only when the scripts did not already
                 ' create it.
                 If Not oDataBaseUpdate.existTableTVersion Then
                     If oDataBaseUpdate.creaTableTVersion Then
@@ -142,7 +106,6 @@ Module MSql
             If Version = 1 And subVersion = 1 Then
                 Version = 1
                 subVersion = 2
-                oDataBaseUpdate.addColumn("")
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -152,14 +115,6 @@ Module MSql
             If Version = 1 And subVersion = 2 Then
                 Version = 1
                 subVersion = 3
-                ' Shown non-modally, and DoEvents lets it paint before the blocking trigger and
-                ' view updates. It is closed before the version is recorded.
-                Message = New DlgMessage(450, 150, "", "")
-                Message.Show()
-                Application.DoEvents()
-                oDataBaseUpdate.majTriggers()
-                oDataBaseUpdate.majViews()
-                Message.Close()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -169,9 +124,6 @@ Module MSql
             If Version = 1 And subVersion = 3 Then
                 Version = 1
                 subVersion = 4
-                oDataBaseUpdate.majProcedures()
-                oDataBaseUpdate.majViews()
-                oDataBaseUpdate.majViews()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -181,12 +133,6 @@ Module MSql
             If Version = 1 And subVersion = 4 Then
                 Version = 1
                 subVersion = 5
-                If Not oDataBaseUpdate.existField("", "") Then
-                    oDataBaseUpdate.addColumn("")
-                End If
-                If Not oDataBaseUpdate.existField("", "") Then
-                    oDataBaseUpdate.execScript("")
-                End If
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -196,9 +142,6 @@ Module MSql
             If Version = 1 And subVersion = 5 Then
                 Version = 1
                 subVersion = 6
-                oDataBaseUpdate.majProcedures()
-                oDataBaseUpdate.majViews()
-                oDataBaseUpdate.majViews()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -219,7 +162,6 @@ Module MSql
             If Version = 1 And subVersion = 7 Then
                 Version = 1
                 subVersion = 8
-                oDataBaseUpdate.majTriggers()
                 oDataBaseUpdate.remTrigDocCount()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
@@ -239,17 +181,7 @@ Module MSql
             If Version = 1 And subVersion = 8 Then
                 Version = 1
                 subVersion = 9
-                oDataBaseUpdate.addColumn("")
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
-            End If
-        End If
-
-        ' Runs for any database at 1.9, including one raised there by the block just above. It
-        ' runs before the 1.9 to 1.10 step.
-        If oDataBaseUpdate.existTableTVersion Then
-            oDataBaseUpdate.getVersion(Version, subVersion, revision)
-            If Version = 1 And subVersion = 9 Then
-                oDataBaseUpdate.execQuery("")
             End If
         End If
 
@@ -258,7 +190,6 @@ Module MSql
             If Version = 1 And subVersion = 9 Then
                 Version = 1
                 subVersion = 10
-                oDataBaseUpdate.majViews()
                 oDataBaseUpdate.majAppVersion(1, 5, 9)
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
@@ -271,7 +202,6 @@ Module MSql
                 subVersion = 11
                 oDataBaseUpdate.majTDocNumVersion(MData.rootDataBasePwd)
                 oDataBaseUpdate.majTDocNumVersion("myDoc3D")
-                oDataBaseUpdate.majProcedures()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -281,8 +211,6 @@ Module MSql
             If Version = 1 And subVersion = 11 Then
                 Version = 1
                 subVersion = 12
-                oDataBaseUpdate.majFunctions()
-                oDataBaseUpdate.majTriggers()
                 oDataBaseUpdate.majAppVersion(1, 6, 4)
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
@@ -304,7 +232,6 @@ Module MSql
                 Version = 1
                 subVersion = 14
                 oDataBaseUpdate.remTrigDocCount()
-                oDataBaseUpdate.majViews()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -314,8 +241,6 @@ Module MSql
             If Version = 1 And subVersion = 14 Then
                 Version = 1
                 subVersion = 15
-                oDataBaseUpdate.majViews()
-                oDataBaseUpdate.majViews()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -338,8 +263,6 @@ Module MSql
             If Version = 1 And subVersion = 16 Then
                 Version = 1
                 subVersion = 17
-                oDataBaseUpdate.majProcedures()
-                oDataBaseUpdate.majViews()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -349,7 +272,6 @@ Module MSql
             If Version = 1 And subVersion = 17 Then
                 Version = 1
                 subVersion = 18
-                oDataBaseUpdate.majProcedures()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If
@@ -359,9 +281,6 @@ Module MSql
             If Version = 1 And subVersion = 18 Then
                 Version = 1
                 subVersion = 19
-                oDataBaseUpdate.majViews()
-                oDataBaseUpdate.majFunctions()
-                oDataBaseUpdate.majTriggers()
                 oDataBaseUpdate.addVersion(Version, subVersion, "")
             End If
         End If

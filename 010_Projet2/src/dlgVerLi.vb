@@ -22,7 +22,7 @@ Public Class dlgVerLi
         '
         Dim msg As String
         msg = My.Resources.ResourceManager.BaseName
-        oDataRsx = New DataRsx(msg.ToString(), Me.Name, GetType(frmLogin).Namespace, New System.Globalization.CultureInfo(My.Application.Culture.Name))
+        oDataRsx = New DataRsx(msg.ToString(), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))
         iteration = 0
         '
         If _lvmd3d.IsEvaluation = True Then
@@ -87,5 +87,10 @@ Public Class dlgVerLi
             lbResult.Text = oDataRsx.GetDataRsx("error_08") & My.Resources.read_version & Exception.Message
         End Try
 
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 62): reads the documents of a choice again.
+    Friend Shared Sub setVersion(ByVal oDataDoc As DataDoc, ByVal code As Integer, ByVal idTEntityDocType As Integer, ByVal idTEntityDoc As Integer, ByVal idTContactDoc As Integer, ByVal idTDocType As Integer, ByVal idTDocClass1 As Integer, ByVal idTDocClass2 As Integer, ByVal codeWhen As Integer, ByVal dateSince As Date, ByVal dateUntil As Date, ByVal versionsCurrent As Boolean, ByVal versionsLast As Integer, ByVal liIdTDoc As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataDoc.getDocuments(code, idTEntityDocType, idTEntityDoc, idTContactDoc, idTDocType, idTDocClass1, idTDocClass2, codeWhen, dateSince, dateUntil, versionsCurrent, versionsLast, liIdTDoc)
     End Sub
 End Class

@@ -156,4 +156,8 @@ Public Class frmExport
         End If
     End Sub
 
+    ' A stored setting read as a flag (frmProjet2 passes it as the document screen's type filter).
+    Friend Shared Function zoomDataScreen(ByVal value As Object) As Boolean
+        Return CBool(value)
+    End Function
 End Class

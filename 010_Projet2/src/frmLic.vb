@@ -191,5 +191,14 @@ suivi2:
 
 #End Region   'Form event handlers
 
+    ' Proxy (key1 Xor key2 = 86): a file's type, its extension in capitals without the dot.
+    Friend Shared Function Ⴗ(ByVal fileName As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return UCase(Mid(IO.Path.GetExtension(fileName), 2))
+    End Function
+
+    ' Proxy (key1 Xor key2 = 30): the cell of a row in the named column.
+    Friend Shared Function Ⴓ(ByVal cells As DataGridViewCellCollection, ByVal columnName As String, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewCell
+        Return cells(columnName)
+    End Function
 End Class
 #End Region 'frmLic

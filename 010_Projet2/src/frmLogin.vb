@@ -425,6 +425,66 @@ Partial Public Class frmLogin
         oDbAdmin = Nothing
     End Sub
 
+    ' Named stand-ins for lost constants: the parts of the settings App_DataBase_Name/_Pwd/
+    ' _Connection, frmLogin_User_Login and frmLogin_BdChoice_Display, the empty name that marks
+    ' no database chosen yet, title separators; the others keep their own names.
+    Private Const cstIniSctBase As String = "App", cstIniKeyBase As String = "DataBase", cstIniKeyName As String = "Name"
+    Private Const cstIniSctData As String = "App", cstIniKeyData As String = "DataBase", cstIniKeyDataBase As String = "Name"
+    Private Const cstDefaultPwd As String = "Pwd", cstIniKeyConnection As String = "Connection", cstIniKeySrc As String = "Connection"
+    Private Const cstIniSctDbGen As String = "App", KeyDbGen As String = "DataBase", cstKeyDbGenDefaultName As String = "Connection"
+    Private Const cstIniKeyUser As String = "User", cstIniKeyLogin As String = "Login"
+    Private Const cstIniSctOpt As String = "frmLogin", cstIniKeySql As String = "BdChoice", cstIniKeyBdChoice As String = "Display"
+    Private Const cstSctmyDoc3dXML As String = "", cstBlank As String = "", cstNewLogin As String = "", cstIniKeyServer As String = ""
+    Private Const cstAppSuffix As String = " - ", cstTitleSep As String = " - ", cstTitleEnd As String = "", cstPts As String = "."
+    Private Const cstIniSctSyst As String = "cstIniSctSyst", cstIniKeyLast As String = "cstIniKeyLast", cstIniKeyDBmyDoc3D As String = "cstIniKeyDBmyDoc3D"
+    Private Const cstIniKeyPasswd As String = "cstIniKeyPasswd", cstIniKeyConnectString As String = "cstIniKeyConnectString"
+    Private Const cstIniSctPrev As String = "cstIniSctPrev", cstIniKeyPrev As String = "cstIniKeyPrev", cstIniKeyPrevDb As String = "cstIniKeyPrevDb", cstIniKeyPrevConn As String = "cstIniKeyPrevConn"
+    Private Const cstIniSctSrv As String = "cstIniSctSrv", cstIniKeySrv As String = "cstIniKeySrv", cstIniKeySrvName As String = "cstIniKeySrvName"
+    Private Const cstIniKeyVersionNum As String = "cstIniKeyVersionNum", cstSctmyDoc3d As String = "cstSctmyDoc3d", cstIniKeyDataVer As String = "cstIniKeyDataVer"
+    Private Const cstIniKeyUpgrade As String = "cstIniKeyUpgrade", cstIniKeyVersion As String = "cstIniKeyVersion", cstIniKeyLastModif As String = "cstIniKeyLastModif"
+    Private Const cstDefaultConnectString As String = "cstDefaultConnectString", cstOptgModifBd As String = "cstOptgModifBd"
+    Private Const cstRsxPwd As String = "cstRsxPwd", cstRsxServer As String = "cstRsxServer", cstDefaultText As String = "cstDefaultText"
+    Private Const cstBdVerErr As String = "cstBdVerErr", cstHlpLoginForm As String = "cstHlpLoginForm"
+
+    ' The login steps, on DataLogin: 1 login found, -1 none, -2 SQL error, -3 not a database or
+    ' wrong password, -4 other error.
+    Private Function testConnexion(ByVal oDbAdmin As DbAdmin, ByVal cs As String, ByVal login As String) As Integer
+        Dim oDataLogin As New DataLogin(cs)
+        testConnexion = oDataLogin.tryConnectDb(login)
+        oDataLogin.dispose()
+    End Function
+
+    ' The profile of the user: -1 all rights, a profile id, or -2 on error.
+    Private Function getIdPrf(ByVal oDbAdmin As DbAdmin, ByVal cs As String, ByVal login As String, ByVal pwd As String, ByVal idTLogin As Integer) As Integer
+        Dim oDataLogin As New DataLogin(cs)
+        getIdPrf = oDataLogin.getIdUser(login, pwd, idTLogin)
+        oDataLogin.dispose()
+    End Function
+
+    Private Function isBDxml(ByVal oDbAdmin As DbAdmin, ByVal oSettings As DataSettings, ByVal dbName As String) As Boolean
+        Return dbName = cstSctmyDoc3dXML
+    End Function
+
+    ' Keeps the database password typed for the -3 code.
+    Private Sub setBd(ByVal oDbAdmin As DbAdmin, ByVal oSettings As DataSettings, ByVal pwd As String)
+        oSettings.setDataSettings(cstIniSctData, cstIniKeyData, cstDefaultPwd, pwd)
+    End Sub
+
+    ' Keeps the last connection as the previous one, which Cancel restores.
+    Private Sub setDataFep(ByVal oSettings As DataSettings, ByVal lastConnection As String)
+        oSettings.setDataSettings(cstIniSctPrev, cstIniKeyPrev, cstIniKeyPrevConn, lastConnection)
+    End Sub
+
+    Private Function getDbGenVer(ByVal oDbGen As DataDbGen, ByRef version As Integer, ByRef upgrade As Integer, ByRef lastUpdate As Integer) As Boolean
+        Return oDbGen.getAppVersion(version, upgrade, lastUpdate)
+    End Function
+
+    ' Shows a dialog above this topmost form.
+    Private Sub showDlg(ByVal dlg As Form)
+        dlg.TopMost = True
+        dlg.ShowDialog(Me)
+    End Sub
+
     ''' <summary>
     ''' Versions are compared in order of version, upgrade, then last update, and the first
     ''' difference decides. The settings copy must not be older than the database. For example,
@@ -483,4 +543,9 @@ Partial Public Class frmLogin
     Friend Shared Function Ⴅ(ByVal box As CheckBox, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Return box.Checked
     End Function
+
+    ' Proxy (key1 Xor key2 = 80): removes a row from a grid.
+    Friend Shared Sub Ⴄ(ByVal rows As DataGridViewRowCollection, ByVal row As DataGridViewRow, ByVal key1 As Integer, ByVal key2 As Integer)
+        rows.Remove(row)
+    End Sub
 End Class

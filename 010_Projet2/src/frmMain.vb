@@ -16,6 +16,12 @@ Public Class frmMain
 
     Private firstDisplay As Boolean
 
+    ' Named stand-ins: the titles of the screens frmProjet2 picks the help topic by.
+    Public Const L_MAIN_DOCUMENT_LIST As String = "L_MAIN_DOCUMENT_LIST", L_SEARCH_RESULT As String = "L_SEARCH_RESULT"
+    Public Const L_CREATION_MOTS_CLES As String = "L_CREATION_MOTS_CLES", L_CONS_ARCHIVE As String = "L_CONS_ARCHIVE"
+    Public Const L_CRYPT_DATABASE As String = "L_CRYPT_DATABASE", L_KEY_IN_PROGRESS As String = "L_KEY_IN_PROGRESS"
+    Public Const L_ALREADY_ENCRYPT_KEYS As String = "L_ALREADY_ENCRYPT_KEYS"
+
     ''' <summary>
     ''' Each label is added to its panel before its bindings, so the saved Top and Left are relative
     ''' to that panel.
@@ -323,7 +329,7 @@ Public Class frmMain
         Dim screenHeight, posCut As Integer
         Dim posState As Point
         If Not IsNothing(oDataFrmSettings.getSettingsVal(Me.Name, CStr(oTarget.Name), "")) Then
-            oParam = New Projet2Library.DlgParam(posCut, oTarget, Me.Name, oDataFrmSettings, My.Application.appTitle,
+            oParam = New Projet2Library.DlgParam(posCut, oTarget, Me.Name, oDataFrmSettings, My.Application.OpenForms,
                                                  CStr(MData.oDataSettings.getSettingsVal("", "", "")),
                                                  CStr(MData.oDataSettings.getSettingsVal("", "", "")),
                                                  CStr(MData.oDataSettings.getSettingsVal("", "", "")),

@@ -337,4 +337,9 @@ Public Class frmProfils
         moduleControl = oDataLogin.tryConnectDbUser(login, pwd)
         oDataLogin.dispose()
     End Function
+
+    ' Proxy (key1 Xor key2 = 113): fills the keyword table.
+    Friend Shared Sub getMcDt(ByVal oDataMc As DataMc, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataMc.getMcDt()
+    End Sub
 End Class

@@ -6,7 +6,7 @@ Partial Public Class frmProjet2
 	Inherits System.Windows.Forms.Form
 
 	#Region "form"
-	Private Sub frmProjet2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub frmProjet2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 		Dim path() As String
 		Dim msg As String
 		Dim sql As String
@@ -239,7 +239,7 @@ Partial Public Class frmProjet2
 		Return MyBase.ProcessCmdKey(msg, keyData)
 	End Function
 
-	Private Sub frmProjet2_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub frmProjet2_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 		Dim oDialogQuestion As DlgQuestion
 
 		''# toolstrip layout

@@ -41,14 +41,14 @@ Partial Public Class frmProjet2
     End Sub
 
     ''' <summary>
-    ''' This returns the first entry whose key is not Dlgs.DStart, or -1 when every entry is DStart
-    ''' or the array is empty.
+    ''' The index in MdiChildren of the screen shown over the home screen (the first visible child
+    ''' that is not fMain), or -1 when only home is shown.
     ''' </summary>
     Private Function getLastFormIndex() As Integer
         Dim indLdlg, i As Integer
         indLdlg = -1
-        For i = 0 To DlgCallProcess.Length - 1
-            If CType(DlgCallProcess(i), KeyValuePair(Of Integer, String)).Key <> Dlgs.DStart Then
+        For i = 0 To MdiChildren.Length - 1
+            If MdiChildren(i).Visible And Not MdiChildren(i) Is fMain Then
                 indLdlg = i
                 Exit For
             End If
@@ -56,11 +56,12 @@ Partial Public Class frmProjet2
         Return indLdlg
     End Function
 
+    ' Leaves the current screen: it is hidden, and kept for its next opening.
     Private Sub exitFromLastForm()
-        Application.Exit()
+        exitFromLastForm(getLastFormIndex())
     End Sub
     Private Sub exitFromLastForm(ByVal indFrmFocus As Integer)
-        Application.Exit()
+        If indFrmFocus >= 0 Then MdiChildren(indFrmFocus).Hide()
     End Sub
 
     Public Sub updateCI()
@@ -81,7 +82,7 @@ Partial Public Class frmProjet2
         Me.CmsSettingsEng.Text = oDataRsx.GetDataRsx(My.Resources.Culture_Eng)
         Me.CmsSettingsFre.Text = oDataRsx.GetDataRsx(My.Resources.Culture_FR)
         MData.oDocChoice.updateCI(oDataRsx)
-        Dim helpStartPath As String = Application.StartupPath & Backslash & MData.oDataSettings.getSettingsVal("helpStartDir", , sDocFileRecu)
+        Dim helpStartPath As String = Application.StartupPath & Backslash & MData.oDataSettings.getSettingsVal("helpStartDir", "", sDocFileRecu)
         ' The help paths are set only when the folder exists and holds at least one file;
         ' otherwise both are set to Nothing together.
         If (Directory.Exists(helpStartPath)) Then
@@ -114,7 +115,7 @@ Partial Public Class frmProjet2
     Private Sub PictureBox1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseHover
         tooltip1.SetToolTip(PictureBox1, oDataRsx.GetDataRsx(My.Resources.TxtSettings))
     End Sub
-    Private Sub PictureBox1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseLeave
         tooltip1.Hide(PictureBox1)
     End Sub
 
@@ -134,7 +135,7 @@ Partial Public Class frmProjet2
         MyBase.OnHandleDestroyed(e)
     End Sub
 
-    Private Sub frmProjet2_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
         If Not dragDropInEnCours And oCtrPrf.gapu(My.Resources.TxtImport) Then
             ' This reuses the verdict from DragEnter; when DropOk is False the effect is left as
             ' it is.
@@ -145,7 +146,7 @@ Partial Public Class frmProjet2
             e.Effect = DragDropEffects.None
         End If
     End Sub
-    Private Sub frmProjet2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         Dim formats As String()
         If Not dragDropInEnCours And oCtrPrf.gapu(sImport) Then
             oDropOutlook.DropOk = False
@@ -183,7 +184,7 @@ Partial Public Class frmProjet2
             e.Effect = DragDropEffects.None
         End If
     End Sub
-    Private Sub frmProjet2_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         Dim th1 As Thread
         ' The flag is raised before the thread starts, so any further DragEnter, DragOver or
         ' DragDrop is refused while this import runs.
@@ -196,9 +197,9 @@ Partial Public Class frmProjet2
             th1.Priority = ThreadPriority.Highest
 
 
-            ' A foreground thread keeps the process alive until the import finishes, even if the
-            ' window closes.
-            th1.IsBackground = False
+            ' A background thread, so a drop that can't go on does not keep the program open
+            ' once the window closes.
+            th1.IsBackground = True
 
             th1.Start()
 

@@ -99,8 +99,8 @@ Partial Public Class frmProjet2
     Private resultProcess As Integer
 
     ''' <summary>
-    ''' Its signature matches a drag-drop handler, so the same DragEventArgs can be passed on once
-    ''' the drop has been processed.
+    ''' Invoked on the form's thread once the drop has been processed, with the name of the screen
+    ''' to refresh (majAftertDragDrop).
     ''' </summary>
-    Public Delegate Sub aftertDragDropHandler(ByVal paramEventArgs As DragEventArgs)
+    Public Delegate Sub aftertDragDropHandler(ByVal lastFormName As String)
 End Class

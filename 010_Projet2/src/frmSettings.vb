@@ -1350,4 +1350,9 @@ Friend NotInheritable Class frmSettings
     Friend Shared Sub Ⴓ(ByVal dlg As OpenFileDialog, ByVal b As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         dlg.AutoUpgradeEnabled = b
     End Sub
+
+    ' Proxy (key1 Xor key2 = 66): copies an array into another from an index.
+    Friend Shared Sub ႭႭ(ByVal source As Array, ByVal dest As Array, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        source.CopyTo(dest, index)
+    End Sub
 End Class

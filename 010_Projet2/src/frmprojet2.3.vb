@@ -53,8 +53,6 @@ Partial Public Class frmProjet2
 
         oDPU = Nothing
 
-        oDataDbGen = New DataDbGen(My.Settings, CStr(oDataSettings.getSettingsVal("[1062258248]", "[63152198]", "[1709634527]")))
-
         oDataDbGen = New DataDbGen(CStr(oDataSettings.getSettingsVal("[1709634523]", "[1378148928]", "[512233619]")))
         oDataDbGen.getDbGen()
 

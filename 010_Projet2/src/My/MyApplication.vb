@@ -37,6 +37,15 @@ Namespace My
             e.ExitApplication = True
 
         End Sub
+
+        ' Proxy: key1 Xor key2 = 64 lets the window repaint; 65 shows the wait cursor.
+        Friend Shared Sub Ⴃ(ByVal key1 As Integer, ByVal key2 As Integer)
+            If (key1 Xor key2) = 65 Then
+                Cursor.Current = Cursors.WaitCursor
+            Else
+                Application.DoEvents()
+            End If
+        End Sub
     End Class
 
 End Namespace

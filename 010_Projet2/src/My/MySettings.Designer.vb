@@ -1592,5 +1592,16 @@ Namespace My
             End Set
         End Property
         
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public Property App_DataBase_Keys() As Global.System.Collections.Specialized.StringCollection
+            Get
+                Return CType(Me("App_DataBase_Keys"),Global.System.Collections.Specialized.StringCollection)
+            End Get
+            Set
+                Me("App_DataBase_Keys") = value
+            End Set
+        End Property
+        
     End Class
 End Namespace
