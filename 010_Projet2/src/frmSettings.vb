@@ -1355,4 +1355,10 @@ Friend NotInheritable Class frmSettings
     Friend Shared Sub ႭႭ(ByVal source As Array, ByVal dest As Array, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         source.CopyTo(dest, index)
     End Sub
+
+    ' The number of users a licence session is opened for (frmMlv). The licence library gives no
+    ' user count, so a session is for one user.
+    Public Shared Function getNbUtilisateurs(ByVal valQ As Projet2LibUtil.CValQ) As Integer
+        Return 1
+    End Function
 End Class
