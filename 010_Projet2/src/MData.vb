@@ -316,7 +316,7 @@ Module MData
                 Exit Do
             End If
             '=================================================================
-            If frmDocChoice.IsNothingObject(dataObject.oDs, 1016, 902) Then
+            If frmDocChoice.IsNothingObject(dataObject.dt, 1016, 902) Then
                 '=================================================================
                 ' do from file ==> read on bd
                 readData = 2
