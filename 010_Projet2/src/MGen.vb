@@ -867,18 +867,6 @@ End_doc:
             Next
         End Sub
 
-        ''' <summary>
-        ''' After DlgListeMove, this profile keeps what it saw at the new place: each row of the
-        ''' moved table (EntityTypeID, EntityDocID, ContactDocID; -1 where a level is absent)
-        ''' becomes a class of the profile. A profile of all documents (-1) changes nothing.
-        ''' </summary>
-        Public Sub addMovedDocChoice(ByVal dtMoved As System.Data.DataTable)
-            If m_idTPU <= -1 Then Exit Sub
-            For Each row As System.Data.DataRow In dtMoved.Rows
-                oDataPuDoc.addNewClass(CInt(row("EntityTypeID")), CInt(row("EntityDocID")), CInt(row("ContactDocID")), -1, -1, -1)
-            Next
-        End Sub
-
         Public Sub addDocuments(ByVal alistNewDoc As ArrayList)
 SetliD:
             Select Case m_idTPU
