@@ -365,7 +365,7 @@ fp:
         dgr1.Columns.Add(dtc)
         dtc.DataPropertyName = "nm_doc_type_entite"
         dtc.Name = ""
-        dtc.Width = 0
+        dtc.Width = dtc.MinimumWidth
         dtc.Visible = False
 
         dtc = New DataGridViewColumnColor

@@ -36,7 +36,7 @@ Partial Public Class frmDocChoice
         ' Every DataPropertyName must match a column name in the bound table exactly.
         tDataColumn.DataPropertyName = "CEntityID"
         tDataColumn.Name = "CENTITYID2"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewColumnColor
         dgr2.Columns.Add(tDataColumn)
@@ -91,13 +91,13 @@ Partial Public Class frmDocChoice
         dgr21.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID2"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewTextBoxColumn
         dgr21.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "ContSID"
         tDataColumn.Name = "CONTSID"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
 
 
@@ -141,7 +141,7 @@ Partial Public Class frmDocChoice
         dgr3.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID3"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewColumnColor
         dgr3.Columns.Add(tDataColumn)
@@ -191,13 +191,13 @@ Partial Public Class frmDocChoice
         dgr4.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID4"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewTextBoxColumn
         dgr4.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CCLASS1ID"
         tDataColumn.Name = "CCLASS1ID4"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
 
         tDataColumn = New DataGridViewColumnColor
@@ -239,7 +239,7 @@ Partial Public Class frmDocChoice
         dgr5.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID5"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewColumnColor
         dgr5.Columns.Add(tDataColumn)
