@@ -497,6 +497,16 @@ Module MData
     End Sub
 #End Region
 #Region "Helpers"
+    ' The DataRsx base name of DlgDatesChoice: the resource base name ("Projet2.Resources"),
+    ' then its first part ("Projet2").
+    Public Function getConnString(ByVal rm As Resources.ResourceManager) As String
+        Return rm.BaseName
+    End Function
+
+    Public Function getProviderConnString(ByVal connString As String) As String
+        Return IO.Path.GetFileNameWithoutExtension(connString)
+    End Function
+
     Friend Sub SetAnchor(ByVal ctl As Control, ByVal anchor As AnchorStyles, ByVal key1 As Integer, ByVal key2 As Integer)
         ' Callers must pass keys whose XOR is 47, for example 40 and 7. Any other pair spins here
         ' forever and the anchor is never set.
