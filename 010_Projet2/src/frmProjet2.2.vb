@@ -194,6 +194,8 @@ Partial Public Class frmProjet2
 			End If
 		End If
 
+		' A window closed above (licence or login refused) has nothing left to prepare.
+		If Me.IsDisposed Then Exit Sub
 		' The toolbars stay hidden during Load. The Shown handler makes them visible.
 		Me.TSMain1.Visible = False
 		Me.TSMain2.Visible = False

@@ -38,10 +38,10 @@ Namespace My
 
         End Sub
 
-        ' Proxy: key1 Xor key2 = 64 lets the window repaint; 65 shows the wait cursor.
+        ' Proxy: key1 Xor key2 = 64 lets the window repaint; 65 frees unused memory.
         Friend Shared Sub Ⴃ(ByVal key1 As Integer, ByVal key2 As Integer)
             If (key1 Xor key2) = 65 Then
-                Cursor.Current = Cursors.WaitCursor
+                GC.Collect()
             Else
                 Application.DoEvents()
             End If
