@@ -447,14 +447,13 @@ suivant:
    End Function
 
    ''' <summary>
-   ''' Reads the stored setting cast to Type. Any failure, including a value that is not a Type,
-   ''' gives Nothing.
+   ''' The type of the stored setting's value. A missing name or a Nothing value gives Nothing.
    ''' </summary>
    Public Function getSettingsType(ByVal vFormName As String, ByVal vControlName As String, ByVal vPropertyName As String) As Type
 
       Dim val As Type
       Try
-         val = CType(settings.Item(vFormName & vsCharUndersore & vControlName & vsCharUndersore & vPropertyName), System.Type)
+         val = settings.Item(vFormName & vsCharUndersore & vControlName & vsCharUndersore & vPropertyName).GetType()
       Catch ex As Exception
          Dim x As Exception = ex
          val = Nothing

@@ -185,6 +185,8 @@ Public Class DataLayerTests
         Dim ds As New DataSettings(New TestSettings())
         Assert.Equal("Documents", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
         Assert.Null(ds.getSettingsVal("frmMain", "fmPanel9", "Text"))
+        Assert.Equal(GetType(String), ds.getSettingsType("frmMain", "fmPanel1", "Text"))
+        Assert.Null(ds.getSettingsType("frmMain", "fmPanel9", "Text"))
         Assert.Equal(1, ds.setDataSettings("frmMain", "fmPanel1", "Text", "Archives"))
         Assert.Equal("Archives", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
         Assert.Equal(-1, ds.setDataSettings("frmMain", "fmPanel9", "Text", "x"))
