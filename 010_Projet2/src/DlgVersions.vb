@@ -294,6 +294,9 @@ Public Class DlgVersions
 
                 'Updating bindingsource
                 bs1.DataSource = oDataDocVer.dt
+                ' The grid was bound while the source held no table: Mono's grid maps its columns to
+                ' the new table's fields only when it is bound again.
+                dgr1.DataSource = Nothing : dgr1.DataSource = bs1
 
                 lastVersionUpdated = oFV.tbLabelVersion.Text
             End If
