@@ -56,6 +56,12 @@ Public Class dlgImportOption
     End Sub
 
 
+    ' Proxy 004's QuestionDialog calls (key1 Xor key2 = 0): the dialog belongs to the window of
+    ' the given control.
+    Public Shared Sub AttachOwner(ByVal frm As Form, ByVal owner As Control, ByVal key1 As Integer, ByVal key2 As Integer)
+        frm.Owner = owner.FindForm()
+    End Sub
+
     ' Proxy (key1 Xor key2 = 102): two strings end to end.
     Friend Shared Function Ⴄ(ByVal a As String, ByVal b As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return a & b
