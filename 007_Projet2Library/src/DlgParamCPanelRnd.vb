@@ -118,7 +118,7 @@ Public Class DlgParam
         ' -- '
         Me.pcolorFORE = CType(Me.cc.ForeColor, System.Drawing.Color)
         Me.pcolorBACK = CType(Me.cc.BackColor, System.Drawing.Color)
-        Me.pcolorGradDeg = CType(Me.cc.GradientColor, System.Drawing.Color)
+        Me.pcolorGradDeg = CType(Me.cc.BackColor2, System.Drawing.Color)
         Me.pfontGen = CType(Me.cc.Font, System.Drawing.Font)
 
         Me.ValueRed.Value = CInt(Me.cc.BackColor.R)
@@ -138,7 +138,7 @@ Public Class DlgParam
 
         majDisplay(CType(Me.cc.BackColor, System.Drawing.Color))
         Me.lbDegColor1.BackColor = CType(Me.cc.BackColor, System.Drawing.Color)
-        Me.lbDegColor2.BackColor = CType(Me.cc.GradientColor, System.Drawing.Color)
+        Me.lbDegColor2.BackColor = CType(Me.cc.BackColor2, System.Drawing.Color)
 
         ' -- '
         ' Options de police
@@ -331,7 +331,7 @@ Public Class DlgParam
 
     ''' <summary>
     ''' Mode 1 writes ForeColor. Mode 2 writes according to pintColorSelect: 1 sets BackColor, 2
-    ''' sets BackColor and the first swatch, 3 sets GradientColor and the second swatch.
+    ''' sets BackColor and the first swatch, 3 sets BackColor2 and the second swatch.
     ''' </summary>
     Public Sub majDisplay(ByVal vColor As System.Drawing.Color)
         ' --'
@@ -356,7 +356,7 @@ Public Class DlgParam
                     Me.cc.BackColor = vColor
                 ElseIf (pintColorSelect = 3) Then
                     Me.lbDegColor2.BackColor = vColor
-                    Me.cc.GradientColor = vColor
+                    Me.cc.BackColor2 = vColor
                 End If
             Catch ex As Exception
 
@@ -456,11 +456,11 @@ Public Class DlgParam
         ' Fore colour, font, alignment and text changed in the dialog stay on the control but are
         ' not written to the settings here.
         color1 = CType(Me.cc.BackColor, System.Drawing.Color)
-        gradDeg = CType(Me.cc.GradientColor, System.Drawing.Color)
+        gradDeg = CType(Me.cc.BackColor2, System.Drawing.Color)
 
         'Save data to settings
         pDataSettingsObj.setDataSettings(Me.pstringFormName, CStr(Me.cc.Name), "BackColor", color1)
-        pDataSettingsObj.setDataSettings(Me.pstringFormName, CStr(Me.cc.Name), "GradientColor", gradDeg)
+        pDataSettingsObj.setDataSettings(Me.pstringFormName, CStr(Me.cc.Name), "BackColor2", gradDeg)
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
@@ -472,7 +472,7 @@ Public Class DlgParam
         ' CancelButton. Closing from the title bar leaves the live changes in place.
         Me.cc.ForeColor = Me.pcolorFORE
         Me.cc.BackColor = Me.pcolorBACK
-        Me.cc.GradientColor = Me.pcolorGradDeg
+        Me.cc.BackColor2 = Me.pcolorGradDeg
         Me.cc.ImageFile = Me.pstringImgFileP
         Me.cc.Font = Me.pfontGen
         If pflagResetCharac Then
@@ -690,7 +690,7 @@ Public Class DlgParam
     End Sub
 
     Private Sub lbDegColor2_Click(ByVal _sender As System.Object, ByVal e As System.EventArgs) Handles lbDegColor2.Click
-        ' Selection 3 sends later colour changes to GradientColor.
+        ' Selection 3 sends later colour changes to BackColor2.
         Me.pintColorSelect = 3
         Me.lbDegColor2.BackColor = Me.lbCaptColor.BackColor
         Me.majDisplay(Me.lbDegColor2.BackColor)
@@ -705,7 +705,7 @@ Public Class DlgParam
             Me.lbDegColor1.BackColor = System.Drawing.Color.Transparent
             Me.lbDegColor2.BackColor = System.Drawing.Color.Transparent
             Me.cc.BackColor = System.Drawing.Color.Transparent
-            Me.cc.GradientColor = System.Drawing.Color.Transparent
+            Me.cc.BackColor2 = System.Drawing.Color.Transparent
         End If
     End Sub
 #End Region
