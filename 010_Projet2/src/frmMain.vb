@@ -254,8 +254,9 @@ Public Class frmMain
         ' This requires an MDI parent with a control of this name that is a ToolStrip.
         targetToolStrip3 = CType(Me.MdiParent.Controls(My.Settings.defaultFormPrincipal_MenuStrip4), Global.System.Windows.Forms.ToolStrip)
 
-        ' Any earlier merge is undone first, so repeated calls do not append the label twice.
-        ToolStripManager.RevertMerge(targetToolStrip3)
+        ' Any earlier merge is undone first, so repeated calls do not append the label twice. The
+        ' target holds items only from a merge; Mono's RevertMerge throws when there was none.
+        If targetToolStrip3.Items.Count > 0 Then ToolStripManager.RevertMerge(targetToolStrip3)
         ToolStripManager.Merge(ToolStrip3, targetToolStrip3)
         ' The source strip is hidden because its items are shown in the parent's strip.
         ToolStrip3.Visible = False

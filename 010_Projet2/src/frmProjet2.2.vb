@@ -244,6 +244,9 @@ Partial Public Class frmProjet2
 	Private Sub frmProjet2_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 		Dim oDialogQuestion As DlgQuestion
 
+		' Mono still raises Shown when Load has closed the window (licence or login refused).
+		If Me.IsDisposed Then Exit Sub
+
 		''# toolstrip layout
 		Me.TSMain1.Visible = True
 		Me.TSMain2.Visible = True

@@ -1,0 +1,248 @@
+Imports System.Data.SQLite
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Projet2
+Imports Projet2Library
+Imports Xunit
+
+' The start (licence, login), the database choice and the main window's menus of 010, as the
+' program runs them. The licence stand-in always refuses: past the licence window the tests start
+' behind it, from the code that runs once the licence and the login are accepted.
+<Collection("Program state")>
+Public Class StartTests
+    Implements IDisposable
+
+    Private ReadOnly dbFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2start-" & Guid.NewGuid().ToString("N") & ".sqlite")
+    Private ReadOnly timers As New List(Of Timer)
+
+    Public Sub New()
+        MData.oDataSettings = New DataSettings(Projet2.My.MySettings.Default)
+        MData.oCtrPrf = New MGen.CtrPrf(-1)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each tm As Timer In timers
+            tm.Dispose()
+        Next
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.InvokeRequired AndAlso (TypeOf f Is frmProjet2 Or TypeOf f Is SplashScreen1 Or TypeOf f Is frmLogin Or TypeOf f Is DlgBdChoice) Then f.Dispose()
+        Next
+        Projet2.My.MySettings.Default.Reset()
+        SQLiteConnection.ClearAllPools()
+        If IO.File.Exists(dbFile) Then IO.File.Delete(dbFile)
+    End Sub
+
+    ' Runs act once on each form of type T that shows while the test waits, modal dialogs included.
+    Private Sub OnOpen(Of T As Form)(ByVal act As Action(Of T))
+        Dim seen As New HashSet(Of Form)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                    If TypeOf f Is T AndAlso Not f.InvokeRequired AndAlso f.Visible AndAlso seen.Add(f) Then act(CType(f, T))
+                                Next
+                            End Sub
+        tm.Start()
+        timers.Add(tm)
+    End Sub
+
+    Private Shared Sub WaitUntil(ByVal done As Func(Of Boolean))
+        Dim limit As Date = Now.AddSeconds(30)
+        Do Until done() OrElse Now > limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Assert.True(done())
+    End Sub
+
+    Private Shared Function Run(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
+    End Function
+
+    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
+    End Function
+
+    ' The main window as Load leaves it once the licence and the login are accepted: its toolbars
+    ' built, then shown, which opens the home screen.
+    Private Function MainWindow() As frmProjet2
+        Dim frm As New frmProjet2()
+        Dim load As MethodInfo = GetType(frmProjet2).GetMethod("frmProjet2_Load", BindingFlags.Instance Or BindingFlags.NonPublic)
+        GetType(Form).GetEvent("Load").RemoveEventHandler(frm, [Delegate].CreateDelegate(GetType(EventHandler), frm, load))
+        frm.IsMdiContainer = True
+        Run(frm, "IniTSMain1") : Run(frm, "IniTSMain2") : Run(frm, "IniTSMain3")
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    Private Function Item(ByVal frm As frmProjet2, ByVal name As String) As ToolStripMenuItem
+        Return CType(GetType(frmProjet2).GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), ToolStripMenuItem)
+    End Function
+
+    <Fact>
+    Public Sub RefusedLicenceShowsTheLicenceWindowThenEndsTheProgram()
+        Dim licenceShown As Integer = 0
+        OnOpen(Of frmLic)(Sub(dlg)
+                              licenceShown += 1
+                              dlg.tbPwd.Text = "ABCD-1234"
+                              dlg.btnOK.PerformClick()
+                              dlg.btnCancel.PerformClick()
+                          End Sub)
+        Dim frm As New frmProjet2()
+        frm.Show()
+        WaitUntil(Function() frm.IsDisposed)
+        Assert.Equal(1, licenceShown)
+        ' The key typed was refused, and none was kept.
+        Dim validator As LicenseValidator = CType(Field(frm, "lvmd3d"), LicenseValidator)
+        Assert.False(validator.ValidateLicenseAtStartup("", False, ""))
+        Assert.True(String.IsNullOrEmpty(validator.ActivationKey))
+    End Sub
+
+    <Fact>
+    Public Sub TheConnectionStringOfADatabaseFileIsSQLites()
+        DatabaseTests.NewDatabase(dbFile)
+        Assert.Equal("Data Source=" & dbFile & ";Version=3", MSql.majConnectionString(dbFile, Nothing))
+        Assert.Equal("Data Source=" & dbFile & ";Version=3", MSql.majConnectionString(dbFile, " "))
+        Assert.Equal("Data Source=" & dbFile & ";Version=3;Password=k", MSql.majConnectionString(dbFile, "k"))
+        Using cn As New SQLiteConnection(MSql.majConnectionString(dbFile, ""))
+            cn.Open()
+            Assert.Equal(0L, CLng(New SQLiteCommand("SELECT COUNT(*) FROM TDoc", cn).ExecuteScalar()))
+        End Using
+    End Sub
+
+    ' The login's SQL in DataLogin is hidden: the chosen base opens, the login finds no user (-1)
+    ' and refuses every password; the third refusal closes the login.
+    <Fact>
+    Public Sub LoginOnADatabaseFileReachesDataLoginWhichRefusesIt()
+        DatabaseTests.NewDatabase(dbFile)
+        Projet2.My.MySettings.Default.App_DataBase_Name = dbFile
+        Projet2.My.MySettings.Default.frmLogin_User_Login = ""
+        Dim refusals As Integer = 0
+        OnOpen(Of DlgQuestion)(Sub(dlg)
+                                   refusals += 1
+                                   dlg.btnOk.PerformClick()
+                               End Sub)
+        Dim login As New frmLogin(False, False, New LicenseValidator())
+        login.Show()
+        Application.DoEvents()
+        Assert.Equal(MSql.majConnectionString(dbFile, ""), Projet2.My.MySettings.Default.App_DataBase_Connection)
+        Assert.Equal("", login.txtLogin.Text)
+        For i As Integer = 1 To 3
+            login.txtLogin.Text = "admin"
+            login.txtPwd.Text = "secret"
+            login.btnOK.PerformClick()
+        Next
+        WaitUntil(Function() login.IsDisposed)
+        Assert.Equal(3, refusals)
+        Assert.False(login.pwdValide)
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseChoiceKeepsOnlyExistingFilesInTheList()
+        DatabaseTests.NewDatabase(dbFile)
+        Dim missing As String = dbFile & ".gone"
+        Projet2.My.MySettings.Default.App_DataBase_List = New Specialized.StringCollection From {dbFile, missing}
+        Dim warnings As Integer = 0
+        OnOpen(Of DlgQuestion)(Sub(dlg)
+                                   warnings += 1
+                                   dlg.btnOk.PerformClick()
+                               End Sub)
+        Dim dlgChoice As New DlgBdChoice()
+        dlgChoice.Show()
+        dlgChoice.lbChoix.SelectedIndex = 1
+        dlgChoice.OK_Button.PerformClick()
+        Assert.Equal(1, warnings)
+        Assert.NotEqual(DialogResult.OK, dlgChoice.DialogResult)
+        dlgChoice.btnRemove.PerformClick()
+        dlgChoice.lbChoix.SelectedIndex = 0
+        dlgChoice.OK_Button.PerformClick()
+        Assert.Equal(DialogResult.OK, dlgChoice.DialogResult)
+        Assert.Equal(dbFile, dlgChoice.lbChoice.Text)
+        Assert.Equal({dbFile}, Projet2.My.MySettings.Default.App_DataBase_List.Cast(Of String).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub NewDatabaseDialogOffersTheShippedTemplate()
+        Dim dlgNew As New DlgBdNew(True)
+        Dim template As ListViewItem = dlgNew.lv1.Items.Cast(Of ListViewItem).Single()
+        Assert.Equal("myDoc3D", template.Text)
+        Assert.Equal(".sqlite", IO.Path.GetExtension(template.SubItems(1).Text))
+        Assert.False(String.IsNullOrEmpty(template.ToolTipText))
+        dlgNew.Dispose()
+    End Sub
+
+    ' Compaction works on the file; SQLite here has no encryption, so a key is refused and not kept.
+    <Fact>
+    Public Sub DbAdminCompactsButCannotEncrypt()
+        Dim cs As String = DatabaseTests.NewDatabase(dbFile)
+        Dim admin As New DbAdmin(cs)
+        admin.load()
+        Assert.True(admin.checkCryptKey("k1"))
+        Assert.False(admin.setCryptKey(MData.oDataSettings, "k1"))
+        Assert.Empty(admin.getlp(MData.oDataSettings))
+        admin.dispose()
+        Using cn As New SQLiteConnection(cs)
+            cn.Open()
+            Assert.Equal(0L, CLng(New SQLiteCommand("SELECT COUNT(*) FROM TDoc", cn).ExecuteScalar()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZoomItemsStoreTheZoomAndKeepTheWindowOpen()
+        Dim frm As frmProjet2 = MainWindow()
+        Item(frm, "ToolStripMenuItem3").PerformClick()
+        Assert.Equal(125, MData.zoomScreen)
+        Assert.Equal(125, Projet2.My.MySettings.Default.App_Screen_Zoom)
+        Item(frm, "ToolStripMenuItem2").PerformClick()
+        Assert.Equal(100, Projet2.My.MySettings.Default.App_Screen_Zoom)
+        Assert.False(frm.IsDisposed)
+        Assert.True(CType(Field(frm, "fMain"), Form).Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ScreenPositionsAndAppearanceGoBackToTheirDefaults()
+        Dim frm As frmProjet2 = MainWindow()
+        Projet2.My.MySettings.Default.App_Screen_Location = New Drawing.Point(50, 60)
+        Projet2.My.MySettings.Default.DlgDoc_Screen_Size = New Drawing.Size(10, 20)
+        Item(frm, "PositionsDesÉcransToolStripMenuItem").PerformClick()
+        Assert.Equal(New Drawing.Point(0, 0), Projet2.My.MySettings.Default.App_Screen_Location)
+        Assert.Equal(New Drawing.Size(800, 540), Projet2.My.MySettings.Default.DlgDoc_Screen_Size)
+
+        Dim prop As System.Configuration.SettingsProperty = MGen.ofrmSettings.Properties.Cast(Of System.Configuration.SettingsProperty).First(Function(p) p.PropertyType Is GetType(Drawing.Color) AndAlso p.DefaultValue IsNot Nothing)
+        Dim initial As Object = System.ComponentModel.TypeDescriptor.GetConverter(GetType(Drawing.Color)).ConvertFromInvariantString(CStr(prop.DefaultValue))
+        MGen.ofrmSettings(prop.Name) = Drawing.Color.FromArgb(1, 2, 3)
+        MData.updateSettingsfDoc = False
+        Item(frm, "CouleursEtImageToolStripMenuItem").PerformClick()
+        Assert.Equal(initial, MGen.ofrmSettings(prop.Name))
+        Assert.True(MData.updateSettingsfDoc)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentScreenTypeIsStoredAndTicked()
+        Dim frm As frmProjet2 = MainWindow()
+        Item(frm, "TabletteToolStripMenuItem").PerformClick()
+        Assert.Equal("1", Projet2.My.MySettings.Default.App_Screen_Type)
+        Assert.True(Item(frm, "TabletteToolStripMenuItem").Checked)
+        Item(frm, "StandardToolStripMenuItem").PerformClick()
+        Assert.Equal("0", Projet2.My.MySettings.Default.App_Screen_Type)
+        Assert.False(Item(frm, "TabletteToolStripMenuItem").Checked)
+    End Sub
+
+    <Fact>
+    Public Sub ChangerDeBaseOpensTheLoginWithTheDatabaseChoiceAndQuitterCloses()
+        DatabaseTests.NewDatabase(dbFile)
+        Projet2.My.MySettings.Default.App_DataBase_Name = dbFile
+        Projet2.My.MySettings.Default.frmLogin_User_Login = ""
+        Dim frm As frmProjet2 = MainWindow()
+        Dim bdChoice As Boolean = False
+        OnOpen(Of frmLogin)(Sub(dlg)
+                                bdChoice = CBool(Field(dlg, "m_BdChoice")) And Not CBool(Field(dlg, "m_NewLogin"))
+                                dlg.btnCancel.PerformClick()
+                            End Sub)
+        Item(frm, "ChangerDeBaseToolStripMenuItem").PerformClick()
+        Assert.True(bdChoice)
+        Assert.False(frm.IsDisposed)
+        Item(frm, "QuitterToolStripMenuItem").PerformClick()
+        WaitUntil(Function() frm.IsDisposed)
+    End Sub
+End Class
