@@ -461,11 +461,12 @@ Module MData
 #End Region
 #Region "Named stand-ins"
     ' Parts of setting names, table names and TDbGen date names the first commit lost: prfName is
-    ' the part of App_Screen_Zoom and App_Screen_Location; the names read as change dates are
+    ' the part of App_Screen_Zoom and App_Screen_Location, DataBaseNameKey of App_DataBase_Name
+    ' (the database MSql.saveDb copies); the names read as change dates are
     ' TDbGen's date columns, GSTR_CurrentUser2 and GSTR_Machine_User DataDocClass1/2's tables; the
     ' others keep their own names.
     Public Const prfName As String = "Screen"
-    Public Const DataBaseNameKey As String = "DataBaseNameKey"
+    Public Const DataBaseNameKey As String = "Name"
     Public Const rootDataBasePwd As String = "rootDataBasePwd"
     Public Const AppVersionKey As String = "AppVersionKey"
     Public Const DbgenVersionKey As String = "DbgenVersionKey"
