@@ -47,5 +47,10 @@ Partial Public Class QuestionDialog
         frmLANNEVEL.SetDialogResult(Me, DialogResult.Cancel, 75, 68)
         Me.Close()
     End Sub
+
+    ' Proxy (key1 Xor key2 = 117 before the import, 118 after it): the window is repainted.
+    Friend Shared Sub RefreshControl(ByVal frm As System.Windows.Forms.Form, ByVal key1 As Integer, ByVal key2 As Integer)
+        frm.Refresh()
+    End Sub
 End Class
 End Namespace

@@ -43,7 +43,8 @@ Public Class frmLANNEVEL
         Dim fR As StreamReader
         If tParam.Length > 1 Then
             pathRunWindows = tParam(1)
-            ControlHelpers.CurrentSettings.setDataSettings("ParamApp", "CatalogueName", "", tParam(1))
+            ' The connection string of the database, under the name the import modules read it.
+            ControlHelpers.CurrentSettings.setDataSettings("App", "DataBase", "Connection", tParam(1))
             myHelp = tParam(2)
             myHelpSection = tParam(3)
             ficDATA = tParam(4)
@@ -208,25 +209,25 @@ Public Class frmLANNEVEL
             Me.Text = ControlHelpers.ResourceData.GetDataRsx("titleFiles")
             Me.CancelButton.Text = ControlHelpers.ResourceData.GetDataRsx("lblCancel") & " " & ControlHelpers.ResourceData.GetDataRsx("lblFiles")
             Me.CancelButton.Visible = True
-            FormHelpers.ImportFiles(Me, Me.SourceProgressBar, Me.SourceLabel, Iln, nbLn, tFicRef)
+            modDD.sourceDD(Me, Me.SourceProgressBar, Me.SourceLabel, Iln, nbLn, tFicRef)
         ElseIf modeImport = 2 Then
             Me.Text = ControlHelpers.ResourceData.GetDataRsx("titleMails")
             Me.CancelButton.Text = ControlHelpers.ResourceData.GetDataRsx("lblCancel") & " " & ControlHelpers.ResourceData.GetDataRsx("lblMails")
             Me.CancelButton.Visible = True
-            ImportHelpers.ImportMails(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, False)
+            ModOutlook.sourceOutlook(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, False)
         ElseIf modeImport = 3 Then
             Me.Text = ControlHelpers.ResourceData.GetDataRsx("titleMails")
             Me.CancelButton.Text = ControlHelpers.ResourceData.GetDataRsx("lblCancel") & " " & ControlHelpers.ResourceData.GetDataRsx("lblMails")
             Me.CancelButton.Visible = True
-            CallHelpers.ImportMails(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, False)
+            modThunderbird.sourceThunderbird(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, False)
         ElseIf modeImport = 4 Then
             Me.Text = ControlHelpers.ResourceData.GetDataRsx("titleMails")
             Me.CancelButton.Text = ControlHelpers.ResourceData.GetDataRsx("lblCancel") & " " & ControlHelpers.ResourceData.GetDataRsx("lblMails")
             Me.CancelButton.Visible = True
             If mailClient = "mailDefault" Then
-                ImportHelpers.ImportMails(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, True)
+                ModOutlook.sourceOutlook(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, True)
             Else
-                CallHelpers.ImportMails(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, True)
+                modThunderbird.sourceThunderbird(Me, Me.SourceProgressBar, Me.SourceLabel, Me.PjLabel, Iln, nbLn, tFicRef, True)
             End If
         End If
         'Ecriture du fichier de retour
@@ -234,7 +235,8 @@ Public Class frmLANNEVEL
         For n = 0 To ControlHelpers.PendingFiles.Count - 1
             tLigne(n) = CStr(ControlHelpers.PendingFiles(n))
         Next
-        tCont = String.Join(";", tLigne)
+        ' 010 splits the ids on commas (frmProjet2.majAftertDragDrop).
+        tCont = String.Join(",", tLigne)
         fW = New StreamWriter(ControlHelpers.CurrentSettings.getSettingsVal("ParamApp", "InitFichier", "").ToString() & "\" & ControlHelpers.CurrentSettings.getSettingsVal("ParamApp", "InitLigneMin", "").ToString())
         fW.Write(tCont)
         fW.Close()
@@ -255,6 +257,16 @@ Public Class frmLANNEVEL
                 Help.ShowHelp(Me, myHelp, "html/" & myHelpSection & ".htm")
             End If
         End If
+    End Sub
+
+    ' The texts of this window (Dialogs.frmLANNEVEL in this program's resources).
+    Private Sub loadRsx()
+        ControlHelpers.ResourceData = New DataRsx("", Me.Name, GetType(frmLANNEVEL).Assembly, New Globalization.CultureInfo(My.Application.UICulture.Name))
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 15).
+    Friend Shared Sub SetDialogResult(ByVal frm As Form, ByVal result As DialogResult, ByVal key1 As Integer, ByVal key2 As Integer)
+        frm.DialogResult = result
     End Sub
 End Class
 End Namespace
