@@ -15,9 +15,10 @@ Public Class DataSettings
    Dim settings As Object
 
    ' Form and control parts of the settings that hold the database, version, backup and login
-   ' values (010's MSql reads them through its DataSettings object).
-   Public Const DbgenTdsqlId As String = "DbgenTdsql"
-   Public Const DbgenSettingId As String = "Dbgen"
+   ' values (010's MSql reads them through its DataSettings object). The first two name 010's
+   ' App_DataBase_* settings, where the login keeps the chosen database.
+   Public Const DbgenTdsqlId As String = "App"
+   Public Const DbgenSettingId As String = "DataBase"
    Public Const AppVersionSettingId As String = "AppVersion"
    Public Const DerniereSauvegardeSettingId As String = "DerniereSauvegarde"
    Public Const LoginQlmDbId As String = "LoginQlmDb"

@@ -1242,9 +1242,9 @@ Public Class DocFile
         Dim idtDocFile As Integer
         oFile = New DataDocFile(Db)
         If oFile.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(oFile.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(oFile.dt.Rows(indDoc).Item("fileType"))
-            idtDocFile = CInt(oFile.dt.Rows(indDoc).Item("id"))
+            docFilename = CStr(oFile.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(oFile.dt.Rows(indDoc).Item("idFileType"))
+            idtDocFile = CInt(oFile.dt.Rows(indDoc).Item("idTDocFile"))
 
             bFile = oFile.getImage(idtDocFile)
             If IsNothing(bFile) Then
@@ -1308,8 +1308,8 @@ Public Class DocFile
         oFile = New DataDocFile(Db)
         If initInfo Then
             If oFile.getDocFile(idTDocFile) Then
-                docFilename = CStr(oFile.dt.Rows(0).Item("name"))
-                fileTypeNum = CInt(oFile.dt.Rows(0).Item("fileType"))
+                docFilename = CStr(oFile.dt.Rows(0).Item("NameFile"))
+                fileTypeNum = CInt(oFile.dt.Rows(0).Item("idFileType"))
             End If
         End If
 
@@ -1363,9 +1363,9 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(docFile.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("fileType"))
-            bOrigZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("id"))
+            docFilename = CStr(docFile.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("idFileType"))
+            bOrigZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("idTDocFile"))
             convertZipBytesToUnZipBytes(bOrigZip, bOrig)
             bOrigZip = Nothing
             docFile.dispose()
@@ -1386,9 +1386,9 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFile(idTDocFile) Then
-            docFilename = CStr(docFile.dt.Rows(0).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(0).Item("fileType"))
-            bOrigZip = docFile.getImage(docFile.dt.Rows(0).Item("id"))
+            docFilename = CStr(docFile.dt.Rows(0).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(0).Item("idFileType"))
+            bOrigZip = docFile.getImage(docFile.dt.Rows(0).Item("idTDocFile"))
             convertZipBytesToUnZipBytes(bOrigZip, bOrig)
             bOrigZip = Nothing
             docFile.dispose()
@@ -1412,8 +1412,8 @@ Public Class DocFile
         oFile = New DataDocFile(Db)
 
         If oFile.getDocFileOfDoc(idTDoc) Then
-            If oFile.dt.Rows(0).Item("fileType") = 2 Then
-                bFile = oFile.getImage(oFile.dt.Rows(0).Item("id"))
+            If oFile.dt.Rows(0).Item("idFileType") = 2 Then
+                bFile = oFile.getImage(oFile.dt.Rows(0).Item("idTDocFile"))
                 convertZipBytesToUnZipBytes(bFile, bPdf)
                 bFile = Nothing
                 oFile.dispose()
@@ -1436,8 +1436,8 @@ Public Class DocFile
         Dim found As Boolean
         FileNeed = New DataDocFile(Db)
         If FileNeed.getDocFile(idTDocFile) Then
-            docFilename = CStr(FileNeed.dt.Rows(0).Item("name"))
-            fileTypeNum = CInt(FileNeed.dt.Rows(0).Item("fileType"))
+            docFilename = CStr(FileNeed.dt.Rows(0).Item("NameFile"))
+            fileTypeNum = CInt(FileNeed.dt.Rows(0).Item("idFileType"))
             found = True
         Else
             found = False
@@ -1454,8 +1454,8 @@ Public Class DocFile
         FileNeed = New DataDocFile(Db)
 
         If FileNeed.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(FileNeed.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(FileNeed.dt.Rows(indDoc).Item("fileType"))
+            docFilename = CStr(FileNeed.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(FileNeed.dt.Rows(indDoc).Item("idFileType"))
             found = True
         Else
             found = False
@@ -1481,10 +1481,10 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(docFile.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("fileType"))
+            docFilename = CStr(docFile.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("idFileType"))
 
-            bFileZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("id"))
+            bFileZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("idTDocFile"))
 
             If IsNothing(filename) Then
                 filename = dirFile & "\" & docFilename
@@ -1533,10 +1533,10 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFile(idTDocFile) Then
-            docFilename = CStr(docFile.dt.Rows(0).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(0).Item("fileType"))
+            docFilename = CStr(docFile.dt.Rows(0).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(0).Item("idFileType"))
 
-            bFileZip = docFile.getImage(docFile.dt.Rows(0).Item("id"))
+            bFileZip = docFile.getImage(docFile.dt.Rows(0).Item("idTDocFile"))
 
             If IsNothing(filename) Then
                 filename = dirFile & "\" & docFilename
@@ -1643,8 +1643,8 @@ Public Class DocFile
         Dim odataDocFile As New DataDocFile(Db)
         renameFileName = False
         If odataDocFile.getDocFileOfDoc(idtDoc) Then
-            If odataDocFile.dt.Rows(0).Item("docFileNiv") = 0 And odataDocFile.dt.Rows(0).Item("fileType") <> 13 And odataDocFile.dt.Rows(0).Item("fileType") <> 31 And odataDocFile.dt.Rows(0).Item("fileType") <> 32 Then
-                odataDocFile.dt.Rows(0).Item("name") = newFilename
+            If odataDocFile.dt.Rows(0).Item("docFileNiv") = 0 And odataDocFile.dt.Rows(0).Item("idFileType") <> 13 And odataDocFile.dt.Rows(0).Item("idFileType") <> 31 And odataDocFile.dt.Rows(0).Item("idFileType") <> 32 Then
+                odataDocFile.dt.Rows(0).Item("NameFile") = newFilename
                 odataDoc.dt.Rows(irowDataDoc).Item("name") = newFilename
                 odataDocFile.UpdateChange()
                 odataDoc.UpdateChange(False)

@@ -267,4 +267,22 @@ Public Class DataLayerTests
         list.alMc.AddRange({"alpha", "beta", "gamma"})
         Assert.Equal("gamma", list.getMcCustomString(2, 0, 0, Nothing, Nothing))
     End Sub
+
+    <Fact>
+    Public Sub AStoredFileIsReadBackWithItsNameAndType()
+        Dim dbCs As String = DatabaseTests.NewDatabase(dbFile)
+        Dim key As String = Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("key-for-tests"))
+        Dim f As New DocFile(dbCs, "", "", key, IO.Path.GetTempPath(), "12345678", "fr-FR", "")
+        Dim original As Byte() = System.Text.Encoding.ASCII.GetBytes("contenu du fichier")
+        Dim zipped As Byte() = Nothing
+        Assert.True(f.convertUnZipBytesToZipBytes(original, zipped))
+        Dim files As New DataDocFile(dbCs)
+        Dim id As Integer = files.insertDocFile(3, "lettre.txt", Now, Now, 1, 0, zipped, Nothing)
+        files.dispose()
+
+        Assert.Equal(original, f.getOriginBytes(id))
+        Assert.Equal("lettre.txt", f.fileName)
+        Assert.Equal("1", f.fileType)
+        Assert.True(f.getFile(3, 0))
+    End Sub
 End Class
