@@ -67,4 +67,52 @@ Public Class dlgImportOption
         Return a & b
     End Function
 
+    ''' <summary>
+    ''' Moves a level of the classification one step down (DlgListeMove): an entity type becomes an
+    ''' entity of newChoice's type (oldNiv 1, newNiv 2), or an entity becomes a contact of
+    ''' newChoice's entity (oldNiv 2, newNiv 3); it keeps its label, and the documents filed under
+    ''' it follow. dt gets one row for what the move made (EntityTypeID, EntityDocID, ContactDocID,
+    ''' -1 for an absent level). Returns 1 when done, -1 for any other pair of levels, -2 when the
+    ''' database refuses it. The database is the one App_DataBase_Connection names.
+    ''' </summary>
+    Public Shared Function changeAddDocChoice(ByVal oDataDoc As Projet2Library.DataDoc, ByVal oldNiv As Integer, ByVal newNiv As Integer, ByVal oldChoice As Projet2Library.DocChoice, ByVal newChoice As Projet2Library.DocChoice, ByRef dt As DataTable) As Integer
+        Dim ids() As Integer
+        dt = New DataTable()
+        dt.Columns.Add("EntityTypeID", GetType(Integer))
+        dt.Columns.Add("EntityDocID", GetType(Integer))
+        dt.Columns.Add("ContactDocID", GetType(Integer))
+        If Not ((oldNiv = 1 And newNiv = 2) Or (oldNiv = 2 And newNiv = 3)) Then Return -1
+        Try
+            Using cn As New System.Data.SQLite.SQLiteConnection(CStr(MData.oDataSettings.getSettingsVal(MDataCst.grpCnxString, MDataCst.varMainDB, MDataCst.dbSearchDb)))
+                cn.Open()
+                If newNiv = 2 Then
+                    ids = {newChoice.idTentityDocType, sqlId(cn, "INSERT INTO entite (idTypeEntite, libelle) VALUES (@p0, @p1)", newChoice.idTentityDocType, oldChoice.txtTentityDocType), -1}
+                    For Each table As String In {"TDoc", "TDocFile"}
+                        sqlId(cn, "UPDATE " & table & " SET idTEntityDocType = @p0, idTEntityDoc = @p1 WHERE idTEntityDocType = @p2", ids(0), ids(1), oldChoice.idTentityDocType)
+                    Next
+                Else
+                    ids = {newChoice.idTentityDocType, newChoice.idTentityDoc, sqlId(cn, "INSERT INTO ContactDoc (IdTEntityDoc, libelle) VALUES (@p0, @p1)", newChoice.idTentityDoc, oldChoice.txtTentityDoc)}
+                    For Each table As String In {"TDoc", "TDocFile"}
+                        sqlId(cn, "UPDATE " & table & " SET idTEntityDocType = @p0, idTEntityDoc = @p1, idTContactDoc = @p2 WHERE idTEntityDoc = @p3", ids(0), ids(1), ids(2), oldChoice.idTentityDoc)
+                    Next
+                End If
+            End Using
+        Catch ex As System.Data.SQLite.SQLiteException
+            Return -2
+        End Try
+        dt.Rows.Add(ids(0), ids(1), ids(2))
+        Return 1
+    End Function
+
+    ' Runs one statement with its values as parameters @p0, @p1 ...; gives the id of the row it added.
+    Private Shared Function sqlId(ByVal cn As System.Data.SQLite.SQLiteConnection, ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+        Using cmd As New System.Data.SQLite.SQLiteCommand(sql, cn)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            cmd.ExecuteNonQuery()
+        End Using
+        Return CInt(cn.LastInsertRowId)
+    End Function
+
 End Class
