@@ -621,7 +621,7 @@ Public Class DocFile
 
     ''' <summary>
     ''' Moves one staged row into the archive and returns the new file id. idTDocFileTempRow is a
-    ''' row index into oDataDocFileTemp.dt; the stored id is read from that row's "id" column.
+    ''' row index into oDataDocFileTemp.dt; the stored id is read from that row's idTDocFileTemp.
     ''' </summary>
     Public Function saveNewDocFileTemp(ByRef idTDoc As Integer, ByVal oDataDocFileTemp As DataDocFileTemp, ByVal idTDocFileTempRow As Integer, ByVal idTentityDoc As Integer, ByVal idTDocType As Integer, ByVal idTContactDoc As Integer, ByVal idTDocClass1 As Integer, ByVal idTDocClass2 As Integer) As Integer
         Dim docFile() As Byte = Nothing
@@ -644,27 +644,27 @@ Public Class DocFile
         Dim mailRecipient As String
 
         retCode = -1
-        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("id"))
+        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("idTDocFileTemp"))
         docFile = oDataDocFileTemp.getDocFile(FoundRow)
         docFilePdf = oDataDocFileTemp.getDocFilePdf(FoundRow)
         oDataDoc = New DataDoc(Db)
         oDataDocFile = New DataDocFile(Db)
-        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileCreaDate"))
-        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileMajDate"))
-        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("name"))
+        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("creaDate"))
+        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("updateDate"))
+        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileName"))
 
-        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes")) Then
+        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes")) Then
             docNotes = Nothing
         Else
-            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes"))
+            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes"))
         End If
 
         ' A level-0 row creates the document and returns its id through idTDoc. Other levels
         ' attach to the idTDoc the caller passes, so a main row has to be saved before its
-        ' attachments. docRef is read with CStr and must not be DBNull, unlike notes, sender and
-        ' recipient.
+        ' attachments. docRef (the Url column) is read with CStr and must not be DBNull, unlike
+        ' notes, sender and recipient.
         If oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docFileNiv") = 0 Then
-            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docRef"))
+            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Url"))
 
             If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("sender")) Then
                 mailSender = Nothing
@@ -966,22 +966,22 @@ Public Class DocFile
         Dim mailRecipient As String
 
         retCode = -1
-        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("id"))
+        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("idTDocFileTemp"))
         docFile = oDataDocFileTemp.getDocFile(FoundRow)
         docFilePdf = oDataDocFileTemp.getDocFilePdf(FoundRow)
         oDataDocFile = New DataDocFile(Db)
-        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileCreaDate"))
-        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileMajDate"))
-        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("name"))
+        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("creaDate"))
+        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("updateDate"))
+        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileName"))
 
-        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes")) Then
+        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes")) Then
             docNotes = Nothing
         Else
-            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes"))
+            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes"))
         End If
 
         If oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docFileNiv") = 0 Then
-            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docRef"))
+            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Url"))
 
             If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("sender")) Then
                 mailSender = Nothing
@@ -1110,8 +1110,8 @@ Public Class DocFile
 
         bFirstPageImg = Nothing
         fileImgDoc = New ImgDoc(Me.GdLn1, Me.GdLn2)
-        fileImgDoc.rotateImg(CType(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("firstPageImg"), Byte()), angle, ww, hh, bFirstPageImg)
-        oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("firstPageImg") = bFirstPageImg
+        fileImgDoc.rotateImg(CType(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("bFirstPageImg"), Byte()), angle, ww, hh, bFirstPageImg)
+        oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("bFirstPageImg") = bFirstPageImg
         fileImgDoc.dispose()
         fileImgDoc = Nothing
         bFirstPageImg = Nothing
@@ -1139,7 +1139,7 @@ Public Class DocFile
         bFilePdf = Nothing
         bFirstPageImg = Nothing
         okprocess = True
-        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("id"))
+        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("idTDocFileTemp"))
         getFileType()
         bFileZip = oDataDocFileTemp.getDocFile(foundRow)
         convertZipBytesToUnZipBytes(bFileZip, bFile)
@@ -1191,7 +1191,7 @@ Public Class DocFile
         tempoOcrFirstPage = 20
         tempoConvert = 50
         okprocess = True
-        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("id"))
+        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("idTDocFileTemp"))
         getFileType()
         bFileZip = oDataDocFileTemp.getDocFile(foundRow)
         convertZipBytesToUnZipBytes(bFileZip, bFile)

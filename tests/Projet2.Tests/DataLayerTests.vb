@@ -285,4 +285,24 @@ Public Class DataLayerTests
         Assert.Equal("1", f.fileType)
         Assert.True(f.getFile(3, 0))
     End Sub
+
+    <Fact>
+    Public Sub AStagedAttachmentIsFiledUnderItsDocumentWithItsNameAndContent()
+        DatabaseTests.NewDatabase(dbFile)
+        Exec("INSERT INTO docFileTemp (idTLogin, changeUsed, idTDocFileMain, creaDate, updateDate, fileType, docFileNiv, fileName, Url, Sender, Recipient, Notes, importState, bDocFile) " &
+             "VALUES (1, 0, 0, '2024-01-02 10:00:00', '2024-01-03 10:00:00', 1, 1, 'annexe.txt', '', '', '', 'note', 0, X'010203')")
+        Dim temp As New DataDocFileTemp(cs)
+        Assert.True(temp.getDocFilesMain(1, 0))
+        Dim idTDoc As Integer = 5
+        Dim f As New DocFile(cs, "", "", "fr-FR", "")
+
+        Dim id As Integer = f.saveNewDocFileTemp(idTDoc, temp, 0, -1, -1, -1, -1, -1)
+
+        Assert.True(id > 0)
+        Assert.Equal("annexe.txt", Scalar("SELECT NameFile FROM TDocFile WHERE idTDocFile = " & id))
+        Assert.Equal(5L, CLng(Scalar("SELECT idTDoc FROM TDocFile WHERE idTDocFile = " & id)))
+        Assert.Equal(New Byte() {1, 2, 3}, Scalar("SELECT Content FROM TDocImage WHERE idTDocFile = " & id))
+        Assert.Equal(-1, CInt(temp.dt.Rows(0)("importState")))
+        temp.dispose()
+    End Sub
 End Class
