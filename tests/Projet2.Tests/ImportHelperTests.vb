@@ -62,6 +62,7 @@ Public Class ImportHelperTests
         ' Arguments, list file, texts, choice and the pending table read from the database all
         ' passed: the files' import began and stopped on DataMc's blank SQL.
         Assert.Equal(1, code)
+        Assert.Contains("SQLiteException", errors)
         Assert.Contains("myDoc3DIHD.modDD.sourceDD", errors)
         Assert.Contains("Projet2Library.DataMc.getMcAl", errors)
         Assert.False(IO.File.Exists(IO.Path.Combine(work, "ret.txt")))
