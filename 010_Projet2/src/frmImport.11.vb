@@ -21,64 +21,67 @@ Partial Public Class frmImport
             Dim curent As Process = Nothing
             Dim myProcess As ProcessStartInfo = Nothing
 
-            myProcess = New ProcessStartInfo(Application.StartupPath & "\tools\doc_select.exe")
+            myProcess = New ProcessStartInfo(Path.Combine(Application.StartupPath, "doc_select.exe"))
             myProcess.WindowStyle = ProcessWindowStyle.Normal
 
+            ' Each field is one argument of the helper's command line, quoted, as it reads them by
+            ' position.
+            Dim arg As Func(Of Object, String) = Function(v) " """ & CStr(v) & """"
             builderCommand = New Text.StringBuilder
-            builderCommand.Append("|" & MData.oDataSettings.getSettingsVal("SECTION_1", "KEY_1", "DEFAULT_1") & "P01")
+            builderCommand.Append(arg(MData.oDataSettings.getSettingsVal(MDataCst.grpCnxString, MDataCst.varMainDB, MDataCst.dbSearchDb)))
 
-            If Not IsNothing(MHelp.helpfile) AndAlso MHelp.helpfile > "P02" Then
-                builderCommand.Append("P03" & MHelp.helpfile & "P04")
-                builderCommand.Append("P05")
+            If Not IsNothing(MHelp.helpfile) AndAlso MHelp.helpfile > "" Then
+                builderCommand.Append(arg(MHelp.helpfile))
+                builderCommand.Append(arg(""))
             Else
-                builderCommand.Append("P06")
-                builderCommand.Append("P06")
+                builderCommand.Append(arg(""))
+                builderCommand.Append(arg(""))
             End If
 
-            builderCommand.Append("P07" & MData.oDataSettings.getSettingsVal("SECTION_2", "KEY_2", "DEFAULT_2"))
-            builderCommand.Append("P07" & CStr(MGen.idTLogin))
-            builderCommand.Append("P08" & CStr(m_changeUsed))
-            builderCommand.Append("P03" & MData.oDataSettings.getSettingsVal("SECTION_3", "KEY_3", "DEFAULT_3") & "P09")
-            builderCommand.Append("P10" & MData.oDataSettings.getSettingsVal("SECTION_4", "KEY_4", "DEFAULT_4") & "P11")
-            builderCommand.Append("P12" & MData.oDataSettings.getSettingsVal("SECTION_5", "KEY_5", "DEFAULT_5") & "|")
+            builderCommand.Append(arg(MData.oDataSettings.getSettingsVal("App", "DragDrop", "FileEvtOk")))
+            builderCommand.Append(arg(MGen.idTLogin))
+            builderCommand.Append(arg(m_changeUsed))
+            builderCommand.Append(arg(MData.oDataSettings.getSettingsVal("App", "Doc", "TempDirFile")))
+            builderCommand.Append(arg(MData.oDataSettings.getSettingsVal("App", "DragDrop", "FileList")))
+            builderCommand.Append(arg(MData.oDataSettings.getSettingsVal("App", "DragDrop", "ReturnFile")))
 
             ' Six -1 values stand in for the six document ids, so the tool always gets the same
             ' number of fields.
             If MGen.lastFormNameDrop = "FORM_1" Or MGen.lastFormNameDrop = "FORM_2" Or IsNothing(dragDropDocChoice) Then
-                builderCommand.Append("P08" & CStr(-1))
-                builderCommand.Append("P13" & CStr(-1))
-                builderCommand.Append("P14" & CStr(-1))
-                builderCommand.Append("P07" & CStr(-1))
-                builderCommand.Append("P15" & CStr(-1))
-                builderCommand.Append("P02" & CStr(-1))
+                builderCommand.Append(arg(-1))
+                builderCommand.Append(arg(-1))
+                builderCommand.Append(arg(-1))
+                builderCommand.Append(arg(-1))
+                builderCommand.Append(arg(-1))
+                builderCommand.Append(arg(-1))
             Else
-                builderCommand.Append("P13" & CStr(dragDropDocChoice.idTentityDocType))
-                builderCommand.Append("P15" & CStr(dragDropDocChoice.idTentityDoc))
-                builderCommand.Append("P13" & CStr(dragDropDocChoice.idTContactDoc))
-                builderCommand.Append("P15" & CStr(dragDropDocChoice.idTDocType))
-                builderCommand.Append("P13" & CStr(dragDropDocChoice.idTDocClass1))
-                builderCommand.Append("P15" & CStr(dragDropDocChoice.idTDocClass2))
+                builderCommand.Append(arg(dragDropDocChoice.idTentityDocType))
+                builderCommand.Append(arg(dragDropDocChoice.idTentityDoc))
+                builderCommand.Append(arg(dragDropDocChoice.idTContactDoc))
+                builderCommand.Append(arg(dragDropDocChoice.idTDocType))
+                builderCommand.Append(arg(dragDropDocChoice.idTDocClass1))
+                builderCommand.Append(arg(dragDropDocChoice.idTDocClass2))
             End If
 
-            builderCommand.Append("P13" & CStr(typeImport))
-            builderCommand.Append("P16" & formatImport & "P04")
+            builderCommand.Append(arg(typeImport))
+            builderCommand.Append(arg(formatImport))
             ' The file count is sent even when it is zero; in that case no folder and no list file
             ' follow.
-            builderCommand.Append("P02" & CStr(listFileName.Length))
+            builderCommand.Append(arg(listFileName.Length))
 
             ' Only the folder of the first file is passed, and the list file holds bare names, so
             ' all dropped files must share that folder. For C:\a\x.pdf and C:\a\y.pdf this sends
-            ' "|C:\a|" and writes "x.pdf" and "y.pdf" on two lines.
+            ' "C:\a" and writes "x.pdf" and "y.pdf" on two lines.
             If listFileName.Length > 0 Then
 
                 Dim pathFile As String
                 pathFile = Path.GetDirectoryName(listFileName(0))
 
-                builderCommand.Append("|" & pathFile & "|")
+                builderCommand.Append(arg(pathFile))
 
                 Dim fileTemp As String
 
-                fileTemp = CStr(MData.oDataSettings.getSettingsVal("SECTION_3", "KEY_3", "DEFAULT_3") & "P17" & MData.oDataSettings.getSettingsVal("SECTION_2", "KEY_6", "DEFAULT_6"))
+                fileTemp = CStr(MData.oDataSettings.getSettingsVal("App", "Doc", "TempDirFile") & "\" & MData.oDataSettings.getSettingsVal("App", "DragDrop", "FileList"))
 
                 'ecrit le fichier des noms de fichier
                 'pour l'import automatique
