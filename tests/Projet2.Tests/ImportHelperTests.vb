@@ -108,7 +108,7 @@ Public Class ImportHelperTests
             myDoc3DIHD.modDD.sourceDD(frm, bar, lbl, imported, waiting, {IO.Path.Combine(files, "a.txt"), IO.Path.Combine(files, "b.txt")})
         End Using
         tm.Dispose()
-        settings.Reset()
+        settings.Reload()
 
         Assert.Contains("2", message)
         Assert.Equal(-1, imported)
