@@ -120,7 +120,7 @@ Partial Public Class CGridComb
         Dim nCol As Integer = Math.Max(1, m_nbComb - m_firstIndTComb)
         Dim p As Point()
         For k As Integer = 0 To nCol - 1
-            drawFaceColor(g, bandPoints(1, k, nCol, False), m_BackColor, m_gridWidth, m_gridColor)
+            drawFace(g, bandPoints(1, k, nCol, False), m_BackColor, m_gridWidth, m_gridColor)
         Next
         For k As Integer = 1 To nbDoc - 1
             p = bandPoints(1, k, nbDoc)

@@ -203,6 +203,25 @@ Partial Public Class CVol
         Return New Point(CInt(a.X + (b.X - a.X) * t), CInt(a.Y + (b.Y - a.Y) * t))
     End Function
 
+    ''' <summary>
+    ''' Fills and outlines a face as drawFaceColor does, unless it is seen edge-on (an area under one
+    ''' pixel): an inset pen on a flat polygon never returns in libgdiplus.
+    ''' </summary>
+    Public Sub drawFace(ByVal g As Graphics, ByVal pts As Point(), ByVal backColor As Color, ByVal penWidth As Single, ByVal penColor As Color)
+        If isFlat(pts) Then Return
+        drawFaceColor(g, pts, backColor, penWidth, penColor)
+    End Sub
+
+    ''' <summary>Whether a polygon covers less than one pixel (shoelace area).</summary>
+    Public Shared Function isFlat(ByVal pts As Point()) As Boolean
+        Dim a As Long = 0
+        For k As Integer = 0 To pts.Length - 1
+            Dim n As Point = pts((k + 1) Mod pts.Length)
+            a += CLng(pts(k).X) * n.Y - CLng(n.X) * pts(k).Y
+        Next
+        Return Math.Abs(a) < 2
+    End Function
+
     ''' <summary>Whether the point (x, y) lies inside the polygon.</summary>
     Public Shared Function isInPolygon(ByVal pts As Point(), ByVal x As Integer, ByVal y As Integer) As Boolean
         Using path As New System.Drawing.Drawing2D.GraphicsPath()

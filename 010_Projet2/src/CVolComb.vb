@@ -171,14 +171,14 @@ Partial Public Class CVolComb
     Public Sub draw(ByVal g As Graphics, ByVal DisplayCode As Integer, ByVal zPosHeaderMin As Integer, ByVal zPosHeaderMax As Integer)
         Dim n As Integer = If(m_tnbMc Is Nothing, 0, m_tnbMc.Length)
         Dim back As Color = If(selected = 0, m_docBackColor, m_selectBackColor)
-        drawFaceColor(g, facePoints(3), back, m_gridDocWidth, m_gridDocColor)
+        drawFace(g, facePoints(3), back, m_gridDocWidth, m_gridDocColor)
         If m_docImg IsNot Nothing Then
-            drawFaceImage(g, facePoints(3), m_docImg)
+            If Not isFlat(facePoints(3)) Then drawFaceImage(g, facePoints(3), m_docImg)
         End If
-        drawFaceColor(g, facePoints(4), back, m_gridDocWidth, m_gridDocColor)
-        drawFaceColor(g, bandPoints(0, 0, n + 1), back, m_gridWidth, m_gridColor)
+        drawFace(g, facePoints(4), back, m_gridDocWidth, m_gridDocColor)
+        drawFace(g, bandPoints(0, 0, n + 1), back, m_gridWidth, m_gridColor)
         For i As Integer = 0 To n - 1
-            drawFaceColor(g, bandPoints(0, i + 1, n + 1), countColor(m_tnbMc(i), i, m_tMcNbMin, m_tMcNbMAx, m_mcBackColor, m_docBackColor), m_gridWidth, m_gridColor)
+            drawFace(g, bandPoints(0, i + 1, n + 1), countColor(m_tnbMc(i), i, m_tMcNbMin, m_tMcNbMAx, m_mcBackColor, m_docBackColor), m_gridWidth, m_gridColor)
             If DisplayCode = 1 Then
                 drawFaceTexte(g, bandPoints(0, i + 1, n + 1), m_mcWidth, m_mcHeight, CStr(m_tnbMc(i)), m_mcFont, m_mcforeColor)
             End If

@@ -154,11 +154,11 @@ Public Class CVolEtComb
     ''' </summary>
     Public Sub draw(ByVal g As Graphics, ByVal DisplayCode As Integer, ByVal zPosHeaderMin As Integer, ByVal zPosHeaderMax As Integer)
         Dim n As Integer = If(m_tnbMc Is Nothing, 0, m_tnbMc.Length)
-        drawFaceColor(g, facePoints(3), m_depthBackColor, m_gridWidth, m_gridColor)
-        drawFaceColor(g, facePoints(4), m_depthBackColor, m_gridWidth, m_gridColor)
-        drawFaceColor(g, bandPoints(0, 0, n + 1), If(selected = 0, m_mcBackColor, m_selectBackColor), m_gridWidth, m_gridColor)
+        drawFace(g, facePoints(3), m_depthBackColor, m_gridWidth, m_gridColor)
+        drawFace(g, facePoints(4), m_depthBackColor, m_gridWidth, m_gridColor)
+        drawFace(g, bandPoints(0, 0, n + 1), If(selected = 0, m_mcBackColor, m_selectBackColor), m_gridWidth, m_gridColor)
         For i As Integer = 0 To n - 1
-            drawFaceColor(g, bandPoints(0, i + 1, n + 1), countColor(m_tnbMc(i), i, m_tMcNbMin, m_tMcNbMAx, m_mcBackColor, m_depthBackColor), m_gridWidth, m_gridColor)
+            drawFace(g, bandPoints(0, i + 1, n + 1), countColor(m_tnbMc(i), i, m_tMcNbMin, m_tMcNbMAx, m_mcBackColor, m_depthBackColor), m_gridWidth, m_gridColor)
             If DisplayCode = 1 Then
                 drawFaceTexte(g, bandPoints(0, i + 1, n + 1), m_mcWidth, m_mcHeight, CStr(m_tnbMc(i)), m_mcFont, m_mcforeColor)
             End If

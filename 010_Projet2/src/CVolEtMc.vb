@@ -154,12 +154,12 @@ Public Class CVolEtMc
             g.FillRectangle(br, rt)
             g.DrawString(m_labelTitle, m_mainTitleFont, fr, rt)
         End Using
-        drawFaceColor(g, facePoints(3), m_depthBackColor, m_gridWidth, m_titleGridColor)
-        drawFaceColor(g, facePoints(4), m_depthBackColor, m_gridWidth, m_titleGridColor)
-        drawFaceColor(g, bandPoints(0, 0, n + 1), m_secondTitleBackColor, m_gridWidth, m_titleGridColor)
+        drawFace(g, facePoints(3), m_depthBackColor, m_gridWidth, m_titleGridColor)
+        drawFace(g, facePoints(4), m_depthBackColor, m_gridWidth, m_titleGridColor)
+        drawFace(g, bandPoints(0, 0, n + 1), m_secondTitleBackColor, m_gridWidth, m_titleGridColor)
         drawFaceTexte(g, bandPoints(0, 0, n + 1), m_totalWidth, m_mcHeight, m_labelMc & " " & m_labelNbMc, m_secondTitleFont, m_mcforeColor)
         For i As Integer = 0 To n - 1
-            drawFaceColor(g, bandPoints(0, i + 1, n + 1), m_mcBackColor, m_gridWidth, m_gridColor)
+            drawFace(g, bandPoints(0, i + 1, n + 1), m_mcBackColor, m_gridWidth, m_gridColor)
             txt = CStr(m_tMcLabel(i))
             If DisplayCode = 1 AndAlso m_tMcNbMin IsNot Nothing AndAlso i < m_tMcNbMin.Count AndAlso i < m_tMcNbMAx.Count Then
                 txt &= " (" & m_tMcNbMin(i) & "-" & m_tMcNbMAx(i) & ")"

@@ -56,7 +56,8 @@ Partial Public Class frmSearchResult
                         End If
 
                         sbTmp.Append(m_oDataSearchMc.dt.Rows(i).Item(j).ToString)
-                        bufListComb.Add(m_oDataSearchMc.dt.Rows(i).Item(j).ToString)
+                        ' getSearchedFilesMc looks the file's keyword codes up in this list as Long.
+                        bufListComb.Add(CLng(m_oDataSearchMc.dt.Rows(i).Item(j)))
 
                     End If
 
@@ -89,9 +90,9 @@ Partial Public Class frmSearchResult
 
                     ' This counts id changes, which is the number of groups the loop below will
                     ' close. That value sizes the progress bar.
-                    If idDocfMc <> dtRechRes(i).Item("idTDocFileMC") Then
+                    If idDocfMc <> dtRechRes(i).Item("idTDocFile") Then
                         nbMcMaxTrouv = nbMcMaxTrouv + 1
-                        idDocfMc = CInt(dtRechRes(i).Item("idTDocFileMC"))
+                        idDocfMc = CInt(dtRechRes(i).Item("idTDocFile"))
                     End If
 
                 Next i
@@ -135,14 +136,14 @@ Partial Public Class frmSearchResult
             k = 0
             ' Seeding from the first row keeps that row from closing an empty group. dtRechRes is
             ' not empty here because nbMcMaxTrouv > 0.
-            idDocfMc = CInt(dtRechRes(0).Item("idTDocFileMC"))
+            idDocfMc = CInt(dtRechRes(0).Item("idTDocFile"))
 
-            ' Rows are grouped by runs of equal idTDocFileMC, so all rows of one document must be
+            ' Rows are grouped by runs of equal idTDocFile, so all rows of one document must be
             ' next to each other in dtRechRes. A group is closed when the id changes, before the
             ' current row is added to the next group.
             While i < dtRechRes.Length
 
-                If idDocfMc <> dtRechRes(i).Item("idTDocFileMC") Then
+                If idDocfMc <> dtRechRes(i).Item("idTDocFile") Then
 
                     k = k + 1
 
@@ -160,7 +161,7 @@ Partial Public Class frmSearchResult
                     'criteria sorting - MCFile path
                     MData.oSearchTComb.addDocFile(idDocfMc, tIdTCount)
 
-                    idDocfMc = CInt(dtRechRes(i).Item("idTDocFileMC"))
+                    idDocfMc = CInt(dtRechRes(i).Item("idTDocFile"))
 
                     nbOccurMc = 0
                     ' The lists are emptied for the next document. The current row is added to
@@ -181,11 +182,11 @@ Partial Public Class frmSearchResult
 
                 End If
 
-                'affecter les DocFileMcs (idDocFileMc) de la ligne à la liste de MCs qui seront étudiés
-                listIdTComb.Add(CInt(dtRechRes(i).Item("idDocFileMc")))
+                'affecter les Mcs (idMc) de la ligne à la liste de MCs qui seront étudiés
+                listIdTComb.Add(CInt(dtRechRes(i).Item("idMc")))
                 ' listIdTComb and tIdTComb are filled together, so the same index refers to the
                 ' same row in both.
-                tIdTComb.Add(CInt(dtRechRes(i).Item("oid")))
+                tIdTComb.Add(CInt(dtRechRes(i).Item("numPos")))
 
                 ' The last group is never followed by an id change, so it is closed here after its
                 ' final row has been added.
@@ -221,12 +222,6 @@ Partial Public Class frmSearchResult
 
             'basculement min, max, combinaison exists et récupération min, max
             MData.oSearchTComb.TCombTrouv.Sort()
-
-            'affichage du résultat grid sample
-            For i = 0 To MData.oSearchTComb.TCombTrouv.Count - 1
-                ' Entries are added in the order produced by the sort above.
-                MData.oSearchTComb.TCombTrouv(i).TComb.addToTData()
-            Next
 
         Else
 

@@ -282,6 +282,12 @@ Partial Public Class frmSearchResult
         liZipFile = CStr(oDataSettings.getSettingsVal(tb, crit, My.Settings.dsParamDoc3DSVGLIST))
         firstImgSize = oDataSettings.getSettingsVal(tb, frmDocSearchResult.dsParamTabSettingsColSize, My.Settings.dsParamFenPosSize)
 
+        ' The preview's placeholders: no document under the mouse, and a page that cannot be read.
+        MData.docVide = My.Resources.DocVide4_2
+        If MData.docIllisible Is Nothing Then
+            MData.docIllisible = If(My.Application.UICulture.Name = "fr-FR", My.Resources.DocIllisble1_Fr, My.Resources.DocIllisble1_En)
+        End If
+
         pi = 3.14
         Dim zoomr As Single = CSng(MData.zoomScreen / 100)
         mcWidth = CInt(zoomr * 50)
