@@ -305,4 +305,31 @@ Public Class DataLayerTests
         Assert.Equal(-1, CInt(temp.dt.Rows(0)("importState")))
         temp.dispose()
     End Sub
+
+    Private Shared Sub Click(dlg As Form, name As String)
+        CType(dlg.Controls.Find(name, True)(0), Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' The style dialog of a panel (frmDocChoice's "Paramétrage" menu) on the appearance settings.
+    <Fact>
+    Public Sub TheStyleDialogPaintsAPanelLiveAndSavesItsColoursOnOK()
+        Dim ds As New DataSettings(New Projet2.frmSettings())
+        Dim panel As New Projet2.CPanelRnd()
+        panel.Name = "Panel1"
+        Using host As New Form()
+            host.Controls.Add(panel)
+            host.Show()
+            Using dlg As New DlgParam(0, panel, "frmDocChoice", ds, Application.OpenForms, "", "", "", "")
+                dlg.Show()
+                Application.DoEvents()
+                Assert.True(dlg.Visible)
+                Click(dlg, "btnBlack")
+                Assert.Equal(Color.Black.ToArgb(), panel.BackColor.ToArgb())
+                Click(dlg, "OK_Button")
+            End Using
+        End Using
+        Assert.Equal(Color.Black.ToArgb(), CType(ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor"), Color).ToArgb())
+        Assert.Equal(panel.BackColor2, ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor2"))
+    End Sub
 End Class
