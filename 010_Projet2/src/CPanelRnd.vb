@@ -443,6 +443,9 @@ Public Class CPanelRnd
 
 
 
+    ''' <summary>Picture file of the panel, as the style dialog (DlgParam) notes and puts back.</summary>
+    Public Property ImageFile() As String
+
     ''' <summary>Gradient direction of the panel: the four of Drawing2D (same values, as Paint casts
     ''' to them) and None for a solid fill.</summary>
     Public Enum LinearGradientMode

@@ -263,7 +263,7 @@ Partial Public Class frmDocChoice
                 oCtrPrf.memoNewDocChoice(oDataChoix)
             End If
             idNew = setMajQQQ(oDataChoix, idName)
-            refreshBindingSource(oDataChoix.bs)
+            refreshBindingSource(CType(dgrx.DataSource, BindingSource))
             If oCtrPrf.getIdTPU() <> -1 Then
                 oCtrPrf.addNewDocChoice(oDataChoix)
                 oCtrPrf.majPrf()
@@ -276,7 +276,7 @@ Partial Public Class frmDocChoice
             refreshData(0)
             refreshTableaux()
         Else
-            oDataChoix.cancelChanges()
+            oDataChoix.RejectChange()
         End If
 
         oDlgListe.Dispose()
