@@ -215,7 +215,8 @@ Public Class DlgColDisplay
             With column
                 .DataPropertyName = ""
                 .Name = oDataRsx.GetDataRsx("")
-                .Width = 0
+                ' The narrowest width a grid column takes (a width of 0 throws).
+                .Width = .MinimumWidth
                 .Visible = True
                 .ReadOnly = True
                 .DefaultCellStyle.BackColor = Color.DarkGray

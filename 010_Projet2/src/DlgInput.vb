@@ -10,7 +10,6 @@ Public Class DlgInput
 
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
-        Me.Visible = True
         Me.Icon = My.Resources.myDoc3D_icon
         MForm.setButton(OK_Button)
         MForm.setButton(Cancel_Button)

@@ -299,11 +299,12 @@ Public Class DlgListeChoix
 
         If Dgr1.SelectedRows.Count > 0 Then
 
-            ' A DBNull id means the row was never stored, so it is only removed from the grid and
-            ' the data object is not called.
+            ' A DBNull id means the row was never stored, so it is only removed from the table and
+            ' the data object is not called. The row is deleted through its DataRowView, which is
+            ' what removing a bound grid row does on .NET; Mono's grid only drops its own row.
             If IsDBNull(Dgr1.CurrentRow.Cells("id").Value) Then
 
-                Dgr1.Rows.Remove(Dgr1.CurrentRow)
+                CType(Dgr1.CurrentRow.DataBoundItem, DataRowView).Delete()
                 Dgr1.Refresh()
 
             Else
@@ -315,7 +316,7 @@ Public Class DlgListeChoix
 
                 If res > 0 Then
 
-                    Dgr1.Rows.Remove(Dgr1.CurrentRow)
+                    CType(Dgr1.CurrentRow.DataBoundItem, DataRowView).Delete()
                     Dgr1.Refresh()
 
                 Else
