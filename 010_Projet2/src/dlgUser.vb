@@ -50,8 +50,9 @@ Public Class DlgUser
     Private Sub DlgUser_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         setComboBoxDataSource(Me.CbIdTPU, m_odataPU.dt)
-        Me.CbIdTPU.DisplayMember = "TPU"
-        Me.CbIdTPU.ValueMember = "IdTPU"
+        ' The profile table (DataPU) holds its id as iPU and its name as nameProfil (frmProfils).
+        Me.CbIdTPU.DisplayMember = "nameProfil"
+        Me.CbIdTPU.ValueMember = "iPU"
 
         Me.TbName.DataBindings.Add("Text", m_odatalogin.dt, CLastName)
 
