@@ -15,9 +15,10 @@ Public Class DataSettings
    Dim settings As Object
 
    ' Form and control parts of the settings that hold the database, version, backup and login
-   ' values (010's MSql reads them through its DataSettings object).
-   Public Const DbgenTdsqlId As String = "DbgenTdsql"
-   Public Const DbgenSettingId As String = "Dbgen"
+   ' values (010's MSql reads them through its DataSettings object). The first two name 010's
+   ' App_DataBase_* settings, where the login keeps the chosen database.
+   Public Const DbgenTdsqlId As String = "App"
+   Public Const DbgenSettingId As String = "DataBase"
    Public Const AppVersionSettingId As String = "AppVersion"
    Public Const DerniereSauvegardeSettingId As String = "DerniereSauvegarde"
    Public Const LoginQlmDbId As String = "LoginQlmDb"
@@ -447,14 +448,13 @@ suivant:
    End Function
 
    ''' <summary>
-   ''' Reads the stored setting cast to Type. Any failure, including a value that is not a Type,
-   ''' gives Nothing.
+   ''' The type of the stored setting's value. A missing name or a Nothing value gives Nothing.
    ''' </summary>
    Public Function getSettingsType(ByVal vFormName As String, ByVal vControlName As String, ByVal vPropertyName As String) As Type
 
       Dim val As Type
       Try
-         val = CType(settings.Item(vFormName & vsCharUndersore & vControlName & vsCharUndersore & vPropertyName), System.Type)
+         val = settings.Item(vFormName & vsCharUndersore & vControlName & vsCharUndersore & vPropertyName).GetType()
       Catch ex As Exception
          Dim x As Exception = ex
          val = Nothing

@@ -11,6 +11,7 @@ Public Class DocFile
     Private DirFile As String
     Private docFilename As String
     Private fileTypeNum As Integer
+    Private docIdTDoc As Integer
     Private zipPwd As String
     Private DirTemp As String
     Private fileCreaDate As Date
@@ -620,7 +621,7 @@ Public Class DocFile
 
     ''' <summary>
     ''' Moves one staged row into the archive and returns the new file id. idTDocFileTempRow is a
-    ''' row index into oDataDocFileTemp.dt; the stored id is read from that row's "id" column.
+    ''' row index into oDataDocFileTemp.dt; the stored id is read from that row's idTDocFileTemp.
     ''' </summary>
     Public Function saveNewDocFileTemp(ByRef idTDoc As Integer, ByVal oDataDocFileTemp As DataDocFileTemp, ByVal idTDocFileTempRow As Integer, ByVal idTentityDoc As Integer, ByVal idTDocType As Integer, ByVal idTContactDoc As Integer, ByVal idTDocClass1 As Integer, ByVal idTDocClass2 As Integer) As Integer
         Dim docFile() As Byte = Nothing
@@ -643,27 +644,27 @@ Public Class DocFile
         Dim mailRecipient As String
 
         retCode = -1
-        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("id"))
+        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("idTDocFileTemp"))
         docFile = oDataDocFileTemp.getDocFile(FoundRow)
         docFilePdf = oDataDocFileTemp.getDocFilePdf(FoundRow)
         oDataDoc = New DataDoc(Db)
         oDataDocFile = New DataDocFile(Db)
-        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileCreaDate"))
-        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileMajDate"))
-        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("name"))
+        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("creaDate"))
+        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("updateDate"))
+        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileName"))
 
-        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes")) Then
+        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes")) Then
             docNotes = Nothing
         Else
-            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes"))
+            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes"))
         End If
 
         ' A level-0 row creates the document and returns its id through idTDoc. Other levels
         ' attach to the idTDoc the caller passes, so a main row has to be saved before its
-        ' attachments. docRef is read with CStr and must not be DBNull, unlike notes, sender and
-        ' recipient.
+        ' attachments. docRef (the Url column) is read with CStr and must not be DBNull, unlike
+        ' notes, sender and recipient.
         If oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docFileNiv") = 0 Then
-            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docRef"))
+            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Url"))
 
             If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("sender")) Then
                 mailSender = Nothing
@@ -965,22 +966,22 @@ Public Class DocFile
         Dim mailRecipient As String
 
         retCode = -1
-        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("id"))
+        FoundRow = CInt(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("idTDocFileTemp"))
         docFile = oDataDocFileTemp.getDocFile(FoundRow)
         docFilePdf = oDataDocFileTemp.getDocFilePdf(FoundRow)
         oDataDocFile = New DataDocFile(Db)
-        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileCreaDate"))
-        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileMajDate"))
-        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("name"))
+        creaDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("creaDate"))
+        majDate = CDate(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("updateDate"))
+        docName = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("fileName"))
 
-        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes")) Then
+        If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes")) Then
             docNotes = Nothing
         Else
-            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docNotes"))
+            docNotes = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Notes"))
         End If
 
         If oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docFileNiv") = 0 Then
-            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("docRef"))
+            docRef = CStr(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("Url"))
 
             If IsDBNull(oDataDocFileTemp.dt.Rows(idTDocFileTempRow).Item("sender")) Then
                 mailSender = Nothing
@@ -1109,8 +1110,8 @@ Public Class DocFile
 
         bFirstPageImg = Nothing
         fileImgDoc = New ImgDoc(Me.GdLn1, Me.GdLn2)
-        fileImgDoc.rotateImg(CType(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("firstPageImg"), Byte()), angle, ww, hh, bFirstPageImg)
-        oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("firstPageImg") = bFirstPageImg
+        fileImgDoc.rotateImg(CType(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("bFirstPageImg"), Byte()), angle, ww, hh, bFirstPageImg)
+        oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("bFirstPageImg") = bFirstPageImg
         fileImgDoc.dispose()
         fileImgDoc = Nothing
         bFirstPageImg = Nothing
@@ -1138,7 +1139,7 @@ Public Class DocFile
         bFilePdf = Nothing
         bFirstPageImg = Nothing
         okprocess = True
-        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("id"))
+        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("idTDocFileTemp"))
         getFileType()
         bFileZip = oDataDocFileTemp.getDocFile(foundRow)
         convertZipBytesToUnZipBytes(bFileZip, bFile)
@@ -1190,7 +1191,7 @@ Public Class DocFile
         tempoOcrFirstPage = 20
         tempoConvert = 50
         okprocess = True
-        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("id"))
+        foundRow = CInt(oDataDocFileTemp.dt.Rows(idDataDocFileTemp).Item("idTDocFileTemp"))
         getFileType()
         bFileZip = oDataDocFileTemp.getDocFile(foundRow)
         convertZipBytesToUnZipBytes(bFileZip, bFile)
@@ -1241,9 +1242,9 @@ Public Class DocFile
         Dim idtDocFile As Integer
         oFile = New DataDocFile(Db)
         If oFile.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(oFile.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(oFile.dt.Rows(indDoc).Item("fileType"))
-            idtDocFile = CInt(oFile.dt.Rows(indDoc).Item("id"))
+            docFilename = CStr(oFile.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(oFile.dt.Rows(indDoc).Item("idFileType"))
+            idtDocFile = CInt(oFile.dt.Rows(indDoc).Item("idTDocFile"))
 
             bFile = oFile.getImage(idtDocFile)
             If IsNothing(bFile) Then
@@ -1307,8 +1308,8 @@ Public Class DocFile
         oFile = New DataDocFile(Db)
         If initInfo Then
             If oFile.getDocFile(idTDocFile) Then
-                docFilename = CStr(oFile.dt.Rows(0).Item("name"))
-                fileTypeNum = CInt(oFile.dt.Rows(0).Item("fileType"))
+                docFilename = CStr(oFile.dt.Rows(0).Item("NameFile"))
+                fileTypeNum = CInt(oFile.dt.Rows(0).Item("idFileType"))
             End If
         End If
 
@@ -1362,9 +1363,9 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(docFile.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("fileType"))
-            bOrigZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("id"))
+            docFilename = CStr(docFile.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("idFileType"))
+            bOrigZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("idTDocFile"))
             convertZipBytesToUnZipBytes(bOrigZip, bOrig)
             bOrigZip = Nothing
             docFile.dispose()
@@ -1385,9 +1386,9 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFile(idTDocFile) Then
-            docFilename = CStr(docFile.dt.Rows(0).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(0).Item("fileType"))
-            bOrigZip = docFile.getImage(docFile.dt.Rows(0).Item("id"))
+            docFilename = CStr(docFile.dt.Rows(0).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(0).Item("idFileType"))
+            bOrigZip = docFile.getImage(docFile.dt.Rows(0).Item("idTDocFile"))
             convertZipBytesToUnZipBytes(bOrigZip, bOrig)
             bOrigZip = Nothing
             docFile.dispose()
@@ -1411,8 +1412,8 @@ Public Class DocFile
         oFile = New DataDocFile(Db)
 
         If oFile.getDocFileOfDoc(idTDoc) Then
-            If oFile.dt.Rows(0).Item("fileType") = 2 Then
-                bFile = oFile.getImage(oFile.dt.Rows(0).Item("id"))
+            If oFile.dt.Rows(0).Item("idFileType") = 2 Then
+                bFile = oFile.getImage(oFile.dt.Rows(0).Item("idTDocFile"))
                 convertZipBytesToUnZipBytes(bFile, bPdf)
                 bFile = Nothing
                 oFile.dispose()
@@ -1435,8 +1436,8 @@ Public Class DocFile
         Dim found As Boolean
         FileNeed = New DataDocFile(Db)
         If FileNeed.getDocFile(idTDocFile) Then
-            docFilename = CStr(FileNeed.dt.Rows(0).Item("name"))
-            fileTypeNum = CInt(FileNeed.dt.Rows(0).Item("fileType"))
+            docFilename = CStr(FileNeed.dt.Rows(0).Item("NameFile"))
+            fileTypeNum = CInt(FileNeed.dt.Rows(0).Item("idFileType"))
             found = True
         Else
             found = False
@@ -1453,8 +1454,8 @@ Public Class DocFile
         FileNeed = New DataDocFile(Db)
 
         If FileNeed.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(FileNeed.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(FileNeed.dt.Rows(indDoc).Item("fileType"))
+            docFilename = CStr(FileNeed.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(FileNeed.dt.Rows(indDoc).Item("idFileType"))
             found = True
         Else
             found = False
@@ -1480,10 +1481,10 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFileOfDoc(idTDoc) Then
-            docFilename = CStr(docFile.dt.Rows(indDoc).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("fileType"))
+            docFilename = CStr(docFile.dt.Rows(indDoc).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(indDoc).Item("idFileType"))
 
-            bFileZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("id"))
+            bFileZip = docFile.getImage(docFile.dt.Rows(indDoc).Item("idTDocFile"))
 
             If IsNothing(filename) Then
                 filename = dirFile & "\" & docFilename
@@ -1532,10 +1533,10 @@ Public Class DocFile
         docFile = New DataDocFile(Db)
 
         If docFile.getDocFile(idTDocFile) Then
-            docFilename = CStr(docFile.dt.Rows(0).Item("name"))
-            fileTypeNum = CInt(docFile.dt.Rows(0).Item("fileType"))
+            docFilename = CStr(docFile.dt.Rows(0).Item("NameFile"))
+            fileTypeNum = CInt(docFile.dt.Rows(0).Item("idFileType"))
 
-            bFileZip = docFile.getImage(docFile.dt.Rows(0).Item("id"))
+            bFileZip = docFile.getImage(docFile.dt.Rows(0).Item("idTDocFile"))
 
             If IsNothing(filename) Then
                 filename = dirFile & "\" & docFilename
@@ -1600,6 +1601,41 @@ Public Class DocFile
     End Function
 
     ''' <summary>
+    ''' The label of version idTDoc among the versions of its document (DataDocVer); every file
+    ''' of a version (indDoc, as getPdfBytes numbers them) shares it. Nothing when idTDoc has no
+    ''' version row.
+    ''' </summary>
+    Public Function getVersionLabel(ByVal idTDoc As Integer, ByVal indDoc As Integer) As String
+        Dim oDataDocVer As New DataDocVer(Db)
+        Dim label As String = Nothing
+        If oDataDocVer.getDocVer(idTDoc) Then
+            For Each row As DataRow In oDataDocVer.dt.Rows
+                If CInt(row(OrmDocVer.Col.IdTDoc.ToString())) = idTDoc Then
+                    label = CStr(row(OrmDocVer.Col.LabelVersion.ToString()))
+                    Exit For
+                End If
+            Next
+        End If
+        oDataDocVer.dispose()
+        Return label
+    End Function
+
+    ''' <summary>
+    ''' The document that an import into an existing document adds this file to.
+    ''' </summary>
+    Public Sub setIdTDoc(ByVal idTDoc As Integer)
+        docIdTDoc = idTDoc
+    End Sub
+
+    ''' <summary>
+    ''' A stored file title as the import grid shows it: its name without the folder. A title that
+    ''' is not a valid path throws.
+    ''' </summary>
+    Public Function TitreFormate(ByVal titre As String) As String
+        Return Path.GetFileName(titre)
+    End Function
+
+    ''' <summary>
     ''' Only the first file row is checked. Renaming is refused for attachments and for types 13, 31
     ''' and 32, and both the file row and the document row get the new name.
     ''' </summary>
@@ -1607,8 +1643,8 @@ Public Class DocFile
         Dim odataDocFile As New DataDocFile(Db)
         renameFileName = False
         If odataDocFile.getDocFileOfDoc(idtDoc) Then
-            If odataDocFile.dt.Rows(0).Item("docFileNiv") = 0 And odataDocFile.dt.Rows(0).Item("fileType") <> 13 And odataDocFile.dt.Rows(0).Item("fileType") <> 31 And odataDocFile.dt.Rows(0).Item("fileType") <> 32 Then
-                odataDocFile.dt.Rows(0).Item("name") = newFilename
+            If odataDocFile.dt.Rows(0).Item("docFileNiv") = 0 And odataDocFile.dt.Rows(0).Item("idFileType") <> 13 And odataDocFile.dt.Rows(0).Item("idFileType") <> 31 And odataDocFile.dt.Rows(0).Item("idFileType") <> 32 Then
+                odataDocFile.dt.Rows(0).Item("NameFile") = newFilename
                 odataDoc.dt.Rows(irowDataDoc).Item("name") = newFilename
                 odataDocFile.UpdateChange()
                 odataDoc.UpdateChange(False)

@@ -74,8 +74,8 @@ Public Class C3DScrool
         m_nbComb = nbComb
         m_nbShowedComb = nbShowedComb
 
-        rightArrow = New C3DArrow(New Point(0, 0), color1)
-        leftArrow = New C3DArrow(New Point(0, 0), color1)
+        rightArrow = New C3DArrow(color1, color2)
+        leftArrow = New C3DArrow(color1, color2)
         scrollBar = New C3DBar(nbComb, m_nbShowedComb, color1, color2)
 
         selectedArrow = 0
@@ -206,4 +206,9 @@ Public Class C3DScrool
 
     End Function
 
+
+    ' Proxy (key1 Xor key2 = 1): sets the text of a label.
+    Friend Shared Sub Ⴗ(ByVal label As Label, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+        label.Text = text
+    End Sub
 End Class

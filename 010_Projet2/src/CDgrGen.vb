@@ -45,13 +45,13 @@ Public Class CDgrGen
         Dim labelName As String = Nothing
         Dim display As Integer
         Dim valueParam As String
-        oDataTypeParam = New DataTypeParam(CStr(MData.oDataSettings.getDataSettings(My.Settings.dbTable, "docFileParam", My.Settings.dbDocParamType)), m_dbParamTableName, m_dbParamTypeColName, m_dsParamTableName)
+        oDataTypeParam = New DataTypeParam(CStr(MData.oDataSettings.getSettingsVal(My.Settings.dbTable, "docFileParam", My.Settings.dbDocParamType)), m_dbParamTableName, m_dbParamTypeColName, m_dsParamTableName)
         ' Stored parameters for this type are reused and flagged for saving on close. Otherwise
         ' type 0 is copied as a template. If neither exists, defaults are built from the current
         ' columns.
-        If oDataTypeParam.getColDataParam(1, idTentityDocType) AndAlso oDataTypeParam.dt.Rows.Count > 0 Then
+        If oDataTypeParam.getDataTypeParam(1, idTentityDocType) AndAlso oDataTypeParam.dt.Rows.Count > 0 Then
             redo = True
-        ElseIf oDataTypeParam.isDataTypeParam(0) Then
+        ElseIf oDataTypeParam.existDocType(0) Then
             oDataTypeParam.copyDataTypeParam(m_dbParamTypeColName, 0, idTentityDocType)
         Else
             For i = 0 To Me.Columns.Count - 1
@@ -78,11 +78,11 @@ Public Class CDgrGen
         Me.AutoGenerateColumns = False
     End Sub
     Public Sub setDataParam()
-        Me.oDataTypeParam.setDataValue(Me.Columns)
+        Me.oDataTypeParam.setParamColumn(Me.Columns)
         oDataTypeParam.UpdateChange()
     End Sub
     Public Function resetDataParam(ByVal idTentityDocType As Integer) As Boolean
-        If oDataTypeParam.resetInstValue(idTentityDocType) > 0 Then
+        If oDataTypeParam.deleteDataTypeParam(idTentityDocType) > 0 Then
             Return True
         End If
 
@@ -92,7 +92,7 @@ Public Class CDgrGen
         Dim res As String
         Dim r As Boolean = False
 
-        res = oDataRsx.read(dbTable & "docFileParam" & dbColumn)
+        res = oDataRsx.GetDataRsx(dbTable & "docFileParam" & dbColumn)
 
         ' With no entry, the method returns False and the ByRef arguments keep the values the
         ' caller passed.
@@ -386,4 +386,28 @@ nodefined:
 
 #End Region
 
+
+    ' Proxy (key1 Xor key2 = 36): the name of a file without its folder.
+    Friend Shared Function Ⴀ(ByVal path As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return System.IO.Path.GetFileName(path)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 40): repaints a form.
+    Friend Shared Sub Ⴄ(ByVal form As Form, ByVal key1 As Integer, ByVal key2 As Integer)
+        form.Refresh()
+    End Sub
+
+    ''' <summary>The document id (idTDoc) of the current row, or -1 when no row is current.</summary>
+    Public ReadOnly Property docSelected() As Integer
+        Get
+            If Me.CurrentRow Is Nothing OrElse Not Me.Columns.Contains("idTDoc") Then Return -1
+            Return CInt(Me.CurrentRow.Cells("idTDoc").Value)
+        End Get
+    End Property
+
+    ''' <summary>Saves the grid's layout and sort (CDgrClose), then releases it.</summary>
+    Public Sub prepareToDispose()
+        CDgrClose()
+        Me.Dispose()
+    End Sub
 End Class

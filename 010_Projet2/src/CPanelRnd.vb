@@ -442,4 +442,27 @@ Public Class CPanelRnd
     End Property
 
 
+
+    ''' <summary>Picture file of the panel, as the style dialog (DlgParam) notes and puts back.</summary>
+    Public Property ImageFile() As String
+
+    ''' <summary>Gradient direction of the panel: the four of Drawing2D (same values, as Paint casts
+    ''' to them) and None for a solid fill.</summary>
+    Public Enum LinearGradientMode
+        Horizontal = 0
+        Vertical = 1
+        ForwardDiagonal = 2
+        BackwardDiagonal = 3
+        None = 4
+    End Enum
 End Class
+
+''' <summary>Corners of a CPanelRnd that are rounded (bit flags, tested with And).</summary>
+<Flags()> Public Enum CornerCurveMode
+    None = 0
+    TopLeft = 1
+    TopRight = 2
+    BottomLeft = 4
+    BottomRight = 8
+    All = TopLeft Or TopRight Or BottomLeft Or BottomRight
+End Enum

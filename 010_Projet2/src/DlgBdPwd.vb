@@ -24,7 +24,7 @@ Public Class DlgBdPwd
         _lvmd3d = lvmd3d
 
         Dim sBaseName As String = My.Resources.ResourceManager.BaseName
-        Me.oDataRsx = New DataRsx(sBaseName, Me.Name, GetType(frmLogin).Namespace, New CultureInfo(My.Application.Culture.Name))
+        Me.oDataRsx = New DataRsx(sBaseName, Me.Name, GetType(frmLogin).Assembly, New CultureInfo(My.Application.Culture.Name))
 
         Dim PasswordCrypt As String = CType(MData.oDataSettings.getSettingsVal("Connection", My.MySettings.Default.DataBaseName, My.MySettings.Default.DefaultRootPwd), String)
         Me.ConnectionString = MSql.majConnectionString(MSql.DataBaseName, PasswordCrypt)
@@ -95,4 +95,9 @@ Public Class DlgBdPwd
         End If
 
     End Sub
+
+    ' Proxy (key1 Xor key2 = 26): a text of the resources.
+    Friend Shared Function Ⴃ(ByVal rsx As DataRsx, ByVal key As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return rsx.GetDataRsx(key)
+    End Function
 End Class

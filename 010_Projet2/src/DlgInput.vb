@@ -10,12 +10,11 @@ Public Class DlgInput
 
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
-        Me.Visible = True
         Me.Icon = My.Resources.myDoc3D_icon
         MForm.setButton(OK_Button)
         MForm.setButton(Cancel_Button)
         Dim rsxName As String = My.Resources.ResourceManager.getDataRsxName
-        oDataRsx = New Projet2Library.DataRsx(Rsx.GetDataRsx(rsxName), Me.Name, GetType(frmLogin).Name, New System.Globalization.CultureInfo(My.Application.Culture.Name))
+        oDataRsx = New Projet2Library.DataRsx(Rsx.GetDataRsx(rsxName), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.Culture.Name))
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
         Me.Text = Title
         LbField.Text = Field
@@ -108,4 +107,9 @@ Public Class DlgInput
         End If
 
     End Sub
+
+    ' Proxy (key1 Xor key2 = 111): the rows of a grid.
+    Friend Shared Function Ⴃ(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRowCollection
+        Return grid.Rows
+    End Function
 End Class

@@ -7,6 +7,8 @@ Friend Module MGen
     Public thStartInit As Threading.ThreadStart
     Public thInit As Threading.Thread
     Public idTLogin As Integer
+    ' Named stand-in: the setting-name part frmImport saves its splitter under.
+    Public Const aucunFocus As String = "SplitterDistance"
     Public fisrtUseBdmyDoc3D As Boolean
     Public pEmailReader As Process
     Public lastFormNameDrop As String = ""
@@ -57,7 +59,7 @@ CloseWait:
         Try
             If CBool(MData.oDataSettings.getSettingsVal("", "", "")) Then
                 oSettings = New Projet2Library.DataSettings(ofrmSettings)
-                oSettings.initDataSettings(1, 3)
+                oSettings.XmlToSettings(1, 3)
                 MData.oDataSettings.setDataSettings("", "", "", False)
                 MData.oDataSettings.setDataSettings("", "", "", oDataRsx.GetDataRsx(""))
             End If
@@ -828,7 +830,7 @@ Ret0:
             Dim oDataPu As New Projet2Library.DataPU(CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 Init_dr:
             Try
-                dr = oDataPu.getDataRowPu(m_idTPU)
+                dr = oDataPu.getPU(m_idTPU)
             Catch ex As Exception
             End Try
 Start:
@@ -838,7 +840,7 @@ Start:
 Init_fileDoc:
             oDataPuDoc = New Projet2Library.DataPUDoc(CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 Fill_fieldDoc:
-            oDataPuDoc.FillDTPuDoc(m_idTPU)
+            oDataPuDoc.getPUDoc(m_idTPU)
 RetDate:
             liET = oDataPuDoc.getLiET()
 retListCombo:
@@ -853,6 +855,18 @@ End_doc:
             liD = oDataPuDoc.getLiDoc()
         End Sub
 
+        ''' <summary>
+        ''' After DlgListeMove, this profile keeps what it saw at the new place: each row of the
+        ''' moved table (EntityTypeID, EntityDocID, ContactDocID; -1 where a level is absent)
+        ''' becomes a class of the profile. A profile of all documents (-1) changes nothing.
+        ''' </summary>
+        Public Sub addMovedDocChoice(ByVal dtMoved As System.Data.DataTable)
+            If m_idTPU <= -1 Then Exit Sub
+            For Each row As System.Data.DataRow In dtMoved.Rows
+                oDataPuDoc.addNewClass(CInt(row("EntityTypeID")), CInt(row("EntityDocID")), CInt(row("ContactDocID")), -1, -1, -1)
+            Next
+        End Sub
+
         Public Sub addDocuments(ByVal alistNewDoc As ArrayList)
 SetliD:
             Select Case m_idTPU
@@ -862,7 +876,7 @@ SetliD:
                     GoTo Ret0
             End Select
 Valider:
-            liD = oDataPuDoc.addDocuments(liD, alistNewDoc)
+            liD = oDataPuDoc.addNewDocument(liD, alistNewDoc)
 Ret0:
         End Sub
 
@@ -914,7 +928,7 @@ Init:
                 GoTo EndAssign
             End If
 getDTDst:
-            Return oDataPuDoc.getLiDocType(oDataDocType, idTEntityDocType, idTEntityDoc, idTContactDoc, liDT)
+            Return oDataPuDoc.getLiDocTypeFilter(oDataDocType, idTEntityDocType, idTEntityDoc, idTContactDoc, liDT)
 EndAssign:
             Return Nothing
         End Function

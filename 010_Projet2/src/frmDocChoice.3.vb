@@ -12,7 +12,7 @@ Imports System.Reflection
 Partial Public Class frmDocChoice
     Inherits System.Windows.Forms.Form
 
-    Private Sub frmDocChoice_Shown(sender As Object, e As System.EventArgs)
+    Private Sub frmDocChoice_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
         ' Settings are reapplied before the data refresh only when the shared flag asks for it.
         If MData.updateSettingsfDoc Then updateSettings()
         ' Dialog use passes 1 to refreshData, and every other use passes 0.
@@ -39,7 +39,7 @@ Partial Public Class frmDocChoice
     Public Sub IniToolStrip3()
         ToolStrip3Label1.Text = oDataRsx.GetDataRsx(My.Settings.duFont2)
         ToolStrip3Label1.Font = New Font(My.Settings.duFont, 12.0!, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
-        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.ColorGetSet(My.Settings.docChoiseExplBackColor, "", ""), Color)
+        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getSettingsVal(My.Settings.docChoiseExplBackColor, "", ""), Color)
         ToolStrip3Label1.BackColor = Color.Transparent
         ' Append places the label after the items already in the target strip rather than
         ' replacing any of them.

@@ -36,7 +36,7 @@ Partial Public Class frmDocChoice
         ' Every DataPropertyName must match a column name in the bound table exactly.
         tDataColumn.DataPropertyName = "CEntityID"
         tDataColumn.Name = "CENTITYID2"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewColumnColor
         dgr2.Columns.Add(tDataColumn)
@@ -56,7 +56,7 @@ Partial Public Class frmDocChoice
     ''' panel. The list must sit directly inside a CPanelRnd, or the conversion of Parent fails at
     ''' run time.
     ''' </summary>
-    Private Sub dgr2_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub dgr2_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles dgr2.Paint
         Dim dgri As DataGridView = sender
         dgrx_paint_more(dgri, sender.Parent)
     End Sub
@@ -91,13 +91,13 @@ Partial Public Class frmDocChoice
         dgr21.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID2"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewTextBoxColumn
         dgr21.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "ContSID"
         tDataColumn.Name = "CONTSID"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
 
 
@@ -141,7 +141,7 @@ Partial Public Class frmDocChoice
         dgr3.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID3"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewColumnColor
         dgr3.Columns.Add(tDataColumn)
@@ -158,7 +158,7 @@ Partial Public Class frmDocChoice
     ''' Works only through late binding. The sender must be a DataGridView, and its Parent must be a
     ''' CPanelRnd.
     ''' </summary>
-    Private Sub dgr3_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub dgr3_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles dgr3.Paint
         dgrx_paint_more(sender, sender.Parent)
     End Sub
 
@@ -191,13 +191,13 @@ Partial Public Class frmDocChoice
         dgr4.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID4"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewTextBoxColumn
         dgr4.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CCLASS1ID"
         tDataColumn.Name = "CCLASS1ID4"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
 
         tDataColumn = New DataGridViewColumnColor
@@ -239,7 +239,7 @@ Partial Public Class frmDocChoice
         dgr5.Columns.Add(tDataColumn)
         tDataColumn.DataPropertyName = "CDocumentID"
         tDataColumn.Name = "CDOCUMENTID5"
-        tDataColumn.Width = 0
+        tDataColumn.Width = tDataColumn.MinimumWidth
         tDataColumn.Visible = False
         tDataColumn = New DataGridViewColumnColor
         dgr5.Columns.Add(tDataColumn)

@@ -14,7 +14,7 @@ Partial Public Class frmDocList
     Inherits System.Windows.Forms.Form
 
     Private Sub bw_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
-        dlgi = New dlgInfoProgress(2, Me.oDataRsx.getMessage("wait"), Me.oDataRsx.getMessage("s1509_#00003"))
+        dlgi = New dlgInfoProgress(2, Me.oDataRsx.GetDataRsx("wait"), Me.oDataRsx.GetDataRsx("s1509_#00003"))
         dlgi.Height = 150
         dlgi.btnOk.Text = "Arrêter"
         dlgi.StartPosition = FormStartPosition.Manual
@@ -77,7 +77,7 @@ Partial Public Class frmDocList
     End Sub
 
     Private Sub DataGridView1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles oCDgeGen.DataError
-        Me.oDlgQuestion = New DlgQuestion(Me.oDataRsx.getMessage("query"), Me.oDataRsx.getMessage("s909_#00002"), False)
+        Me.oDlgQuestion = New DlgQuestion(Me.oDataRsx.GetDataRsx("query"), Me.oDataRsx.GetDataRsx("s909_#00002"), False)
         Me.oDlgQuestion.StartPosition = FormStartPosition.CenterScreen
         Me.oDlgQuestion.ShowDialog()
         ' The grid's own exception is suppressed because the application is closed right after the
@@ -86,4 +86,75 @@ Partial Public Class frmDocList
         Application.Exit()
         Exit Sub
     End Sub
+
+    ' Proxy (key1 Xor key2 = 55): closes a file being written.
+    Friend Shared Sub ႥႣ(ByVal writer As System.IO.StreamWriter, ByVal key1 As Integer, ByVal key2 As Integer)
+        writer.Close()
+    End Sub
+
+    ''' <summary>Called once by MData's module constructor before any data is read; nothing of the
+    ''' list needs setting up that early.</summary>
+    Public Shared Sub Initialize()
+    End Sub
+
+    ' The string is hidden in the first commit and is not decoded here.
+    Private Shared Function CrStr(ByVal id As Integer) As String
+        Return String.Empty
+    End Function
+
+    ''' <summary>Scales the list to the screen zoom (MData.zoomScreen), as frmSearch does.</summary>
+    Public Sub updateZoom(ByVal init As Boolean)
+        Dim zoomFactor As Single
+        If currentZoom <> MData.zoomScreen Or init Then
+            zoomFactor = CSng(MData.zoomScreen / currentZoom)
+            Me.Scale(New SizeF(zoomFactor, zoomFactor))
+            currentZoom = MData.zoomScreen
+        End If
+    End Sub
+
+#Region "Named stand-ins for lost constants"
+    ' Columns of the document list: those sorted by code (tSpecialSort), the duplicate filter's,
+    ' the ids, the name and the dates' columns.
+    Private Const dbIndName As String = "dbIndName"
+    Private Const sFldrRelPath As String = "sFldrRelPath"
+    Private Const sSFldrRelPath As String = "sSFldrRelPath"
+    Private Const sBTilePdf As String = "sBTilePdf"
+    Private Const dbFilePath As String = "dbFilePath"
+    Private Const dbFileVer2 As String = "dbFileVer2"
+    Private Const sFiling As String = "sFiling"
+    Private Const sNextVersion As String = "sNextVersion"
+    Private Const sLastApprovedVersion As String = "sLastApprovedVersion"
+    Private Const sVersion As String = "sVersion"
+    Private Const dbfldRev As String = "numVersion"
+    Private Const dbfldIdTDoc As String = "idTDoc"
+    Private Const dbfldIdTDocType As String = "idTDocType"
+    Private Const DOC_ID As String = "idTDocFile"
+    Private Const DOC_NAME As String = "NameFile"
+    Private Const ColDocCDoc As String = "ColDocCDoc"
+    Private Const ColDocCCli As String = "ColDocCCli"
+    Private Const ColdocdDate As String = "ColdocdDate"
+    Private Const ColdocdDate2_2 As String = "ColdocdDate2_2"
+    Private Const ColdoccNum As String = "ColdoccNum"
+    Private Const ColdoccNum2 As String = "ColdoccNum2"
+    Private Const ColdoccNum3 As String = "ColdoccNum3"
+    Private Const ColdoccNumP As String = "ColdoccNumP"
+    ' Resource keys: the duplicate filter's menu text, the conversion notice.
+    Private Const filtreDocDblSup As String = "filtreDocDblSup"
+    Private Const CONVERT As String = "CONVERT"
+    Private Const WAIT As String = "WAIT"
+    ' Settings key of the splitter position; the change dates that MData's reads of the documents,
+    ' their counts and their files compare.
+    Private Const _splitDist As String = "frmDocList"
+    Private Const SETTING_USER As String = "SplitterDistance"
+    Private Const _lastDateDoc As String = MData.GSTR_APPNAME_NAME
+    Private Const _lastDateDatabase As String = MData.GSTR_CurrentUser
+    Private Const _lastDateDocFile As String = MData.GSTR_Version_User
+
+    ''' <summary>Columns of the document list read by the original-file and drag-out jobs.</summary>
+    Private Class DocListColumn
+        Public Const iIdTDocFile As String = "idTDocFile"
+        Public Const sFext As String = "vDLastName"
+        Public Const MHdtChd As String = "updateDate"
+    End Class
+#End Region
 End Class

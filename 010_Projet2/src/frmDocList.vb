@@ -128,7 +128,7 @@ Partial Public Class frmDocList
         firstImgSize = CType(oDataSettings.getSettingsVal(Me.Name, MySettings.SettingsKey.firstImageSize, ""), Size)
 
         ' Any UI culture other than the French one gets the English placeholder.
-        If My.Application.UICulture.Name = mdlGen.CultureFr Then
+        If My.Application.UICulture.Name = "fr-FR" Then
             docIllisible = New Bitmap(My.Resources.DocIllisble1_Fr, firstImgSize.Width, firstImgSize.Height)
         Else
             docIllisible = New Bitmap(My.Resources.DocIllisble1_En, firstImgSize.Width, firstImgSize.Height)
@@ -168,7 +168,7 @@ Partial Public Class frmDocList
 #Region "Load Form"
     Private Sub frmLoad()
         'Pour faciliter la refresh de la form
-        oDataDbGen.refreshData()
+        oDataDbGen.getDbGen()
         ' refreshData and readDataDoc must run before initcc, which builds the grid on
         ' oDataDoc.dt.
         readDataDoc(True, oDocChoice, False)
@@ -306,7 +306,7 @@ Partial Public Class frmDocList
     Public Sub updateForm()
         ' The duplicate filter is reset on every show, and the menu text is reset to match.
         filtreDoublons = False
-        Me.cms1Item7.Text = oDataRsx.getRsxByName(filtreDocDblSup)
+        Me.cms1Item7.Text = oDataRsx.GetDataRsx(filtreDocDblSup)
 
         updateData()
 
@@ -334,7 +334,7 @@ Partial Public Class frmDocList
             updateAuto()
         End If
         IniToolStrip3()
-        valTitre = getTitle(oDocChoice)
+        valTitre = oDocChoice.getTitle()
         oCDgeGen.initTitleLabel(lbCdgeGen, Trim(valTitre))
 
 

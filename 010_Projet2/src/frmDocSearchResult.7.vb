@@ -12,9 +12,9 @@ Partial Public Class frmDocSearchResult
 
     Public Sub printDoc(ByVal Code As Integer, ByVal idTDocFile As Integer)
         Dim Size As Integer
-        If oDataDoc.getDataDoc(idTDocFile) Then
+        If oDataDoc.getDocumentFromDocFile(idTDocFile) Then
             ' Size holds the doc-file id loaded by getDataDoc, not a byte count.
-            Size = MData.oDataDoc.getIdTDocFile
+            Size = MData.oDataDoc.getFirstDocFile(MData.oDataDoc.getCurrentidTDoc)
             Me.PrintDialog1.AllowSomePages = False
             Me.PrintDialog1.UseEXDialog = True
             Dim result As DialogResult = Me.PrintDialog1.ShowDialog
@@ -79,9 +79,9 @@ Partial Public Class frmDocSearchResult
             idDRes = CInt(oCDgeGen.CurrentRow.Cells("").Value)
             If idDRes >= 0 Then
 
-                If oDataDoc.getDataDoc(idDRes) Then
+                If oDataDoc.getDocumentFromDocFile(idDRes) Then
 
-                    Dim idTdocFile As Integer = MData.oDataDoc.getIdTDocFile
+                    Dim idTdocFile As Integer = MData.oDataDoc.getFirstDocFile(MData.oDataDoc.getCurrentidTDoc)
                     ' Assumes getDataDoc loaded a row with this id; an empty Select result would
                     ' throw here.
                     Dim docFileRow As DataRow = MData.oDataDoc.dt.Select("IdTDocFile=" & idTdocFile)(0)
@@ -125,9 +125,9 @@ Partial Public Class frmDocSearchResult
         ' selected row.
         If isOnlyOneDocSelected(oCDgeGen.SelectedRows.Count) Then
 
-            If oDataDoc.getDataDoc(idTDocFile) Then
+            If oDataDoc.getDocumentFromDocFile(idTDocFile) Then
 
-                FileSize = MData.oDataDoc.getIdTDocFile
+                FileSize = MData.oDataDoc.getFirstDocFile(MData.oDataDoc.getCurrentidTDoc)
 
                 If code = 1 Then
                     ' And does not short-circuit, so _lvmd3d must be set even when the profile
@@ -172,10 +172,10 @@ Partial Public Class frmDocSearchResult
 
 #Region "Resize"
 
-    Private Sub frmDocSearchResult_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmDocSearchResult_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.enableBGI = True
     End Sub
-    Private Sub frmDocSearchResult_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmDocSearchResult_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Temporary files are removed before the layout is saved.
         MDoc.purgeTempFiles(Me.TempDirFile)
@@ -187,7 +187,7 @@ Partial Public Class frmDocSearchResult
 
     End Sub
 
-    Private Sub frmDocSearchResult_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmDocSearchResult_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' The grid is closed before the data objects it shows are disposed.
         oCDgeGen.CDgrClose()
@@ -224,7 +224,7 @@ Partial Public Class frmDocSearchResult
 
         If Not IsNothing(Me.oCDgeGen.CurrentRow) Then
 
-            MData.bFirstPage = oDataDocImg.getFirstPage(CInt(Me.oCDgeGen.CurrentRow.Cells("").Value))
+            MData.bFirstPage = oDataDocImg.getImage(CInt(Me.oCDgeGen.CurrentRow.Cells("").Value))
 
             If Not IsNothing(MData.bFirstPage) Then
                 ' An empty byte array is treated like no first page and shows the placeholder.
@@ -263,4 +263,49 @@ Partial Public Class frmDocSearchResult
 
 #End Region
 
+
+    ' Proxy: sets a switch of a file dialog (key1 Xor key2 = 11 CheckPathExists, 10 RestoreDirectory).
+    Friend Shared Sub Ⴅ(ByVal dlg As OpenFileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        If (key1 Xor key2) = 11 Then
+            dlg.CheckPathExists = value
+        Else
+            dlg.RestoreDirectory = value
+        End If
+    End Sub
+
+#Region "Named stand-ins for lost constants"
+    ' Settings tables and columns the result window reads its paths, licences and sizes from.
+    Friend Const dsParamTabTableName As String = "dsParamTabTableName"
+    Friend Const dsParamTabSettingsColCrit As String = "dsParamTabSettingsColCrit"
+    Friend Const dsParamTabSettingsColSize As String = "dsParamTabSettingsColSize"
+    Friend Const dsParamTabSettingsColDetails As String = "dsParamTabSettingsColDetails"
+    ' Column of the result table holding the id of a document's search entry.
+    Private Const GtsEmgpId As String = "GtsEmgpId"
+
+    ''' <summary>Columns of the result table (TDocRes, DataDocSearchRes).</summary>
+    Private Class DataGridFieldName
+        Public Const IDTAB As String = "idTDocFile"
+        Public Const IDDOC As String = "idTDoc"
+        Public Const FILENAME As String = "docFileName"
+        Public Const PERSO As String = "PERSO"
+    End Class
+
+    ''' <summary>Sections, keys and properties of the settings the property editor reads.</summary>
+    Private Class DataVueUtilisateur
+        Public Const S_DATABASE As String = "S_DATABASE"
+        Public Const S_CONNECTION As String = "S_CONNECTION"
+        Public Const S_PARAM As String = "S_PARAM"
+        Public Const S_GENERAL As String = "S_GENERAL"
+        Public Const S_PATHS As String = "S_PATHS"
+        Public Const S_IMPORTDOC As String = "S_IMPORTDOC"
+        Public Const S_SERVER As String = "S_SERVER"
+        Public Const S_DOCSRV As String = "S_DOCSRV"
+        Public Const S_WEB As String = "S_WEB"
+        Public Const S_MFIELDS As String = "S_MFIELDS"
+        Public Const S_DOCSRVMFIELDS As String = "S_DOCSRVMFIELDS"
+        Public Const S_PATHFILEMETHOD As String = "S_PATHFILEMETHOD"
+        Public Const S_GRAPHICS As String = "S_GRAPHICS"
+        Public Const S_DIRGRAPH As String = "S_DIRGRAPH"
+    End Class
+#End Region
 End Class

@@ -12,21 +12,21 @@ Partial Public Class frmImport
 
         rsp = Nothing
         With dataRessources
-            userActif = CInt(oDataSettings.getDataSettings(dataSetting.cst_SECTION_USER, dataSetting.cst_USER_ACTIF, dataSetting.cst_USER_ACTIF_DEFAULT))
-            attribution = CInt(oDataSettings.getDataSettings(dataSetting.cst_SECTION_USER, .cst_IDD_ATT_ACT, dataSetting.cst_USER_ACTIF_DEFAULT))
+            userActif = CInt(oDataSettings.getSettingsVal(dataSetting.cst_SECTION_USER, dataSetting.cst_USER_ACTIF, dataSetting.cst_USER_ACTIF_DEFAULT))
+            attribution = CInt(oDataSettings.getSettingsVal(dataSetting.cst_SECTION_USER, .cst_IDD_ATT_ACT, dataSetting.cst_USER_ACTIF_DEFAULT))
             ' Any nonzero active-user value starts the email process and shows the confirmation
             ' text; otherwise the message depends on the assignment state.
             If userActif <> 0 Then
                 startEmailProcess(_lvmd3d)
-                rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_CONFIRM_NEW3)
+                rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_CONFIRM_NEW3)
             Else
                 Select Case attribution
                     Case 0
-                        rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_NOT_LOGGED)
+                        rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_NOT_LOGGED)
                     Case 1
-                        rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_NOT_ATTRIB1) & .cst_IDD_ATT_ACT_NOT_ATTRIB2
+                        rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_NOT_ATTRIB1) & .cst_IDD_ATT_ACT_NOT_ATTRIB2
                     Case 2
-                        rsp = oDataRsx.traduction(.cst_IDD_ATT_ACT_NOT_ATTRIB3) & .cst_IDD_ATT_ACT_NOT_ATTRIB4
+                        rsp = oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_NOT_ATTRIB3) & .cst_IDD_ATT_ACT_NOT_ATTRIB4
                 End Select
             End If
             ' An assignment value other than 0, 1 or 2 leaves no message, so no dialog is shown.
@@ -35,7 +35,7 @@ Partial Public Class frmImport
             End If
 
             'affiche dlg
-            oDlgQuestion = New DlgQuestion(oDataRsx.traduction(.cst_IDD_ATT_ACT_HEAD2), rsp, False)
+            oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx(.cst_IDD_ATT_ACT_HEAD2), rsp, False)
 
             oDlgQuestion.StartPosition = FormStartPosition.Manual
             ' The sender's Left and Top are read late-bound and treated as coordinates in this
@@ -54,7 +54,7 @@ Partial Public Class frmImport
         oDlgSourceWeb.ShowDialog()
         If oDlgSourceWeb.DialogResult = Windows.Forms.DialogResult.OK Then
             ' The grid is updated only when the web source dialog returns OK.
-            DlgBdNew.effaceAddDB(oDataDocFileTemp, idTLogin, m_changeUsed)
+            oDataDocFileTemp.getDocFilesMain(idTLogin, m_changeUsed)
             ' Reset the bindings before refreshing, so the grid shows the rows added to the
             ' temporary data.
             bs1.ResetBindings(False)
@@ -73,7 +73,7 @@ Partial Public Class frmImport
     ''' The form's own drag-drop flag guards the reset, so a drag started elsewhere keeps the global
     ''' flag.
     ''' </summary>
-    Private Sub frmImport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmImport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If m_useAsDlg = False Then
             If dragDropEnCours = True Then
                 MGen.dragDropInEnCours = False
@@ -86,7 +86,7 @@ Partial Public Class frmImport
         End If
     End Sub
 
-    Private Sub frmImport_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmImport_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         dgr1.Dispose() 'mx
         openfiledialog1.Dispose() 'mx
         bs1.Dispose() 'mx
@@ -114,4 +114,29 @@ Partial Public Class frmImport
         Me.cms2Item5.Dispose()
         Me.cms2Item5 = Nothing
     End Sub
+
+    ' Named stand-ins for lost constants: resource keys of the mail import's messages, and parts of
+    ' setting names (frmImport_Splitter_SplitterDistance as My.Settings spells it; the others keep
+    ' their own names).
+    ' pb13_Click reads the keys in a With block, so they stand on an object.
+    Private Shared ReadOnly dataRessources As New DataRessourcesKeys()
+    Private Class DataRessourcesKeys
+        Public Const cst_IDD_ATT_ACT As String = "IDD_ATT_ACT"
+        Public Const cst_IDD_ATT_ACT_CONFIRM_NEW3 As String = "IDD_ATT_ACT_CONFIRM_NEW3"
+        Public Const cst_IDD_ATT_ACT_NOT_LOGGED As String = "IDD_ATT_ACT_NOT_LOGGED"
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB1 As String = "IDD_ATT_ACT_NOT_ATTRIB1"
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB2 As String = ""
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB3 As String = "IDD_ATT_ACT_NOT_ATTRIB3"
+        Public Const cst_IDD_ATT_ACT_NOT_ATTRIB4 As String = ""
+        Public Const cst_IDD_ATT_ACT_HEAD2 As String = "IDD_ATT_ACT_HEAD2"
+        Public Const cst_PANEL_NO_TEXT As String = "frmImport"
+    End Class
+    Private Class dataSetting
+        Public Const cst_SECTION_USER As String = "User"
+        Public Const cst_USER_ACTIF As String = "Actif"
+        Public Const cst_USER_ACTIF_DEFAULT As String = "Value"
+        Public Const cst_FRM_DOC_FILE_FOCUS_SEARCHTEXT As String = "Splitter"
+        Public Const cst_LAYOUT_DOC_FILE_VERTICAL As String = "frmImport"
+        Public Const cst_LAYOUT_DOC_FILE_HORIZONTAL As String = "Screen"
+    End Class
 End Class

@@ -112,10 +112,10 @@ Partial Public Class frmImport
         Dim s As String
 
 
-        s = My.Resources.DirHomeApp
-        ' The resource table is rebuilt on every call from the file for the current language.
+        s = My.Resources.ResourceManager.BaseName
+        ' The resource table is rebuilt on every call for the current language.
         ' Every text and image lookup below depends on it, so it must come first.
-        oDataRsx = New DataRsx(s & ":Rsx\" & CI.IDioma & ".rsx", Me.Icon, frmProjet2.FLogin.User, New Globalization.CultureInfo(My.Application.Culture.Name))
+        oDataRsx = New DataRsx(s, Me.Name, GetType(frmLogin).Assembly, New Globalization.CultureInfo(My.Application.Culture.Name))
 
 
         ' The tool strip is built only when m_changeUsed is zero and the form is not used as a
@@ -169,7 +169,7 @@ Partial Public Class frmImport
         ' Drop handling follows the window handle. It is opened when a handle is created and
         ' closed when it is destroyed, so each recreated handle gets its own registration.
         oDropOutlook = New Projet2LibMAil.DropOutlook(Me, True, nbMaxFileToImport)
-        oDropOutlook.Open(Me)
+        oDropOutlook.EnsureRegistered(Me)
 
 
         MyBase.OnHandleCreated(e)
@@ -177,11 +177,11 @@ Partial Public Class frmImport
 
     Protected Overrides Sub OnHandleDestroyed(ByVal e As System.EventArgs)
 
-        oDropOutlook.Close(Me)
+        oDropOutlook.EnsureUnRegistered(Me)
         MyBase.OnHandleDestroyed(e)
     End Sub
 
-    Private Sub frmProjet2_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
 
         If Not dragDropInEnCours And oCtrPrf.gapu("95DropFileImportAllowed") Then
 
@@ -198,7 +198,7 @@ Partial Public Class frmImport
         End If
     End Sub
 
-    Private Sub frmProjet2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         If Not dragDropInEnCours And oCtrPrf.gapu(CI.IdApp & "_DropDocumentsAllowed") Then
 
             ' Reset first so a value from an earlier drag does not carry over.
@@ -257,7 +257,7 @@ Partial Public Class frmImport
 
     End Sub
 
-    Private Sub frmProjet2_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub frmProjet2_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         If Not dragDropInEnCours Then
 
             ' Both flags are set before the worker starts, so drags arriving meanwhile are

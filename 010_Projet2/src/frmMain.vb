@@ -16,6 +16,12 @@ Public Class frmMain
 
     Private firstDisplay As Boolean
 
+    ' Named stand-ins: the titles of the screens frmProjet2 picks the help topic by.
+    Public Const L_MAIN_DOCUMENT_LIST As String = "L_MAIN_DOCUMENT_LIST", L_SEARCH_RESULT As String = "L_SEARCH_RESULT"
+    Public Const L_CREATION_MOTS_CLES As String = "L_CREATION_MOTS_CLES", L_CONS_ARCHIVE As String = "L_CONS_ARCHIVE"
+    Public Const L_CRYPT_DATABASE As String = "L_CRYPT_DATABASE", L_KEY_IN_PROGRESS As String = "L_KEY_IN_PROGRESS"
+    Public Const L_ALREADY_ENCRYPT_KEYS As String = "L_ALREADY_ENCRYPT_KEYS"
+
     ''' <summary>
     ''' Each label is added to its panel before its bindings, so the saved Top and Left are relative
     ''' to that panel.
@@ -168,7 +174,7 @@ Public Class frmMain
         Dim title As String
         ' The merge runs before drawing. It needs MdiParent to be set.
         IniToolStrip3()
-        title = CStr(MData.oDataSettings.getDataValue(My.Settings.defaultColTitle1, My.Settings.defaultCol_X, My.Settings.defaultCol_Y))
+        title = CStr(MData.oDataSettings.getSettingsVal(My.Settings.defaultColTitle1, My.Settings.defaultCol_X, My.Settings.defaultCol_Y))
 
         ' oDataFrmSettings is Nothing only after FormClosed, so drawing is skipped then.
         If Not IsNothing(oDataFrmSettings) Then
@@ -237,7 +243,7 @@ Public Class frmMain
 
         ToolStrip3Label1.Name = ""
         ToolStrip3Label1.Font = New Font("", 12.0F, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
-        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getDataValue(My.Settings.defaultColTitle0,
+        ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getSettingsVal(My.Settings.defaultColTitle0,
                                                                           My.Settings.DefaultForeColor,
                                                                           My.Settings.frmMainToolStrip3Color), Color)
         ToolStrip3Label1.BackColor = SystemColors.Control
@@ -248,8 +254,9 @@ Public Class frmMain
         ' This requires an MDI parent with a control of this name that is a ToolStrip.
         targetToolStrip3 = CType(Me.MdiParent.Controls(My.Settings.defaultFormPrincipal_MenuStrip4), Global.System.Windows.Forms.ToolStrip)
 
-        ' Any earlier merge is undone first, so repeated calls do not append the label twice.
-        ToolStripManager.RevertMerge(targetToolStrip3)
+        ' Any earlier merge is undone first, so repeated calls do not append the label twice. The
+        ' target holds items only from a merge; Mono's RevertMerge throws when there was none.
+        If targetToolStrip3.Items.Count > 0 Then ToolStripManager.RevertMerge(targetToolStrip3)
         ToolStripManager.Merge(ToolStrip3, targetToolStrip3)
         ' The source strip is hidden because its items are shown in the parent's strip.
         ToolStrip3.Visible = False
@@ -322,12 +329,12 @@ Public Class frmMain
         Dim oParam As Projet2Library.DlgParam
         Dim screenHeight, posCut As Integer
         Dim posState As Point
-        If Not IsNothing(oDataFrmSettings.getCtrSetting(Me.Name, CStr(oTarget.Name), "")) Then
-            oParam = New Projet2Library.DlgParam(posCut, oTarget, Me.Name, oDataFrmSettings, My.Application.appTitle,
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")),
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")),
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")),
-                                                 CStr(MData.oDataSettings.getDataValue("", "", "")))
+        If Not IsNothing(oDataFrmSettings.getSettingsVal(Me.Name, CStr(oTarget.Name), "")) Then
+            oParam = New Projet2Library.DlgParam(posCut, oTarget, Me.Name, oDataFrmSettings, My.Application.OpenForms,
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")),
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")),
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")),
+                                                 CStr(MData.oDataSettings.getSettingsVal("", "", "")))
 
             ' The dialog is pinned to the top of the screen. If it is taller than the primary
             ' screen, its height is cut to the screen height minus 10.
@@ -390,4 +397,9 @@ Public Class frmMain
         CmssettingsParametrageLabel.Text = oDataRsx.GetDataRsx(My.Resources.Resources.Coordoonnate_frmMainCmssettingsParametrageLabel_Text)
         CmssettingsParametragePanel.Text = oDataRsx.GetDataRsx(My.Resources.Resources.Coordoonnate_frmMainCmssettingsParametragePanel_Text)
     End Sub
+
+    ' Proxy (key1 Xor key2 = 42): late-bound read of a member of an object.
+    Friend Shared Function Ⴗ(ByVal instance As Object, ByVal type As Type, ByVal memberName As String, ByVal arguments As Object(), ByVal argumentNames As String(), ByVal typeArguments As Type(), ByVal copyBack As Boolean(), ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateGet(instance, type, memberName, arguments, argumentNames, typeArguments, copyBack)
+    End Function
 End Class

@@ -6,7 +6,7 @@ Partial Public Class frmProjet2
 	Inherits System.Windows.Forms.Form
 
 	#Region "form"
-	Private Sub frmProjet2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub frmProjet2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 		Dim path() As String
 		Dim msg As String
 		Dim sql As String
@@ -59,7 +59,7 @@ Partial Public Class frmProjet2
 		End If
 
 		MData.oDataDbGen = New DataDbGen(CStr(MData.oDataSettings.getSettingsVal("", "", "")))
-		MData.oDataDbGen.initDataDbGen()
+		MData.oDataDbGen.getDbGen()
 		MGen.alReturnIdTDoc = New ArrayList()
 
 		' bStarted is set False above and is not changed before here, so this block runs only when
@@ -194,6 +194,8 @@ Partial Public Class frmProjet2
 			End If
 		End If
 
+		' A window closed above (licence or login refused) has nothing left to prepare.
+		If Me.IsDisposed Then Exit Sub
 		' The toolbars stay hidden during Load. The Shown handler makes them visible.
 		Me.TSMain1.Visible = False
 		Me.TSMain2.Visible = False
@@ -239,8 +241,11 @@ Partial Public Class frmProjet2
 		Return MyBase.ProcessCmdKey(msg, keyData)
 	End Function
 
-	Private Sub frmProjet2_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub frmProjet2_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 		Dim oDialogQuestion As DlgQuestion
+
+		' Mono still raises Shown when Load has closed the window (licence or login refused).
+		If Me.IsDisposed Then Exit Sub
 
 		''# toolstrip layout
 		Me.TSMain1.Visible = True
@@ -293,7 +298,7 @@ Partial Public Class frmProjet2
 		MGen.thInit.Start()
 
 		MData.oDocChoice = New DocChoice(oDataRsx)
-		MData.oDocChoice.initDocChoice(True)
+		MData.oDocChoice.init(True)
 
 		tooltip1 = New System.Windows.Forms.ToolTip()
 		tooltip1.AutoPopDelay = 5000
@@ -329,7 +334,7 @@ Partial Public Class frmProjet2
 		' Wraps the embedded licence bytes in a stream. The stream is closed once setLicense
 		' returns.
 		licStream = New System.IO.MemoryStream(My.Resources.Aspose_Total)
-		oPdfFile.setLicense(licStream)
+		oPdfFile.setLicenses(licStream)
 		licStream.Close()
 
 		Projet2LibPdf.CAspose.initComponents()

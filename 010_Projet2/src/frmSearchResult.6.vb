@@ -5,7 +5,7 @@ Partial Public Class frmSearchResult
 
     Private tMcLabel() As Object
 
-    Private Sub pb1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub pb1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pb1.MouseMove
         Dim namePic As String
         Dim infoRet As Integer
         Dim infoRetTitle As Integer
@@ -143,7 +143,7 @@ Partial Public Class frmSearchResult
         ' Only documents whose flag property is true get a row; i numbers them 0, 1, 2 … and fills
         ' the primary-key column, so keys never repeat.
         For Each icomb In oSearchTComb.TCombTrouv
-            For j = 0 To icomb.TCDocFileTrouv.Length - 1
+            For j = 0 To icomb.TCDocFileTrouv.Count - 1
                 If CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1378148464), CallType.Get) Then
                     Dim res As New System.Text.StringBuilder
                     For k = 0 To CallByName(CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1062257779), CallType.Get), oDataRsx.GetDataRsx(512234423), CallType.Get) + 1
@@ -239,7 +239,7 @@ Partial Public Class frmSearchResult
         ' -2 gives the empty placeholder. Any other negative id, a missing blob or a zero-length
         ' blob gives the unreadable image.
         If idTDocFile > -1 Then
-            MData.bFirstPage = oDataDocImg.selectBlobImg(idTDocFile)
+            MData.bFirstPage = oDataDocImg.getImageFile(idTDocFile)
             If Not IsNothing(MData.bFirstPage) Then
                 If MData.bFirstPage.Length > 0 Then
                     isOk = True
@@ -253,7 +253,7 @@ Partial Public Class frmSearchResult
             isOk = False
         End If
         If isOk Then
-            Dim oDocFile As New DocFile(CStr(MData.oDataSettings.GetDataColDisplay(oDataRsx.GetDataRsx(1709634523), oDataRsx.GetDataRsx(1378148928), oDataRsx.GetDataRsx(512233619))), GdLicense, GdLicenseTessera, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.GetDataColDisplay(oDataRsx.GetDataRsx(303915106), oDataRsx.GetDataRsx(1062258338), oDataRsx.GetDataRsx(63152631))))
+            Dim oDocFile As New DocFile(CStr(MData.oDataSettings.getSettingsVal(oDataRsx.GetDataRsx(1709634523), oDataRsx.GetDataRsx(1378148928), oDataRsx.GetDataRsx(512233619))), GdLicense, GdLicenseTessera, liZipFile, TempDirPdf, pwdZipFile, My.Application.Info.DirectoryPath, CStr(MData.oDataSettings.getSettingsVal(oDataRsx.GetDataRsx(303915106), oDataRsx.GetDataRsx(1062258338), oDataRsx.GetDataRsx(63152631))))
             oDocFile.getFirstPageResized(MData.bFirstPage, firstImgSize.Width, firstImgSize.Height, pb2.Image)
             pb2.Refresh()
             oDocFile.dispose()
@@ -266,16 +266,16 @@ Partial Public Class frmSearchResult
             End If
         End If
     End Sub
-    Private Sub frmSearchResult_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSearchResult_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeBegin
         ' While the user drags the border, SizeChanged would redraw on every step; the layout is
         ' rebuilt once at ResizeEnd instead.
         splitterEvtEnable = False
     End Sub
-    Private Sub frmSearchResult_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSearchResult_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         initGraphiques()
         splitterEvtEnable = True
     End Sub
-    Private Sub frmSearchResult_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSearchResult_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' Size changes that skip ResizeBegin, such as maximizing, still rebuild the layout here.
         If splitterEvtEnable Then
             initGraphiques()
@@ -285,5 +285,10 @@ Partial Public Class frmSearchResult
         If Me.splitterEvtEnable Then
             initGraphiques()
         End If
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 99): stores a setting.
+    Friend Shared Sub Ⴅ(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer)
+        oDataSettings.setDataSettings(formName, controlName, propertyName, value)
     End Sub
 End Class

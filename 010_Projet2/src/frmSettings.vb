@@ -1340,4 +1340,25 @@ Friend NotInheritable Class frmSettings
             Me("frmSearch_frmSearch_Text") = value
         End Set
     End Property
+
+    ' Proxy (key1 Xor key2 = 35): an object converted to the given type.
+    Friend Shared Function Ⴍ(ByVal value As Object, ByVal targetType As Type, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Return Microsoft.VisualBasic.CompilerServices.Conversions.ChangeType(value, targetType)
+    End Function
+
+    ' Proxy (key1 Xor key2 = 11): whether the dialog uses the current system look.
+    Friend Shared Sub Ⴓ(ByVal dlg As OpenFileDialog, ByVal b As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        dlg.AutoUpgradeEnabled = b
+    End Sub
+
+    ' Proxy (key1 Xor key2 = 66): copies an array into another from an index.
+    Friend Shared Sub ႭႭ(ByVal source As Array, ByVal dest As Array, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+        source.CopyTo(dest, index)
+    End Sub
+
+    ' The number of users a licence session is opened for (frmMlv). The licence library gives no
+    ' user count, so a session is for one user.
+    Public Shared Function getNbUtilisateurs(ByVal valQ As Projet2LibUtil.CValQ) As Integer
+        Return 1
+    End Function
 End Class

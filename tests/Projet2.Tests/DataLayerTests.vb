@@ -185,6 +185,8 @@ Public Class DataLayerTests
         Dim ds As New DataSettings(New TestSettings())
         Assert.Equal("Documents", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
         Assert.Null(ds.getSettingsVal("frmMain", "fmPanel9", "Text"))
+        Assert.Equal(GetType(String), ds.getSettingsType("frmMain", "fmPanel1", "Text"))
+        Assert.Null(ds.getSettingsType("frmMain", "fmPanel9", "Text"))
         Assert.Equal(1, ds.setDataSettings("frmMain", "fmPanel1", "Text", "Archives"))
         Assert.Equal("Archives", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
         Assert.Equal(-1, ds.setDataSettings("frmMain", "fmPanel9", "Text", "x"))
@@ -229,5 +231,105 @@ Public Class DataLayerTests
         Assert.True(f.convertUnZipBytesToZipBytes(both, zipped))
         Assert.True(New Projet2LibZip.FileZip(key, "12345678").UnZipBytesToBytes("", zipped, unzipped))
         Assert.Equal(both, unzipped)
+    End Sub
+
+    <Fact>
+    Public Sub VersionsAddedToADocumentAreListedWithTheirLabels()
+        Dim dbCs As String = DatabaseTests.NewDatabase(dbFile)
+        Dim ver As New DataDocVer(dbCs)
+        Assert.True(ver.insert(-1, Date.MinValue, 5, "V1", New Date(2024, 1, 1), "ann", "first"))
+        Assert.True(ver.insert(5, New Date(2024, 1, 1), 6, "V2", New Date(2024, 2, 1), "bob", "second"))
+
+        Assert.True(ver.getDocVer(5))
+        Assert.Equal({"V1", "V2"}, ver.dt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("LabelVersion"))).OrderBy(Function(l) l).ToArray())
+        ver.dispose()
+        Dim f As New DocFile(dbCs, "", "", "fr-FR", "")
+        Assert.Equal("V2", f.getVersionLabel(6, -1))
+        Assert.Equal("V1", f.getVersionLabel(5, -1))
+        Assert.Null(f.getVersionLabel(7, -1))
+    End Sub
+
+    <Fact>
+    Public Sub AKeywordTakesLettersDigitsAndTheKeptSymbolsOnly()
+        Dim tool As New McTool()
+        For Each ok As String In {"a", "Z", "é", "7", "&", "€", "_", ChrW(8)}
+            Assert.False(tool.validationMotCle(ok), ok)
+        Next
+        For Each refused As String In {" ", "-", ".", "'", "/"}
+            Assert.True(tool.validationMotCle(refused), refused)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AKeywordLabelComesFromTheTableOrTheListByItsId()
+        Assert.Equal("[beta]", Keywords().getMcCustomString(1, 0, 0, "[", "]"))
+        Dim list As New DataMc(2, cs)
+        list.alMc.AddRange({"alpha", "beta", "gamma"})
+        Assert.Equal("gamma", list.getMcCustomString(2, 0, 0, Nothing, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub AStoredFileIsReadBackWithItsNameAndType()
+        Dim dbCs As String = DatabaseTests.NewDatabase(dbFile)
+        Dim key As String = Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("key-for-tests"))
+        Dim f As New DocFile(dbCs, "", "", key, IO.Path.GetTempPath(), "12345678", "fr-FR", "")
+        Dim original As Byte() = System.Text.Encoding.ASCII.GetBytes("contenu du fichier")
+        Dim zipped As Byte() = Nothing
+        Assert.True(f.convertUnZipBytesToZipBytes(original, zipped))
+        Dim files As New DataDocFile(dbCs)
+        Dim id As Integer = files.insertDocFile(3, "lettre.txt", Now, Now, 1, 0, zipped, Nothing)
+        files.dispose()
+
+        Assert.Equal(original, f.getOriginBytes(id))
+        Assert.Equal("lettre.txt", f.fileName)
+        Assert.Equal("1", f.fileType)
+        Assert.True(f.getFile(3, 0))
+    End Sub
+
+    <Fact>
+    Public Sub AStagedAttachmentIsFiledUnderItsDocumentWithItsNameAndContent()
+        DatabaseTests.NewDatabase(dbFile)
+        Exec("INSERT INTO docFileTemp (idTLogin, changeUsed, idTDocFileMain, creaDate, updateDate, fileType, docFileNiv, fileName, Url, Sender, Recipient, Notes, importState, bDocFile) " &
+             "VALUES (1, 0, 0, '2024-01-02 10:00:00', '2024-01-03 10:00:00', 1, 1, 'annexe.txt', '', '', '', 'note', 0, X'010203')")
+        Dim temp As New DataDocFileTemp(cs)
+        Assert.True(temp.getDocFilesMain(1, 0))
+        Dim idTDoc As Integer = 5
+        Dim f As New DocFile(cs, "", "", "fr-FR", "")
+
+        Dim id As Integer = f.saveNewDocFileTemp(idTDoc, temp, 0, -1, -1, -1, -1, -1)
+
+        Assert.True(id > 0)
+        Assert.Equal("annexe.txt", Scalar("SELECT NameFile FROM TDocFile WHERE idTDocFile = " & id))
+        Assert.Equal(5L, CLng(Scalar("SELECT idTDoc FROM TDocFile WHERE idTDocFile = " & id)))
+        Assert.Equal(New Byte() {1, 2, 3}, Scalar("SELECT Content FROM TDocImage WHERE idTDocFile = " & id))
+        Assert.Equal(-1, CInt(temp.dt.Rows(0)("importState")))
+        temp.dispose()
+    End Sub
+
+    Private Shared Sub Click(dlg As Form, name As String)
+        CType(dlg.Controls.Find(name, True)(0), Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' The style dialog of a panel (frmDocChoice's "Paramétrage" menu) on the appearance settings.
+    <Fact>
+    Public Sub TheStyleDialogPaintsAPanelLiveAndSavesItsColoursOnOK()
+        Dim ds As New DataSettings(New Projet2.frmSettings())
+        Dim panel As New Projet2.CPanelRnd()
+        panel.Name = "Panel1"
+        Using host As New Form()
+            host.Controls.Add(panel)
+            host.Show()
+            Using dlg As New DlgParam(0, panel, "frmDocChoice", ds, Application.OpenForms, "", "", "", "")
+                dlg.Show()
+                Application.DoEvents()
+                Assert.True(dlg.Visible)
+                Click(dlg, "btnBlack")
+                Assert.Equal(Color.Black.ToArgb(), panel.BackColor.ToArgb())
+                Click(dlg, "OK_Button")
+            End Using
+        End Using
+        Assert.Equal(Color.Black.ToArgb(), CType(ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor"), Color).ToArgb())
+        Assert.Equal(panel.BackColor2, ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor2"))
     End Sub
 End Class
