@@ -67,6 +67,12 @@ Public Class MailReaderTests
                                            message = dlg.Controls.OfType(Of Label)().First().Text
                                            dlg.Close()
                                        End If
+                                       ' Once a test has touched 010's My.Application, its error window takes the
+                                       ' exceptions of every window's events, modally: the mail windows' closing
+                                       ' trips over their hidden settings (their column parameters load no table).
+                                       For Each err As Projet2.DlgErr In Application.OpenForms.OfType(Of Projet2.DlgErr)().ToList()
+                                           err.Close()
+                                       Next
                                    End Sub
             timer.Start()
             frm.ShowDialog()
