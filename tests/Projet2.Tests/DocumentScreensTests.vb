@@ -1,0 +1,147 @@
+Imports System.Data.SQLite
+Imports System.Windows.Forms
+Imports Projet2
+Imports Projet2Library
+Imports Xunit
+
+' Issue 9's screens (browse, list and search documents), opened as the program opens them,
+' behind the login, on a database made from the schema 010 ships.
+<Collection("Program state")>
+Public Class DocumentScreensTests
+    Implements IDisposable
+
+    Private ReadOnly dbFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2doc-" & Guid.NewGuid().ToString("N") & ".sqlite")
+    Private ReadOnly cs As String
+    ' The licence helper as frmProjet2 creates it (its stand-in library refuses every feature).
+    Private lv As New LicenseValidator
+
+    Public Sub New()
+        cs = DatabaseTests.NewDatabase(dbFile)
+        ' Two documents of type 3 (one with two files), one of type 4.
+        Exec("INSERT INTO TDoc (idTDoc, idTEntityDocType, idTEntityDoc, idTContactDoc, idTDocType, idTDocClass1, idTDocClass2) VALUES (1, 1, 1, -1, 3, -1, -1), (2, 1, 1, -1, 3, -1, -1), (3, 1, 1, -1, 4, -1, -1);" &
+             "INSERT INTO TDocFile (idTDocFile, idTDoc, NameFile) VALUES (10, 1, 'a.pdf'), (11, 1, 'a2.pdf'), (20, 2, 'b.pdf'), (30, 3, 'c.pdf');")
+        MGen.ofrmSettings = New frmSettings
+        MData.oDataSettings = New DataSettings(Projet2.My.MySettings.Default)
+        MData.oCtrPrf = New MGen.CtrPrf(-1)
+        MData.zoomScreen = 100
+        MData.oDataDbGen = New DataDbGen(cs)
+        MData.oDataDbGen.getDbGen()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SQLiteConnection.ClearAllPools()
+        If IO.File.Exists(dbFile) Then IO.File.Delete(dbFile)
+    End Sub
+
+    Private Sub Exec(ByVal sql As String)
+        Using cn As New SQLiteConnection(cs)
+            cn.Open()
+            Using cmd As New SQLiteCommand(sql, cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function NewChoice() As DocChoice
+        Dim choice As New DocChoice(New DataRsx(Projet2.My.Resources.ResourceManager.BaseName, "frmDocChoice", GetType(frmDocChoice).Assembly, New Globalization.CultureInfo("fr-FR")))
+        choice.init(True)
+        Return choice
+    End Function
+
+    <Fact>
+    Public Sub DocChoiceCountsTheFilesOfAClass()
+        Dim choice As DocChoice = NewChoice()
+        choice.idTDocType = 3
+        ' The counts as MData reads them after the login (MData builds its caches on settings
+        ' whose names are lost, so the test builds this one on the test database), read after the
+        ' database's last change.
+        MData.oDataDocCount = New DataDocCount(cs)
+        MData.oDataDocCount.getDocCount("", "", "", "", "", "", Nothing)
+        MData.lastReadDocCount = MData.oDataDbGen.getLastDateDatabase(MData.GSTR_CurrentUser)
+        Dim count As New Label
+        Using f As New frmDocChoice(True, False, False, False, True, False, True, False, False, choice, False, lv, -1, count)
+            f.updateData()
+            Assert.Equal("3", count.Text)
+            choice.idTDocType = 4
+            f.updateData()
+            Assert.Equal("1", count.Text)
+        End Using
+    End Sub
+
+    Private Sub AddKeywords(ByVal idTDocFile As Integer, ByVal ParamArray ids() As Integer)
+        Dim blob As New List(Of Byte)
+        For Each id As Integer In ids
+            blob.AddRange(BitConverter.GetBytes(id))
+        Next
+        Using cn As New SQLiteConnection(cs)
+            cn.Open()
+            Using cmd As New SQLiteCommand("INSERT INTO TMcFile (idTDocFile, Mc) VALUES (@f, @b)", cn)
+                cmd.Parameters.AddWithValue("@f", idTDocFile)
+                cmd.Parameters.AddWithValue("@b", blob.ToArray())
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchForAKeywordFindsTheFileThatHoldsItAndNotTheOther()
+        Exec("INSERT INTO Op (id_Mc, Mc) VALUES (1, 'facture'), (2, 'devis');")
+        AddKeywords(10, 1, 2)
+        AddKeywords(30, 2)
+        ' The criteria as the criteria dialog leaves them (DataSearchMc.dt): one row, keyword 1 in
+        ' the first of the ten keyword columns, any occurrence counts.
+        Dim crit As New DataTable("SearchMc")
+        For Each c As String In {"id_DBSearch", "idTSearch", "Next", "IsNext"}
+            crit.Columns.Add(c, GetType(Integer))
+        Next
+        For k As Integer = 1 To 10
+            crit.Columns.Add("MC" & k, GetType(Integer))
+        Next
+        crit.Columns.Add("RelativeProximity", GetType(Integer))
+        crit.Columns.Add("McOrder", GetType(Integer))
+        crit.Columns.Add("McRange", GetType(Integer))
+        crit.Columns.Add("mcId", GetType(Integer))
+        crit.Rows.Add(1, 7, 0, 0, 1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, 0, 0, 1)
+        Dim searchMc As New DataSearchMc(cs)
+        searchMc.dt = crit
+        MData.oDataDocFileMc = New DataDocFileMc(cs)
+        Dim choice As DocChoice = NewChoice()
+        ' As frmSearch's search button does: the files of the choice, then the result view.
+        MData.oDataDocFileMc.setlistDoc(choice.idTentityDocType, choice.idTentityDoc, choice.idTContactDoc, choice.idTDocType, choice.idTDocClass1, choice.idTDocClass2,
+                                        choice.codeWhen, choice.dateSince, choice.dateUntil, choice.versionsCurrent, choice.versionsLast, "")
+        Using lb As New Label, bar As New ProgressBar, frm As New frmSearchResult(7, Nothing, searchMc, lb, bar, choice, "", "", lv)
+            Assert.True(frm.foundedDoc)
+            Dim found As New List(Of Integer)
+            For Each comb As CSearchComb In MData.oSearchTComb.TCombTrouv
+                For Each f As CDocFileTrouv In comb.TCDocFileTrouv
+                    found.Add(f.idTDocFile)
+                Next
+            Next
+            Assert.Equal({10}, found.ToArray())
+            ' The 3D view is built and drawn when the window shows; the keyword list as DataMc
+            ' holds it (its read, getMcDt, has its SQL hidden).
+            MData.oDataMc = New DataMc(1, cs)
+            MData.oDataMc.dtMc.Rows.Add(1, "facture")
+            MData.oDataDocFile = New DataDocFile(cs)
+            Dim failure As Exception = Nothing
+            Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) failure = ev.Exception
+            AddHandler Application.ThreadException, onError
+            frm.Show()
+            Application.DoEvents()
+            ' The view paints once the mouse has moved over it.
+            GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.pb1, {New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0)})
+            frm.pb1.Refresh()
+            RemoveHandler Application.ThreadException, onError
+            Assert.Null(failure)
+            ' The keyword header, the shelf of the one combination and the floor are drawn.
+            Dim colours As New HashSet(Of Integer)
+            For x As Integer = 0 To MData.bmpSearch.Width - 1 Step 4
+                For y As Integer = 0 To MData.bmpSearch.Height - 1 Step 4
+                    colours.Add(MData.bmpSearch.GetPixel(x, y).ToArgb())
+                Next
+            Next
+            Assert.True(colours.Count > 5)
+        End Using
+    End Sub
+
+End Class
