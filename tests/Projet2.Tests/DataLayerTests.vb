@@ -313,7 +313,7 @@ Public Class DataLayerTests
 
     ' The style dialog of a panel (frmDocChoice's "Paramétrage" menu) on the appearance settings.
     <Fact>
-    Public Sub TheStyleDialogPaintsAPanelLiveAndSavesItsColoursOnOK()
+    Public Sub TheStyleDialogPaintsAPanelLiveSavesItsColoursOnOKAndPutsThemBackOnCancel()
         Dim ds As New DataSettings(New Projet2.frmSettings())
         Dim panel As New Projet2.CPanelRnd()
         panel.Name = "Panel1"
@@ -328,6 +328,14 @@ Public Class DataLayerTests
                 Assert.Equal(Color.Black.ToArgb(), panel.BackColor.ToArgb())
                 Click(dlg, "OK_Button")
             End Using
+            Using dlg As New DlgParam(0, panel, "frmDocChoice", ds, Application.OpenForms, "", "", "", "")
+                dlg.Show()
+                Application.DoEvents()
+                Click(dlg, "btnWhite")
+                Assert.Equal(Color.White.ToArgb(), panel.BackColor.ToArgb())
+                Click(dlg, "Cancel_Button")
+            End Using
+            Assert.Equal(Color.Black.ToArgb(), panel.BackColor.ToArgb())
         End Using
         Assert.Equal(Color.Black.ToArgb(), CType(ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor"), Color).ToArgb())
         Assert.Equal(panel.BackColor2, ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor2"))
