@@ -80,7 +80,7 @@ Partial Class frmArchive
         '
         'DtpBefore
         '
-        Me.DtpBefore.CalendarMonthBackground = System.Drawing.Color.Transparent
+        Me.DtpBefore.CalendarMonthBackground = System.Drawing.SystemColors.Window
         Me.DtpBefore.CalendarTitleBackColor = System.Drawing.Color.Transparent
         Me.DtpBefore.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
         resources.ApplyResources(Me.DtpBefore, "DtpBefore")

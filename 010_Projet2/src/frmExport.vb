@@ -22,7 +22,7 @@ Public Class frmExport
         currentZoom = 100
         oDataFrmSettings = New DataSettings(ofrmSettings)
         Dim baseName As String = My.Resources.Resources.ResourceManager.BaseName
-        oDataRsx = New DataRsx(Trim(baseName), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
+        oDataRsx = New DataRsx(IO.Path.GetFileNameWithoutExtension(baseName), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
         GdLicense = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(LICENSES.ValueMember)), String)
         tempDirPdf = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(SPRT_MD3D_DOCDIRTMP.ValueMember)), String)
         pwdZipFile = CType(oDataSettings.getSettingsVal(RTRIM(SETTINGS.BoundColumn), RTRIM(SETTINGS.ValueMember), RTRIM(SPRT_MD3D_PWD_ARC.ValueMember)), String)
@@ -113,9 +113,10 @@ Public Class frmExport
         ToolStrip3.Items.Add(ToolStrip3Label1)
         ' Needs MdiParent set and holding a control with that toolbar's name, or this fails.
         targetToolStrip3 = CType(MdiParent.Controls(fMain.ToolStrip3.Name), ToolStrip)
-        ' Undo the earlier merge first, so calling this again on every show or culture change does
-        ' not append the label a second time.
-        ToolStripManager.RevertMerge(targetToolStrip3)
+        ' Undo the earlier merge of this strip first, so calling this again on every show or culture
+        ' change does not append the label a second time (naming the source: Mono's one-argument
+        ' RevertMerge throws on a strip that holds no merge yet).
+        ToolStripManager.RevertMerge(targetToolStrip3, ToolStrip3)
         ToolStripManager.Merge(ToolStrip3, targetToolStrip3)
         ' The label is meant to appear only in the main window's toolbar after the merge.
         ToolStrip3.Visible = False
@@ -138,7 +139,7 @@ Public Class frmExport
     Sub updateCI()
         Dim baseName As String = My.Resources.Resources.ResourceManager.BaseName
         ' Rebuilt with the current UI culture so that resource names resolve in the new language.
-        oDataRsx = New DataRsx(Trim(baseName), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
+        oDataRsx = New DataRsx(IO.Path.GetFileNameWithoutExtension(baseName), Me.Name, GetType(frmLogin).Assembly, New System.Globalization.CultureInfo(My.Application.UICulture.Name))
         IniToolStrip3()
         pb11.Image = My.Resources.Resources.ResourceManager.GetObject(oDataRsx.GetDataRsx(fExport.pb11.Name))
         pb12.Image = My.Resources.Resources.ResourceManager.GetObject(oDataRsx.GetDataRsx(fExport.pb12.Name))

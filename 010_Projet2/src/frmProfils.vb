@@ -102,7 +102,7 @@ Public Class frmProfils
         dgc1.Name = My.Resources.frmListProfiles_colProfilId
         ' The hidden id column is still needed, because delete reads the profile id from it by its
         ' resource name.
-        dgc1.Width = 0
+        dgc1.Width = dgc1.MinimumWidth
         dgc1.Visible = False
         dgc1 = New DataGridViewTextBoxColumn
         dgr1.Columns.Add(dgc1)

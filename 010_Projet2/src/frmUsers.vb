@@ -114,7 +114,7 @@ Public Class frmUsers
         dgr1.Columns.Add(dgc)
         dgc.DataPropertyName = sDocCheck
         dgc.Name = sDocCheck
-        dgc.Width = 0
+        dgc.Width = dgc.MinimumWidth
         dgc.Visible = False
         'col 1
         dgc = New DataGridViewTextBoxColumn
