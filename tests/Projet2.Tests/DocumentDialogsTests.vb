@@ -1,0 +1,184 @@
+Imports System.Data.SQLite
+Imports System.Windows.Forms
+Imports Projet2
+Imports Projet2Library
+Imports Xunit
+
+' The document dialogs (versions, export), the look settings and the users screen of 010, on a
+' new database made through the schema 010 ships. They start behind the licence: the licence
+' validator is the stand-in, which enables no feature.
+<Collection("Program state")>
+Public Class DocumentDialogsTests
+    Implements IDisposable
+
+    Private ReadOnly dbFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2dd-" & Guid.NewGuid().ToString("N") & ".sqlite")
+    Private ReadOnly exportDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2dd-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly cs As String
+    Private ReadOnly settings As Global.Projet2.My.MySettings = Global.Projet2.My.MySettings.Default
+    ' The compression library's key and password that DocFile reads from the settings.
+    Private ReadOnly zipKey As String = Convert.ToBase64String(Text.Encoding.ASCII.GetBytes("key-for-tests"))
+
+    Public Sub New()
+        cs = DatabaseTests.NewDatabase(dbFile)
+        IO.Directory.CreateDirectory(exportDir)
+        settings.App_DataBase_Connection = cs
+        settings.App_Doc_ExportDir = exportDir
+        settings.App_Doc_LiZipFile = zipKey
+        settings.App_Doc_PwdZipFile = "12345678"
+        MData.oDataSettings = New DataSettings(settings)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        settings.Reload()
+        MData.oDataSettings = Nothing
+        SQLiteConnection.ClearAllPools()
+        If IO.File.Exists(dbFile) Then IO.File.Delete(dbFile)
+        IO.Directory.Delete(exportDir, True)
+    End Sub
+
+    ''' <summary>
+    ''' Runs act on the first open form of type T once the message loop of a modal dialog is
+    ''' running (the code under test opens it with ShowDialog).
+    ''' </summary>
+    Private Shared Function OnDialog(Of T As Form)(ByVal act As Action(Of T)) As Timer
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If TypeOf f Is T Then
+                                        tm.Stop()
+                                        act(CType(f, T))
+                                        Exit For
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
+
+    ''' <summary>
+    ''' A document's file stored as the program stores a new version's file (MDoc.majDoc): the
+    ''' original compressed by DocFile, then a TDocFile row and its content through DataDocFile.
+    ''' </summary>
+    Private Function StoreFile(ByVal idTDoc As Integer, ByVal name As String, ByVal content As Byte()) As Integer
+        Dim odocfile As New DocFile(cs, "", "", zipKey, exportDir, "12345678", "fr-FR", "")
+        Dim zip() As Byte = Nothing
+        Assert.True(odocfile.convertUnZipBytesToZipBytes(content, zip))
+        odocfile.dispose()
+        Dim oFile As New DataDocFile(cs)
+        Dim id As Integer = oFile.insertDocFile(idTDoc, name, Now, Now, 1, 0, zip, Nothing)
+        oFile.dispose()
+        Assert.True(id > 0)
+        Return id
+    End Function
+
+    <Fact>
+    Public Sub VersionsAddsTheFirstVersionOfADocumentAndListsIt()
+        ' With no version yet, DlgVersions opens DlgNotesVersion on Load to create the first one.
+        Dim tm As Timer = OnDialog(Of DlgNotesVersion)(Sub(d)
+                                                           d.tbLabelVersion.Text = "V1"
+                                                           d.tbVerAuteur.Text = "Anne"
+                                                           d.OK_Button.PerformClick()
+                                                       End Sub)
+        Using f As New DlgVersions(New LicenseValidator(), 7, New Date(2024, 3, 1), "rapport.txt")
+            f.Show()
+            tm.Dispose()
+            Assert.Equal("V1", f.lastVersionUpdated)
+            Dim rows = f.dgr1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).ToList()
+            Assert.Equal(1, rows.Count)
+            Assert.Equal("V1", CStr(rows(0).Cells("LabelVersion").Value))
+            Assert.Equal(7, CInt(rows(0).Cells("IdTDoc").Value))
+            Assert.False(f.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VersionsClosesWhenTheFirstVersionIsCancelled()
+        Dim tm As Timer = OnDialog(Of DlgNotesVersion)(Sub(d) d.Cancel_Button.PerformClick())
+        Dim f As New DlgVersions(New LicenseValidator(), 8, Date.Today, "plan.dwg")
+        f.Show()
+        tm.Dispose()
+        Assert.Equal(DialogResult.Cancel, f.DialogResult)
+        Assert.True(f.IsDisposed OrElse Not f.Visible)
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesTheDocumentsOriginalFileToTheExportFolder()
+        Dim content As Byte() = Text.Encoding.UTF8.GetBytes("Facture 2024-117, montant 120 EUR")
+        StoreFile(12, "facture.txt", content)
+        Using f As New DlgFileExport(12, 0, New LicenseValidator(), False, False, Nothing)
+            f.Show()
+            f.rbOriginFormat.Checked = True
+            Dim target As String = IO.Path.Combine(exportDir, "facture.txt")
+            Assert.Equal(target, f.LbExportPathValue.Text.Replace("\", IO.Path.DirectorySeparatorChar))
+            f.OK_Button.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.Equal(content, IO.File.ReadAllBytes(target))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportWithoutAFormatChosenWritesNothing()
+        StoreFile(13, "note.txt", {1, 2, 3})
+        Dim tm As Timer = OnDialog(Of DlgQuestion)(Sub(d) d.Close())
+        Using f As New DlgFileExport(13, 0, New LicenseValidator(), False, False, Nothing)
+            f.Show()
+            f.OK_Button.PerformClick()
+            tm.Dispose()
+            Assert.NotEqual(DialogResult.OK, f.DialogResult)
+        End Using
+        Assert.Empty(IO.Directory.GetFiles(exportDir))
+    End Sub
+
+    <Fact>
+    Public Sub LookSettingsSavedAreReadBack()
+        ' DataSettings over frmSettings, as the screens read and write their look; Save keeps it
+        ' for the next start, which reads a new frmSettings.
+        Dim look As New frmSettings()
+        Dim before As Drawing.Color = look.frmExport_frmExport_BackColor
+        Try
+            Assert.Equal(1, New DataSettings(look).setDataSettings("frmExport", "frmExport", "BackColor", Drawing.Color.Gold))
+            look.Save()
+            Dim nextStart As New DataSettings(New frmSettings())
+            Assert.Equal(Drawing.Color.Gold, nextStart.getSettingsVal("frmExport", "frmExport", "BackColor"))
+            ' A name that is no setting is refused, not stored.
+            Assert.Equal(-1, New DataSettings(look).setDataSettings("frmExport", "nothing", "BackColor", Drawing.Color.Red))
+        Finally
+            look.frmExport_frmExport_BackColor = before
+            look.Save()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AUserWithAnEmptyLoginIsRefused()
+        ' frmUsers reads the user list through DataLogin, whose SQL is hidden in the first commit:
+        ' getLogin gives no table, so the screen's add job stops there. The refusal it rests on is
+        ' DlgUser's check, run here on a user table with the columns the screens bind and a
+        ' profile stored through DataPU.
+        Dim login As New DataLogin(cs)
+        Assert.False(login.getLogin())
+        login.dt = New DataTable()
+        For Each c As String In {"IdTLogin", "iPU", "Blocage", "DateCrea", "DateModif", "LastName", "FirstName", "Function", "Login", "Pwd"}
+            login.dt.Columns.Add(c)
+        Next
+        Dim pu As New DataPU(cs)
+        pu.getPU()
+        Dim profile As DataRow = pu.dt.NewRow()
+        profile("nameProfil") = "Lecteur"
+        pu.dt.Rows.Add(profile)
+        Assert.True(pu.UpdateChange() >= 0)
+        Assert.True(pu.getPU())
+        Using d As New DlgUser(1, -1, login, pu)
+            d.Show()
+            d.TbPwd.Text = "secret"
+            d.CbIdTPU.SelectedIndex = 0
+            d.TbLogin.Text = ""
+            Assert.False(d.verif())
+            d.OK_Button.PerformClick()
+            Assert.NotEqual(DialogResult.OK, d.DialogResult)
+            d.TbLogin.Text = "anne"
+            Assert.True(d.verif())
+        End Using
+        pu.dispose()
+    End Sub
+End Class
