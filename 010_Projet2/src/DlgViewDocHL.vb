@@ -13,8 +13,9 @@ Public Class DlgViewDocHL
     Dim m_oViewDoc As Projet2LibScan.ViewDoc
     Dim m_nbMc As Int32 'permet dobtenir le nb de mots correctement lu
     ''' <summary>
-    ''' Starts at 1 so that the Activated handler runs the highlighting only on the first
-    ''' activation, since Activated fires each time the dialog regains focus.
+    ''' Starts at 1 so that the handler runs the highlighting only once. It runs on Shown: Mono
+    ''' raises Activated only when a window manager gives the dialog the focus (none under Xvfb),
+    ''' and the modal dialog then never closed.
     ''' </summary>
     Dim init As Int32 = 1 'init à 1 permet de recuperer les var d'init coté form: à la premiere activation puis de les repasser à 0
     ''' <summary>
@@ -48,7 +49,7 @@ Public Class DlgViewDocHL
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub DlgViewDocHL_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub DlgViewDocHL_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         'si nous sommes à l'initialisation
         If init = 1 Then
             Me.Visible = False 'rend la fenetre invisible
