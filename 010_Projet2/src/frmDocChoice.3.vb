@@ -45,7 +45,7 @@ Partial Public Class frmDocChoice
         ' replacing any of them.
         ToolStrip3Label1.MergeAction = MergeAction.Append
         ToolStrip3.Items.Add(ToolStrip3Label1)
-        targetToolStrip3 = CType(Me.MdiParent.Controls(""), ToolStrip)
+        targetToolStrip3 = CType(Me.MdiParent.Controls(My.Settings.defaultFormPrincipal_MenuStrip4), ToolStrip)
         ToolStripManager.RevertMerge(targetToolStrip3) '3. Delete the traces of all the previous merges It happens that after execution of revertmerge, the toolstrip just merged became invisible.
         ToolStripManager.Merge(ToolStrip3, targetToolStrip3) '7. Merge the strip onto the target
         ' After the merge, the label is shown in the parent strip, so this form's own strip is

@@ -382,10 +382,11 @@ fp:
     End Sub
 
     ''' <summary>
-    ''' The panel is read from the sender by late binding, so a missing member fails only when the
-    ''' grid paints, not at compile time.
+    ''' There is no Handles clause, so this runs only for grids it is attached to at run time. The
+    ''' panel is read from the sender by late binding, so a missing member fails only when the grid
+    ''' paints, not at compile time.
     ''' </summary>
-    Private Sub dgr1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles dgr1.Paint
+    Private Sub dgr1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         dgrx_paint_more(CType(sender, DataGridView), CType(CallByName(sender, "", CallType.Get), CPanelRnd))
     End Sub
 End Class

@@ -56,7 +56,7 @@ Partial Public Class frmDocChoice
     ''' panel. The list must sit directly inside a CPanelRnd, or the conversion of Parent fails at
     ''' run time.
     ''' </summary>
-    Private Sub dgr2_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles dgr2.Paint
+    Private Sub dgr2_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles dgr1.Paint, dgr2.Paint
         Dim dgri As DataGridView = sender
         dgrx_paint_more(dgri, sender.Parent)
     End Sub

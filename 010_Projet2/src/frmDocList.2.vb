@@ -123,9 +123,9 @@ returnNow:
         ToolStrip3Label1.BackColor = Color.Transparent
         ToolStrip3Label1.MergeAction = MergeAction.Append
         ToolStrip3.Items.Add(ToolStrip3Label1)
-        ' This requires MdiParent to be set, and its controls must include a ToolStrip named
-        ' "ToolStrip2".
-        targetToolStrip3 = CType(MdiParent.Controls("ToolStrip2"), ToolStrip)
+        ' This requires MdiParent to be set; the title joins its strip frmMain and frmSearch merge
+        ' into.
+        targetToolStrip3 = CType(MdiParent.Controls(My.Settings.defaultFormPrincipal_MenuStrip4), ToolStrip)
 
         ' Reverting first removes any earlier merge, so repeated calls do not append the label
         ' twice.

@@ -66,6 +66,27 @@ Public Class DocumentScreensTests
             f.updateData()
             Assert.Equal("1", count.Text)
         End Using
+
+        ' Opened as frmProjet2's Documents button opens it: an MDI child whose title joins the
+        ' strip frmMain merged into (TSMain3).
+        Using main As New Form With {.IsMdiContainer = True}, home As New ToolStrip, strip As New ToolStrip With {.Name = "TSMain3"}
+            main.Controls.Add(strip)
+            home.Items.Add(New ToolStripLabel("home") With {.MergeAction = MergeAction.Append})
+            ToolStripManager.Merge(home, strip)
+            main.Show()
+            Dim failure As Exception = Nothing
+            Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) failure = ev.Exception
+            AddHandler Application.ThreadException, onError
+            Dim fDoc As New frmDocChoice(False, False, False, True, True, True, True, False, False, choice, False, lv, -1, Nothing)
+            fDoc.updateData()
+            fDoc.MdiParent = main
+            fDoc.Dock = DockStyle.Fill
+            fDoc.Show()
+            Application.DoEvents()
+            RemoveHandler Application.ThreadException, onError
+            Assert.Null(failure)
+            Assert.Same(fDoc.ToolStrip3Label1, strip.Items(0))
+        End Using
     End Sub
 
     Private Sub AddKeywords(ByVal idTDocFile As Integer, ByVal ParamArray ids() As Integer)
