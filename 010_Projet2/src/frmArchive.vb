@@ -190,7 +190,8 @@ Public Class frmArchive
         Me.PanelOkCancel.Top = Me.lv1.Top + Me.lv1.Height + 5
 
         'fonts
-        oFont = Me.fdc.dgr1.RowsDefaultCellStyle.Font
+        ' dgr1's rows take the grid's cell font unless frmDocChoice's zoom has given them their own.
+        oFont = If(Me.fdc.dgr1.RowsDefaultCellStyle.Font, Me.fdc.dgr1.DefaultCellStyle.Font)
         ' Grid fonts drop to 80%, so 10 pt becomes 8 pt. Shown fires once per form, so this is not
         ' compounded.
         Me.fdc.dgr1.RowsDefaultCellStyle.Font = New Font(oFont.FontFamily, oFont.Size * xRatio, FontStyle.Regular, GraphicsUnit.Point)
