@@ -587,7 +587,7 @@ Module MDoc
         End If
     End Sub
     Friend Sub UnlockOpenOffice()
-        Dim pdf As COO
+        Dim pdf As OfficeToPdfConverter
         Dim fileListLock() As String
         Dim isLocked As Boolean
         Dim lineToCheck As String
@@ -596,7 +596,7 @@ Module MDoc
 
         ' COO is only created when the folder holds files.
         If Directory.GetFiles(CStr(oDataSettings.getSettingsVal("", "", ""))).Length > 0 Then
-            pdf = New COO(CStr(oDataSettings.getSettingsVal("", "", "")))
+            pdf = New OfficeToPdfConverter(CStr(oDataSettings.getSettingsVal("", "", "")))
             fileListLock = Directory.GetFiles(CStr(oDataSettings.getSettingsVal("", "", "")))
             i = 0
             While i < fileListLock.Length
