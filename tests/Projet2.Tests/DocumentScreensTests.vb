@@ -48,6 +48,30 @@ Public Class DocumentScreensTests
         Return choice
     End Function
 
+    ''' <summary>
+    ''' Opens a screen as frmProjet2's loadForm does: an MDI child of the main window, after frmMain
+    ''' merged its title into the main window's strip TSMain3 (which the screen's title then joins).
+    ''' Returns TSMain3; fails on any error raised while the screen settles.
+    ''' </summary>
+    Private Shared Function OpenAsScreen(ByVal screen As Form) As ToolStrip
+        Dim main As New Form With {.IsMdiContainer = True}
+        Dim strip As New ToolStrip With {.Name = "TSMain3"}, home As New ToolStrip
+        main.Controls.Add(strip)
+        home.Items.Add(New ToolStripLabel("home") With {.MergeAction = MergeAction.Append})
+        ToolStripManager.Merge(home, strip)
+        main.Show()
+        Dim failure As Exception = Nothing
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) failure = ev.Exception
+        AddHandler Application.ThreadException, onError
+        screen.MdiParent = main
+        screen.Dock = DockStyle.Fill
+        screen.Show()
+        Application.DoEvents()
+        RemoveHandler Application.ThreadException, onError
+        Assert.Null(failure)
+        Return strip
+    End Function
+
     <Fact>
     Public Sub DocChoiceCountsTheFilesOfAClass()
         Dim choice As DocChoice = NewChoice()
@@ -67,26 +91,10 @@ Public Class DocumentScreensTests
             Assert.Equal("1", count.Text)
         End Using
 
-        ' Opened as frmProjet2's Documents button opens it: an MDI child whose title joins the
-        ' strip frmMain merged into (TSMain3).
-        Using main As New Form With {.IsMdiContainer = True}, home As New ToolStrip, strip As New ToolStrip With {.Name = "TSMain3"}
-            main.Controls.Add(strip)
-            home.Items.Add(New ToolStripLabel("home") With {.MergeAction = MergeAction.Append})
-            ToolStripManager.Merge(home, strip)
-            main.Show()
-            Dim failure As Exception = Nothing
-            Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) failure = ev.Exception
-            AddHandler Application.ThreadException, onError
-            Dim fDoc As New frmDocChoice(False, False, False, True, True, True, True, False, False, choice, False, lv, -1, Nothing)
-            fDoc.updateData()
-            fDoc.MdiParent = main
-            fDoc.Dock = DockStyle.Fill
-            fDoc.Show()
-            Application.DoEvents()
-            RemoveHandler Application.ThreadException, onError
-            Assert.Null(failure)
-            Assert.Same(fDoc.ToolStrip3Label1, strip.Items(0))
-        End Using
+        ' Opened as frmProjet2's Documents button opens it.
+        Dim fDoc As New frmDocChoice(False, False, False, True, True, True, True, False, False, choice, False, lv, -1, Nothing)
+        fDoc.updateData()
+        Assert.Same(fDoc.ToolStrip3Label1, OpenAsScreen(fDoc).Items(0))
     End Sub
 
     Private Sub AddKeywords(ByVal idTDocFile As Integer, ByVal ParamArray ids() As Integer)
@@ -123,6 +131,14 @@ Public Class DocumentScreensTests
         crit.Columns.Add("McRange", GetType(Integer))
         crit.Columns.Add("mcId", GetType(Integer))
         crit.Rows.Add(1, 7, 0, 0, 1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, 0, 0, 1)
+        ' The keyword list as DataMc holds it (its read, getMcDt, has its SQL hidden), read after
+        ' the database's last change; frmSearch opens as frmProjet2's Search button opens it.
+        MData.oDataMc = New DataMc(1, cs)
+        MData.oDataMc.dtMc.Rows.Add(1, "facture")
+        MData.lastReadMC = MData.oDataDbGen.getLastDateDatabase(MData.GSTR_Version_User)
+        Dim fSearch As New frmSearch(NewChoice(), lv)
+        OpenAsScreen(fSearch)
+        Assert.NotNull(fSearch.pb4.Image)
         Dim searchMc As New DataSearchMc(cs)
         searchMc.dt = crit
         MData.oDataDocFileMc = New DataDocFileMc(cs)
@@ -139,10 +155,7 @@ Public Class DocumentScreensTests
                 Next
             Next
             Assert.Equal({10}, found.ToArray())
-            ' The 3D view is built and drawn when the window shows; the keyword list as DataMc
-            ' holds it (its read, getMcDt, has its SQL hidden).
-            MData.oDataMc = New DataMc(1, cs)
-            MData.oDataMc.dtMc.Rows.Add(1, "facture")
+            ' The 3D view is built and drawn when the window shows.
             MData.oDataDocFile = New DataDocFile(cs)
             Dim failure As Exception = Nothing
             Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, ev) failure = ev.Exception
