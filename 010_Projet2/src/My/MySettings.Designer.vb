@@ -697,12 +697,12 @@ Namespace My
             "                        <string>opera</string>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                    </ArrayOfString>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & _ 
             "                ")>  _
-        Public Property frmImport_SourceWeb_WebBrowsers() As Global.System.Collections.Specialized.StringCollection
+        Public Property App_Web_WebBrowsers() As Global.System.Collections.Specialized.StringCollection
             Get
-                Return CType(Me("frmImport_SourceWeb_WebBrowsers"),Global.System.Collections.Specialized.StringCollection)
+                Return CType(Me("App_Web_WebBrowsers"),Global.System.Collections.Specialized.StringCollection)
             End Get
             Set
-                Me("frmImport_SourceWeb_WebBrowsers") = value
+                Me("App_Web_WebBrowsers") = value
             End Set
         End Property
         
