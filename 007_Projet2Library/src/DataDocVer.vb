@@ -42,6 +42,7 @@ Public Class DataDocVer
         If idTDocFile >= 0 Then
             sb.Append("SELECT " & OrmDocVer.Col.LabelVersion.ToString() & ",")
             sb.Append(OrmDocVer.Col.IdTDocFile.ToString() & "," & OrmDocVer.Col.IdTDoc.ToString())
+            sb.Append("," & OrmDocVer.Col.VersionDate.ToString() & "," & OrmDocVer.Col.VersionNum.ToString() & "," & OrmDocVer.Col.VerAuteur.ToString() & "," & OrmDocVer.Col.VerDesc.ToString() & "," & OrmDocVer.Col.FileName.ToString())
             sb.Append(" FROM " & OrmDocVer.TableName)
             sb.Append(" WHERE ")
             sb.Append(OrmDocFile.Col.FirstVerIdTDocFile.ToString() & "=" & idTDocFile.ToString())
@@ -99,7 +100,7 @@ Public Class DataDocVer
         If IsNothing(dt) Then
             getDocVer(idTDoc)
         End If
-        If idTDoc = dt.Rows(dt.Rows.Count - 1).Item(OrmDocVer.Col.IdTDoc.ToString()) Then
+        If idTDoc = dt.Rows(0).Item(OrmDocVer.Col.IdTDoc.ToString()) Then
             Return True
         Else
             Return False
@@ -129,11 +130,11 @@ Public Class DataDocVer
             sql.Append(OrmDocVer.Col.VersionDate.ToString() & "='" & Format(verDate, "yyyy-MM-dd HH:mm:ss") & "'")
             sql.Append("," & OrmDocVer.Col.VerAuteur.ToString() & "='" & Replace(verAuteur, "'", "''") & "'")
             sql.Append("," & OrmDocVer.Col.VerDesc.ToString() & "='" & Replace(verDesc, "'", "''") & "'")
-            sql.Append(" WHERE " & OrmDocVer.Col.IdTDocFile.ToString() & "=" & idTDocFile.ToString() & ";")
+            sql.Append(" WHERE " & OrmDocVer.Col.IdTDoc.ToString() & "=" & idTDoc.ToString() & ";")
             If gen.update(sql.ToString) > 0 Then
                 sql = New StringBuilder()
                 sql.Append("UPDATE " & Me.dbTableName & " SET " & OrmDocVer.Col.LabelVersion.ToString() & "='" & Replace(labelVersion, "'", "''") & "'")
-                sql.Append(" WHERE " & OrmDocFileVer.Col.IdTDocFile.ToString() & "=" & CStr(idTDoc) & ";")
+                sql.Append(" WHERE " & OrmDocVer.Col.IdTDoc.ToString() & "=" & CStr(idTDoc) & ";")
                 If gen.update(sql.ToString()) > 0 Then
                     Return True
                 Else
@@ -237,7 +238,7 @@ Public Class DataDocVer
                     sql.Append("UPDATE " & OrmDocVer.TableName & " SET " & OrmDocVer.Col.LabelVersion.ToString() & "='" & Replace(labelVersion, "'", "''") & "'")
                     sql.Append(" WHERE " & OrmDocVer.Col.IdTDoc.ToString() & "=" & CStr(idTDoc) & ";")
                     If gen.update(sql.ToString()) > 0 Then
-                        ret = True
+                        ret = update(idTDoc, labelVersion, verDate, verAuteur, verDesc)
                     End If
                 End If
             End If

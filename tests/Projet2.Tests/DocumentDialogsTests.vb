@@ -103,6 +103,37 @@ Public Class DocumentDialogsTests
     End Sub
 
     <Fact>
+    Public Sub EditingAVersionChangesThatVersionOnly()
+        ' Two versions chained as an import files them (frmImport.8: DataDocVer.insert).
+        Dim ver As New DataDocVer(cs)
+        Assert.True(ver.insert(-1, Date.MinValue, 20, "V1", New Date(2024, 1, 5), "Anne", "premier"))
+        Assert.True(ver.insert(20, New Date(2024, 1, 5), 21, "V2", New Date(2024, 2, 5), "Paul", "second"))
+        ver.dispose()
+        Dim shown As String = Nothing
+        Dim tm As Timer = OnDialog(Of DlgNotesVersion)(Sub(d)
+                                                           shown = d.tbVerAuteur.Text & " " & d.tbVerDesc.Text & " " & d.dtpVerDate.Value.ToString("yyyy-MM-dd")
+                                                           d.tbLabelVersion.Text = "V2b"
+                                                           d.tbVerAuteur.Text = "Marie"
+                                                           d.OK_Button.PerformClick()
+                                                       End Sub)
+        Using f As New DlgVersions(New LicenseValidator(), 21, Date.Today, "rapport.txt")
+            f.Show()
+            Dim newest As DataGridViewRow = f.dgr1.Rows(0)
+            Assert.Equal(21, CInt(newest.Cells("IdTDoc").Value))
+            f.dgr1.CurrentCell = newest.Cells("LabelVersion")
+            f.cms2Item1.PerformClick()
+            tm.Dispose()
+            Assert.Equal("Paul second 2024-02-05", shown)
+            Assert.Equal("V2b", f.lastVersionUpdated)
+        End Using
+        ver = New DataDocVer(cs)
+        ver.getDocVer(21)
+        Dim rows = ver.dt.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("LabelVersion")) & " " & CStr(r("VerAuteur"))).ToArray()
+        ver.dispose()
+        Assert.Equal({"V2b Marie", "V1 Anne"}, rows)
+    End Sub
+
+    <Fact>
     Public Sub ExportWritesTheDocumentsOriginalFileToTheExportFolder()
         Dim content As Byte() = Text.Encoding.UTF8.GetBytes("Facture 2024-117, montant 120 EUR")
         StoreFile(12, "facture.txt", content)
