@@ -57,8 +57,6 @@ Namespace Aspose.Cells
     Public Class License
         Public Sub SetLicense(ByVal licenseStream As Stream)
         End Sub
-        Public Sub SetLicense(ByVal licenseName As String)
-        End Sub
     End Class
 
     Public Class LoadDataOption

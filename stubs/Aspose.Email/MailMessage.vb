@@ -12,8 +12,6 @@ Namespace Aspose.Email
     Public Class License
         Public Sub SetLicense(ByVal licenseStream As Stream)
         End Sub
-        Public Sub SetLicense(ByVal licenseName As String)
-        End Sub
     End Class
 
 End Namespace

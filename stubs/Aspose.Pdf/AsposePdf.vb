@@ -13,8 +13,6 @@ Namespace Aspose.Pdf
     Public Class License
         Public Sub SetLicense(ByVal licenseStream As Stream)
         End Sub
-        Public Sub SetLicense(ByVal licenseName As String)
-        End Sub
     End Class
 
     Public Class Document

@@ -23,8 +23,6 @@ Namespace Aspose.Slides
     Public Class License
         Public Sub SetLicense(ByVal licenseStream As Stream)
         End Sub
-        Public Sub SetLicense(ByVal licenseName As String)
-        End Sub
     End Class
 
     Public Class FillFormat

@@ -40,8 +40,6 @@ Namespace Aspose.Words
     Public Class License
         Public Sub SetLicense(ByVal licenseStream As Stream)
         End Sub
-        Public Sub SetLicense(ByVal licenseName As String)
-        End Sub
     End Class
 
     Public Class LoadOptions
