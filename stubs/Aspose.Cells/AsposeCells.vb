@@ -231,9 +231,7 @@ Namespace Aspose.Cells
         End Sub
 
         Public Sub New(ByVal stream As Stream, ByVal options As LoadOptions)
-            Dim ms As New MemoryStream()
-            stream.CopyTo(ms)
-            Dim bytes As Byte() = ms.ToArray()
+            Dim bytes As Byte() = ReadAll(stream)
             If options.LoadFormat = LoadFormat.Ods OrElse IsOds(bytes) Then
                 LoadOds(bytes)
             Else

@@ -5,6 +5,7 @@
 Imports System.Drawing
 Imports System.Drawing.Printing
 Imports System.IO
+Imports AsposeStandIn
 Imports Pig = UglyToad.PdfPig
 
 Namespace Aspose.Pdf
@@ -19,9 +20,7 @@ Namespace Aspose.Pdf
         Friend ReadOnly Bytes As Byte()
 
         Public Sub New(ByVal input As Stream)
-            Dim ms As New MemoryStream()
-            input.CopyTo(ms)
-            Bytes = ms.ToArray()
+            Bytes = ReadAll(input)
             ' Opened once here, so that a file that is not a PDF fails at load, as it should.
             Using Pig.PdfDocument.Open(Bytes)
             End Using
@@ -141,9 +140,7 @@ Namespace Aspose.Pdf.Facades
         Private nextPage As Integer
 
         Public Sub BindPdf(ByVal input As Stream)
-            Dim ms As New MemoryStream()
-            input.CopyTo(ms)
-            pdf = ms.ToArray()
+            pdf = ReadAll(input)
         End Sub
 
         Public Sub DoConvert()
@@ -173,9 +170,7 @@ Namespace Aspose.Pdf.Facades
         Private nextImage As Integer
 
         Public Sub BindPdf(ByVal input As Stream)
-            Dim ms As New MemoryStream()
-            input.CopyTo(ms)
-            pdf = ms.ToArray()
+            pdf = ReadAll(input)
         End Sub
 
         Public Sub DoExtractText()
@@ -226,9 +221,7 @@ Namespace Aspose.Pdf.Facades
         Public Property PrintPageDialog As Boolean
 
         Public Sub BindPdf(ByVal input As Stream)
-            Dim ms As New MemoryStream()
-            input.CopyTo(ms)
-            pdf = ms.ToArray()
+            pdf = ReadAll(input)
         End Sub
 
         Public Sub PrintDocument()

@@ -121,16 +121,15 @@ Namespace Aspose.Pdf.Generator
         Friend Overrides Sub Lay(ByVal flow As PdfFlow)
             If ImageInfo.ImageStream Is Nothing Then Return
             ImageInfo.ImageStream.Position = 0
-            Dim ms As New MemoryStream()
-            ImageInfo.ImageStream.CopyTo(ms)
+            Dim bytes As Byte() = ReadAll(ImageInfo.ImageStream)
             Dim w As Double = ImageInfo.FixWidth, h As Double = ImageInfo.FixHeight
             If w <= 0 Or h <= 0 Then
-                Using pic As System.Drawing.Image = System.Drawing.Image.FromStream(New MemoryStream(ms.ToArray()))
+                Using pic As System.Drawing.Image = System.Drawing.Image.FromStream(New MemoryStream(bytes))
                     w = pic.Width * 72.0 / pic.HorizontalResolution
                     h = pic.Height * 72.0 / pic.VerticalResolution
                 End Using
             End If
-            flow.AddImage(ms.ToArray(), w, h)
+            flow.AddImage(bytes, w, h)
         End Sub
     End Class
 

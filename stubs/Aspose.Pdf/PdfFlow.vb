@@ -1,12 +1,22 @@
 ' Part of the Aspose stand-ins (compiled into Aspose.Pdf and linked into Aspose.Words, Aspose.Cells
 ' and Aspose.Slides): lays lines of text and images out on pages, then writes the pages as a PDF
 ' through PDFsharp 6.2.4, or draws one page with System.Drawing. A plain layout, not a renderer.
+' Also the one reading of a caller's stream that these stand-ins share.
 Imports System.IO
 Imports PdfSharp.Drawing
 Imports PdfSharp.Fonts
 Imports PdfSharp.Pdf
 
 Namespace AsposeStandIn
+
+    Friend Module Streams
+        ''' <summary>What is left to read in the stream, as bytes.</summary>
+        Friend Function ReadAll(ByVal input As Stream) As Byte()
+            Dim ms As New MemoryStream()
+            input.CopyTo(ms)
+            Return ms.ToArray()
+        End Function
+    End Module
 
     Friend Class FlowItem
         Public IsImage As Boolean

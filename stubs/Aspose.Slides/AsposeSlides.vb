@@ -60,9 +60,7 @@ Namespace Aspose.Slides
         Public ReadOnly Property Slides As New Slides()
 
         Public Sub New(ByVal stream As Stream)
-            Dim ms As New MemoryStream()
-            stream.CopyTo(ms)
-            Dim bytes As Byte() = ms.ToArray()
+            Dim bytes As Byte() = ReadAll(stream)
             If bytes.Length < 2 OrElse bytes(0) <> &H50 OrElse bytes(1) <> &H4B Then Throw New NotSupportedException("Only .pptx files are read by this stand-in.")
             Dim a As XNamespace = "http://schemas.openxmlformats.org/drawingml/2006/main"
             Using zip As New ZipArchive(New MemoryStream(bytes), ZipArchiveMode.Read)

@@ -93,9 +93,7 @@ Namespace Aspose.Words
         End Sub
 
         Public Sub New(ByVal stream As Stream, ByVal loadOptions As LoadOptions)
-            Dim ms As New MemoryStream()
-            stream.CopyTo(ms)
-            Dim text As String = DocumentText.Read(ms.ToArray(), loadOptions.LoadFormat)
+            Dim text As String = DocumentText.Read(ReadAll(stream), loadOptions.LoadFormat)
             Sections(0).Blocks.Add(New Block With {.Text = text, .FontName = "Arial", .Size = 11})
         End Sub
 
