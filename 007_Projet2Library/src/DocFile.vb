@@ -264,13 +264,13 @@ Public Class DocFile
             Case 11
                 getFileTypeProg = "ZIP"
             Case 12
-                getFileTypeProg = "MSG"
+                getFileTypeProg = ""
             Case 13
-                getFileTypeProg = "XLSX"
+                getFileTypeProg = "MSG"
             Case 14
-                getFileTypeProg = "DOCX"
+                getFileTypeProg = "XLSX"
             Case 15
-                getFileTypeProg = "PPTX"
+                getFileTypeProg = "DOCX"
             Case 16, 17, 18, 19
                 getFileTypeProg = ""
             Case 20
@@ -282,9 +282,9 @@ Public Class DocFile
             Case 23, 24, 25, 26, 27, 28, 29, 30
                 getFileTypeProg = ""
             Case 31
-                getFileTypeProg = "TBR"
+                getFileTypeProg = "TBE"
             Case 32
-                getFileTypeProg = ""
+                getFileTypeProg = "TBR"
             Case 33
                 getFileTypeProg = "DOC"
             Case Else
@@ -1841,15 +1841,15 @@ Public Class DocFile
         If convertAction = 1 Then
             Select Case fileTypeNum
                 Case 1
-                    convertResult = convertSource
+                    convertTextToPdf(convertSource, convertResult)
                 Case 2
-                    convertResult = convertSource
+                    convertXlsToPdf(convertSource, convertResult)
                 Case 3
                     convertPptToPdf(convertSource, convertResult)
                 Case 4
                     convertDocToPdf(convertSource, convertResult)
                 Case 10
-                    convertXlsToPdf(convertSource, convertResult)
+                    convertResult = convertSource
                 Case 11
                     convertPptxToPdf(convertSource, convertResult)
                 Case 12

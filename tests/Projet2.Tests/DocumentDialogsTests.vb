@@ -63,9 +63,11 @@ Public Class DocumentDialogsTests
         Dim odocfile As New DocFile(cs, "", "", zipKey, exportDir, "12345678", "fr-FR", "")
         Dim zip() As Byte = Nothing
         Assert.True(odocfile.convertUnZipBytesToZipBytes(content, zip))
+        odocfile.fileName = name
+        Dim type As Integer = odocfile.getFileType()
         odocfile.dispose()
         Dim oFile As New DataDocFile(cs)
-        Dim id As Integer = oFile.insertDocFile(idTDoc, name, Now, Now, 1, 0, zip, Nothing)
+        Dim id As Integer = oFile.insertDocFile(idTDoc, name, Now, Now, type, 0, zip, Nothing)
         oFile.dispose()
         Assert.True(id > 0)
         Return id
@@ -147,6 +149,46 @@ Public Class DocumentDialogsTests
             Assert.Equal(content, IO.File.ReadAllBytes(target))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PdfExportConvertsATextFileAndKeepsAPdfAsItIs()
+        StoreFile(14, "releve.txt", Text.Encoding.UTF8.GetBytes("Relevé de compte 2024"))
+        Dim pdf As Byte() = ExportAsPdf(14, "releve.pdf")
+        Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(pdf, 0, 4))
+        StoreFile(15, "copie.pdf", pdf)
+        Assert.Equal(pdf, ExportAsPdf(15, "copie.pdf"))
+    End Sub
+
+    <Fact>
+    Public Sub BrowseOffersTheOriginalFilesType()
+        StoreFile(16, "lettre.docx", {1, 2, 3})
+        ' Closes the save dialog that Browse opens (Mono's common dialog form).
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                    If Not TypeOf f Is DlgFileExport AndAlso f.Visible Then f.Close()
+                                Next
+                            End Sub
+        tm.Start()
+        Using f As New DlgFileExport(16, 0, New LicenseValidator(), False, False, Nothing)
+            f.Show()
+            f.rbOriginFormat.Checked = True
+            f.btnBrowse.PerformClick()
+            tm.Dispose()
+            Dim save As Object = GetType(DlgFileExport).GetField("saveFileDialog1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)
+            Assert.Equal("DOCX (*.docx)|*.docx", CType(save, SaveFileDialog).Filter)
+        End Using
+    End Sub
+
+    Private Function ExportAsPdf(ByVal idTDoc As Integer, ByVal name As String) As Byte()
+        Using f As New DlgFileExport(idTDoc, 0, New LicenseValidator(), False, False, Nothing)
+            f.Show()
+            f.rbPdfFormat.Checked = True
+            f.OK_Button.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+        Return IO.File.ReadAllBytes(IO.Path.Combine(exportDir, name))
+    End Function
 
     <Fact>
     Public Sub ExportWithoutAFormatChosenWritesNothing()
