@@ -11,8 +11,6 @@ Imports AsposeStandIn
 Namespace Aspose.Cells
 
     Public Enum SaveFormat
-        Auto = 0
-        CSV = 1
         Excel97To2003 = 5
         Xlsx = 6
         Pdf = 13
@@ -20,19 +18,13 @@ Namespace Aspose.Cells
 
     Public Enum LoadFormat
         Auto = 0
-        CSV = 1
-        Excel97To2003 = 5
-        Xlsx = 6
         Ods = 14
     End Enum
 
     Public Enum TextAlignmentType
         General
-        Bottom
         Center
         Left
-        Right
-        Top
     End Enum
 
     Public Enum BorderType
@@ -45,11 +37,6 @@ Namespace Aspose.Cells
     Public Enum CellBorderType
         None
         Thin
-        Medium
-        Dashed
-        Dotted
-        Thick
-        [Double]
         Hair
     End Enum
 
@@ -336,10 +323,8 @@ Namespace Aspose.Cells
             f.IsBold = s.Font.IsBold
             cs.SetFont(f)
             cs.Alignment = If(s.HorizontalAlignment = TextAlignmentType.Center, HorizontalAlignment.Center,
-                           If(s.HorizontalAlignment = TextAlignmentType.Right, HorizontalAlignment.Right,
-                           If(s.HorizontalAlignment = TextAlignmentType.Left, HorizontalAlignment.Left, HorizontalAlignment.General)))
-            cs.VerticalAlignment = If(s.VerticalAlignment = TextAlignmentType.Center, VerticalAlignment.Center,
-                                   If(s.VerticalAlignment = TextAlignmentType.Top, VerticalAlignment.Top, VerticalAlignment.Bottom))
+                           If(s.HorizontalAlignment = TextAlignmentType.Left, HorizontalAlignment.Left, HorizontalAlignment.General))
+            cs.VerticalAlignment = If(s.VerticalAlignment = TextAlignmentType.Center, VerticalAlignment.Center, VerticalAlignment.Bottom)
             cs.Indention = CShort(s.IndentLevel)
             cs.BorderTop = NpoiBorder(s.Borders(BorderType.TopBorder).LineStyle)
             cs.BorderBottom = NpoiBorder(s.Borders(BorderType.BottomBorder).LineStyle)
@@ -352,11 +337,6 @@ Namespace Aspose.Cells
         Private Shared Function NpoiBorder(ByVal b As CellBorderType) As BorderStyle
             Select Case b
                 Case CellBorderType.Thin : Return BorderStyle.Thin
-                Case CellBorderType.Medium : Return BorderStyle.Medium
-                Case CellBorderType.Dashed : Return BorderStyle.Dashed
-                Case CellBorderType.Dotted : Return BorderStyle.Dotted
-                Case CellBorderType.Thick : Return BorderStyle.Thick
-                Case CellBorderType.Double : Return BorderStyle.Double
                 Case CellBorderType.Hair : Return BorderStyle.Hair
                 Case Else : Return BorderStyle.None
             End Select

@@ -20,7 +20,6 @@ Namespace Aspose.Email.Imap
 
     Public Enum ImapSslSecurityMode
         None
-        Explicit
         Implicit
     End Enum
 

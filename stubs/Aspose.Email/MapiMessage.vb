@@ -14,11 +14,7 @@ Namespace Aspose.Email.Outlook
 
     <Flags>
     Public Enum MapiMessageFlags
-        MSGFLAG_READ = &H1
-        MSGFLAG_UNMODIFIED = &H2
-        MSGFLAG_SUBMIT = &H4
         MSGFLAG_UNSENT = &H8
-        MSGFLAG_HASATTACH = &H10
         MSGFLAG_FROMME = &H20
     End Enum
 

@@ -8,24 +8,14 @@ Namespace Aspose.Pdf.Generator
 
     Public Enum AlignmentType
         Left
-        Center
-        Right
-        Justify
     End Enum
 
     Public Enum HyperlinkType
         Web
-        File
-        Local
     End Enum
 
     Public Enum ImageFileType
-        Unknown = 0
-        Bmp = 1
         Jpeg = 2
-        Gif = 3
-        Png = 4
-        Tiff = 5
     End Enum
 
     Public Class Pdf
@@ -175,7 +165,6 @@ Namespace Aspose.Pdf.Generator
             flow.AddText(all, TextInfo.FontName, TextInfo.FontSize, False, TextInfo.IsTrueTypeFontItalic, TextInfo.IsUnderline,
                          If(TextInfo.Color Is Nothing, System.Drawing.Color.Black, TextInfo.Color.Value),
                          If(TextInfo.BackgroundColor Is Nothing, System.Drawing.Color.Empty, TextInfo.BackgroundColor.Value),
-                         If(TextInfo.Alignment = AlignmentType.Center, 1, If(TextInfo.Alignment = AlignmentType.Right, 2, 0)),
                          If(link Is Nothing, Nothing, link.Hyperlink.Url))
         End Sub
     End Class

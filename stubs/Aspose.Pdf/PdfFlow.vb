@@ -68,22 +68,18 @@ Namespace AsposeStandIn
             Return measure.MeasureString(text, StandInFonts.MakeFont(fontName, size, bold, italic)).Width
         End Function
 
-        ''' <summary>Adds text, one paragraph per line, wrapped at the margins. align: 0 left, 1 centre, 2 right.</summary>
+        ''' <summary>Adds text, one paragraph per line, wrapped at the margins, from the left margin.</summary>
         Public Sub AddText(ByVal text As String, ByVal fontName As String, ByVal size As Double, Optional ByVal bold As Boolean = False,
                            Optional ByVal italic As Boolean = False, Optional ByVal underline As Boolean = False,
                            Optional ByVal color As System.Drawing.Color = Nothing, Optional ByVal backColor As System.Drawing.Color = Nothing,
-                           Optional ByVal align As Integer = 0, Optional ByVal link As String = Nothing)
+                           Optional ByVal link As String = Nothing)
             If size <= 0 Then size = 10
             Dim lineH As Double = size * 1.2
             For Each para As String In If(text, "").Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(ChrW(10))
                 For Each line As String In Wrap(para.Replace(vbTab, "    "), fontName, size, bold, italic)
                     NeedRoom(lineH)
-                    Dim p As FlowPage = Current
                     Dim w As Double = TextWidth(line, fontName, size, bold, italic)
-                    Dim x As Double = MarginLeft
-                    If align = 1 Then x = (p.Width - w) / 2
-                    If align = 2 Then x = p.Width - MarginRight - w
-                    p.Items.Add(New FlowItem With {.X = x, .Y = cursorY, .W = w, .H = lineH, .Text = line, .FontName = fontName, .Size = size,
+                    Current.Items.Add(New FlowItem With {.X = MarginLeft, .Y = cursorY, .W = w, .H = lineH, .Text = line, .FontName = fontName, .Size = size,
                                 .Bold = bold, .Italic = italic, .Underline = underline, .Link = link,
                                 .Color = If(color.IsEmpty, System.Drawing.Color.Black, color), .BackColor = backColor})
                     cursorY += lineH

@@ -11,12 +11,7 @@ Imports AsposeStandIn
 Namespace Aspose.Slides
 
     Public Enum FillType
-        NotDefined
-        NoFill
         Solid
-        Gradient
-        Pattern
-        Picture
     End Enum
 
     ''' <summary>The licence call changes nothing here.</summary>
@@ -103,19 +98,15 @@ End Namespace
 
 Namespace Aspose.Slides.Export
     Public Enum SaveFormat
-        Ppt
-        Pptx
         Pdf
     End Enum
 
     Public Enum PdfTextCompression
-        None
         Flate
     End Enum
 
     Public Enum PdfCompliance
         Pdf15
-        PdfA1b
     End Enum
 
     Public Class PdfOptions

@@ -9,30 +9,15 @@ Imports AsposeStandIn
 Namespace Aspose.Words
 
     Public Enum SaveFormat
-        Unknown = 0
-        Doc = 10
-        Docx = 20
-        Rtf = 30
-        Html = 50
-        Mhtml = 51
-        Text = 70
         Pdf = 40
     End Enum
 
     Public Enum LoadFormat
         Auto = 0
-        Doc = 10
-        Docx = 20
-        Rtf = 30
-        Html = 50
         Mhtml = 51
-        Text = 70
-        Odt = 60
     End Enum
 
     Public Enum BreakType
-        ParagraphBreak
-        PageBreak
         SectionBreakNewPage
     End Enum
 
@@ -226,24 +211,15 @@ End Namespace
 
 Namespace Aspose.Words.Drawing
     Public Enum RelativeHorizontalPosition
-        Margin
         Page
-        Column
     End Enum
 
     Public Enum RelativeVerticalPosition
-        Margin
         Page
-        Paragraph
     End Enum
 
     Public Enum WrapType
-        None
-        Inline
-        TopBottom
         Square
-        Tight
-        Through
     End Enum
 
     Public Class Shape

@@ -22,7 +22,6 @@ Namespace QlmLicenseLib
     Public Enum ELicenseType
         Evaluation = 0
         Activation = 1
-        Permanent = 2
     End Enum
 
     Public Class LicenseInfo

@@ -6,14 +6,10 @@ Imports System.IO.Compression
 Namespace Xceed.Compression
 
     Public Enum CompressionMethod
-        Stored = 0
         Deflated = 8
     End Enum
 
     Public Enum CompressionLevel
-        None = 0
-        Lowest = 1
-        Normal = 6
         Highest = 9
     End Enum
 
@@ -32,15 +28,9 @@ Namespace Xceed.Compression
             m_inner = New DeflateStream(stream, CompressionMode.Decompress, True)
         End Sub
 
-        ''' <summary>Compresses what is written into stream.</summary>
+        ''' <summary>Deflates what is written into stream, at the highest level (the one FileZip asks for).</summary>
         Public Sub New(ByVal stream As Stream, ByVal method As CompressionMethod, ByVal level As CompressionLevel)
-            If method = CompressionMethod.Stored OrElse level = CompressionLevel.None Then
-                m_inner = New DeflateStream(stream, System.IO.Compression.CompressionLevel.NoCompression, True)
-            ElseIf level = CompressionLevel.Highest Then
-                m_inner = New DeflateStream(stream, System.IO.Compression.CompressionLevel.Optimal, True)
-            Else
-                m_inner = New DeflateStream(stream, System.IO.Compression.CompressionLevel.Fastest, True)
-            End If
+            m_inner = New DeflateStream(stream, System.IO.Compression.CompressionLevel.Optimal, True)
         End Sub
 
         Public Property EncryptionPassword As String
