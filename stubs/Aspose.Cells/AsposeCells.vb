@@ -135,17 +135,8 @@ Namespace Aspose.Cells
         End Sub
     End Class
 
+    ''' <summary>006 only makes one (to ready a new workbook) and reads nothing of it.</summary>
     Public Class Range
-        Public ReadOnly Property FirstRow As Integer
-        Public ReadOnly Property FirstColumn As Integer
-        Public ReadOnly Property RowCount As Integer
-        Public ReadOnly Property ColumnCount As Integer
-        Friend Sub New(ByVal r As Integer, ByVal c As Integer, ByVal nr As Integer, ByVal nc As Integer)
-            FirstRow = r
-            FirstColumn = c
-            RowCount = nr
-            ColumnCount = nc
-        End Sub
     End Class
 
     Public Class Cells
@@ -173,7 +164,7 @@ Namespace Aspose.Cells
         End Sub
 
         Public Function CreateRange(ByVal firstRow As Integer, ByVal firstColumn As Integer, ByVal totalRows As Integer, ByVal totalColumns As Integer) As Range
-            Return New Range(firstRow, firstColumn, totalRows, totalColumns)
+            Return New Range()
         End Function
 
         ''' <summary>Width in characters.</summary>
@@ -192,11 +183,6 @@ Namespace Aspose.Cells
         Default Public ReadOnly Property Item(ByVal index As Integer) As Worksheet
             Get
                 Return List(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
             End Get
         End Property
         Public Function Add() As Integer

@@ -132,10 +132,9 @@ Namespace Aspose.Pdf.Generator
         Public Property Title As String
     End Class
 
+    ''' <summary>Images are laid out without a border here.</summary>
     Public Class BorderInfo
-        Public ReadOnly Sides As Integer
         Public Sub New(ByVal sides As Integer)
-            Me.Sides = sides
         End Sub
     End Class
 

@@ -45,14 +45,12 @@ Namespace Aspose.Words
     Public Class Font
         Public Property Name As String = "Arial"
         Public Property Size As Double = 11
-        Public Property Bold As Boolean
     End Class
 
     Friend Class Block
         Public Text As String
         Public FontName As String
         Public Size As Double
-        Public Bold As Boolean
         Public Image As Byte()
         Public X, Y, W, H As Double
     End Class
@@ -96,7 +94,7 @@ Namespace Aspose.Words
                         If b.Image IsNot Nothing Then
                             flow.PlaceImage(b.Image, b.X, b.Y, b.W, b.H)
                         Else
-                            flow.AddText(b.Text, b.FontName, b.Size, b.Bold)
+                            flow.AddText(b.Text, b.FontName, b.Size)
                         End If
                     Next
                 Next
@@ -148,7 +146,7 @@ Namespace Aspose.Words
         End Property
 
         Public Sub Writeln(ByVal text As String)
-            Section.Blocks.Add(New Block With {.Text = text, .FontName = Font.Name, .Size = Font.Size, .Bold = Font.Bold})
+            Section.Blocks.Add(New Block With {.Text = text, .FontName = Font.Name, .Size = Font.Size})
             doc.UpdatePageLayout()
         End Sub
 
@@ -176,7 +174,7 @@ Namespace Aspose.Words
             End Using
             Section.Blocks.Add(New Block With {.Image = ms.ToArray(), .X = left, .Y = top, .W = width, .H = height})
             doc.UpdatePageLayout()
-            Return New Drawing.Shape(width, height)
+            Return New Drawing.Shape()
         End Function
     End Class
 
@@ -222,12 +220,7 @@ Namespace Aspose.Words.Drawing
         Square
     End Enum
 
+    ''' <summary>What InsertImage gives back; 006 reads nothing of it.</summary>
     Public Class Shape
-        Public ReadOnly Property Width As Double
-        Public ReadOnly Property Height As Double
-        Friend Sub New(ByVal width As Double, ByVal height As Double)
-            Me.Width = width
-            Me.Height = height
-        End Sub
     End Class
 End Namespace
