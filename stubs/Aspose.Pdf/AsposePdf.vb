@@ -50,7 +50,7 @@ Namespace Aspose.Pdf
         End Sub
     End Class
 
-    ''' <summary>Reads and draws the pages of a PDF with PdfPig.</summary>
+    ''' <summary>Reads the pages of a PDF with PdfPig, and draws them.</summary>
     Friend NotInheritable Class PdfPages
         Public Shared Function Text(ByVal pdf As Byte()) As String
             Dim sb As New System.Text.StringBuilder()
@@ -88,39 +88,11 @@ Namespace Aspose.Pdf
             Return list
         End Function
 
-        ''' <summary>Each page as a bitmap at the given resolution: its pictures, then its words.</summary>
+        ''' <summary>Each page as a bitmap at the given resolution, drawn by the GdPicture stand-in's PdfPages (linked in).</summary>
         Public Shared Function Render(ByVal pdf As Byte(), ByVal dpi As Single) As List(Of Bitmap)
-            Dim list As New List(Of Bitmap)
-            Dim k As Single = dpi / 72.0F
-            Using doc = Pig.PdfDocument.Open(pdf)
-                For Each page In doc.GetPages()
-                    Dim bmp As New Bitmap(Math.Max(1, CInt(page.Width * k)), Math.Max(1, CInt(page.Height * k)))
-                    bmp.SetResolution(dpi, dpi)
-                    Using g As Graphics = Graphics.FromImage(bmp)
-                        g.Clear(Color.White)
-                        For Each img In page.GetImages()
-                            Dim bytes As Byte() = Nothing
-                            If Not img.TryGetPng(bytes) Then bytes = img.RawMemory.ToArray()
-                            Try
-                                Using pic As Image = Image.FromStream(New MemoryStream(bytes))
-                                    g.DrawImage(pic, CSng(img.Bounds.Left * k), CSng((page.Height - img.Bounds.Top) * k), CSng(img.Bounds.Width * k), CSng(img.Bounds.Height * k))
-                                End Using
-                            Catch ex As ArgumentException
-                                ' A picture in a form System.Drawing can't read is left out.
-                            End Try
-                        Next
-                        For Each w In page.GetWords()
-                            Dim size As Single = CSng(Math.Max(1, w.Letters(0).PointSize) * k)
-                            Using f As New Font("Arial", size, FontStyle.Regular, GraphicsUnit.Pixel)
-                                ' Placed on its baseline: the line box of the font starts about one size above it.
-                                g.DrawString(w.Text, f, Brushes.Black, CSng(w.BoundingBox.Left * k), CSng((page.Height - w.Letters(0).StartBaseLine.Y) * k - size))
-                            End Using
-                        Next
-                    End Using
-                    list.Add(bmp)
-                Next
+            Using pages As New GdPicture.PdfPages(pdf)
+                Return Enumerable.Range(1, pages.Count).Select(Function(n) pages.Render(n, dpi)).ToList()
             End Using
-            Return list
         End Function
     End Class
 

@@ -1,8 +1,8 @@
 ' Stand-in for GdPicture's imaging object, which can't be had here: only the members 008 calls.
 ' Images are real work through System.Drawing (load, pages, rotate, resize, crop, tone, grey and
 ' black-and-white, blank test, save as JPEG/PNG/TIFF). The OCR engine is not rebuilt: a
-' "searchable" PDF gets each page as an image, with no text layer. Deskew leaves the image as it
-' is. The scanner (TWAIN and WIA) is a device: see ScanFolder.
+' "searchable" PDF gets each page as an image, with no text layer (PdfBuild, through PDFsharp
+' 6.2.4). Deskew leaves the image as it is. The scanner (TWAIN and WIA) is a device: see ScanFolder.
 Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports System.IO
@@ -536,6 +536,43 @@ Namespace GdPicture
         End Function
 #End Region
 
+    End Class
+
+    ''' <summary>A PDF made of page images, each page the size of its image at the image's resolution.</summary>
+    Friend Class PdfBuild
+        Private ReadOnly target As Stream
+        Private ReadOnly info As String()
+        Private ReadOnly pages As New List(Of Tuple(Of Byte(), Double, Double))
+
+        Public Sub New(ByVal target As Stream, ParamArray info As String())
+            Me.target = target
+            Me.info = info
+        End Sub
+
+        Public Sub AddPage(ByVal bmp As Bitmap)
+            Using ms As New MemoryStream
+                ImageStore.Encode(New List(Of Bitmap) From {bmp}, ms, DocumentFormat.DocumentFormatJPEG, 85)
+                Dim dpiX = If(bmp.HorizontalResolution > 0, bmp.HorizontalResolution, 96), dpiY = If(bmp.VerticalResolution > 0, bmp.VerticalResolution, 96)
+                pages.Add(Tuple.Create(ms.ToArray(), bmp.Width * 72.0 / dpiX, bmp.Height * 72.0 / dpiY))
+            End Using
+        End Sub
+
+        Public Sub Finish()
+            If pages.Count = 0 Then Return
+            Using doc As New PdfSharp.Pdf.PdfDocument()
+                doc.Info.Title = If(info(0), "") : doc.Info.Author = If(info(1), "")
+                doc.Info.Subject = If(info(2), "") : doc.Info.Keywords = If(info(3), "") : doc.Info.Creator = If(info(4), "")
+                For Each p In pages
+                    Dim page = doc.AddPage()
+                    page.Width = PdfSharp.Drawing.XUnit.FromPoint(p.Item2)
+                    page.Height = PdfSharp.Drawing.XUnit.FromPoint(p.Item3)
+                    Using gfx = PdfSharp.Drawing.XGraphics.FromPdfPage(page), ms As New MemoryStream(p.Item1), img = PdfSharp.Drawing.XImage.FromStream(ms)
+                        gfx.DrawImage(img, 0, 0, p.Item2, p.Item3)
+                    End Using
+                Next
+                doc.Save(target, False)
+            End Using
+        End Sub
     End Class
 
 End Namespace

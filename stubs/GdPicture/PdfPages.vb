@@ -1,7 +1,7 @@
 ' Stand-in for GdPicture's PDF reading and rendering, which can't be had here: PdfPig 0.1.16 reads
 ' the pages (text, words with their places, images). The renderer is not rebuilt: a page is
 ' drawn as white paper with its images at their places and its visible letters in a plain font.
-' PdfBuild writes a PDF of page images with PDFsharp 6.2.4.
+' The Aspose.Pdf stand-in links this file in and draws its pages with it too.
 Imports System.Drawing
 Imports System.IO
 Imports UglyToad.PdfPig
@@ -124,43 +124,6 @@ Namespace GdPicture
 
         Public Sub Dispose() Implements IDisposable.Dispose
             doc.Dispose()
-        End Sub
-    End Class
-
-    ''' <summary>A PDF made of page images, each page the size of its image at the image's resolution.</summary>
-    Friend Class PdfBuild
-        Private ReadOnly target As Stream
-        Private ReadOnly info As String()
-        Private ReadOnly pages As New List(Of Tuple(Of Byte(), Double, Double))
-
-        Public Sub New(ByVal target As Stream, ParamArray info As String())
-            Me.target = target
-            Me.info = info
-        End Sub
-
-        Public Sub AddPage(ByVal bmp As Bitmap)
-            Using ms As New MemoryStream
-                ImageStore.Encode(New List(Of Bitmap) From {bmp}, ms, DocumentFormat.DocumentFormatJPEG, 85)
-                Dim dpiX = If(bmp.HorizontalResolution > 0, bmp.HorizontalResolution, 96), dpiY = If(bmp.VerticalResolution > 0, bmp.VerticalResolution, 96)
-                pages.Add(Tuple.Create(ms.ToArray(), bmp.Width * 72.0 / dpiX, bmp.Height * 72.0 / dpiY))
-            End Using
-        End Sub
-
-        Public Sub Finish()
-            If pages.Count = 0 Then Return
-            Using doc As New PdfSharp.Pdf.PdfDocument()
-                doc.Info.Title = If(info(0), "") : doc.Info.Author = If(info(1), "")
-                doc.Info.Subject = If(info(2), "") : doc.Info.Keywords = If(info(3), "") : doc.Info.Creator = If(info(4), "")
-                For Each p In pages
-                    Dim page = doc.AddPage()
-                    page.Width = PdfSharp.Drawing.XUnit.FromPoint(p.Item2)
-                    page.Height = PdfSharp.Drawing.XUnit.FromPoint(p.Item3)
-                    Using gfx = PdfSharp.Drawing.XGraphics.FromPdfPage(page), ms As New MemoryStream(p.Item1), img = PdfSharp.Drawing.XImage.FromStream(ms)
-                        gfx.DrawImage(img, 0, 0, p.Item2, p.Item3)
-                    End Using
-                Next
-                doc.Save(target, False)
-            End Using
         End Sub
     End Class
 
