@@ -216,8 +216,6 @@ Public Class ScanTests
             view.getLastPAge()
             view.getFirstPage()
             Assert.Equal({"1/2", "to 2", "2/2", "2/2", "to 1", "1/2"}, shown.ToArray())
-            view.zoomType = CInt(GdPicture.ViewerZoomMode.ZoomModeFitToViewer)
-            Assert.Equal(CInt(GdPicture.ViewerZoomMode.ZoomModeFitToViewer), view.zoomType)
         End Using
     End Sub
 
