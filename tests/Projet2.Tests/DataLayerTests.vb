@@ -30,10 +30,11 @@ Public Class DataLayerTests
         End Using
     End Sub
 
-    Private Function Scalar(sql As String) As Object
+    Private Function Scalar(sql As String, Optional id As Object = Nothing) As Object
         Using cn As New SQLiteConnection(cs)
             cn.Open()
             Using cmd As New SQLiteCommand(sql, cn)
+                If id IsNot Nothing Then cmd.Parameters.AddWithValue("@id", id)
                 Return cmd.ExecuteScalar()
             End Using
         End Using
@@ -299,9 +300,9 @@ Public Class DataLayerTests
         Dim id As Integer = f.saveNewDocFileTemp(idTDoc, temp, 0, -1, -1, -1, -1, -1)
 
         Assert.True(id > 0)
-        Assert.Equal("annexe.txt", Scalar("SELECT NameFile FROM TDocFile WHERE idTDocFile = " & id))
-        Assert.Equal(5L, CLng(Scalar("SELECT idTDoc FROM TDocFile WHERE idTDocFile = " & id)))
-        Assert.Equal(New Byte() {1, 2, 3}, Scalar("SELECT Content FROM TDocImage WHERE idTDocFile = " & id))
+        Assert.Equal("annexe.txt", Scalar("SELECT NameFile FROM TDocFile WHERE idTDocFile = @id", id))
+        Assert.Equal(5L, CLng(Scalar("SELECT idTDoc FROM TDocFile WHERE idTDocFile = @id", id)))
+        Assert.Equal(New Byte() {1, 2, 3}, Scalar("SELECT Content FROM TDocImage WHERE idTDocFile = @id", id))
         Assert.Equal(-1, CInt(temp.dt.Rows(0)("importState")))
         temp.dispose()
     End Sub
