@@ -57,9 +57,14 @@ Public Class MailReaderTests
         End Using
     End Function
 
-    ''' <summary>Shows the window modally and closes the first QuestionDialog it opens; returns that dialog's text.</summary>
+    ''' <summary>
+    ''' Shows the window modally and closes the first QuestionDialog it opens; returns that dialog's text.
+    ''' A window still open 30 seconds on is closed here, so that the run goes on, and the test fails.
+    ''' </summary>
     Private Shared Function ShowAndAnswer(ByVal frm As Form) As String
         Dim message As String = Nothing
+        Dim limit As Date = Now.AddSeconds(30)
+        Dim leftOpen As Boolean = False
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
                                        Dim dlg As QuestionDialog = Application.OpenForms.OfType(Of QuestionDialog)().FirstOrDefault()
@@ -73,10 +78,15 @@ Public Class MailReaderTests
                                        For Each err As Projet2.DlgErr In Application.OpenForms.OfType(Of Projet2.DlgErr)().ToList()
                                            err.Close()
                                        Next
+                                       If Now > limit AndAlso frm.Visible Then
+                                           leftOpen = True
+                                           frm.Close()
+                                       End If
                                    End Sub
             timer.Start()
             frm.ShowDialog()
         End Using
+        Assert.False(leftOpen, "the window did not close by itself")
         Return message
     End Function
 
