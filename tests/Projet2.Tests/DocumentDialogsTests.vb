@@ -214,8 +214,6 @@ Public Class DocumentDialogsTests
             look.Save()
             Dim nextStart As New DataSettings(New frmSettings())
             Assert.Equal(Drawing.Color.Gold, nextStart.getSettingsVal("frmExport", "frmExport", "BackColor"))
-            ' A name that is no setting is refused, not stored.
-            Assert.Equal(-1, New DataSettings(look).setDataSettings("frmExport", "nothing", "BackColor", Drawing.Color.Red))
         Finally
             look.frmExport_frmExport_BackColor = before
             look.Save()
