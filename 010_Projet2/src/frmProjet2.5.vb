@@ -64,10 +64,10 @@ Partial Public Class frmProjet2
         indFrm = getLastFormIndex()
         If indFrm >= 0 Then
             frmName = getFrmCtrlName(MdiChildren(indFrm))
-            ' The document list of the visualization screen is closed before any other screen is
-            ' shown.
+            ' The document list of the visualization screen, when it was opened, is closed before
+            ' any other screen is shown.
             If frmName = mySettings.Visualization Then
-                MForm.m_fDocList.closeForm()
+                MForm.m_fDocList?.closeForm()
             End If
         End If
         showSelectedTSMain1Item(e.ClickedItem.Name)
@@ -134,6 +134,7 @@ Partial Public Class frmProjet2
                         loadForm(fSearch)
                     Else
                         fSearch.updateForm()
+                        fSearch.Show()
                         fSearch.BringToFront()
                     End If
                     Me.Cursor = Cursors.Default
@@ -148,6 +149,7 @@ Partial Public Class frmProjet2
                         loadForm(fExport)
                     Else
                         fExport.updateForm()
+                        fExport.Show()
                         fExport.BringToFront()
                     End If
                 End If
@@ -192,7 +194,7 @@ Partial Public Class frmProjet2
             exitFromLastForm(indFrm)
             Select Case frmName
                 Case mySettings.Visualization
-                    MForm.m_fDocList.closeForm()
+                    MForm.m_fDocList?.closeForm()
                     ' fDoc is expected to exist whenever the visualization screen is the active
                     ' child.
                     fDoc.updateData()
@@ -230,7 +232,7 @@ Partial Public Class frmProjet2
                         ' screen.
                         Case mySettings.Visualization
                             lastFormNameDrop = mySettings.Visualization
-                            MForm.m_fDocList.closeForm()
+                            MForm.m_fDocList?.closeForm()
                             fDoc.updateData()
                             TSMain2.Items(0).Enabled = True
                             TSMain2.Cursor = Cursors.Hand

@@ -228,6 +228,37 @@ Public Class StartTests
         Assert.False(Item(frm, "TabletteToolStripMenuItem").Checked)
     End Sub
 
+    ' The toolbar buttons that reach their screens, on a test database: MData's caches are built on
+    ' it here, since the program builds them on settings whose names are lost.
+    <Fact>
+    Public Sub ToolbarButtonsSwitchBetweenTheirScreensAndFermerGoesHome()
+        Dim cs As String = DatabaseTests.NewDatabase(dbFile)
+        MGen.ofrmSettings = New frmSettings
+        MData.zoomScreen = 100
+        MData.oDataDbGen = New DataDbGen(cs)
+        MData.oDataDbGen.getDbGen()
+        MData.oDocChoice = New DocChoice(New DataRsx(Projet2.My.Resources.ResourceManager.BaseName, "frmDocChoice", GetType(frmDocChoice).Assembly, New Globalization.CultureInfo("fr-FR")))
+        MData.oDocChoice.init(True)
+        MData.oDataDocCount = New DataDocCount(cs)
+        MData.oDataDocCount.getDocCount("", "", "", "", "", "", Nothing)
+        MData.lastReadDocCount = MData.oDataDbGen.getLastDateDatabase(MData.GSTR_CurrentUser)
+        MData.oDataMc = New DataMc(1, cs)
+        MData.oDataMc.dtMc.Rows.Add(1, "facture")
+        MData.lastReadMC = MData.oDataDbGen.getLastDateDatabase(MData.GSTR_Version_User)
+        Dim frm As frmProjet2 = MainWindow()
+        Dim shown As Func(Of String) = Function() String.Join(",", frm.MdiChildren.Where(Function(c) c.Visible AndAlso Not TypeOf c Is frmMain).Select(Function(c) c.Name))
+        ' A click raises the strip's ItemClicked (Mono's PerformClick raises only the item's Click).
+        Dim click As Action(Of ToolStrip, Integer) = Sub(strip, i) Run(strip, "OnItemClicked", New ToolStripItemClickedEventArgs(strip.Items(i)))
+        For Each screen In {"frmDocChoice", "frmSearch", "frmExport", "frmSearch"}
+            click(frm.TSMain1, {"", "frmDocChoice", "frmSearch", "frmExport"}.ToList().IndexOf(screen))
+            Application.DoEvents()
+            Assert.Equal(screen, shown())
+        Next
+        click(frm.TSMain2, 0)
+        Assert.Equal("", shown())
+        MData.oDataDocCount = Nothing : MData.oDataMc = Nothing
+    End Sub
+
     <Fact>
     Public Sub ChangerDeBaseOpensTheLoginWithTheDatabaseChoiceAndQuitterCloses()
         DatabaseTests.NewDatabase(dbFile)
