@@ -343,7 +343,10 @@ Public Class SqlTool
 
         Catch ex As Exception
 
+            ' Cleared once disposed, so dispose() does not touch it again (a disposed
+            ' connection throws on State).
             disposeConnection(vcn)
+            vcn = Nothing
             Throw
         End Try
 
