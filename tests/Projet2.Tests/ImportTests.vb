@@ -74,4 +74,22 @@ Public Class ImportTests
         Assert.Contains("frmImport..ctor", ex.StackTrace)
         Assert.Contains("ResourceManager.GetObject", ex.StackTrace)
     End Sub
+
+    ' The mail settings as the menu Messagerie > Paramétrage builds them: the five clients, and an
+    ' IMAP account without server or password is refused with its messages.
+    <Fact>
+    Public Sub MailSettingsOfferTheClientsAndRefuseAnImapAccountWithoutServer()
+        MData.oCtrPrf = New MGen.CtrPrf(-1)
+        Using d As New DlgMailSetting(New LicenseValidator())
+            d.Show()
+            Assert.Equal({"Outlook", "Thunderbird", "Eudora", "IMAP", "Exchange"}, d.cbTypeMes.Items.Cast(Of String).ToArray())
+            d.cbTypeMes.SelectedIndex = 3
+            d.tbImapServer.Text = ""
+            d.tbPwd.Text = ""
+            Assert.False(d.verif())
+            Dim errors = CType(GetType(DlgMailSetting).GetField("ep1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(d), Windows.Forms.ErrorProvider)
+            Assert.Equal("Serveur IMAP manquant", errors.GetError(d.tbImapServer))
+            Assert.Equal("Mot de passe manquant", errors.GetError(d.tbPwd))
+        End Using
+    End Sub
 End Class
