@@ -74,7 +74,11 @@ Partial Public Class frmProjet2
 
 			msg = String.Empty
 			computerID = String.Empty
-			lvmd3d.ValidateLicenseAtStartup(computerID, activate, msg)
+			' The command-line start ends, as the interactive one does, when the licence is refused.
+			If Not lvmd3d.ValidateLicenseAtStartup(computerID, activate, msg) Then
+				Me.Close()
+				Exit Sub
+			End If
 
 			MData.oCtrPrf = New MGen.CtrPrf(-1)
 

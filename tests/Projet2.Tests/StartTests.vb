@@ -79,6 +79,19 @@ Public Class StartTests
         Return CType(GetType(frmProjet2).GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), ToolStripMenuItem)
     End Function
 
+    ' The command-line start (My.Settings.runApp) skips the licence window: a refused licence
+    ' ends it at once, before any of the program's work.
+    <Fact>
+    Public Sub CommandLineStartEndsWhenTheLicenceIsRefused()
+        Dim exe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Projet2.exe")
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & Projet2.My.MySettings.runApp) With {.UseShellExecute = False})
+            Dim ended As Boolean = p.WaitForExit(30000)
+            If Not ended Then p.Kill()
+            Assert.True(ended)
+            Assert.Equal(0, p.ExitCode)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RefusedLicenceShowsTheLicenceWindowThenEndsTheProgram()
         Dim licenceShown As Integer = 0
