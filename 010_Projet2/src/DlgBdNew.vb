@@ -123,7 +123,7 @@ Public Class DlgBdNew
             End If
 
 
-            If Me.newDataBaseFile > "none/null" Then
+            If Me.newDataBaseFile <> "none/null" AndAlso Me.newDataBaseFile <> "" Then
                 ' DialogResult is set before Close so that the caller of ShowDialog receives it.
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             Else
@@ -253,12 +253,13 @@ Public Class DlgBdNew
                 Me.newDataBaseFile = Path.Combine(Path.GetDirectoryName(Me.newDataBaseFile), Path.GetFileNameWithoutExtension(Me.newDataBaseFile) + ".sqlite")
             End If
 
-            If Me.newDataBaseFile > "none/null" Then
+            If Me.newDataBaseFile <> "none/null" AndAlso Me.newDataBaseFile <> "" Then
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
                 Try
                     ' ThrowException makes a cancel in the shell dialog raise an exception, so a
-                    ' cancelled copy ends in the Catch below just like a failed one.
-                    My.Computer.FileSystem.CopyFile(source, Me.newDataBaseFile,
+                    ' cancelled copy ends in the Catch below just like a failed one. FileIO.FileSystem is
+                    ' called itself: under Mono, My.Computer.FileSystem.CopyFile with a UIOption copies a folder.
+                    Microsoft.VisualBasic.FileIO.FileSystem.CopyFile(source, Me.newDataBaseFile,
                                                     Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
                                                     Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
 
@@ -290,7 +291,7 @@ Public Class DlgBdNew
             End If
         End If
 
-        If Me.newDataBaseFile <= "none/null" Then Exit Sub
+        If Me.newDataBaseFile = "none/null" OrElse Me.newDataBaseFile = "" Then Exit Sub
 
 
         MData.oDataSettings.setDataSettings("DATABASE/MODELDIR", "BdModelBasePath", "_myDoc3DLibrary", Path.GetDirectoryName(Me.newDataBaseFile))
@@ -355,7 +356,7 @@ Public Class DlgBdNew
 
 
         SaveFileDialog_dd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        If ddModel > "none/null" Then
+        If ddModel <> "none/null" AndAlso ddModel <> "" Then
             ' Répertoire de la dernière base d'archive
             SaveFileDialog_dd.InitialDirectory = ddModel
         End If
@@ -411,12 +412,12 @@ Public Class DlgBdNew
             Me.newDataBaseFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Me.newDataBaseFile), System.IO.Path.GetFileNameWithoutExtension(Me.newDataBaseFile) + "_3DDOC.sqlite")
         End If
 
-        If Me.newDataBaseFile <= "none/null" Then
+        If Me.newDataBaseFile = "none/null" OrElse Me.newDataBaseFile = "" Then
             Exit Sub
         End If
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         Try
-            My.Computer.FileSystem.CopyFile(source, Me.newDataBaseFile,
+            Microsoft.VisualBasic.FileIO.FileSystem.CopyFile(source, Me.newDataBaseFile,
                                             Microsoft.VisualBasic.FileIO.UIOption.AllDialogs,
                                             Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
 

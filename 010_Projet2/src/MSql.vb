@@ -573,8 +573,9 @@ ExitCtrlDbToSave:
                         Try
                             ' AllDialogs shows the Windows copy progress dialog. With
                             ' ThrowException, cancelling it raises an exception, which is handled
-                            ' by the Catch below.
-                            My.Computer.FileSystem.CopyFile(source, dest, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
+                            ' by the Catch below. FileIO.FileSystem is called itself: under Mono,
+                            ' My.Computer.FileSystem.CopyFile with a UIOption copies a folder.
+                            Microsoft.VisualBasic.FileIO.FileSystem.CopyFile(source, dest, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
                             ' The last-backup date is written only after the copy returns without
                             ' an exception. A cancelled or failed copy leaves the previous date in
                             ' place.

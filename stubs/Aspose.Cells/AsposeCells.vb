@@ -239,7 +239,7 @@ Namespace Aspose.Cells
 
         Private Shared Function CachedValue(ByVal c As ICell) As String
             Select Case c.CachedFormulaResultType
-                Case CellType.Numeric : Return c.NumericCellValue.ToString()
+                Case CellType.Numeric : Return New DataFormatter().FormatRawCellContents(c.NumericCellValue, c.CellStyle.DataFormat, c.CellStyle.GetDataFormatString())
                 Case CellType.Boolean : Return c.BooleanCellValue.ToString()
                 Case CellType.String : Return c.StringCellValue
                 Case Else : Return ""

@@ -93,6 +93,14 @@ Namespace Aspose.Email.Outlook
                 m.Body = msg.BodyText
                 m.HtmlBody = msg.BodyHtml
                 For Each o As Object In msg.Attachments
+                    ' A mail attached to the mail is a Message, kept as its own .msg file.
+                    Dim attachedMail As MsgReader.Outlook.Storage.Message = TryCast(o, MsgReader.Outlook.Storage.Message)
+                    If attachedMail IsNot Nothing Then
+                        Dim mailBytes As New MemoryStream()
+                        attachedMail.Save(mailBytes)
+                        m.Attachments.Add(New Attachment(New MemoryStream(mailBytes.ToArray()), attachedMail.FileName))
+                        Continue For
+                    End If
                     Dim att As MsgReader.Outlook.Storage.Attachment = TryCast(o, MsgReader.Outlook.Storage.Attachment)
                     If att Is Nothing Then Continue For
                     If att.IsInline AndAlso Not String.IsNullOrEmpty(att.ContentId) Then

@@ -70,6 +70,7 @@ Namespace GdPicture
         Private images As List(Of Bitmap)
         Private pdf As PdfPages
         Private pdfDoc As GdPicturePDF
+        Private shownId As Integer
         Private ReadOnly rendered As New Dictionary(Of Integer, Bitmap)
         Private page As Integer
         Private mode As ViewerZoomMode = ViewerZoomMode.ZoomModeWidthViewer
@@ -143,7 +144,7 @@ Namespace GdPicture
             rendered.Clear()
             If pdf IsNot Nothing AndAlso pdfDoc Is Nothing Then pdf.Dispose()
             If images IsNot Nothing Then images.ForEach(Sub(b) b.Dispose())
-            pdf = Nothing : pdfDoc = Nothing : images = Nothing
+            pdf = Nothing : pdfDoc = Nothing : images = Nothing : shownId = 0
             regions.Clear() : notes.Clear() : rect = Rectangle.Empty
         End Sub
 
@@ -167,6 +168,7 @@ Namespace GdPicture
             If p Is Nothing Then Return GdPictureStatus.InvalidParameter
             Forget()
             images = p.Select(Function(b) ImageStore.Copy(b)).ToList()
+            shownId = id
             Return ShowFirst(1)
         End Function
 
@@ -287,6 +289,9 @@ Namespace GdPicture
             Dim b = PageImage(page)
             If b Is Nothing Then Return GdPictureStatus.InvalidParameter
             b.RotateFlip(kind)
+            ' The image shown is the program's own: turning the view turns it too.
+            Dim src = If(shownId = 0, Nothing, ImageStore.Pages(shownId))
+            If src IsNot Nothing AndAlso page <= src.Count Then src(page - 1).RotateFlip(kind)
             Invalidate()
             Return GdPictureStatus.OK
         End Function

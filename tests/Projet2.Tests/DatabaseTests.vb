@@ -47,6 +47,11 @@ Public Class DatabaseTests
         Assert.True(dbGen.setLastDateDatabase("dateArchive", New Date(2024, 5, 1)))
         dbGen.getDbGen()
         Assert.Equal(New Date(2024, 5, 1), dbGen.getLastDateDatabase("dateArchive"))
+        ' The change dates the screens write under their names (import, search results, helper).
+        For Each name As String In {"tDoc", "tDocVer", "tDocFile", "tMc", "dDoc", "DateDoc", "DateDossier", "DateBase",
+                                    "MAJ_LIST_DOC", "MAJ_LIST_DOC_IMAGE", "MAJ_STATUS_DOC", "REFRESH_LIST_DOC"}
+            Assert.True(dbGen.setLastDateDatabase(name, Now))
+        Next
         dbGen.dispose()
         Dim upd As New DataBaseUpdate(cs)
         Dim v1, v2 As Integer

@@ -66,6 +66,27 @@ Public Class PdfTests
     End Sub
 
     <Fact>
+    Public Sub SpreadsheetConvertedAtImportShowsItsCellsAsFormatted()
+        Dim wb As New NPOI.XSSF.UserModel.XSSFWorkbook()
+        Dim percent = wb.CreateCellStyle()
+        percent.DataFormat = wb.CreateDataFormat().GetFormat("0%")
+        Dim sheet = wb.CreateSheet("Taux")
+        sheet.CreateRow(0).CreateCell(0).SetCellValue(0.25)
+        sheet.GetRow(0).GetCell(0).CellStyle = percent
+        ' A formula cell shows its computed value in its own format.
+        sheet.CreateRow(1).CreateCell(0).SetCellFormula("A1*3")
+        sheet.GetRow(1).GetCell(0).CellStyle = percent
+        wb.GetCreationHelper().CreateFormulaEvaluator().EvaluateAll()
+        Dim ms As New MemoryStream()
+        wb.Write(ms)
+        Dim pdf As Byte() = Nothing
+        Assert.True(CAspose.ConvertXlsxToPdf(ms.ToArray(), pdf))
+        Dim text As String = New PdfFile().getAscii(pdf)
+        Assert.Contains("25%", text)
+        Assert.Contains("75%", text)
+    End Sub
+
+    <Fact>
     Public Sub JoiningTwoPdfsGivesTheSumOfTheirPagesInOrder()
         Dim notes As Byte() = Nothing, doc As Byte() = Nothing, joined As Byte() = Nothing
         Assert.True(CAspose.ConvertStringToPdf("Notes du dossier", notes))

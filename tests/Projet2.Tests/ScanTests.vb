@@ -132,9 +132,15 @@ Public Class ScanTests
             Assert.Equal(1, scan.SavePageDoc("", ""))
             Assert.True(scan.ScanAlreadyStarted())
             Assert.Equal(1, scan.ScanPageDoc("", ""))
+            ' The scanner window's Rotate button turns the page that is saved.
+            scan.rotate90()
             Assert.Equal(1, scan.SavePageDoc("", ""))
             Assert.Equal(1, scan.EndScanDoc())
-            Assert.Equal(2, Pages(scan.getScanBytes()))
+            Using d = UglyToad.PdfPig.PdfDocument.Open(scan.getScanBytes())
+                Assert.Equal(2, d.NumberOfPages)
+                Assert.True(d.GetPage(1).Width < d.GetPage(1).Height)
+                Assert.True(d.GetPage(2).Width > d.GetPage(2).Height)
+            End Using
             ' The feeder is empty now.
             Assert.Equal(-2, scan.ScanPageDoc("", ""))
             scan.EndScan()

@@ -174,14 +174,49 @@ Public Class StartTests
         Assert.Equal({dbFile}, Projet2.My.MySettings.Default.App_DataBase_List.Cast(Of String).ToArray())
     End Sub
 
+    ' Answers Mono's save dialog (a form of System.Windows.Forms) with the given path.
+    Private Sub SaveAs(ByVal path As String)
+        OnOpen(Of Form)(Sub(f)
+                            If f.GetType().Name <> "DialogForm" Then Return
+                            Dim ctrls As List(Of Control) = f.Controls.Cast(Of Control).ToList()
+                            ctrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                            ctrls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                        End Sub)
+    End Sub
+
+    ' The shipped template is offered, and OK copies it to the file named in the save dialog.
     <Fact>
-    Public Sub NewDatabaseDialogOffersTheShippedTemplate()
+    Public Sub NewDatabaseDialogCopiesTheShippedTemplateToTheChosenFile()
         Dim dlgNew As New DlgBdNew(True)
         Dim template As ListViewItem = dlgNew.lv1.Items.Cast(Of ListViewItem).Single()
         Assert.Equal("myDoc3D", template.Text)
-        Assert.Equal(".sqlite", IO.Path.GetExtension(template.SubItems(1).Text))
         Assert.False(String.IsNullOrEmpty(template.ToolTipText))
+        OnOpen(Of DlgQuestion)(Sub(dlg) dlg.btnOk.PerformClick())
+        SaveAs(dbFile)
+        dlgNew.Show()
+        template.Selected = True
+        dlgNew.OK_Button.PerformClick()
+        Assert.Equal(DialogResult.OK, dlgNew.DialogResult)
+        Assert.Equal(IO.File.ReadAllBytes(template.SubItems(1).Text), IO.File.ReadAllBytes(dbFile))
         dlgNew.Dispose()
+    End Sub
+
+    ' frmExport's Save tile copies the open database to the file named in the save dialog.
+    <Fact>
+    Public Sub SaveTileCopiesTheDatabaseToTheChosenFile()
+        DatabaseTests.NewDatabase(dbFile)
+        Projet2.My.MySettings.Default.App_DataBase_Name = dbFile
+        Dim copy As String = dbFile & ".bak"
+        OnOpen(Of DlgQuestion)(Sub(dlg) dlg.btnOk.PerformClick())
+        SaveAs(copy)
+        Using exp As New frmExport(False, New LicenseValidator())
+            Run(exp, "pb11_Click", exp, EventArgs.Empty)
+        End Using
+        Try
+            Assert.Equal(IO.File.ReadAllBytes(dbFile), IO.File.ReadAllBytes(copy))
+        Finally
+            IO.File.Delete(copy)
+        End Try
     End Sub
 
     ' Compaction works on the file; SQLite here has no encryption, so a key is refused and not kept.

@@ -16,7 +16,9 @@ CREATE TABLE IF NOT EXISTS TDbGen (id INTEGER PRIMARY KEY, label varchar, value 
   DbGenDateMajDbFile datetime, DbGenDateMajDoc datetime, DbGenDateMajEndTraitDoc datetime,
   DbGenDateMajImportFile datetime, dateArchive datetime, datePurge datetime, dateModif datetime,
   dateVersion datetime, LAST_DOC datetime, LAST_FOLDER datetime, LAST_ENTITY datetime,
-  LAST_CONTACT datetime);
+  LAST_CONTACT datetime, tDoc datetime, tDocVer datetime, tDocFile datetime, tMc datetime, dDoc datetime,
+  DateDoc datetime, DateDossier datetime, DateBase datetime, MAJ_LIST_DOC datetime, MAJ_LIST_DOC_IMAGE datetime,
+  MAJ_STATUS_DOC datetime, REFRESH_LIST_DOC datetime);
 INSERT INTO TDbGen (label, PP, "Version Number", "Build Number", "Revision Number", NbTDocRows,
   NbTDocFileRows, NbTDocFileTMcRows, MajDate) SELECT 'maj', '', 0, 0, 0, 0, 0, 0, datetime('now')
   WHERE NOT EXISTS (SELECT 1 FROM TDbGen);
