@@ -165,8 +165,11 @@ Public Class DlgListeChoix
 
                 Dgr1.CurrentCell = Dgr1.Rows(r - 1).Cells("libelle")
 
-                Dgr1.Rows(r - 1).Cells("ordre").Value = newIndex
-                Dgr1.Rows(r).Cells("ordre").Value = r2
+                ' Both rows are taken first: on a sorted grid, the first write moves its row.
+                Dim rowAbove As DataRowView = CType(Dgr1.Rows(r - 1).DataBoundItem, DataRowView)
+                Dim rowSel As DataRowView = CType(Dgr1.Rows(r).DataBoundItem, DataRowView)
+                rowAbove("ordre") = newIndex
+                rowSel("ordre") = r2
 
                 Dgr1.CurrentCell = Dgr1.Rows(r - 1).Cells("libelle")
 
@@ -197,8 +200,10 @@ Public Class DlgListeChoix
 
                 Dgr1.CurrentCell = Dgr1.Rows(r + 1).Cells("libelle")
 
-                Dgr1.Rows(r + 1).Cells("ordre").Value = r2
-                Dgr1.Rows(r).Cells("ordre").Value = newIndex
+                Dim rowBelow As DataRowView = CType(Dgr1.Rows(r + 1).DataBoundItem, DataRowView)
+                Dim rowSel As DataRowView = CType(Dgr1.Rows(r).DataBoundItem, DataRowView)
+                rowBelow("ordre") = r2
+                rowSel("ordre") = newIndex
 
                 Dgr1.CurrentCell = Dgr1.Rows(r + 1).Cells("libelle")
 
@@ -247,7 +252,7 @@ Public Class DlgListeChoix
 
             ' Cells(1) is the libelle column, the second one added in initDgr1. The new row has
             ' the highest order, so it is last even after a sort on ordre.
-            Me.Dgr1.Rows(Me.Dgr1.Rows.Count - 1).Cells(1).Selected = True
+            Me.Dgr1.CurrentCell = Me.Dgr1.Rows(Me.Dgr1.Rows.Count - 1).Cells(1)
 
             Me.Dgr1.BeginEdit(True)
 

@@ -555,7 +555,7 @@ Public Class DlgVersions
             End If
 
             oDocFile = New DocFile(CStr(MData.oDataSettings.getSettingsVal(SettingsName.paths.ToString, SettingsName.DataBase.ToString, SettingsName.tempDir.ToString)), GdLn1, GdLn2, liZipFile, tempDirPdf, pwdZipFile, My.Application.Culture.Name, CStr(MData.oDataSettings.getSettingsVal(SettingsName.objs.ToString, SettingsName.pdf_printer.ToString, SettingsName.printer_name.ToString)))
-            idver = CInt(dgr1.CurrentRow.Cells(ResFic.idver.ToString).Value)
+            idver = CInt(dgr1.CurrentRow.Cells(ResFic.idfic.ToString).Value)
             versionLabel = oDocFile.getVersionLabel(idver, -1)
             iWait = MGen.waitInitAspose()
             pdfBytes = oDocFile.getPdfBytes(CInt(dgr1.CurrentRow.Cells(ResFic.idfic.ToString).Value), 0, versionLabel, False)
@@ -604,9 +604,9 @@ Public Class DlgVersions
         Dim oDocFile As DocFile
 
         ' Same pattern as viewDoc but built from No_version rather than nom_file. For example,
-        ' "report.docx" with version 3 gives "report3.docx". This is the file name passed to
-        ' getOriginFile and then opened.
-        originFile = CStr(Path.GetFileNameWithoutExtension(m_fileName) & "" & dgr1.CurrentRow.Cells(ResVer.No_version.ToString).Value & Path.GetExtension(m_fileName))
+        ' "report.docx" with version 3 gives "report3.docx" in TempDirFile. This is the file name
+        ' passed to getOriginFile and then opened.
+        originFile = CStr(TempDirFile & "\" & Path.GetFileNameWithoutExtension(m_fileName) & "" & dgr1.CurrentRow.Cells(ResVer.No_version.ToString).Value & Path.GetExtension(m_fileName))
 
         ' Clears the temporary folder before extracting, so files from earlier extractions are
         ' removed first.

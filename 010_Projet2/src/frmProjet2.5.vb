@@ -72,13 +72,13 @@ Partial Public Class frmProjet2
         End If
         showSelectedTSMain1Item(e.ClickedItem.Name)
         majTSMAIN2(True)
-        exitFromLastForm()
         sCourant = e.ClickedItem.Name
         Select Case sCourant
             Case TS_IMPORT ' 
                 ' Clicking the button of the screen already shown skips the create or refresh
                 ' step.
                 If frmName <> mySettings.IMPORT Then
+                    exitFromLastForm(indFrm)
                     lastFormNameDrop = mySettings.IMPORT
                     TSMain2.Items(0).Enabled = True
                     TSMain2.Cursor = Cursors.Hand
@@ -104,6 +104,7 @@ Partial Public Class frmProjet2
                 End If
             Case TS_DOC ' 
                 If frmName <> mySettings.Visualization Then
+                    exitFromLastForm(indFrm)
                     lastFormNameDrop = mySettings.Visualization
                     TSMain2.Items(0).Enabled = True
                     TSMain2.Cursor = Cursors.Hand
@@ -123,6 +124,7 @@ Partial Public Class frmProjet2
                 End If
             Case TS_SEARCH ' 
                 If frmName <> mySettings.Search Then
+                    exitFromLastForm(indFrm)
                     lastFormNameDrop = mySettings.ExitApp
                     TSMain2.Items(0).Enabled = True
                     TSMain2.Cursor = Cursors.Hand
@@ -141,6 +143,7 @@ Partial Public Class frmProjet2
                 End If
             Case TS_EXPORT '
                 If frmName <> mySettings.Export Then
+                    exitFromLastForm(indFrm)
                     lastFormNameDrop = mySettings.ExitApp
                     TSMain2.Items(0).Enabled = True
                     TSMain2.Cursor = Cursors.Hand

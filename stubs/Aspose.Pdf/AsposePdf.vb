@@ -202,7 +202,9 @@ Namespace Aspose.Pdf.Facades
 
         Public Sub PrintDocumentWithSettings(ByVal settings As PrinterSettings)
             Dim pages As List(Of Bitmap) = PdfPages.Render(pdf, 150)
-            Dim i As Integer = 0
+            Dim i As Integer = 0, last As Integer = pages.Count - 1
+            ' A page range chosen in the print dialog is printed alone.
+            If settings.PrintRange = PrintRange.SomePages Then i = Math.Max(0, settings.FromPage - 1) : last = Math.Min(last, settings.ToPage - 1)
             Using doc As New PrintDocument()
                 doc.PrinterSettings = settings
                 AddHandler doc.PrintPage, Sub(s, e)
@@ -214,9 +216,9 @@ Namespace Aspose.Pdf.Facades
                                                   e.Graphics.DrawImage(pages(i), area.Location)
                                               End If
                                               i += 1
-                                              e.HasMorePages = i < pages.Count
+                                              e.HasMorePages = i <= last
                                           End Sub
-                doc.Print()
+                If i <= last Then doc.Print()
             End Using
             pages.ForEach(Sub(b) b.Dispose())
         End Sub

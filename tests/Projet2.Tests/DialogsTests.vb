@@ -62,10 +62,13 @@ Public Class DialogsTests
 
             ' A new row at the end, whose label the user types.
             Find(Of Button)(dlg, "BtnAdd").PerformClick()
-            grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells("libelle")
-            grid.BeginEdit(True)
             grid.EditingControl.Text = "new"
             grid.EndEdit()
+            ' Up twice, then down once: the new value ends one place up.
+            SelectRow(grid, "new")
+            For Each btn As String In {"BtnUp", "BtnUp", "BtnDown"}
+                Find(Of Button)(dlg, btn).PerformClick()
+            Next
 
             SelectRow(grid, "free")
             Find(Of Button)(dlg, "BtnRem").PerformClick()

@@ -135,6 +135,36 @@ Public Class DocumentDialogsTests
         Assert.Equal({"V2b Marie", "V1 Anne"}, rows)
     End Sub
 
+    ' Viewing a version shows that version's file as a PDF, with its own label as notes.
+    <Fact>
+    Public Sub ViewingAVersionShowsItsOwnFileAndLabel()
+        Dim ver As New DataDocVer(cs)
+        Assert.True(ver.insert(-1, Date.MinValue, 20, "V1", New Date(2024, 1, 5), "Anne", ""))
+        Assert.True(ver.insert(20, New Date(2024, 1, 5), 21, "V2", New Date(2024, 2, 5), "Paul", ""))
+        ver.dispose()
+        StoreFile(20, "rapport.txt", Text.Encoding.UTF8.GetBytes("texte un"))
+        StoreFile(21, "rapport.txt", Text.Encoding.UTF8.GetBytes("texte deux"))
+        MGen.thInit = New Threading.Thread(Sub() Return)
+        MGen.thInit.Start()
+        MGen.ofrmSettings = New frmSettings
+        MData.oCtrPrf = New MGen.CtrPrf(-1)
+        MData.zoomScreen = 100
+        Using f As New DlgVersions(New LicenseValidator(), 21, Date.Today, "rapport.txt")
+            f.Show()
+            f.dgr1.CurrentCell = f.dgr1.Rows(0).Cells("LabelVersion")
+            f.dgr1.Rows(0).Selected = True
+            ' A double-click on the row (the context menu's items are enabled by a right-click).
+            GetType(DlgVersions).GetMethod("dgr1_CellMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.dgr1, New DataGridViewCellMouseEventArgs(0, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0))})
+            Dim view As DlgViewDoc = Application.OpenForms.OfType(Of DlgViewDoc)().Single()
+            Dim pdf = CType(GetType(DlgViewDoc).GetField("m_fileBytes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(view), Byte())
+            view.Close()
+            Dim text As String = New Projet2LibPdf.PdfFile().getAscii(pdf)
+            Assert.Contains("texte deux", text)
+            Assert.Contains("V2", text)
+            Assert.DoesNotContain("V1", text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ExportWritesTheDocumentsOriginalFileToTheExportFolder()
         Dim content As Byte() = Text.Encoding.UTF8.GetBytes("Facture 2024-117, montant 120 EUR")

@@ -297,7 +297,8 @@ Public Class StartTests
         Dim shown As Func(Of String) = Function() String.Join(",", frm.MdiChildren.Where(Function(c) c.Visible AndAlso Not TypeOf c Is frmMain).Select(Function(c) c.Name))
         ' A click raises the strip's ItemClicked (Mono's PerformClick raises only the item's Click).
         Dim click As Action(Of ToolStrip, Integer) = Sub(strip, i) Run(strip, "OnItemClicked", New ToolStripItemClickedEventArgs(strip.Items(i)))
-        For Each screen In {"frmDocChoice", "frmSearch", "frmExport", "frmSearch"}
+        ' The button of the screen shown leaves it shown.
+        For Each screen In {"frmDocChoice", "frmSearch", "frmExport", "frmSearch", "frmSearch"}
             click(frm.TSMain1, {"", "frmDocChoice", "frmSearch", "frmExport"}.ToList().IndexOf(screen))
             Application.DoEvents()
             Assert.Equal(screen, shown())
