@@ -297,7 +297,7 @@ Public Class DlgBdChoice
         If chkDisplay.Checked Then
             oDataSettings.setDataSettings(CVol.constDbDispVisu, My.MySettings.Default.appSettingUseDBDisp, My.MySettings.Default.propsNameUseDBDisp, True)
         Else
-            oDataSettings.setDataSettings(My.MySettings.Default.appSettingUseDBDisp, My.MySettings.Default.propsNameUseDBDisp, My.MySettings.Default.constDbDispVisu, False)
+            oDataSettings.setDataSettings(CVol.constDbDispVisu, My.MySettings.Default.appSettingUseDBDisp, My.MySettings.Default.propsNameUseDBDisp, False)
         End If
     End Sub
 

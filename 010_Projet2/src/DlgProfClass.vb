@@ -141,7 +141,8 @@ Public Class DlgProfClass
         End If
         Me.lbArchivage.Left = Me.dgr1.Left
 
-        font = Me.fdc.dgr1.RowsDefaultCellStyle.Font
+        ' dgr1's rows take the grid's cell font unless frmDocChoice's zoom has given them their own.
+        font = If(Me.fdc.dgr1.RowsDefaultCellStyle.Font, Me.fdc.dgr1.DefaultCellStyle.Font)
         Me.fdc.dgr1.RowsDefaultCellStyle.Font = New Drawing.Font(font.FontFamily, font.Size * fontSize, Drawing.FontStyle.Regular, Drawing.GraphicsUnit.Point)
 
         font = Me.fdc.dgr2.RowsDefaultCellStyle.Font
@@ -185,13 +186,13 @@ Public Class DlgProfClass
         If verif(Me.m_oDocChoice.idTentityDocType, Me.m_oDocChoice.idTentityDoc, Me.m_oDocChoice.idTContactDoc, _
                  Me.m_oDocChoice.idTDocType, Me.m_oDocChoice.idTDocClass1, Me.m_oDocChoice.idTDocClass2) = 0 Then
             Dim oRowInsert As DataRow = Me.m_odatapudoc.dt.NewRow()
-            oRowInsert("idTPU") = Me.m_idTPU
-            oRowInsert("idTentityDocType") = Me.m_oDocChoice.idTentityDocType
-            oRowInsert("idTentityDoc") = Me.m_oDocChoice.idTentityDoc
-            oRowInsert("idTContactDoc") = Me.m_oDocChoice.idTContactDoc
-            oRowInsert("idTDocType") = Me.m_oDocChoice.idTDocType
-            oRowInsert("idTDocClass1") = Me.m_oDocChoice.idTDocClass1
-            oRowInsert("idTDocClass2") = Me.m_oDocChoice.idTDocClass2
+            oRowInsert("idPU") = Me.m_idTPU
+            oRowInsert("idTEntity") = Me.m_oDocChoice.idTentityDocType
+            oRowInsert("idEntity") = Me.m_oDocChoice.idTentityDoc
+            oRowInsert("idContact") = Me.m_oDocChoice.idTContactDoc
+            oRowInsert("idDocType") = Me.m_oDocChoice.idTDocType
+            oRowInsert("idDocClass1") = Me.m_oDocChoice.idTDocClass1
+            oRowInsert("idDocClass2") = Me.m_oDocChoice.idTDocClass2
             Me.m_odatapudoc.dt.Rows.InsertAt(oRowInsert, Me.m_odatapudoc.dt.Rows.Count)
 
             If dgr1.SelectedRows.Count > 0 Then
@@ -364,12 +365,13 @@ Public Class DlgProfClass
         Me.dgr1.Columns.Add(col)
         col.DataPropertyName = "ID"
         col.Name = "ID"
-        col.Width = 0
+        ' The narrowest width a grid column takes (a width of 0 throws).
+        col.Width = col.MinimumWidth
         col.Visible = False
 
         col = New DataGridViewTextBoxColumn
         Me.dgr1.Columns.Add(col)
-        col.DataPropertyName = "idTentityDocType"
+        col.DataPropertyName = "idTEntity"
         col.Name = "tEntityDocType"
         col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         ' The six visible columns share the grid width, e.g. 600px gives 100px each.
@@ -378,35 +380,35 @@ Public Class DlgProfClass
 
         col = New DataGridViewTextBoxColumn
         Me.dgr1.Columns.Add(col)
-        col.DataPropertyName = "idTentityDoc"
+        col.DataPropertyName = "idEntity"
         col.Name = "tEntityDoc"
         col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         col.Width = CInt(dgr1.Width / 6)
 
         col = New DataGridViewTextBoxColumn
         Me.dgr1.Columns.Add(col)
-        col.DataPropertyName = "idTContactDoc"
+        col.DataPropertyName = "idContact"
         col.Name = "tContactDoc"
         col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         col.Width = CInt(dgr1.Width / 6)
 
         col = New DataGridViewTextBoxColumn
         Me.dgr1.Columns.Add(col)
-        col.DataPropertyName = "idTDocType"
+        col.DataPropertyName = "idDocType"
         col.Name = "tDocType"
         col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         col.Width = CInt(dgr1.Width / 6)
 
         col = New DataGridViewTextBoxColumn
         Me.dgr1.Columns.Add(col)
-        col.DataPropertyName = "idTDocClass1"
+        col.DataPropertyName = "idDocClass1"
         col.Name = "tDocClass1"
         col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         col.Width = CInt(dgr1.Width / 6)
 
         col = New DataGridViewTextBoxColumn
         Me.dgr1.Columns.Add(col)
-        col.DataPropertyName = "idTDocClass2"
+        col.DataPropertyName = "idDocClass2"
         col.Name = "tDocClass2"
         col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         col.Width = CInt(dgr1.Width / 6)
@@ -459,8 +461,8 @@ Public Class DlgProfClass
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
-        ' OK only hides the form and keeps the rows added in m_odatapudoc.
-        Me.Hide()
+        ' OK closes the dialog with OK and keeps the rows added in m_odatapudoc.
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

@@ -3,16 +3,18 @@ Imports Projet2Library
 ''' <summary>
 ''' The profile dialog frmProfils opens: code 1 adds a profile to odataPU (saved at once, so that
 ''' its rules get its id), code 0 takes the profile of row iRow. It shows the profile's
-''' classification rules (DlgProfClass) and saves them on OK.
+''' classification rules (DlgProfClass) and saves them on OK; a cancelled add deletes the new profile.
 ''' </summary>
 Public Class DlgProfFunc
     Inherits DlgProfClass
 
     Private ReadOnly m_rules As DataPUDoc
     Private ReadOnly m_idProfile As Integer
+    Private ReadOnly m_addedTo As DataPU
 
     Public Sub New(ByVal code As Integer, ByVal iRow As Integer, ByVal odataPU As DataPU, ByVal lvmd3d As LicenseValidator)
         Me.New(lvmd3d, profileId(code, iRow, odataPU))
+        If code = 1 Then m_addedTo = odataPU
     End Sub
 
     Private Sub New(ByVal lvmd3d As LicenseValidator, ByVal idProfile As Integer)
@@ -40,7 +42,12 @@ Public Class DlgProfFunc
     End Function
 
     Private Sub DlgProfFunc_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        If DialogResult = DialogResult.OK Then m_rules.UpdateChange(m_idProfile)
+        If DialogResult = DialogResult.OK Then
+            m_rules.UpdateChange(m_idProfile)
+        ElseIf m_addedTo IsNot Nothing Then
+            m_addedTo.dt.Select("iPU=" & m_idProfile)(0).Delete()
+            m_addedTo.UpdateDelete()
+        End If
     End Sub
 
 End Class

@@ -224,9 +224,10 @@ Public Class frmProfils
                 Else
                     lockShowDoc = True
                     drow = dgr1.SelectedRows(0)
-                    ' Removing the bound row removes it from the data source. UpdateDelete then
-                    ' writes the deletion.
-                    dgr1.Rows.Remove(drow)
+                    ' The bound row is deleted through its DataRowView (removing the grid row does
+                    ' that on .NET; Mono's grid only drops its own row). UpdateDelete then writes
+                    ' the deletion.
+                    CType(drow.DataBoundItem, DataRowView).Delete()
                     lockShowDoc = False
                     Cursor = Cursors.WaitCursor
                     m_odataPU.UpdateDelete()
@@ -256,7 +257,7 @@ Public Class frmProfils
                             oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx("msgProfileUsed_dialogMsgTitle"), CStr(oDataRsx.GetDataRsx(My.Resources.msgProfileSuppPermiss) & " " & drow.Cells(My.Resources.msgConfirmDelete_colProfilName).Value), False)
                             oDlgQuestion.ShowDialog()
                         Else
-                            dgr1.Rows.Remove(drow)
+                            CType(drow.DataBoundItem, DataRowView).Delete()
                         End If
 
                     End If

@@ -250,6 +250,40 @@ Public Class DocumentDialogsTests
         End Try
     End Sub
 
+    ' Profiles (frmProfils): a cancelled add leaves no profile; a profile added with one
+    ' classification rule (DlgProfClass) is stored with it, then deleted.
+    <Fact>
+    Public Sub AProfileAddedWithARuleIsStoredThenDeleted()
+        MData.oCtrPrf = New MGen.CtrPrf(-1)
+        StartTests.BuildDocChoiceCaches(cs)
+        Dim count As Func(Of String, Long) = Function(sql) CLng(New SqlTool(cs).getDataObj(sql))
+        Dim pu As New DataPU(cs)
+        pu.getPU()
+        Using f As New frmProfils(New LicenseValidator(), pu)
+            f.Show()
+            Dim tm As Timer = OnDialog(Of DlgProfFunc)(Sub(d) d.Cancel_Button.PerformClick())
+            f.btnAdd.PerformClick()
+            tm.Dispose()
+            Assert.Equal(0L, count("SELECT COUNT(*) FROM tintegrationpu"))
+            tm = OnDialog(Of DlgProfFunc)(Sub(d)
+                                              GetType(DlgProfClass).GetMethod("btnAdd_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {d, EventArgs.Empty})
+                                              d.OK_Button.PerformClick()
+                                          End Sub)
+            f.btnAdd.PerformClick()
+            tm.Dispose()
+            Assert.Equal(1L, count("SELECT COUNT(*) FROM tintegrationpu"))
+            Assert.Equal(1L, count("SELECT COUNT(*) FROM puDocument JOIN tintegrationpu ON idPU = iPU"))
+            tm = OnDialog(Of DlgQuestion)(Sub(d) d.btnOk.PerformClick())
+            f.dgr1.CurrentCell = f.dgr1.Rows(0).Cells(0)
+            f.dgr1.Rows(0).Selected = True
+            f.cms1Item2.PerformClick()
+            tm.Dispose()
+            Assert.Equal(0L, count("SELECT COUNT(*) FROM tintegrationpu"))
+        End Using
+        pu.dispose()
+        MData.oDataDocCount = Nothing
+    End Sub
+
     <Fact>
     Public Sub AUserWithAnEmptyLoginIsRefused()
         ' frmUsers reads the user list through DataLogin, whose SQL is hidden in the first commit:

@@ -75,10 +75,10 @@ Public Class ImportTests
         Assert.Contains("ResourceManager.GetObject", ex.StackTrace)
     End Sub
 
-    ' The mail settings as the menu Messagerie > Paramétrage builds them: the five clients, and an
-    ' IMAP account without server or password is refused with its messages.
+    ' The mail settings as the menu Messagerie > Paramétrage builds them: the five clients, an
+    ' IMAP account without server or password is refused with its messages, a complete one kept.
     <Fact>
-    Public Sub MailSettingsOfferTheClientsAndRefuseAnImapAccountWithoutServer()
+    Public Sub MailSettingsRefuseAnImapAccountWithoutServerAndKeepACompleteOne()
         MData.oCtrPrf = New MGen.CtrPrf(-1)
         Using d As New DlgMailSetting(New LicenseValidator())
             d.Show()
@@ -90,6 +90,15 @@ Public Class ImportTests
             Dim errors = CType(GetType(DlgMailSetting).GetField("ep1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(d), Windows.Forms.ErrorProvider)
             Assert.Equal("Serveur IMAP manquant", errors.GetError(d.tbImapServer))
             Assert.Equal("Mot de passe manquant", errors.GetError(d.tbPwd))
+            d.tbImapServer.Text = "imap.example.org"
+            d.tbPwd.Text = "secret"
+            d.tbImapMailAdress.Text = "moi@example.org"
+            d.OK_Button.PerformClick()
         End Using
+        Using d As New DlgMailSetting(New LicenseValidator())
+            Assert.Equal("imap.example.org", d.tbImapServer.Text)
+            Assert.Equal("moi@example.org", d.tbImapMailAdress.Text)
+        End Using
+        Projet2.My.MySettings.Default.Reload()
     End Sub
 End Class

@@ -147,6 +147,28 @@ Public Class ScanTests
         End Using
     End Sub
 
+    ' The main window's scanner settings (010 DlgParamScan) keep a manual feeder offset.
+    <Fact>
+    Public Sub ScannerSettingsKeepTheManualFeederOffset()
+        Dim dir = NewFolder()
+        IO.File.WriteAllBytes(Path.Combine(dir, "a.png"), Png(50, 60, Color.White))
+        Projet2.MData.oDataSettings = New Projet2Library.DataSettings(Projet2.My.MySettings.Default)
+        Projet2.MData.oCtrPrf = New Projet2.MGen.CtrPrf(-1)
+        Using scan As New ScanViewDoc("", "", IntPtr.Zero, 200, 400, dir)
+            scan.StartScan(0, "", "", False, 0, 0, "")
+            Using d As New Projet2.DlgParamScan(scan, New Projet2.LicenseValidator(), True)
+                d.Show()
+                d.chkFeederOffsetAuto.Checked = False
+                d.tbFeederOffsetValue.Text = "2.5"
+                d.OK_Button.PerformClick()
+            End Using
+            Using d As New Projet2.DlgParamScan(scan, New Projet2.LicenseValidator(), True)
+                Assert.Equal(2.5, CDbl(d.tbFeederOffsetValue.Text))
+            End Using
+        End Using
+        Projet2.My.MySettings.Default.Reload()
+    End Sub
+
     <Fact>
     Public Sub AnEmptyFolderIsNoScanner()
         Dim dir = NewFolder()

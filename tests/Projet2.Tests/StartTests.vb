@@ -174,6 +174,20 @@ Public Class StartTests
         Assert.Equal({dbFile}, Projet2.My.MySettings.Default.App_DataBase_List.Cast(Of String).ToArray())
     End Sub
 
+    ' The database choice's "show at start" box is saved whichever way it is clicked.
+    <Fact>
+    Public Sub DatabaseChoiceSavesItsShowAtStartBoxBothWays()
+        DatabaseTests.NewDatabase(dbFile)
+        Projet2.My.MySettings.Default.App_DataBase_List = New Specialized.StringCollection From {dbFile}
+        Using dlgChoice As New DlgBdChoice()
+            For Each shown As Boolean In {True, False}
+                dlgChoice.chkDisplay.Checked = shown
+                Run(dlgChoice, "chkDisplay_Click", dlgChoice.chkDisplay, EventArgs.Empty)
+                Assert.Equal(shown, Projet2.My.MySettings.Default.frmLogin_BdChoice_Display)
+            Next
+        End Using
+    End Sub
+
     ' Answers Mono's save dialog (a form of System.Windows.Forms) with the given path.
     Private Sub SaveAs(ByVal path As String)
         OnOpen(Of Form)(Sub(f)
@@ -276,11 +290,9 @@ Public Class StartTests
         Assert.False(Item(frm, "TabletteToolStripMenuItem").Checked)
     End Sub
 
-    ' The toolbar buttons that reach their screens, on a test database: MData's caches are built on
-    ' it here, since the program builds them on settings whose names are lost.
-    <Fact>
-    Public Sub ToolbarButtonsSwitchBetweenTheirScreensAndFermerGoesHome()
-        Dim cs As String = DatabaseTests.NewDatabase(dbFile)
+    ' MData's caches that frmDocChoice reads, built on a test database, since the program builds
+    ' them on settings whose names are lost.
+    Friend Shared Sub BuildDocChoiceCaches(ByVal cs As String)
         MGen.ofrmSettings = New frmSettings
         MData.zoomScreen = 100
         MData.oDataDbGen = New DataDbGen(cs)
@@ -290,6 +302,13 @@ Public Class StartTests
         MData.oDataDocCount = New DataDocCount(cs)
         MData.oDataDocCount.getDocCount("", "", "", "", "", "", Nothing)
         MData.lastReadDocCount = MData.oDataDbGen.getLastDateDatabase(MData.GSTR_CurrentUser)
+    End Sub
+
+    ' The toolbar buttons that reach their screens, on a test database.
+    <Fact>
+    Public Sub ToolbarButtonsSwitchBetweenTheirScreensAndFermerGoesHome()
+        Dim cs As String = DatabaseTests.NewDatabase(dbFile)
+        BuildDocChoiceCaches(cs)
         MData.oDataMc = New DataMc(1, cs)
         MData.oDataMc.dtMc.Rows.Add(1, "facture")
         MData.lastReadMC = MData.oDataDbGen.getLastDateDatabase(MData.GSTR_Version_User)

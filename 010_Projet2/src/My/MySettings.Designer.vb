@@ -1050,6 +1050,18 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property App_Mail_imapMailAdress() As String
+            Get
+                Return CType(Me("App_Mail_imapMailAdress"),String)
+            End Get
+            Set
+                Me("App_Mail_imapMailAdress") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
         Public Property App_Mail_ImapPort() As Integer
             Get
@@ -1500,9 +1512,9 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
-        Public Property App_Ocr_WiaFeederOffsetValue() As String
+        Public Property App_Ocr_WiaFeederOffsetValue() As Double
             Get
-                Return CType(Me("App_Ocr_WiaFeederOffsetValue"),String)
+                Return CType(Me("App_Ocr_WiaFeederOffsetValue"),Double)
             End Get
             Set
                 Me("App_Ocr_WiaFeederOffsetValue") = value
