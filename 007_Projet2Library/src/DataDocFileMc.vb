@@ -353,14 +353,14 @@ Public Class DataDocFileMc
     End Function
 
     ''' <summary>
-    ''' Overwrites the stored code blob of this file's row. It always returns True, whatever the
-    ''' count.
+    ''' Overwrites the stored code blob of this file's row, or inserts the row when the file has
+    ''' none. It always returns True, whatever the count.
     ''' </summary>
     Public Function updateMc(ByVal idTDocFile As Integer, ByVal bTMC() As Byte) As Boolean
 
         Dim nb As Integer = dg.getInt("SELECT COUNT(*) FROM " & dbTableName & " WHERE " & TB_DOCFILE_ID & " = " & idTDocFile & ";")
         Dim sql As Text.StringBuilder
-        If nb >= 0 Then
+        If nb > 0 Then
             nb = Me.dg.updateFile(Me.dbTableName, TB_CONLIMITVALUE, TB_DOCFILE_ID & "=" & idTDocFile, bTMC)
         Else
             sql = New Text.StringBuilder

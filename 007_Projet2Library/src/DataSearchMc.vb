@@ -197,6 +197,7 @@ Partial Public Class DataSearchMc
 
         Dim posFind As New List(Of Integer)
         Dim listFind As New List(Of Integer)
+        Dim mcFind As New List(Of Integer)
 
         Dim rw As DataRow
 
@@ -236,20 +237,22 @@ Partial Public Class DataSearchMc
 
             Case 1
 
-                ' Each start index k scans forward and collects the positions of criterion
-                ' keywords until it has as many as the criterion lists.
+                ' Each start index k scans forward and collects the positions of the criterion's
+                ' keywords, each keyword once, until it has every keyword the criterion lists.
                 k = 0
                 While k < listMc.Count
 
                     xx = k
                     posFind.Clear()
+                    mcFind.Clear()
                     isC = False
 
                     While xx < listMc.Count And Not isC
 
                         gMcTrouve = False
-                        If listFind.Contains(listMc(xx)) Then
+                        If listFind.Contains(listMc(xx)) AndAlso Not mcFind.Contains(listMc(xx)) Then
                             gMcTrouve = True
+                            mcFind.Add(listMc(xx))
                         End If
 
                         If gMcTrouve Then

@@ -1804,6 +1804,7 @@ Public Class DocFile
         convertFileName = pdfFileName
         convertAction = action
         convertDone = False
+        convertResult = Nothing
 
         ' A Thread can be started only once, so every run creates a new one from the shared
         ' convertThreadStart delegate.
@@ -2037,7 +2038,10 @@ Public Class DocFile
 
         If okTranspose Then
             oDataDocFile = New DataDocFile(Db)
-            okTranspose = oDataDocFile.updateFile(idTDocFile, dateMaj, bZip, bPdf)
+            ' The stored PDF is compressed, as getPdfBytes reads it.
+            Dim bZipPdf() As Byte = Nothing
+            If Not IsNothing(bPdf) Then convertUnZipBytesToZipBytes(bPdf, bZipPdf)
+            okTranspose = oDataDocFile.updateFile(idTDocFile, dateMaj, bZip, bZipPdf)
             oDataDocFile.dispose()
             oDataDocFile = Nothing
         End If

@@ -165,9 +165,9 @@ Public Class CVolEtComb
         Next
     End Sub
 
-    ''' <summary>The face under (x, y): 0 front, 3 top, 4 side, or -1.</summary>
+    ''' <summary>The face under (x, y): 0 front, or -1 (faces 3 and 4 are a document's).</summary>
     Public Function isPathF(ByVal x As Integer, ByVal y As Integer) As Integer
-        Return hitFace(x, y, 0, 3, 4)
+        Return hitFace(x, y, 0)
     End Function
 
     ''' <summary>The front row under (x, y): 1 for the first keyword, 0 for the title row or none.</summary>

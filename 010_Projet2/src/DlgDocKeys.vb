@@ -21,13 +21,13 @@ Partial Class DlgVersions
         Public Const date_version As String = "VersionDate"
         Public Const Label As String = "VerDesc"
     End Class
-    ' App_DataBase_Connection and DlgViewDoc_Screen_Size.
+    ' App_DataBase_Connection and DlgViewDocLight_Screen_Size (the size DlgViewDoc option 2 saves).
     Private NotInheritable Class SettingsName
         Public Const paths As String = "App"
         Public Const DataBase As String = "DataBase"
         Public Const tempDir As String = "Connection"
         Public Const MaxRowsCount As String = "Connection"
-        Public Const objs As String = "DlgViewDoc"
+        Public Const objs As String = "DlgViewDocLight"
         Public Const pdf_printer As String = "Ocr"
         Public Const printer_name As String = "DictionaryPath"
         Public Const viewDoc As String = "Screen"

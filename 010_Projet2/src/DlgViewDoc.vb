@@ -119,7 +119,8 @@ Public Class DlgViewDoc
 
         ' A setting value of 1 forces touch mode, which always uses view option 2 without the
         ' thumbnail grid, whatever the caller passed.
-        If MData.oDataSettings.getSettingsVal(My.Settings.LGCONV_CONFIG_FORMTYPE, "LANGUE", My.Settings.bfEnglish) = 1 Then
+        ' The main window's Standard/Tablette menu stores the type (a String setting).
+        If CStr(MData.oDataSettings.getSettingsVal("App", "Screen", "Type")) = "1" Then
             m_viewOption = 2
             targetTouch = True
         Else
@@ -250,7 +251,7 @@ Public Class DlgViewDoc
             .Width = Me.getViewDocWidth(Me.Width)
             .Height = Me.getViewDocHeight(Me.Height)
             ' The zoom type must be set before setNewSize so the first layout uses it.
-            .zoomType = CInt(MData.oDataSettings.getSettingsVal(formSettingName, "LANGUE", My.Settings.bfZoom))
+            .zoomType = CInt(MData.oDataSettings.getSettingsVal(formSettingName, My.Settings.LGCONV_CONFIG_FORMPOSITION, My.Settings.lbViewZoom))
             .setNewSize()
 
             If targetTouch Then

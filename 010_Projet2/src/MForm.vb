@@ -567,7 +567,7 @@ Module MForm
             oDataRsx.setCi(ci)
             oDataSettings.RsxToSettings(oDataRsx)
 
-            oDataSettings.setSettingsVal(My.Settings.Lg, My.Settings.Version, "lg", cultureName)
+            oDataSettings.setSettingsVal("App", "Ci", "Culturename", cultureName)
         Catch ex As System.Exception
             Return False
         End Try
@@ -589,7 +589,7 @@ Module MForm
             oDataRsx.setCi(ci)
             oDataSettings.RsxToSettings(oDataRsx)
 
-            oDataSettings.setSettingsVal(My.Settings.Lg, My.Settings.Version, "lg", cultureName)
+            oDataSettings.setSettingsVal("App", "Ci", "Culturename", cultureName)
 
             ' Every per-form flag is raised first. Each open form below clears its own flag once
             ' it has been updated, so only flags for forms that are not open now stay True.

@@ -16,7 +16,7 @@ Partial Public Class frmProjet2
     Private Const C_FILE_ZOOM As String = "App", C_LIBELLE As String = "Screen", C_NONE As String = "Zoom", C_VIS_DEFAULT As String = "C_VIS_DEFAULT"
     Private Const sImport As String = "TxtImport", sLicense As String = "sLicense", sDocFileRecu As String = "sDocFileRecu"
     Private Const Backslash As String = "\", StartPage As String = "\"
-    Private Const VolPdvDefautId As String = "frmProjet2", BdLangue As String = "fr-FR", UserNom As String = "UserNom", GenLangueCulture As String = "GenLangueCulture"
+    Private Const VolPdvDefautId As String = "frmProjet2", BdLangue As String = "fr-FR"
 #End Region
 
 

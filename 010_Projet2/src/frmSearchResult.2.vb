@@ -124,6 +124,9 @@ Partial Public Class frmSearchResult
         tIdTCount.Capacity = 10
 
         nbOccurMc = 0
+        ' Each keyword's least and most counts are taken again from the files now found.
+        tMcNbMin.Clear()
+        tMcNbMAx.Clear()
 
         ' This stays 0 when m_idTSearch <= 0, when there are no criteria rows or when nothing
         ' matched. dtRechRes is then never indexed.

@@ -164,6 +164,8 @@ Public Class DataLayerTests
         Assert.Equal(0, search.getNbOccur(0, listMc, listPos))
         r("RelativeProximity") = 3
         Assert.Equal(1, search.getNbOccur(0, listMc, listPos))
+        ' One keyword found twice is not the group.
+        Assert.Equal(0, search.getNbOccur(0, New List(Of Integer) From {0, 0}, New List(Of Integer) From {1, 2}))
         r("IsNext") = 2
         Assert.Equal(2, search.getNbOccur(0, listMc, listPos))
     End Sub
@@ -285,6 +287,24 @@ Public Class DataLayerTests
         Assert.Equal("lettre.txt", f.fileName)
         Assert.Equal("1", f.fileType)
         Assert.True(f.getFile(3, 0))
+
+        ' Its PDF; then a file no converter takes gives no PDF, not the previous one.
+        Assert.Contains("contenu du fichier", f.convertPdfToAscii(f.getPdfBytes(3, 0, Nothing, False)))
+        Assert.True(f.convertUnZipBytesToZipBytes(New Byte() {&HD0, &HCF, &H11, &HE0, &HA1, &HB1, &H1A, &HE1, 0, 0}, zipped))
+        files = New DataDocFile(dbCs)
+        files.insertDocFile(4, "vieux.doc", Now, Now, 4, 0, zipped, Nothing)
+        files.dispose()
+        Assert.Null(f.getPdfBytes(4, 0, Nothing, False))
+    End Sub
+
+    ' The keywords found in a file (import helper, McImporter) go to a new row, then replace it.
+    <Fact>
+    Public Sub AFilesKeywordsAreInsertedThenReplaced()
+        Dim mc As New DataDocFileMc(DatabaseTests.NewDatabase(dbFile))
+        mc.updateMc(5, New Byte() {3})
+        mc.updateMc(5, New Byte() {4})
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM TMcFile")))
+        Assert.Equal(New Byte() {4}, CType(Scalar("SELECT Mc FROM TMcFile WHERE idTDocFile = @id", 5), Byte()))
     End Sub
 
     <Fact>

@@ -135,7 +135,8 @@ Public Class DocumentDialogsTests
         Assert.Equal({"V2b Marie", "V1 Anne"}, rows)
     End Sub
 
-    ' Viewing a version shows that version's file as a PDF, with its own label as notes.
+    ' Viewing a version shows that version's file as a PDF, with its own label as notes; the
+    ' viewer opens again at the size and zoom it was closed with.
     <Fact>
     Public Sub ViewingAVersionShowsItsOwnFileAndLabel()
         Dim ver As New DataDocVer(cs)
@@ -154,9 +155,19 @@ Public Class DocumentDialogsTests
             f.dgr1.CurrentCell = f.dgr1.Rows(0).Cells("LabelVersion")
             f.dgr1.Rows(0).Selected = True
             ' A double-click on the row (the context menu's items are enabled by a right-click).
-            GetType(DlgVersions).GetMethod("dgr1_CellMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.dgr1, New DataGridViewCellMouseEventArgs(0, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0))})
-            Dim view As DlgViewDoc = Application.OpenForms.OfType(Of DlgViewDoc)().Single()
+            Dim open As Func(Of DlgViewDoc) = Function()
+                                                  GetType(DlgVersions).GetMethod("dgr1_CellMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.dgr1, New DataGridViewCellMouseEventArgs(0, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0))})
+                                                  Return Application.OpenForms.OfType(Of DlgViewDoc)().Single()
+                                              End Function
+            Dim viewer As Func(Of DlgViewDoc, Projet2LibScan.ViewDoc) = Function(v) CType(GetType(DlgViewDoc).GetField("_oViewDoc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(v), Projet2LibScan.ViewDoc)
+            Dim view As DlgViewDoc = open()
             Dim pdf = CType(GetType(DlgViewDoc).GetField("m_fileBytes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(view), Byte())
+            view.Size = New Drawing.Size(520, 410)
+            viewer(view).zoomType = 3
+            view.Close()
+            view = open()
+            Assert.Equal(New Drawing.Size(520, 410), view.Size)
+            Assert.Equal(3, viewer(view).zoomType)
             view.Close()
             Dim text As String = New Projet2LibPdf.PdfFile().getAscii(pdf)
             Assert.Contains("texte deux", text)

@@ -175,6 +175,10 @@ Public Class DocumentScreensTests
                 Next
             Next
             Assert.True(colours.Count > 5)
+            ' A point on the shelf's top is not the combination's first document.
+            Dim top As Drawing.Point() = MData.oSearchTComb.TCombTrouv(0).VolEt.facePoints(3)
+            MData.oSearchTComb.setCurrentCombVolFace(CInt(top.Average(Function(p) p.X)), CInt(top.Average(Function(p) p.Y)))
+            Assert.Equal(-1, MData.oSearchTComb.getCurrentIdDocFile())
         End Using
     End Sub
 

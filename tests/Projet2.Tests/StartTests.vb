@@ -285,9 +285,30 @@ Public Class StartTests
         Item(frm, "TabletteToolStripMenuItem").PerformClick()
         Assert.Equal("1", Projet2.My.MySettings.Default.App_Screen_Type)
         Assert.True(Item(frm, "TabletteToolStripMenuItem").Checked)
+        ' The document viewer then takes its touch mode.
+        Using viewer As New DlgViewDoc(2, "", "", New LicenseValidator(), Nothing, 600, 400, "x.pdf")
+            Assert.True(CBool(Field(viewer, "targetTouch")))
+        End Using
         Item(frm, "StandardToolStripMenuItem").PerformClick()
         Assert.Equal("0", Projet2.My.MySettings.Default.App_Screen_Type)
         Assert.False(Item(frm, "TabletteToolStripMenuItem").Checked)
+    End Sub
+
+    ' The language chosen in the main window's menu is the one the next start takes.
+    <Fact>
+    Public Sub TheLanguageChosenIsTheOneTheNextStartTakes()
+        Dim ui As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            MainWindow().CmsSettingsEng.PerformClick()
+            Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("fr-FR")
+            Using frm As New frmProjet2()
+                Assert.Equal("en-US", Threading.Thread.CurrentThread.CurrentUICulture.Name)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentUICulture = ui
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     ' MData's caches that frmDocChoice reads, built on a test database, since the program builds
