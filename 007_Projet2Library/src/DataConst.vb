@@ -19,7 +19,7 @@ Friend Module DataConst
     Public Const TB_CONCLIMIT_IDT As String = "idMc"
     Public Const TB_DOCFILE_COL_NUM_PAGE As String = "numPos"
     Public Const DTN_int As String = "System.Int32"
-    Public Const DTN_date As String = "yyyy-MM-dd"
+    Public Const DTN_date As String = "yyyy-MM-dd HH:mm:ss"
     Public Const DBT_DOCFILE As String = "TDocFile"
     Public Const DBT_DOCFILE_ID As String = "idTDocFile"
     Public Const TB_DOCFILE_ENTITYTYPE As String = "idTEntityDocType"

@@ -116,8 +116,8 @@ Public Class DlgDatesChoice
                                                                         0, 0, 0)
                 Me.DtpWhenSince.Value = dateWhen
 
-            ' Both single-date choices read DtpWhenSince; dtpWhenUntil is hidden for them, so "up
-            ' to" is stored in dateSince with the time set to 23:59:59.
+            ' Both single-date choices read DtpWhenSince; dtpWhenUntil is hidden for them, so
+            ' "after" is stored in dateSince with the time set to 23:59:59.
             Case 2
                 ' à la fin de la date
                 dateini = Me.DtpWhenSince.Value

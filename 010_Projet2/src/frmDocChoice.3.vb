@@ -197,13 +197,10 @@ lbWhenVal.MouseClick, lbWhenUntilVal.MouseClick, lbWhenSinceVal.MouseClick
         fDatesChoice.Left = CInt(CallByName(CallByName(sender, My.Settings.Frm6Width, CallType.Get), My.Settings.Frm24Left, CallType.Get))
         fDatesChoice.Top = CInt(CallByName(CallByName(sender, My.Settings.Frm6Top, CallType.Get), My.Settings.Frm24Top, CallType.Get))
         fDatesChoice.ShowDialog()
-        ' Filters and tables are refreshed only when the dialog is confirmed; cancelling leaves
-        ' the current selection unchanged.
-        If fDatesChoice.DialogResult = Windows.Forms.DialogResult.OK Then
-            setPanel3()
-            refreshData(0)
-            refreshTableaux()
-        End If
+        ' Filters and tables are refreshed after OK and after Cancel, which drops the date filter.
+        setPanel3()
+        refreshData(0)
+        refreshTableaux()
         ' A form shown with ShowDialog is not disposed when it closes, so it is released here.
         fDatesChoice.Dispose()
     End Sub

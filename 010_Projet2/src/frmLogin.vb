@@ -476,6 +476,7 @@ Partial Public Class frmLogin
     End Sub
 
     Private Function getDbGenVer(ByVal oDbGen As DataDbGen, ByRef version As Integer, ByRef upgrade As Integer, ByRef lastUpdate As Integer) As Boolean
+        oDbGen.getDbGen()
         Return oDbGen.getAppVersion(version, upgrade, lastUpdate)
     End Function
 

@@ -97,6 +97,50 @@ Public Class DocumentScreensTests
         Assert.Same(fDoc.ToolStrip3Label1, OpenAsScreen(fDoc).Items(0))
     End Sub
 
+    ' The date filter chosen in the dates dialog (frmDocChoice's date label), as the search applies
+    ' it to the files' creation dates; a cancelled dialog drops the filter from the screen too.
+    <Fact>
+    Public Sub TheDateChoiceFindsTheFilesItsLabelSays()
+        Exec("UPDATE TDocFile SET creaDate = CASE idTDocFile WHEN 10 THEN '2024-04-20 10:00:00' WHEN 11 THEN '2024-05-05 10:00:00' WHEN 20 THEN '2024-05-10 10:00:00' ELSE '2024-06-01 10:00:00' END")
+        For Each f As Integer In {10, 11, 20, 30}
+            AddKeywords(f, 1)
+        Next
+        StartTests.BuildDocChoiceCaches(cs)
+        Dim found As Func(Of Integer, String) = Function(i)
+                                                    Dim label As String
+                                                    Using dlg As New DlgDatesChoice()
+                                                        dlg.cbWhen.SelectedIndex = i
+                                                        label = CStr(dlg.cbWhen.SelectedItem)
+                                                        dlg.DtpWhenSince.Value = #5/5/2024#
+                                                        dlg.dtpWhenUntil.Value = #5/10/2024#
+                                                        AddHandler dlg.Shown, Sub() dlg.OK_Button.PerformClick()
+                                                        dlg.ShowDialog()
+                                                    End Using
+                                                    Dim c As DocChoice = MData.oDocChoice, mc As New DataDocFileMc(cs)
+                                                    mc.setlistDoc(-1, -1, -1, -1, -1, -1, c.codeWhen, c.dateSince, c.dateUntil, True, 0, "")
+                                                    Return label & " -> " & mc.listIdTDoc.ToString()
+                                                End Function
+        Assert.Equal("Avant le -> 10", found(1))
+        Assert.Equal("Après le -> 20,30", found(2))
+        Assert.Equal("Entre deux dates -> 11,20", found(3))
+
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each d As DlgDatesChoice In Application.OpenForms.OfType(Of DlgDatesChoice).ToList()
+                                    d.Cancel_Button.PerformClick()
+                                Next
+                            End Sub
+        Using fDoc As New frmDocChoice(False, True, True, True, True, False, True, False, False, MData.oDocChoice, True, lv, -1, Nothing)
+            fDoc.Show()
+            Assert.True(fDoc.lbWhenSinceVal.Visible)
+            tm.Start()
+            GetType(frmDocChoice).GetMethod("lbWhenVal_MouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fDoc, {fDoc.lbWhenSinceVal, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+            tm.Dispose()
+            Assert.Equal(0, MData.oDocChoice.codeWhen)
+            Assert.False(fDoc.lbWhenSinceVal.Visible)
+        End Using
+    End Sub
+
     Private Sub AddKeywords(ByVal idTDocFile As Integer, ByVal ParamArray ids() As Integer)
         Dim blob As New List(Of Byte)
         For Each id As Integer In ids
