@@ -576,8 +576,11 @@ Module MDoc
         oCDgeGen.Width = panelWidth
     End Sub
     Friend Sub purgeTempFiles(ByVal dirTemp As String)
-        ' dirTemp must end with a path separator because the wildcard is appended directly. All
-        ' matching PDFs are deleted, and errors are ignored.
+        ' The callers pass the folder without a final separator (App_Doc_TempDirFile), or no folder
+        ' at all where the setting is not found: the separator is added, and without a folder
+        ' nothing is deleted. All matching PDFs are deleted, and errors are ignored.
+        If String.IsNullOrEmpty(dirTemp) Then Exit Sub
+        If Not (dirTemp.EndsWith("\") OrElse dirTemp.EndsWith("/")) Then dirTemp &= "\"
         Dim strZipFileName As String = dirTemp + "*.pdf"
         If Dir(strZipFileName) > "" Then
             Try

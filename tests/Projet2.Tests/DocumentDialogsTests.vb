@@ -176,6 +176,23 @@ Public Class DocumentDialogsTests
         End Using
     End Sub
 
+    ' The temporary folder's PDFs are cleared before a version's original is written there
+    ' (DlgVersions), and nothing else: not a file beside the folder, nor one in the working folder
+    ' when a screen finds no folder setting (the search result's close).
+    <Fact>
+    Public Sub PurgeClearsTheTempFolderOnly()
+        Dim temp As String = IO.Path.Combine(exportDir, "Temp")
+        IO.Directory.CreateDirectory(temp)
+        Dim files As String() = {IO.Path.Combine(temp, "old.pdf"), IO.Path.Combine(exportDir, "Temp-rapport.pdf"), IO.Path.GetFullPath("p2purge-" & Guid.NewGuid().ToString("N") & ".pdf")}
+        For Each f As String In files
+            IO.File.WriteAllText(f, "x")
+        Next
+        MDoc.purgeTempFiles(temp)
+        MDoc.purgeTempFiles(Nothing)
+        Assert.Equal({False, True, True}, files.Select(Function(f) IO.File.Exists(f)).ToArray())
+        IO.File.Delete(files(2))
+    End Sub
+
     <Fact>
     Public Sub ExportWritesTheDocumentsOriginalFileToTheExportFolder()
         Dim content As Byte() = Text.Encoding.UTF8.GetBytes("Facture 2024-117, montant 120 EUR")
