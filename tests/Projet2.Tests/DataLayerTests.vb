@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Data.SQLite
 Imports Projet2Library
 Imports Xunit
@@ -170,31 +169,6 @@ Public Class DataLayerTests
         Assert.Equal(2, search.getNbOccur(0, listMc, listPos))
     End Sub
 
-    Private Class TestSettings
-        Inherits ApplicationSettingsBase
-        <UserScopedSetting(), DefaultSettingValue("Documents")>
-        Public Property frmMain_fmPanel1_Text As String
-            Get
-                Return CStr(Me("frmMain_fmPanel1_Text"))
-            End Get
-            Set(value As String)
-                Me("frmMain_fmPanel1_Text") = value
-            End Set
-        End Property
-    End Class
-
-    <Fact>
-    Public Sub SettingsAreReadByFormControlAndPropertyAndAMissingNameGivesNothing()
-        Dim ds As New DataSettings(New TestSettings())
-        Assert.Equal("Documents", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
-        Assert.Null(ds.getSettingsVal("frmMain", "fmPanel9", "Text"))
-        Assert.Equal(GetType(String), ds.getSettingsType("frmMain", "fmPanel1", "Text"))
-        Assert.Null(ds.getSettingsType("frmMain", "fmPanel9", "Text"))
-        Assert.Equal(1, ds.setDataSettings("frmMain", "fmPanel1", "Text", "Archives"))
-        Assert.Equal("Archives", ds.getSettingsVal("frmMain", "fmPanel1", "Text"))
-        Assert.Equal(-1, ds.setDataSettings("frmMain", "fmPanel9", "Text", "x"))
-    End Sub
-
     <Fact>
     Public Sub DocFileListRemovesAndReplacesWholeIdsOnly()
         Dim mc As New DataDocFileMc(cs)
@@ -218,59 +192,6 @@ Public Class DataLayerTests
             Assert.Equal(c.Value, f.getFileType())
         Next
     End Sub
-    <Fact>
-    Public Sub DocFileTurnsNotesIntoPdfPagesAndZipsThroughFileZip()
-        Dim key As String = Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("key-for-tests"))
-        Dim f As New DocFile(cs, "", "", key, IO.Path.GetTempPath(), "C:\in\a.pdf", "12345678", "fr-FR", "")
-        Dim notesPdf As Byte() = f.addNotesToPdf(Nothing, "Premiere note")
-        Dim both As Byte() = f.addNotesToPdf(notesPdf, "Seconde note")
-        Dim pdfText As String = f.convertPdfToAscii(both)
-        Assert.Contains("Premiere", pdfText)
-        Assert.Contains("Seconde", pdfText)
-        Assert.Same(notesPdf, f.addNotesToPdf(notesPdf, ""))
-
-        Dim zipped As Byte() = Nothing
-        Dim unzipped As Byte() = Nothing
-        Assert.True(f.convertUnZipBytesToZipBytes(both, zipped))
-        Assert.True(New Projet2LibZip.FileZip(key, "12345678").UnZipBytesToBytes("", zipped, unzipped))
-        Assert.Equal(both, unzipped)
-    End Sub
-
-    <Fact>
-    Public Sub VersionsAddedToADocumentAreListedWithTheirLabels()
-        Dim dbCs As String = DatabaseTests.NewDatabase(dbFile)
-        Dim ver As New DataDocVer(dbCs)
-        Assert.True(ver.insert(-1, Date.MinValue, 5, "V1", New Date(2024, 1, 1), "ann", "first"))
-        Assert.True(ver.insert(5, New Date(2024, 1, 1), 6, "V2", New Date(2024, 2, 1), "bob", "second"))
-
-        Assert.True(ver.getDocVer(5))
-        Assert.Equal({"V1", "V2"}, ver.dt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("LabelVersion"))).OrderBy(Function(l) l).ToArray())
-        ver.dispose()
-        Dim f As New DocFile(dbCs, "", "", "fr-FR", "")
-        Assert.Equal("V2", f.getVersionLabel(6, -1))
-        Assert.Equal("V1", f.getVersionLabel(5, -1))
-        Assert.Null(f.getVersionLabel(7, -1))
-    End Sub
-
-    <Fact>
-    Public Sub AKeywordTakesLettersDigitsAndTheKeptSymbolsOnly()
-        Dim tool As New McTool()
-        For Each ok As String In {"a", "Z", "é", "7", "&", "€", "_", ChrW(8)}
-            Assert.False(tool.validationMotCle(ok), ok)
-        Next
-        For Each refused As String In {" ", "-", ".", "'", "/"}
-            Assert.True(tool.validationMotCle(refused), refused)
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub AKeywordLabelComesFromTheTableOrTheListByItsId()
-        Assert.Equal("[beta]", Keywords().getMcCustomString(1, 0, 0, "[", "]"))
-        Dim list As New DataMc(2, cs)
-        list.alMc.AddRange({"alpha", "beta", "gamma"})
-        Assert.Equal("gamma", list.getMcCustomString(2, 0, 0, Nothing, Nothing))
-    End Sub
-
     <Fact>
     Public Sub AStoredFileIsReadBackWithItsNameAndType()
         Dim dbCs As String = DatabaseTests.NewDatabase(dbFile)

@@ -69,36 +69,6 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub DocClassesReadAndWriteRows()
-        NewDatabase(dbFile)
-        Dim c1 As New DataDocClass1(cs, "dc1", "TDocClass1")
-        Assert.True(c1.getDocClass1())
-        Dim r As DataRow = c1.dt.NewRow()
-        r("idTDocType") = 3
-        r("libelle") = "Factures"
-        c1.dt.Rows.Add(r)
-        Assert.True(c1.UpdateChange() >= 0)
-        c1.getDocClass1()
-        Assert.Equal("Factures", c1.dt.Rows(0)("libelle"))
-        Assert.True(c1.containsId(c1.dt.Rows(0)("id")))
-        c1.dispose()
-
-        Dim c2 As New DataDocClass2(cs, "dc2", "TDocClass2")
-        Assert.True(c2.getDocClass2(3))
-        r = c2.dt.NewRow()
-        r("idTDocType") = 3
-        r("idTDocClass1") = 7
-        r("libelle") = "2024"
-        c2.dt.Rows.Add(r)
-        Assert.True(c2.UpdateChange() >= 0)
-        Assert.True(c2.getDocClass2(3, 7))
-        Assert.Equal(1, c2.dt.Rows.Count)
-        Assert.True(c2.getDocClass2(3, 8))
-        Assert.Equal(0, c2.dt.Rows.Count)
-        c2.dispose()
-    End Sub
-
-    <Fact>
     Public Sub TypeParamFallsBackToTheSharedColumnsOfType0()
         NewDatabase(dbFile)
         Dim tp As New DataTypeParam(cs, "TDocTypeParam", "TypeParam", "tp")

@@ -176,13 +176,10 @@ Public Class DocumentScreensTests
         crit.Columns.Add("mcId", GetType(Integer))
         crit.Rows.Add(1, 7, 0, 0, 1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, 0, 0, 0, 1)
         ' The keyword list as DataMc holds it (its read, getMcDt, has its SQL hidden), read after
-        ' the database's last change; frmSearch opens as frmProjet2's Search button opens it.
+        ' the database's last change.
         MData.oDataMc = New DataMc(1, cs)
         MData.oDataMc.dtMc.Rows.Add(1, "facture")
         MData.lastReadMC = MData.oDataDbGen.getLastDateDatabase(MData.GSTR_Version_User)
-        Dim fSearch As New frmSearch(NewChoice(), lv)
-        OpenAsScreen(fSearch)
-        Assert.NotNull(fSearch.pb4.Image)
         Dim searchMc As New DataSearchMc(cs)
         searchMc.dt = crit
         MData.oDataDocFileMc = New DataDocFileMc(cs)

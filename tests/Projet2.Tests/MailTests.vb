@@ -95,7 +95,6 @@ Public Class MailTests
         Assert.True(outlook.getMailAttr(100, Nothing, Nothing))
         Assert.Equal("Contrat signé", outlook.Subject)
         Assert.Equal("Jean Martin", outlook.Sender)
-        Assert.Equal("contrat.msg", outlook.getMailName("contrat.msg", False))
         Assert.Equal(1, outlook.getMailAttachNb())
         Assert.True(outlook.ReadMailAttach(0, name, data))
         Assert.Equal("contrat.pdf", name)

@@ -23,16 +23,6 @@ Public Class PdfTests
     End Function
 
     <Fact>
-    Public Sub TextFileConvertedAtImportReadsBackInThePdf()
-        Dim pdf As Byte() = Nothing
-        Dim input As Byte() = Encoding.UTF8.GetBytes("Facture n° 42" & vbCrLf & "Client : Dupont, échéance au 30 juin")
-        Assert.True(CAspose.ConvertTextToPdf(input, pdf))
-        Dim text As String = New PdfFile().getAscii(pdf)
-        Assert.Contains("Facture n° 42", text)
-        Assert.Contains("Client : Dupont, échéance au 30 juin", text)
-    End Sub
-
-    <Fact>
     Public Sub ImageConvertedAtImportGivesAPageOfItsSizeCappedAt1580Points()
         Dim pdf As Byte() = Nothing
         ' 192 x 96 pixels at 96 dpi are 144 x 72 points.

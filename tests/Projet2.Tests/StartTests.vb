@@ -237,16 +237,19 @@ Public Class StartTests
     <Fact>
     Public Sub DbAdminCompactsButCannotEncrypt()
         Dim cs As String = DatabaseTests.NewDatabase(dbFile)
+        Using cn As New SQLiteConnection(cs)
+            cn.Open()
+            Call New SQLiteCommand("CREATE TABLE filler (b BLOB); INSERT INTO filler VALUES (zeroblob(500000)); DROP TABLE filler", cn).ExecuteNonQuery()
+        End Using
+        SQLiteConnection.ClearAllPools()
+        Dim before As Long = New IO.FileInfo(dbFile).Length
         Dim admin As New DbAdmin(cs)
         admin.load()
+        Assert.True(New IO.FileInfo(dbFile).Length < before)
         Assert.True(admin.checkCryptKey("k1"))
         Assert.False(admin.setCryptKey(MData.oDataSettings, "k1"))
         Assert.Empty(admin.getlp(MData.oDataSettings))
         admin.dispose()
-        Using cn As New SQLiteConnection(cs)
-            cn.Open()
-            Assert.Equal(0L, CLng(New SQLiteCommand("SELECT COUNT(*) FROM TDoc", cn).ExecuteScalar()))
-        End Using
     End Sub
 
     <Fact>
@@ -292,6 +295,34 @@ Public Class StartTests
         Item(frm, "StandardToolStripMenuItem").PerformClick()
         Assert.Equal("0", Projet2.My.MySettings.Default.App_Screen_Type)
         Assert.False(Item(frm, "TabletteToolStripMenuItem").Checked)
+    End Sub
+
+    ' The menus that open a tool window: Outils (TSMain2), Compacter, Contrôler les versions, Indexer,
+    ' À propos and Changer d'utilisateur; the logo then returns home from a screen.
+    <Fact>
+    Public Sub TheToolMenusOpenTheirWindowsAndTheLogoGoesHome()
+        Dim cs As String = DatabaseTests.NewDatabase(dbFile)
+        BuildDocChoiceCaches(cs)
+        Projet2.My.MySettings.Default.App_DataBase_Name = dbFile
+        Projet2.My.MySettings.Default.frmLogin_User_Login = ""
+        Dim frm As frmProjet2 = MainWindow()
+        Dim opened As New List(Of String)
+        OnOpen(Of Form)(Sub(d)
+                            If TypeOf d Is DlgTool OrElse TypeOf d Is DlgBdAdmin OrElse TypeOf d Is dlgMcBuild OrElse TypeOf d Is dlgAbout OrElse TypeOf d Is frmLogin Then
+                                opened.Add(d.GetType().Name)
+                                If TypeOf d Is frmLogin Then CType(d, frmLogin).btnCancel.PerformClick() Else d.Close()
+                            End If
+                        End Sub)
+        Run(frm.TSMain2, "OnItemClicked", New ToolStripItemClickedEventArgs(frm.TSMain2.Items(1)))
+        For Each name As String In {"CompacterMenuItem", "CtrlVersionsMenuItem", "IndexerMenuItem", "AProposDeMyDoc3DToolStripMenuItem", "ChangerDutilisateurToolStripMenuItem"}
+            Item(frm, name).PerformClick()
+        Next
+        Assert.Equal({"DlgTool", "DlgBdAdmin", "DlgBdAdmin", "dlgMcBuild", "dlgAbout", "frmLogin"}, opened.ToArray())
+        Run(frm.TSMain1, "OnItemClicked", New ToolStripItemClickedEventArgs(frm.TSMain1.Items(3)))
+        Application.DoEvents()
+        frm.TSLogoLabel1.PerformClick()
+        Assert.False(frm.MdiChildren.Any(Function(c) c.Visible AndAlso Not TypeOf c Is frmMain))
+        MData.oDataDocCount = Nothing
     End Sub
 
     ' The language chosen in the main window's menu is the one the next start takes.
