@@ -44,6 +44,8 @@ Public Class ImportHelperTests
         psi.UseShellExecute = False
         psi.RedirectStandardError = True
         psi.RedirectStandardOutput = True
+        ' The tests' display connection is opened first (Xvfb resets when its last client leaves).
+        Application.DoEvents()
         Using p As Process = Process.Start(psi)
             Dim output = p.StandardOutput.ReadToEndAsync()
             errors = p.StandardError.ReadToEnd() & output.Result

@@ -84,6 +84,9 @@ Public Class StartTests
     <Fact>
     Public Sub CommandLineStartEndsWhenTheLicenceIsRefused()
         Dim exe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Projet2.exe")
+        ' The tests' own display connection is opened first: Xvfb resets when its last client leaves,
+        ' and a program starting then finds no display.
+        Application.DoEvents()
         Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & Projet2.My.MySettings.runApp) With {.UseShellExecute = False})
             Dim ended As Boolean = p.WaitForExit(30000)
             If Not ended Then p.Kill()
