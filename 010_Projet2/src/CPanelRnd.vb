@@ -42,10 +42,7 @@ Public Class CPanelRnd
     '<VB.NET CBuilder Wizard Added>
     'Overrides to clean up resources in Dispose method
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
-        If disposing Then
-        Else
-            MyBase.Finalize()
-        End If
+        MyBase.Dispose(disposing)
     End Sub
 
     Protected Overloads Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)

@@ -180,10 +180,22 @@ Namespace GdPicture
             Return ShowFirst(1)
         End Function
 
+        ''' <summary>The pages shown: those of an edited document as they stand now (an edit drops its reader).</summary>
+        Private Function Pages() As PdfPages
+            If pdfDoc IsNot Nothing AndAlso pdfDoc.Reader() IsNot pdf Then
+                For Each b In rendered.Values
+                    b.Dispose()
+                Next
+                rendered.Clear()
+                pdf = pdfDoc.Reader()
+            End If
+            Return pdf
+        End Function
+
         Public ReadOnly Property PageCount As Integer
             Get
                 If images IsNot Nothing Then Return images.Count
-                If pdf IsNot Nothing Then Return pdf.Count
+                If Pages() IsNot Nothing Then Return Pages().Count
                 Return 0
             End Get
         End Property
@@ -197,7 +209,7 @@ Namespace GdPicture
         Private Function PageImage(ByVal n As Integer) As Bitmap
             If n < 1 OrElse n > PageCount Then Return Nothing
             If images IsNot Nothing Then Return images(n - 1)
-            If Not rendered.ContainsKey(n) Then rendered(n) = pdf.Render(n, PdfDpi)
+            If Not rendered.ContainsKey(n) Then rendered(n) = Pages().Render(n, PdfDpi)
             Return rendered(n)
         End Function
 
@@ -420,8 +432,8 @@ Namespace GdPicture
 
         ''' <summary>Finds the occurrence-th match on the current page and selects it as the rectangle.</summary>
         Public Function PdfSearchText(ByVal text As String, ByVal occurrence As Integer, ByVal caseSensitive As Boolean) As Boolean
-            If pdf Is Nothing Then Return False
-            Dim found = pdf.Find(page, text, occurrence, caseSensitive)
+            If Pages() Is Nothing Then Return False
+            Dim found = Pages().Find(page, text, occurrence, caseSensitive)
             If Not found.HasValue Then Return False
             rect = Pixels(found.Value)
             Return True
@@ -429,16 +441,16 @@ Namespace GdPicture
 
         ''' <summary>Finds the occurrence-th match on a page; the place is in inches from the top left.</summary>
         Public Function PdfSearchText(ByVal pageNo As Integer, ByVal text As String, ByVal occurrence As Integer, ByVal caseSensitive As Boolean, ByRef left As Single, ByRef top As Single, ByRef width As Single, ByRef height As Single) As Boolean
-            If pdf Is Nothing Then Return False
-            Dim found = pdf.Find(pageNo, text, occurrence, caseSensitive)
+            If Pages() Is Nothing Then Return False
+            Dim found = Pages().Find(pageNo, text, occurrence, caseSensitive)
             If Not found.HasValue Then Return False
             left = found.Value.X : top = found.Value.Y : width = found.Value.Width : height = found.Value.Height
             Return True
         End Function
 
         Public Function GetPageTextArea(ByVal pageNo As Integer, ByVal left As Single, ByVal top As Single, ByVal width As Single, ByVal height As Single) As String
-            If pdf Is Nothing OrElse pageNo < 1 OrElse pageNo > PageCount Then Return ""
-            Return pdf.TextIn(pageNo, New RectangleF(left, top, width, height))
+            If Pages() Is Nothing OrElse pageNo < 1 OrElse pageNo > PageCount Then Return ""
+            Return Pages().TextIn(pageNo, New RectangleF(left, top, width, height))
         End Function
 
         Public Sub GetRectCoordinatesOnDocument(ByRef left As Integer, ByRef top As Integer, ByRef width As Integer, ByRef height As Integer)
@@ -497,10 +509,10 @@ Namespace GdPicture
         ''' <summary>Page n fitted into w x h on a canvas of the given colour, as a new image id.</summary>
         Public Function GetPageThumbnailAsGdPictureImage(ByVal w As Integer, ByVal h As Integer, ByVal n As Integer, ByVal back As Color) As Integer
             If n < 1 OrElse n > PageCount Then Return 0
-            If pdf IsNot Nothing Then
+            If Pages() IsNot Nothing Then
                 ' Rendered at the resolution that fills the box, for a sharp thumbnail.
-                Dim size = pdf.SizeInches(n)
-                Using b = pdf.Render(n, CSng(Math.Max(1, Math.Min(w / size.Width, h / size.Height))))
+                Dim size = Pages().SizeInches(n)
+                Using b = Pages().Render(n, CSng(Math.Max(1, Math.Min(w / size.Width, h / size.Height))))
                     Return ImageStore.Add(ImageStore.Thumbnail(b, w, h, back))
                 End Using
             End If

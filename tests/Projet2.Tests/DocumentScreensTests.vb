@@ -123,6 +123,17 @@ Public Class DocumentScreensTests
         Assert.Equal("Avant le -> 10", found(1))
         Assert.Equal("Après le -> 20,30", found(2))
         Assert.Equal("Entre deux dates -> 11,20", found(3))
+        ' A range whose end comes before its start is refused, and says why.
+        Using dlg As New DlgDatesChoice()
+            dlg.cbWhen.SelectedIndex = 3
+            dlg.DtpWhenSince.Value = #5/10/2024#
+            dlg.dtpWhenUntil.Value = #5/5/2024#
+            dlg.Show()
+            dlg.OK_Button.PerformClick()
+            Assert.True(dlg.Visible)
+            Dim ep1 = CType(GetType(DlgDatesChoice).GetField("ep1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ErrorProvider)
+            Assert.Equal("La date de fin doit suivre la date de début.", ep1.GetError(dlg.dtpWhenUntil))
+        End Using
 
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()

@@ -245,6 +245,24 @@ Public Class ScanTests
             view.getFirstPage()
             Assert.Equal({"1/2", "to 2", "2/2", "2/2", "to 1", "1/2"}, shown.ToArray())
         End Using
+        ' A PDF opened from its file is edited: the listed pages turn, their thumbnails and the
+        ' viewer show them turned, and the saved document keeps it.
+        Dim path = IO.Path.GetTempFileName()
+        File.WriteAllBytes(path, TextPdf("un", "deux", "trois"))
+        Using view As New ViewDoc("", "", 400, 300, path), list As New Windows.Forms.ImageList With {.ImageSize = New Size(120, 120)}
+            For i As Integer = 1 To 3
+                list.Images.Add(New Bitmap(1, 1))
+            Next
+            Dim width = view.getPageWidth()
+            view.rotate(list, 90, New ArrayList From {1, 3})
+            Assert.True(view.getPageWidth() > width)
+            Dim saved() As Byte = Nothing
+            Assert.True(view.getUpdatedPdf(saved))
+            Using d = UglyToad.PdfPig.PdfDocument.Open(saved)
+                Assert.Equal({90, 0, 90}, d.GetPages().Select(Function(p) p.Rotation.Value).ToArray())
+            End Using
+        End Using
+        File.Delete(path)
     End Sub
 
     <Fact>

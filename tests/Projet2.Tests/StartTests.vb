@@ -98,16 +98,19 @@ Public Class StartTests
     <Fact>
     Public Sub RefusedLicenceShowsTheLicenceWindowThenEndsTheProgram()
         Dim licenceShown As Integer = 0
+        Dim refusal As String = Nothing
         OnOpen(Of frmLic)(Sub(dlg)
                               licenceShown += 1
                               dlg.tbPwd.Text = "ABCD-1234"
                               dlg.btnOK.PerformClick()
+                              refusal = dlg.lbResult.Text
                               dlg.btnCancel.PerformClick()
                           End Sub)
         Dim frm As New frmProjet2()
         frm.Show()
         WaitUntil(Function() frm.IsDisposed)
         Assert.Equal(1, licenceShown)
+        Assert.Equal("La licence n'est pas enregistrée ou a pris fin.", refusal)
         ' The key typed was refused, and none was kept.
         Dim validator As LicenseValidator = CType(Field(frm, "lvmd3d"), LicenseValidator)
         Assert.False(validator.ValidateLicenseAtStartup("", False, ""))
@@ -158,9 +161,10 @@ Public Class StartTests
         DatabaseTests.NewDatabase(dbFile)
         Dim missing As String = dbFile & ".gone"
         Projet2.My.MySettings.Default.App_DataBase_List = New Specialized.StringCollection From {dbFile, missing}
-        Dim warnings As Integer = 0
+        Dim warnings As Integer = 0, warning As String = Nothing
         OnOpen(Of DlgQuestion)(Sub(dlg)
                                    warnings += 1
+                                   warning = dlg.lbQuestion.Text
                                    dlg.btnOk.PerformClick()
                                End Sub)
         Dim dlgChoice As New DlgBdChoice()
@@ -168,6 +172,7 @@ Public Class StartTests
         dlgChoice.lbChoix.SelectedIndex = 1
         dlgChoice.OK_Button.PerformClick()
         Assert.Equal(1, warnings)
+        Assert.Equal("Le fichier de la base de données est introuvable.", warning)
         Assert.NotEqual(DialogResult.OK, dlgChoice.DialogResult)
         dlgChoice.btnRemove.PerformClick()
         dlgChoice.lbChoix.SelectedIndex = 0
@@ -379,6 +384,11 @@ Public Class StartTests
         Next
         click(frm.TSMain2, 0)
         Assert.Equal("", shown())
+        ' Quitter disposes the screens' rounded panels (left to the finalizer, they ended the process).
+        Dim docChoice As frmDocChoice = frm.MdiChildren.OfType(Of frmDocChoice).First()
+        Item(frm, "QuitterToolStripMenuItem").PerformClick()
+        WaitUntil(Function() frm.IsDisposed)
+        Assert.True(docChoice.Panel1.IsDisposed And docChoice.Panel2.IsDisposed And docChoice.Panel3.IsDisposed)
         MData.oDataDocCount = Nothing : MData.oDataMc = Nothing
     End Sub
 
