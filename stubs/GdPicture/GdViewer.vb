@@ -172,11 +172,10 @@ Namespace GdPicture
             Return ShowFirst(1)
         End Function
 
-        ''' <summary>Shows the document as it stands; Redraw shows it again after it is edited.</summary>
+        ''' <summary>Shows the document, with its edits as they are made (its pages are read through Pages).</summary>
         Public Function DisplayFromGdPicturePDF(ByVal doc As GdPicturePDF) As GdPictureStatus
             Forget()
             pdfDoc = doc
-            pdf = doc.Reader()
             Return ShowFirst(1)
         End Function
 
@@ -274,7 +273,6 @@ Namespace GdPicture
                 Dim doc = pdfDoc, keep = page
                 Forget()
                 pdfDoc = doc
-                pdf = doc.Reader()
                 ShowFirst(Math.Max(1, Math.Min(keep, PageCount)))
             Else
                 Invalidate()
