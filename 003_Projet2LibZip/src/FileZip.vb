@@ -137,6 +137,7 @@ Public Class FileZip
             ' The key is cleared on every outcome, so later calls on this instance use an empty
             ' password.
             Me._cle.Clear()
+            Marshal.ZeroFreeBSTR(pwdString)
             buffer = Nothing
         End Try
     End Function
@@ -173,7 +174,15 @@ Public Class FileZip
             Return True
         Catch ex As Exception
             Me._cle.Clear()
+            If out IsNot Nothing Then
+                out.Close()
+                File.Delete(destFile)
+            End If
+            If mem IsNot Nothing Then mem.Close()
+            If z IsNot Nothing Then z.Close()
             Return False
+        Finally
+            Marshal.ZeroFreeBSTR(pwdString)
         End Try
     End Function
 
