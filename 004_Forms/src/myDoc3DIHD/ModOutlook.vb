@@ -204,6 +204,7 @@ Module ModOutlook
 
                                 oDataDocFile = New Projet2Library.DataDoc(oDataSettings.getSettingsVal("App", "DataBase", "Connection"))
                                 idImportFile = oDataDocFile.existFile(2, oDocFile.fileName, oDocChoice, oMailOutlook.RecDate, oMailOutlook.RecDate, oMailOutlook.Sender, oMailOutlook.Recipient, idTWorkFlowStepLog)
+                                oDataDocFile.dispose()
 
                                 ' existFile returns -1 when there is no match. The answer then
                                 ' means 1 to replace the existing entry, 3 to add a new one, and
@@ -214,8 +215,8 @@ Module ModOutlook
                                     Else
                                         Dim dlgImportOpt As New dlgImportOption(2, idTWorkFlowStepLog)
                                         dlgImportOpt.lbTitre.Text = Replace(dlgImportOpt.lbTitre.Text, "xxx", oDocFile.fileName)
-                                        dlgImportOpt.lbTitre.Text = Replace(dlgImportOpt.lbTitre.Text, "yyy", SenderC)
-                                        dlgImportOpt.lbTitre.Text = Replace(dlgImportOpt.lbTitre.Text, "zzz", RecipientC)
+                                        dlgImportOpt.lbTitre.Text = Replace(dlgImportOpt.lbTitre.Text, "yyy", oMailOutlook.Sender)
+                                        dlgImportOpt.lbTitre.Text = Replace(dlgImportOpt.lbTitre.Text, "zzz", oMailOutlook.Recipient)
                                         dlgImportOpt.lbTitre.Text = Replace(dlgImportOpt.lbTitre.Text, "www", oMailOutlook.RecDate)
                                         dlgImportOpt.ShowDialog()
                                         Application.DoEvents()
@@ -223,6 +224,7 @@ Module ModOutlook
                                         If dlgImportOpt.chkDefault.CheckState = CheckState.Checked Then
                                             typeTraitExistDocFile = ans
                                         End If
+                                        dlgImportOpt.Dispose()
                                     End If
                                 Else
                                     ' A mail with no existing match is always added as new.
