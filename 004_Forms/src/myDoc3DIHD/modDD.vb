@@ -118,6 +118,7 @@ Module modDD
                             pBarSource.PerformStep()
                             Windows.Forms.Application.DoEvents()
                             iRetDoc = -1
+                            textDoc = Nothing
 
                             If myDocFile.convertFileToBytes(vDocFileBytes) Then
                                 myDocFile.getFileType()
@@ -243,6 +244,7 @@ Module modDD
                                             If myDlg.chkDefault.CheckState = CheckState.Checked Then
                                                 iChoixDefault = iChoix
                                             End If
+                                            myDlg.Dispose()
                                         End If
                                     Else
                                         iChoix = 3
@@ -336,9 +338,13 @@ Module modDD
                                                              0, _
                                                              docZipBytes, _
                                                              zipFileBytes)
+                                        oDataDocFile.dispose()
+                                        oDataDocFile = Nothing
 
                                     End If
                                     alReturnIdTDoc.Add(iAns)
+                                    oDataDoc.dispose()
+                                    oDataDoc = Nothing
                                 End If
                             End If
 
@@ -377,6 +383,11 @@ Module modDD
 
                 Windows.Forms.Application.DoEvents()
             Next
+
+            If Not IsNothing(myDocFile) Then
+                myDocFile.dispose()
+                myDocFile = Nothing
+            End If
 
             ' endInsertFiles is called only when at least one file was indexed.
             If nbFilesImport > 0 Then
