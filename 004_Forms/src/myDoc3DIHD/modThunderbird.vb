@@ -104,6 +104,7 @@ Friend Sub sourceThunderbird(ByVal oForm As System.Windows.Forms.Form, ByVal pBa
             ' Reset for each mail so that a failure before the name is read reports the file name
             ' instead.
             id_message = ""
+            recenseDocTemp = Nothing
 
             Try
 
@@ -257,6 +258,7 @@ Friend Sub sourceThunderbird(ByVal oForm As System.Windows.Forms.Form, ByVal pBa
 
                             oDataFactory = New Projet2Library.DataDoc(MGen.oDataSettings.getSettingsVal("App", "DataBase", "Connection"))
                             ExistDateSender = oDataFactory.existFile(2, oDocFile.fileName, MGen.oDocChoice, thunbMail.RecDate, thunbMail.RecDate, thunbMail.Sender, thunbMail.Recipient, otherTxt)
+                            oDataFactory.dispose()
 
                             ' -1 means no matching document exists, so the mail is added as new
                             ' (3). Any other value is treated as the id of the existing document
@@ -286,6 +288,7 @@ Friend Sub sourceThunderbird(ByVal oForm As System.Windows.Forms.Form, ByVal pBa
                                     If DlgOption.chkDefault.CheckState = CheckState.Checked Then
                                         firstChange = [continue]
                                     End If
+                                    DlgOption.Dispose()
 
                                 End If
                             Else
