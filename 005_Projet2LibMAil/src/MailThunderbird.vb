@@ -40,7 +40,7 @@ Public Class MailThunderbird
         If indmail < listFileName_.Length Then
             mailName = w.Subject
             subjectLength = Len(mailName)
-            mailName = Trim(Path.GetExtension(mailName))
+            mailName = Trim(mailName)
             If isWebMail Then
                 If mailName = "" Then mailName = RecMailDefaultName
                 Return mailName & RecMailExt
@@ -84,6 +84,7 @@ Public Class MailThunderbird
             If bMail.Length > 0 Then Return True
             Return False
         Catch ex As Exception
+            If Not IsNothing(f) Then f.Close()
             bMail = Nothing
             Return False
         End Try
@@ -104,7 +105,7 @@ Public Class MailThunderbird
             Me.Sender = testSender
         ElseIf Not IsNothing(w.From) Then
             Me.Sender = w.From.DisplayName
-            If Me.Sender = "" Then Me.Sender = w.From.DisplayName
+            If Me.Sender = "" Then Me.Sender = w.From.Address
         Else
             Me.Sender = ""
         End If
