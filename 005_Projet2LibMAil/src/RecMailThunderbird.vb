@@ -329,6 +329,9 @@ Partial Public Class RecMailThunderbird
             ' After this, changes in the folder no longer refresh the list.
             RemoveHandler watcherTh.Created, AddressOf updateWatcherEvent
             RemoveHandler watcherTh.Deleted, AddressOf updateWatcherEvent
+            watcherTh.EnableRaisingEvents = False
+            watcherTh.Dispose()
+            watcherTh = Nothing
         End If
     End Sub
 End Class
