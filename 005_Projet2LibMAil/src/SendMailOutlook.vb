@@ -23,6 +23,7 @@ Public Class SendMailOutlook
     End Sub
 
     Public Sub setMsgFrom(ByVal msgFrom As String)
+        sender = msgFrom
         msg.From = Projet2LibMAil.RecMailOutlook.GetSndName(msgFrom)
     End Sub
 
@@ -50,8 +51,7 @@ Public Class SendMailOutlook
 
     Public Function getMsg() As Boolean
         Try
-            ' Always overwrites From with the constructor's sender, so a value set through
-            ' setMsgFrom does not last.
+            ' Sets From from the current sender, which setMsgFrom also updates.
             Me.msg.From = RecMailOutlook.GetSndName(sender)
             Dim mapiMsg As MapiMessage = MapiMessage.FromMailMessage(msg)
             ' Flags the file as unsent and from the user, so it is saved as a draft.
