@@ -80,6 +80,9 @@ Public Class WebMail
         Dim cpt As Integer
 
         Try
+            If Not IsNothing(oClientImap) Then
+                oClientImap.Dispose()
+            End If
             oClientImap = New ImapClient()
             oClientImap.Host = ImapServer
             oClientImap.Port = ImapPort
@@ -117,6 +120,7 @@ Public Class WebMail
                 bgw.CancelAsync()
                 bgw.Dispose()
                 bgw = Nothing
+                oClientImap.Dispose()
 
             End If
 
@@ -362,7 +366,11 @@ Public Class WebMail
         If Not IsNothing(ExchangeMessage) Then
             newrow.Item(ColMsgSubject) = ExchangeMessage.Subject
             newrow.Item("[?1]") = foldername
-            newrow.Item(ColMsgFrom) = ExchangeMessage.From.Address
+            If Not IsNothing(ExchangeMessage.From) Then
+                newrow.Item(ColMsgFrom) = ExchangeMessage.From.Address
+            Else
+                newrow.Item(ColMsgFrom) = ""
+            End If
 
             If ExchangeMessage.To.Count > 0 Then
                 newrow.Item(ColMsgTo) = ExchangeMessage.To(0).Address
@@ -665,11 +673,11 @@ Public Class WebMail
         result = Replace(result, "[?12]", "[?6]")
         result = Replace(result, "[?13]", "[?6]")
 
-        ' Cuts the subject so the folder, the slash and the subject total 259 characters; the
-        ' ".eml" extension is not counted. Example: a 200-character folder and an 80-character
-        ' subject give nb = 22, leaving 58 characters. If the folder alone has 259 characters or
-        ' more, nb exceeds the subject length and Left throws outside the Try.
-        nb = Len(pathMail2) + 1 + Len(result) - 259
+        ' Cuts the subject so the folder, the slash, the subject, the ".eml" extension and room for
+        ' a rename suffix total at most 259 characters. Example: with a 200-character folder, an
+        ' 80-character subject loses the characters beyond that total. If the folder leaves no
+        ' room for any subject, nb exceeds the subject length and Left throws outside the Try.
+        nb = Len(pathMail2) + 1 + Len(result) + Len(".eml") + Len("_OLD_99" & "[?9]") - 259
 
         If nb > 0 Then
             result = Left(result, result.Length - nb)
