@@ -458,7 +458,7 @@ Public Class CAspose
         Try
 
             ' Messages that are not HTML go through the RTF body. Both bodies are encoded as UTF-8
-            ' and loaded with the Mhtml format set below.
+            ' and loaded with the format set below, Mhtml for HTML and Rtf otherwise.
             If mmessage.BodyContentType = BodyContentType.Html Then
                 Dim htmlBytes() As Byte = Encoding.UTF8.GetBytes(mmessage.BodyHtml)
                 output = New MemoryStream(htmlBytes, 0, htmlBytes.Length)
@@ -468,7 +468,11 @@ Public Class CAspose
             End If
 
             loadOptions = New Aspose.Words.LoadOptions
-            loadOptions.LoadFormat = Aspose.Words.LoadFormat.Mhtml
+            If mmessage.BodyContentType = BodyContentType.Html Then
+                loadOptions.LoadFormat = Aspose.Words.LoadFormat.Mhtml
+            Else
+                loadOptions.LoadFormat = Aspose.Words.LoadFormat.Rtf
+            End If
 
             doc = New Document(output, loadOptions)
             Return True
@@ -716,6 +720,8 @@ Public Class CAspose
         Dim mstream As New MemoryStream
         Try
             Dim section As New Aspose.Pdf.Generator.Section
+            Dim pdfDoc As New Aspose.Pdf.Generator.Pdf
+            pdfDoc.Sections.Add(section)
             Dim oImage As Aspose.Pdf.Generator.Image
             ' Image.FromStream keeps bfichier in use until the Using block ends.
             Using Pic As Image = Image.FromStream(bfichier)
@@ -728,10 +734,14 @@ Public Class CAspose
                 oImage.ImageInfo.ImageStream = mstream
             End Using
 
-            ReDim m_bPdf(mstream.Length - 1)
-            Dim p As New BinaryReader(mstream)
+            Dim pdfStream As New MemoryStream
+            mstream.Position = 0
+            pdfDoc.Save(pdfStream)
+
+            ReDim m_bPdf(pdfStream.Length - 1)
+            Dim p As New BinaryReader(pdfStream)
             p.BaseStream.Position = 0
-            m_bPdf = p.ReadBytes(mstream.Length)
+            m_bPdf = p.ReadBytes(pdfStream.Length)
             p.Close()
             p = Nothing
             Return True

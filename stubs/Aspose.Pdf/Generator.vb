@@ -51,6 +51,10 @@ Namespace Aspose.Pdf.Generator
             List.Add(sec)
             Return sec
         End Function
+
+        Public Sub Add(ByVal sec As Section)
+            List.Add(sec)
+        End Sub
     End Class
 
     Public Class Section

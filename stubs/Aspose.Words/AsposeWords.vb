@@ -14,6 +14,7 @@ Namespace Aspose.Words
 
     Public Enum LoadFormat
         Auto = 0
+        Rtf = 30
         Mhtml = 51
     End Enum
 
