@@ -44,7 +44,7 @@ Public Class CExcel
 
         '-------------------------Titres---------------------------------
 
-        cellStyle.VerticalAlignment = TextAlignmentType.Left
+        cellStyle.HorizontalAlignment = TextAlignmentType.Left
         cellStyle.IndentLevel = 1
         cellStyle.Font.IsBold = True
 
