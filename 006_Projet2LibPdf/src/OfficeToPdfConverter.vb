@@ -108,6 +108,14 @@ Public Class OfficeToPdfConverter
                     CallByName(pdfDocument, My.MyApplication.LookupString(1111907672), CallType.Method, True)
                     pdfDocument = Nothing
                 End If
+                Try
+                    CallByName(ObjAspose, My.MyApplication.LookupString(1111907663), CallType.Method)
+                Catch
+                End Try
+                Try
+                    CallByName(automat, My.MyApplication.LookupString(1111907663), CallType.Method)
+                Catch
+                End Try
                 ' Deletion errors are swallowed so cleanup never changes the returned result.
                 Try
                     If Dir(unzipFileName) > My.MyApplication.LookupString(1111907676) Then
@@ -176,6 +184,14 @@ Public Class OfficeToPdfConverter
                 Return True
             Catch ex As Exception
 
+                Try
+                    CallByName(ObjAspose, My.MyApplication.LookupString(1111907663), CallType.Method)
+                Catch
+                End Try
+                Try
+                    CallByName(automat, My.MyApplication.LookupString(1111907663), CallType.Method)
+                Catch
+                End Try
                 Return False
             End Try
         Else
@@ -198,11 +214,11 @@ Public Class OfficeToPdfConverter
     End Function
 
     Public Function convertByteToFile(ByVal bFile As Byte(), ByVal fileName As String) As Boolean
-        Dim docStream As FileStream
+        Dim docStream As FileStream = Nothing
         Dim nwriter As BinaryWriter
         Try
-            ' OpenOrCreate opens an existing file instead of failing.
-            docStream = New FileStream(fileName, FileMode.OpenOrCreate, FileAccess.Write)
+            ' Create replaces an existing file instead of failing.
+            docStream = New FileStream(fileName, FileMode.Create, FileAccess.Write)
             nwriter = New BinaryWriter(docStream)
             nwriter.Write(bFile)
             nwriter.Flush()
@@ -211,11 +227,18 @@ Public Class OfficeToPdfConverter
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If docStream IsNot Nothing Then
+                Try
+                    docStream.Close()
+                Catch
+                End Try
+            End If
         End Try
     End Function
     Public Function convertFileToByte(ByVal fileName As String) As Byte()
         Dim tempData As Byte()
-        Dim docStream As FileStream
+        Dim docStream As FileStream = Nothing
         Try
             docStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
             ' The upper bound is Length - 1, so a zero-length file gives an empty array. A length
@@ -226,6 +249,13 @@ Public Class OfficeToPdfConverter
             Return tempData
         Catch ex As Exception
             Return Nothing
+        Finally
+            If docStream IsNot Nothing Then
+                Try
+                    docStream.Close()
+                Catch
+                End Try
+            End If
         End Try
     End Function
 End Class
