@@ -4,6 +4,8 @@ Imports System.IO
 Imports Aspose.Pdf.Facades
 Imports Helpers
 Public Class PdfFile
+    ' Windows only: under Mono the handle is no GDI object and gdi32 has no DeleteObject.
+    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
     ''' <summary>
     ''' Feeds one licence stream to five components in turn. The stream must be seekable, because it
     ''' is rewound between calls. Any exception returns False, and the components set before the
@@ -63,6 +65,7 @@ Public Class PdfFile
         Dim ms As MemoryStream
         Dim pdf As Aspose.Pdf.Generator.Pdf
         Dim MyGeneratorSection As Aspose.Pdf.Generator.Section
+        Dim pdfImages As New System.Collections.Generic.List(Of Image)
 
 
         ms = New MemoryStream
@@ -87,9 +90,17 @@ Public Class PdfFile
                     ' caption text.
                     For i = 0 To (ImageBitmapList.Length - 1)
                         ' On récupére les dimensions de l'image par rapport à la taille de la page
-                        getWH(.PageSetup, Image.FromHbitmap(ImageBitmapList(i).GetHbitmap()), width, height)
+                        Dim hBmp As IntPtr = ImageBitmapList(i).GetHbitmap()
+                        Dim imWH As Image = Image.FromHbitmap(hBmp)
+                        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DeleteObject(hBmp)
+                        getWH(.PageSetup, imWH, width, height)
+                        imWH.Dispose()
                         'On initialise l'image standard.
-                        pdfImg = AppHelpers.ToPdfImage(Image.FromHbitmap(ImageBitmapList(i).GetHbitmap()), 211, 195)
+                        hBmp = ImageBitmapList(i).GetHbitmap()
+                        Dim imPdf As Image = Image.FromHbitmap(hBmp)
+                        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DeleteObject(hBmp)
+                        pdfImages.Add(imPdf)
+                        pdfImg = AppHelpers.ToPdfImage(imPdf, 211, 195)
                         pdfImg.ImageInfo.ImageFileType = CType(2, Aspose.Pdf.Generator.ImageFileType)
                         ' On met la hauteur de l'image par rapport à la taille de l'image trouvée précédemment
                         pdfImg.ImageInfo.FixHeight = height
@@ -149,6 +160,9 @@ Public Class PdfFile
             retVal = -1
         Finally
             pdf = Nothing
+            For Each imDone As Image In pdfImages
+                imDone.Dispose()
+            Next
             ms.Close()
             ms.Dispose()
             ms = Nothing
@@ -206,7 +220,9 @@ Public Class PdfFile
             pdfConv.GetNextImage(imgStream)
         End If
         pdfConv.Close()
-        img = New Bitmap(imgStream)
+        Using tmpImg As New Bitmap(imgStream)
+            img = New Bitmap(tmpImg)
+        End Using
         strm.Close()
         imgStream.Close()
         strm.Dispose()
@@ -329,7 +345,7 @@ Public Class PdfFile
             If newStrm.Length > 0 Then
                 ReDim bFile((newStrm.Length - 1))
                 newStrm.Read(bFile, 0, newStrm.Length)
-                bFile = bPdf1
+                bFile = newStrm.ToArray()
                 readWrite = True
             Else
                 readWrite = False
