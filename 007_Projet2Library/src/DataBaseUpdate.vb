@@ -469,7 +469,7 @@ Public Class DataBaseUpdate
                 sql = New StringBuilder
                 ' The index name includes the table name, so each table gets its own index.
                 ' For example, TDoc gets IndexSortTDoc.
-                sql.Append("CREATE INDEX IndexSort" & tableName & " (Sort);")
+                sql.Append("CREATE INDEX IndexSort" & tableName & " ON " & tableName & " (Sort);")
                 If dbGen.update(sql.ToString) >= 0 Then
                     result = True
                 End If
@@ -679,7 +679,7 @@ Public Class DataBaseUpdate
         sql.Append("CREATE TRIGGER TrigDocFileModified ")
         sql.Append("delete on TdocFile ")
         sql.Append("BEGIN ")
-        sql.Append("update TDoc set Sort='' where Tdoc.iddoc=TDocFile.iddoc; ")
+        sql.Append("update TDoc set Sort='' where Tdoc.iddoc=old.iddoc; ")
         sql.Append("END;")
         ' The index and the final statement run only if the trigger was created. A later
         ' failure leaves the trigger in place and returns False.
@@ -1120,9 +1120,7 @@ Public Class DataBaseUpdate
             sql = Nothing
             Return result
         End If
-        If dbGen.update(sql.ToString) < 0 Then
-            Return False
-        End If
+        sql = Nothing
         Return True
     End Function
 
