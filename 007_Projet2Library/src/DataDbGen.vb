@@ -264,16 +264,18 @@ Public Class DataDbGen
 			cmd.CommandText = "select count(" & vKeyName & ") from " & baseTableName
 			dr = cmd.ExecuteReader()
 			nbRows = 0
-			' Comptage des lignes retournées.
-			While dr.Read()
-				nbRows = nbRows + 1
-			End While
+			' Lecture du nombre de lignes retourné par la requête.
+			If dr.Read() Then
+				nbRows = Convert.ToInt32(dr(0))
+			End If
+			dr.Close()
 			cmd.Dispose()
 			cnDbGen.Close()
 			cnDbGen.Dispose()
 			Return nbRows
 		Catch ex As Exception
 			' Any failure to open or query the database is reported as a count of 0.
+			cnDbGen.Dispose()
 			Return 0
 		End Try
 	End Function
