@@ -38,7 +38,7 @@ Public Class DataDocClass1
     End Function
     '--> getTable : return updated DataTable from the connected table and load it into the main dt
     Public Function getDocClass1(ByVal idTDocType As Integer) As Boolean
-        Me.dt = ad.getTable(tableName, "Select * from " + dbTableName + " where " + CStr(idTDocType) + " order by id ASC")
+        Me.dt = ad.getTable(tableName, "Select * from " + dbTableName + " where idTDocType = " + CStr(idTDocType) + " order by id ASC")
         If Not IsNothing(Me.dt) Then
             Return True
         End If
@@ -65,16 +65,16 @@ Public Class DataDocClass1
 
     'execution requete delete ds db
     Public Function deleteDocClass1(ByVal idTDocType As Integer) As Integer
-        Return ad.update("Delete from " + dbTableName + " where " + CStr(idTDocType) + ";")
+        Return ad.update("Delete from " + dbTableName + " where idTDocType = " + CStr(idTDocType) + ";")
 
     End Function
 
     Public Function CtrlRemoveRow(ByVal idTDocClass1 As Integer) As Integer
 
-        If ad.getInt("Select count(*) from ClassTDocuments where " + CStr(idTDocClass1) + ";") > 0 Then
+        If ad.getInt("Select count(*) from ClassTDocuments where idTDocClass1 = " + CStr(idTDocClass1) + ";") > 0 Then
             Return -1
         Else
-            If ad.getInt("Select count(*) from Documents where " + CStr(idTDocClass1) + ";") > 0 Then
+            If ad.getInt("Select count(*) from Documents where idTDocClass1 = " + CStr(idTDocClass1) + ";") > 0 Then
                 Return -2
             End If
         End If
