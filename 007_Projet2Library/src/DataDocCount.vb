@@ -405,6 +405,9 @@ Public Class DataDocCount
         End If
 
         ' Apply the where condition
+        If dtPuDoc Is Nothing Then
+            Return New DataRow() {}
+        End If
         Return dtPuDoc.Select(_fwhere.ToString)
     End Function
 
@@ -503,7 +506,7 @@ Public Class DataDocCount
 
         Dim cnx As SQLiteConnection
         Dim cmd As SQLiteCommand
-        Dim rdr As SQLiteDataReader
+        Dim rdr As SQLiteDataReader = Nothing
 
         Dim i As Integer = 0
 
@@ -518,31 +521,36 @@ Public Class DataDocCount
         cmd = cnx.CreateCommand
         cmd.CommandText = "SELECT * FROM " & dbTableName
 
-        ' Read data
-        rdr = cmd.ExecuteReader
+        Try
+            ' Read data
+            rdr = cmd.ExecuteReader
 
-        ' Rows are read only to advance the progress bar. Each row's "nb" value is read but not
-        ' kept.
-        Do While (rdr.Read() = True)
-            i += 1
-            idoc = CInt(rdr("nb"))
-            If unitbar > 0 Then
-                ' Steps the bar once every unitbar rows. Example: 1000 rows with unitbar 50 give
-                ' 20 steps. A unitbar of 0 or less never moves the bar.
-                If i Mod unitbar = 0 Then
-                    progbar.PerformStep()
-                    progbar.Refresh()
-                    ' DoEvents lets the form repaint and handle input while this loop runs on the
-                    ' UI thread.
-                    System.Windows.Forms.Application.DoEvents()
+            ' Rows are read only to advance the progress bar. Each row's "nb" value is read but not
+            ' kept.
+            Do While (rdr.Read() = True)
+                i += 1
+                idoc = CInt(rdr("nb"))
+                If unitbar > 0 Then
+                    ' Steps the bar once every unitbar rows. Example: 1000 rows with unitbar 50 give
+                    ' 20 steps. A unitbar of 0 or less never moves the bar.
+                    If i Mod unitbar = 0 Then
+                        progbar.PerformStep()
+                        progbar.Refresh()
+                        ' DoEvents lets the form repaint and handle input while this loop runs on the
+                        ' UI thread.
+                        System.Windows.Forms.Application.DoEvents()
+                    End If
                 End If
+            Loop
+        Finally
+            ' Close database connection.
+            If Not rdr Is Nothing Then
+                rdr.Close()
             End If
-        Loop
-
-        ' Close database connection.
-        cmd.Dispose()
-        cnx.Close()
-        cnx.Dispose()
+            cmd.Dispose()
+            cnx.Close()
+            cnx.Dispose()
+        End Try
 
     End Sub
 
