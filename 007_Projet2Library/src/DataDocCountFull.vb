@@ -341,13 +341,14 @@ Public Class DataDocCountFull
     Public Sub loadDataDoc(ByVal progbar As System.Windows.Forms.ProgressBar, ByVal unitbar As Integer)
 
         Dim _ctr As Integer
-        Dim _cmd As SQLite.SQLiteCommand
+        Dim _cmd As SQLite.SQLiteCommand = Nothing
         Dim _cnx As SQLite.SQLiteConnection
-        Dim _reader As SQLite.SQLiteDataReader
+        Dim _reader As SQLite.SQLiteDataReader = Nothing
         Dim _idc As Integer
 
         _cnx = New SQLite.SQLiteConnection()
         _cnx.ConnectionString = connectionStr
+        Try
 
         _cnx.Open()
 
@@ -379,10 +380,13 @@ Public Class DataDocCountFull
 
         End While
 
-        _cmd.Dispose()
+        Finally
+            If _reader IsNot Nothing Then _reader.Close()
+            If _cmd IsNot Nothing Then _cmd.Dispose()
 
-        _cnx.Close()
-        _cnx.Dispose()
+            _cnx.Close()
+            _cnx.Dispose()
+        End Try
 
     End Sub
 
