@@ -62,7 +62,7 @@ Public Class DataDocImg
         Dim i As Integer
         i = CInt(myData.getObj("SELECT COUNT(CINSERTKEY__FILE) FROM t_docfile WHERE CINSERTKEY=" & CLng(idTDocFile) & ";"))
         If i >= 0 Then
-            Return myData.getObj("SELECT __THumbnail FROM " & dbTableName & " WHERE CINSERTKEY=" & i & ";")
+            Return myData.getObj("SELECT __THumbnail FROM " & dbTableName & " WHERE CINSERTKEY=" & CLng(idTDocFile) & ";")
         End If
         Return Nothing
     End Function
@@ -81,12 +81,14 @@ Public Class DataDocImg
         ' No row with this key means a new row is inserted; otherwise the thumbnail of the
         ' existing row is replaced.
         If myData.getInt(mySQL.ToString) = 0 Then
+            mySQL.Length = 0
             mySQL.Append("INSERT INTO " & dbTableName & " (__THumbnail, CINSERTKEY")
             ' The image bytes go in through the file parameter (?), never as SQL text; only the
             ' Integer key is concatenated.
             mySQL.Append(") VALUES (?")
             mySQL.Append(", " & idTDoc & ")")
         Else
+            mySQL.Length = 0
             mySQL.Append("UPDATE " & dbTableName)
             mySQL.Append(" SET __THumbnail = ?")
             mySQL.Append(" WHERE ")
