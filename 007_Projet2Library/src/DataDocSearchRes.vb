@@ -84,7 +84,7 @@ Public Class DataDocSearchRes
 
         dtDocFile = Dga.getTable(dbTableNameType, "select * from " & sType _
                                  & " where " & sType & "." & sId & " in (" _
-                                 & sbFields.ToString & ")")
+                                 & If(sbFields.Length = 0, "null", sbFields.ToString) & ")")
 
         sbValues = New StringBuilder
 
@@ -98,7 +98,7 @@ Public Class DataDocSearchRes
 
         dtTDoc = Dga.getTable(dbTableNameDocFile, "select * from " & sTDocFile _
                               & " where " & sTDocFile & "." & sId & " in (" _
-                              & sbValues.ToString & ")")
+                              & If(sbValues.Length = 0, "null", sbValues.ToString) & ")")
 
         For nRow As Integer = 0 To dtDocFile.Rows.Count - 1
             drDocFile = dtDocFile.Rows(nRow)
@@ -169,7 +169,7 @@ Public Class DataDocSearchRes
 
                 For nRow = 0 To dt.Rows.Count - 1
 
-                    If dt.Rows(nRow)(sIdTEntity) = idTDoc Then
+                    If Not IsDBNull(dt.Rows(nRow)(sIdTEntity)) AndAlso dt.Rows(nRow)(sIdTEntity) = idTDoc Then
                         ' The row just rebuilt by dtSetDrValue is skipped; it already holds the
                         ' name.
                         If dt.Rows(nRow)(sIdTDocFile) <> idTDocFile Then
