@@ -93,7 +93,7 @@ Public Class DataEntity
         Dim returnCode As Integer
         Try
             'single primary key
-            Dim row As DataRow = dt.Select(dbDocFile_Id & MyResources.de1_2 & IdTEntityDoc)(0)
+            Dim row As DataRow = dt.Select(dbDocEntity_Id & MyResources.de1_2 & IdTEntityDoc)(0)
             Dim i As Integer = dt.Rows.IndexOf(row)
             dt.Rows(i).Delete()
             returnCode = 1
