@@ -244,12 +244,11 @@ Public Class DataGen
     Public Function UpdateChange(ByVal dtName As String) As Integer
 
         Try
-            ' On -1 the changes are still accepted, so the rows lose their pending state and the
+            ' On -1 the changes are kept pending, and the
             ' caller only gets -1 back.
             If Me.UtilBd.vdbUpdateDatasetSpeed(bd, dtName) <> -1 Then
 
             Else
-                bd.Tables(dtName).AcceptChanges()
                 Return -1
             End If
 
@@ -264,12 +263,11 @@ Public Class DataGen
     Public Function UpdateChange(ByVal dtName As String, ByVal withSetDtId As Boolean) As Integer
 
         Try
-            ' The result of the update is not checked, so 1 comes back unless an exception is
-            ' thrown.
+            ' On -1 from the update the changes are kept pending and -1 is returned.
             If withSetDtId Then
-                Me.UtilBd.vdbUpdateDatasetSpeed(bd, dtName)
+                If Me.UtilBd.vdbUpdateDatasetSpeed(bd, dtName) = -1 Then Return -1
             Else
-                Me.UtilBd.vdbUpdateDatasetSpeed(bd, dtName)
+                If Me.UtilBd.vdbUpdateDatasetSpeed(bd, dtName) = -1 Then Return -1
             End If
             bd.Tables(dtName).AcceptChanges()
 
