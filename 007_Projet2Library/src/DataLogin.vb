@@ -77,6 +77,7 @@ Public Class DataLogin
 
             Next
             Dim ret As Integer = mysql.exeInTransaction(connDb, al)
+            If ret = -1 Then Return False
         End If
         al.Clear() : al = Nothing
         Return True
