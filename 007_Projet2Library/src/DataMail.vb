@@ -59,7 +59,7 @@ Public Class DataMail
 
         If IsNothing(folderName) Then Return 0
 
-        If folderName <= "constAllFolder" Then
+        If folderName = "constAllFolder" Then
             Return 0
         Else
             ' Doubling single quotes keeps the folder name inside the SQL string literal. Each
@@ -81,7 +81,7 @@ Public Class DataMail
 
         If IsNothing(folderName) Then Return 0
 
-        If folderName <= "constAllFolder" Then
+        If folderName = "constAllFolder" Then
             Return 0
         Else
             ' Needs dt loaded by an earlier getMails call. The filter only hides rows in the view
@@ -97,7 +97,7 @@ Public Class DataMail
 
         If IsNothing(folderUrI) Then Return 0
 
-        If folderUrI > "constOther" Then
+        If folderUrI <> "constOther" Then
 
             Try
 
