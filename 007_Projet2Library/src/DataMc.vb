@@ -117,6 +117,8 @@ Public Class DataMc
     Public Function getMcDt() As Boolean
 
         Dim dbConnexion As New SQLiteConnection
+        Dim dr As SQLiteDataReader = Nothing
+        Try
         ' Ouverture de la connexion
         dbConnexion.ConnectionString = [CSTR]
         dbConnexion.Open()
@@ -124,7 +126,7 @@ Public Class DataMc
         ' Creation du reader
         Dim dbCmd As SQLiteCommand = dbConnexion.CreateCommand()
         dbCmd.CommandText = "" & dbTableName & ""
-        Dim dr As SQLiteDataReader = dbCmd.ExecuteReader()
+        dr = dbCmd.ExecuteReader()
 
         dtMc.Rows.Clear()
         Dim idMc As Int32 = 0
@@ -149,6 +151,10 @@ Public Class DataMc
         dbConnexion.Close()
         dbConnexion.Dispose()
         Return True
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            dbConnexion.Dispose()
+        End Try
     End Function
 
     ''' <summary>
@@ -157,6 +163,8 @@ Public Class DataMc
     Public Function getMcAl() As Boolean
 
         Dim dbConnexion As New SQLiteConnection
+        Dim dr As SQLiteDataReader = Nothing
+        Try
         ' Ouverture de la connexion
         dbConnexion.ConnectionString = [CSTR]
         dbConnexion.Open()
@@ -164,7 +172,7 @@ Public Class DataMc
         ' Creation du reader
         Dim dbCmd As SQLiteCommand = dbConnexion.CreateCommand()
         dbCmd.CommandText = "" & dbTableName & ""
-        Dim dr As SQLiteDataReader = dbCmd.ExecuteReader()
+        dr = dbCmd.ExecuteReader()
 
         While dr.Read()
             ' Recupere dans la alexp la list des Valeur Mc de la colonne 
@@ -183,6 +191,10 @@ Public Class DataMc
         dbConnexion.Close()
         dbConnexion.Dispose()
         Return True
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            dbConnexion.Dispose()
+        End Try
     End Function
 #End Region
 
@@ -256,7 +268,7 @@ Public Class DataMc
         Dim DeleteAllRowInTable As String = "" & dbTableName & ""
         dbObj = New DataGen([CSTR])
 
-        If dbObj.update(DeleteAllRowInTable) > 0 Then
+        If dbObj.update(DeleteAllRowInTable) >= 0 Then
             If dtMc Is Nothing = False Then
                 dtMc.Clear()
             End If
