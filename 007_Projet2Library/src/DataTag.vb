@@ -22,7 +22,6 @@ Public Class DataTag
     End If
     ' Str pads a non-negative number with a leading space, which Trim removes. For example,
     ' Str(42) gives " 42", which is stored as "42".
-    Me.tagValue = Trim(Str(display)) & DataSearchMc.Ⴅ(1518919928) & FirstDisplayName
   End Sub
 
   Public Function getValTag() As String
