@@ -307,7 +307,8 @@ Public Class DataTypeParam
         Dim dr As DataRow
         Dim index As Integer
         ' The first matching row is taken. Label and textbox get the same visibility.
-        dr = dt.Select(DataBaseArchiv.columNameDbLabelCol + "='" + columnName + "'")(0)
+        Dim found As DataRow() = dt.Select(DataBaseArchiv.columNameDbLabelCol + "='" + columnName + "'")
+        If found.Length > 0 Then dr = found(0)
         index = dt.Rows.IndexOf(dr)
 
         If Not IsNothing(dr) Then
@@ -343,7 +344,7 @@ Public Class DataTypeParam
 
         ' Rows are applied in ascending display index. DataGridView shifts other columns when a
         ' DisplayIndex is set, so this order lets earlier placements survive later ones.
-        dr = dt.Select(DataBaseArchiv.columnNameFrozen, DataBaseArchiv.columNameDbDisplayIndex)
+        dr = dt.Select("", DataBaseArchiv.columNameDbDisplayIndex)
         For x = 0 To dr.Length - 1
             'on charge les informations de parametrage de type de document qui corespond aux information de la base historique
             If existRow(x) Then
