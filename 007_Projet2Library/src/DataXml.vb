@@ -19,7 +19,7 @@ Public Class DataXml
     ''' </summary>
     Public Function WriteObjectToXml(ByVal obj As Object) As Integer
         Dim retour As Integer = -1
-        Dim writer As StreamWriter
+        Dim writer As StreamWriter = Nothing
         Dim serializer As XmlSerializer
         If Not obj Is Nothing Then
             Try
@@ -36,6 +36,8 @@ Public Class DataXml
                 retour = 1
             Catch ex As Exception
                 Throw
+            Finally
+                If writer IsNot Nothing Then writer.Dispose()
             End Try
         End If
         Return retour
@@ -43,7 +45,7 @@ Public Class DataXml
 
     Public Function ReadObjectFromXml(ByVal objType As Type) As Object
         Dim serializer As XmlSerializer
-        Dim fileStream As FileStream
+        Dim fileStream As FileStream = Nothing
         Try
             serializer = New XmlSerializer(objType)
             ' FileMode.Open throws when the file does not exist.
@@ -55,6 +57,8 @@ Public Class DataXml
             serializer = Nothing
         Catch ex As Exception
             Throw
+        Finally
+            If fileStream IsNot Nothing Then fileStream.Dispose()
         End Try
     End Function
 
@@ -110,6 +114,7 @@ Public Class SerialFont
         reader.ReadEndElement()
         reader.ReadStartElement("Underline")
         underline = reader.ReadContentAsBoolean
+        reader.ReadEndElement()
         reader.ReadEndElement()
     End Sub
 
