@@ -49,8 +49,10 @@ Public Class DataBaseArchiv
         Dim r As DataGen
         Dim i As Integer
         Dim t As System.Data.DataTable
+        Dim ok As Boolean
 
         r = Nothing
+        ok = True
         t = q.getTable(DataSearchMc.GetString3(907188218), DataSearchMc.GetString2(154108000))
         If Not IsNothing(t) Then
             If t.Rows.Count > 0 Then
@@ -64,7 +66,7 @@ Public Class DataBaseArchiv
                     For i = 0 To t.Rows.Count - 1
                         If Not IsNothing(t.Rows(i)(DataSearchMc.GetString3(907188219))) Then
                             If InStr(CStr(t.Rows(i)(DataSearchMc.GetString1(1518919685))), DataSearchMc.GetString1(1518919686), CompareMethod.Text) = 1 Then
-                                r.exeQuery(CStr(t.Rows(i)(DataSearchMc.GetString1(1518919685)) & DataSearchMc.GetString2(154108030)))
+                                If r.exeQuery(CStr(t.Rows(i)(DataSearchMc.GetString1(1518919685)) & DataSearchMc.GetString2(154108030))) < 0 Then ok = False
                             End If
                         End If
                     Next
@@ -72,10 +74,12 @@ Public Class DataBaseArchiv
                     For i = 0 To t.Rows.Count - 1
                         If Not IsDBNull(t.Rows(i)(DataSearchMc.GetString2(154108031))) Then
                             If InStr(CStr(t.Rows(i)(DataSearchMc.GetString3(907188219))), DataSearchMc.GetString3(907188216), CompareMethod.Text) <> 1 Then
-                                r.exeQuery(CStr(t.Rows(i)(DataSearchMc.GetString3(907188219)) & DataSearchMc.GetString1(1518919687)))
+                                If r.exeQuery(CStr(t.Rows(i)(DataSearchMc.GetString3(907188219)) & DataSearchMc.GetString1(1518919687))) < 0 Then ok = False
                             End If
                         End If
                     Next
+                Else
+                    ok = False
                 End If
 
                 r.exeEnd()
@@ -85,10 +89,10 @@ Public Class DataBaseArchiv
             End If
         End If
 
-        t.Dispose()
+        If Not IsNothing(t) Then t.Dispose()
         t = Nothing
 
-        Return True
+        Return ok
 
     End Function
 
@@ -264,7 +268,7 @@ Public Class DataBaseArchiv
                     Changes.Append(DataSearchMc.GetString1(1518919692) & dbrName & DataSearchMc.GetString3(907188193))
                     Changes.Append(DataSearchMc.GetString2(154108027))
                     Changes.Append(DataSearchMc.GetString2(154108024) & CStr(tIdCat(i)) & DataSearchMc.GetString3(907188198))
-                    rv = q.exeQuery(Changes.ToString)
+                    If rv >= 0 Then rv = q.exeQuery(Changes.ToString)
                 Else
                     'change Tdoc idgr
                     Changes = New System.Text.StringBuilder
@@ -275,13 +279,13 @@ Public Class DataBaseArchiv
                         Changes = New System.Text.StringBuilder
                         Changes.Append(DataSearchMc.GetString2(154108028) & dbrName & DataSearchMc.GetString1(1518919695))
                         Changes.Append(DataSearchMc.GetString3(907188196) & CStr(tIdGr(i)) & DataSearchMc.GetString1(1518919687))
-                        rv = q.exeQuery(Changes.ToString)
+                        If rv >= 0 Then rv = q.exeQuery(Changes.ToString)
                     Else
                         'change Tdoc idsg
                         Changes = New System.Text.StringBuilder
                         Changes.Append(DataSearchMc.GetString2(154108028) & dbrName & DataSearchMc.GetString1(1518919695))
                         Changes.Append(DataSearchMc.GetString3(907188197) & CStr(tIdSg(i)) & DataSearchMc.GetString1(1518919687))
-                        rv = q.exeQuery(Changes.ToString)
+                        If rv >= 0 Then rv = q.exeQuery(Changes.ToString)
                     End If
                 End If
             End If
@@ -486,37 +490,37 @@ Public Class DataBaseArchiv
         query.Append(DataSearchMc.GetString2(154107912))
         query.Append(DataSearchMc.GetString2(154107913) & dbrName & DataSearchMc.GetString1(1518919805))
         query.Append(DataSearchMc.GetString3(907188182))
-        rv = q.exeQuery(query.ToString)
+        If rv >= 0 Then rv = q.exeQuery(query.ToString)
 
         query = New System.Text.StringBuilder
         query.Append(DataSearchMc.GetString3(907188115))
         query.Append(DataSearchMc.GetString3(907188112) & dbrName & DataSearchMc.GetString2(154107910))
         query.Append(DataSearchMc.GetString1(1518919687))
-        rv = q.exeQuery(query.ToString)
+        If rv >= 0 Then rv = q.exeQuery(query.ToString)
 
         query = New System.Text.StringBuilder
         query.Append(DataSearchMc.GetString1(1518919806))
         query.Append(DataSearchMc.GetString1(1518919690) & dbrName & DataSearchMc.GetString3(907188200))
         query.Append(DataSearchMc.GetString2(154108030))
-        rv = q.exeQuery(query.ToString)
+        If rv >= 0 Then rv = q.exeQuery(query.ToString)
 
         query = New System.Text.StringBuilder
         query.Append(DataSearchMc.GetString2(154107911))
         query.Append(DataSearchMc.GetString2(154107908) & dbrName & DataSearchMc.GetString1(1518919805))
         query.Append(DataSearchMc.GetString3(907188182))
-        rv = q.exeQuery(query.ToString)
+        If rv >= 0 Then rv = q.exeQuery(query.ToString)
 
         query = New System.Text.StringBuilder
         query.Append(DataSearchMc.GetString3(907188113))
         query.Append(DataSearchMc.GetString3(907188118) & dbrName & DataSearchMc.GetString2(154107909))
         query.Append(DataSearchMc.GetString1(1518919687))
-        rv = q.exeQuery(query.ToString)
+        If rv >= 0 Then rv = q.exeQuery(query.ToString)
 
         query = New System.Text.StringBuilder
         query.Append(DataSearchMc.GetString1(1518919807))
         query.Append(DataSearchMc.GetString1(1518919796) & dbrName & DataSearchMc.GetString3(907188201))
         query.Append(DataSearchMc.GetString2(154108030))
-        rv = q.exeQuery(query.ToString)
+        If rv >= 0 Then rv = q.exeQuery(query.ToString)
 
         If rv >= 0 Then
             For i = 0 To tIdCat.Length - 1
