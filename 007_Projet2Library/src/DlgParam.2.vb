@@ -220,7 +220,7 @@ Partial Public Class DlgParam
 			surroundColor(2) = Color.Blue
 			surroundColor(3) = Color.Yellow
 			surroundColor(4) = Color.Red
-			surroundColor(5) = Color.Blue
+			surroundColor(5) = Color.Magenta
 
 			.SurroundColors = surroundColor
 		End With
