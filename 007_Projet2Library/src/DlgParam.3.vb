@@ -7,7 +7,7 @@ Partial Public Class DlgParam
         Dim valeurs As Object
         Dim valeur As Object
 
-        If ib = 0 Then
+        If ib = 0 AndAlso cmbTexte.SelectedIndex >= 0 Then
             ' The "file" setting for this sheet is read as an array, and the entry at the index
             ' picked in cmbTexte becomes the text.
             valeurs = CType(ic.getSettingsType(hu, CStr(cc.Name), "file"), Array)
@@ -191,7 +191,9 @@ Partial Public Class DlgParam
         End If
 
         lrfau.Text = _strFichierImage
+        Dim oldImage As Image = cc.BackgroundImage
         cc.BackgroundImage = Image.FromFile(_strFichierImage)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         ' Only the file name is saved, so the image is expected to sit in folder ie, where it is
         ' copied below.
@@ -210,11 +212,13 @@ Partial Public Class DlgParam
         Call ic.setDataSettings(hu, CStr(cc.Name), "backgroundColor", Color.Transparent)
 
         ' The copy is skipped when the picked file already is the destination, compared without
-        ' case. A failed copy is ignored.
+        ' case. A failed copy is reported and the saved file name is cleared.
         If String.Compare(_strFichierImage, _strFichierDest, True) <> 0 Then
             Try
                 System.IO.File.Copy(_strFichierImage, _strFichierDest, True)
             Catch ex As Exception
+                Call ic.setDataSettings(hu, CStr(cc.Name), "BackgroundImage", "")
+                MessageBox.Show(ex.Message)
 
             End Try
         End If
@@ -230,7 +234,7 @@ Partial Public Class DlgParam
         Dim _strReponse As String
 
         ofdImage.InitialDirectory = _strDossier
-        ofdImage.Filter = "jpg|.jpeg|.png|.bmp"
+        ofdImage.Filter = "Images|*.jpg;*.jpeg;*.png;*.bmp"
         ofdImage.FileName = ""
 
         ofdImage.RestoreDirectory = True
