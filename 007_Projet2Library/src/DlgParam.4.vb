@@ -138,6 +138,7 @@ Partial Public Class DlgParam
         If SerialColor.SameColor(DataSettings.GetBackColor(TitleSkinCtrl(), 55, 56), DataEntityType.GetColor(894, 774), 93, 58) And SerialColor.SameColor(DataSettings.GetBackColor(ThemeCtrl(), 487, 488), DataEntityType.GetColor(935, 991), 158, 249) Then
             rect = New Rectangle(0, 0, McImporter.ToNumber(DataMail.GetMember(DataMail.GetMember(cc, Nothing, DataSearchMc.GetText(1518920318), New Object() {}, Nothing, Nothing, Nothing, 102, 57), Nothing, DataSearchMc.GetValue(907187658), New Object() {}, Nothing, Nothing, Nothing, 512, 607), 327, 305), McImporter.ToNumber(DataMail.GetMember(DataMail.GetMember(cc, Nothing, DataSearchMc.GetText(1518920318), New Object() {}, Nothing, Nothing, Nothing, 10, 85), Nothing, DataSearchMc.GetValue(907187659), New Object() {}, Nothing, Nothing, Nothing, 2, 93), 190, 200))
             g = CType(DataMail.GetMember(cc, Nothing, DataSearchMc.GetValue(907187656), New Object() {}, Nothing, Nothing, Nothing, 859, 772), Graphics)
+            g.Dispose()
             b = New Bitmap(DataDocFile.RectWidth(rect, 189, 139), My.MyApplication.RectHeight(rect, 456, 399))
             g = DataEntity.GetGraphics(b, 584, 638)
             ' Vertical gradient from the title control colour at the top to the theme control
@@ -145,6 +146,7 @@ Partial Public Class DlgParam
             ' height.
             br = New LinearGradientBrush(rect, DataSettings.GetBackColor(TitleSkinCtrl(), 118, 121), DataSettings.GetBackColor(ThemeCtrl(), 561, 574), LinearGradientMode.Vertical)
             DataDocFileMc.FillArea(g, br, rect, 567, 566)
+            g.Dispose()
             DocFile.CallMember(cc, Nothing, DataSearchMc.GetText(1518920319), New Object() {b}, Nothing, Nothing, 465, 485)
             ' Stretch makes the generated bitmap fill the target regardless of its pixel size.
             DocFile.CallMember(cc, Nothing, DataSearchMc.GetString(154107990), New Object() {ImageLayout.Stretch}, Nothing, Nothing, 38, 18)
@@ -221,9 +223,9 @@ Partial Public Class DlgParam
         ' This overload sets alpha to 255. It is replaced below with the reduced alpha.
         rInversColor = System.Drawing.Color.FromArgb(r, g, b)
         aUneColor = vColor.A
-        ' Byte minus Integer is computed as Integer, so CByte raises OverflowException when
-        ' the source alpha is below 100; alpha 255 gives 155.
-        aUneColor = CByte(aUneColor - 100)
+        ' Byte minus Integer is computed as Integer, so the result is held at 0 or more
+        ' before CByte; alpha 255 gives 155.
+        aUneColor = CByte(Math.Max(aUneColor - 100, 0))
         rInversColor = System.Drawing.Color.FromArgb(aUneColor, rInversColor)
         Return rInversColor
     End Function
@@ -249,6 +251,7 @@ Partial Public Class DlgParam
         ' skipped when either dimension is not positive.
         If My.MyApplication.RectHeight(rect, 608, 551) > 0 And DataDocFile.RectWidth(rect, 603, 621) > 0 Then
             g = DataPUDoc.GetGraphics(PictureView, 77, 30)
+            g.Dispose()
             b = New Bitmap(DataDocFile.RectWidth(rect, 13, 59), My.MyApplication.RectHeight(rect, 94, 25))
             g = DataEntity.GetGraphics(b, 662, 672)
 
@@ -289,6 +292,7 @@ Partial Public Class DlgParam
                 Next
             Next
 
+            g.Dispose()
             PictureView.BackgroundImage = b
             PictureView.BackgroundImageLayout = ImageLayout.Stretch
         End If
