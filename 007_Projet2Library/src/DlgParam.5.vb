@@ -18,7 +18,7 @@ Partial Public Class DlgParam
             Else
                 cc.Left = cc.Left - 5
             End If
-            ic.setSettingsVal(hu, CStr(cc.Name), "thumbW", cc.Left)
+            ic.setSettingsVal(hu, CStr(cc.Name), "Left", cc.Left)
         ElseIf optRight.Checked Then
             ' Clamps flush to the right edge: parent width 200, width 50, Left 148 gives 203 >
             ' 200, so Left becomes 150.
@@ -27,21 +27,21 @@ Partial Public Class DlgParam
             Else
                 cc.Left = cc.Left + 5
             End If
-            ic.setSettingsVal(hu, CStr(cc.Name), "thumbH", cc.Left)
+            ic.setSettingsVal(hu, CStr(cc.Name), "Left", cc.Left)
         ElseIf optUp.Checked Then
             If cc.Top - 5 < 0 Then
                 cc.Top = 0
             Else
                 cc.Top = cc.Top - 5
             End If
-            ic.setSettingsVal(hu, CStr(cc.Name), "Title", cc.Top)
+            ic.setSettingsVal(hu, CStr(cc.Name), "Top", cc.Top)
         ElseIf optDown.Checked Then
             If cc.Top + cc.Height + 5 > cc.Parent.Height Then
                 cc.Top = cc.Parent.Height - cc.Height
             Else
                 cc.Top = cc.Top + 5
             End If
-            ic.setSettingsVal(hu, CStr(cc.Name), "Subject", cc.Top)
+            ic.setSettingsVal(hu, CStr(cc.Name), "Top", cc.Top)
         End If
     End Sub
 
