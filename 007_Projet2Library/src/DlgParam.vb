@@ -127,14 +127,16 @@ Partial Public Class DlgParam
         Me.majDisplay(CType(CallByName(m_oTarget, DataSearchMc.GetString1(154108530), CallType.Get), Color))
 
         cColor = CType(m_oSettings.getSettingsVal(m_sSection, CStr(CallByName(m_oTarget, DataSearchMc.GetString3(907187668), CallType.Get)), DataSearchMc.GetString3(907188171)), Color)
-        If cColor = Color.Transparent Then
+        If cColor <> Color.Transparent Then
             lblColor.BackColor = CType(CallByName(m_oTarget, DataSearchMc.GetString2(1518920200), CallType.Get), Color)
             pnlColor.BackColor = cColor
         Else
             lblColor.BackColor = Color.Transparent
             pnlColor.BackColor = Color.Transparent
         End If
-        m_BackImageFile = m_oSettings.GetImageFile(m_sSection, CStr(CallByName(m_oTarget, DataSearchMc.GetString2(1518920202), CallType.Get)), DataSearchMc.GetString2(1518919742))
+        If Not m_bHasBackImage Then
+            m_BackImageFile = m_oSettings.GetImageFile(m_sSection, CStr(CallByName(m_oTarget, DataSearchMc.GetString2(1518920202), CallType.Get)), DataSearchMc.GetString2(1518919742))
+        End If
         pnlOption1.Enabled = True
         pnlOption2.Enabled = True
 
