@@ -120,6 +120,7 @@ Public Class DlgParam
         Me.pcolorBACK = CType(Me.cc.BackColor, System.Drawing.Color)
         Me.pcolorGradDeg = CType(Me.cc.BackColor2, System.Drawing.Color)
         Me.pfontGen = CType(Me.cc.Font, System.Drawing.Font)
+        Me.pstringImgFileP = CStr(Me.cc.ImageFile)
 
         Me.ValueRed.Value = CInt(Me.cc.BackColor.R)
         Me.ValueGreen.Value = CInt(Me.cc.BackColor.G)
@@ -412,7 +413,7 @@ Public Class DlgParam
         colors(2) = System.Drawing.Color.Blue
         colors(3) = System.Drawing.Color.Yellow
         colors(4) = System.Drawing.Color.Red
-        colors(5) = System.Drawing.Color.Blue
+        colors(5) = System.Drawing.Color.Magenta
         pPathGradient.SurroundColors = colors
 
         gp.FillRectangle(pPathGradient, Me.PictureBox1.ClientRectangle)
@@ -732,6 +733,7 @@ Public Class DlgParam
         pPictureBox.Size = CType(Me.cc.Size, System.Drawing.Size)
         rcImage = New System.Drawing.Rectangle(0, 0, CInt(Me.cc.ClientSize.Width), CInt(Me.cc.ClientSize.Height))
         oGraphics = pPictureBox.CreateGraphics()
+        oGraphics.Dispose()
         bmGrid = New System.Drawing.Bitmap(rcImage.Width, rcImage.Height)
         oGraphics = System.Drawing.Graphics.FromImage(bmGrid)
 
@@ -770,6 +772,7 @@ Public Class DlgParam
             Next
         Next
 
+        oGraphics.Dispose()
         pPictureBox.BackgroundImage = bmGrid
         pPictureBox.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         rcImage = Nothing
@@ -778,6 +781,7 @@ Public Class DlgParam
     Private Sub btnWhat_MouseUp(ByVal _sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnWhat.MouseUp
         ' Assumes MouseDown has created the overlay.
         pPictureBox.Visible = False
+        pPictureBox.BackgroundImage.Dispose()
         pPictureBox.Dispose()
         pPictureBox = Nothing
     End Sub
