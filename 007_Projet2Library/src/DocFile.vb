@@ -366,7 +366,7 @@ Public Class DocFile
     End Function
 
     Public Function setFileNAme(ByVal docFileName As String) As Boolean
-        If fileName Is Nothing Then Return False
+        If docFileName Is Nothing Then Return False
         fileName = docFileName
         Return True
     End Function
@@ -391,8 +391,9 @@ Public Class DocFile
     ''' returns False.
     ''' </summary>
     Public Function convertFileToBytes(ByRef blobFile() As Byte) As Boolean
+        Dim fi As FileStream = Nothing
         Try
-            Dim fi As New FileStream(filePathName, FileMode.Open, FileAccess.Read)
+            fi = New FileStream(filePathName, FileMode.Open, FileAccess.Read)
             ReDim blobFile(CType(fi.Length - 1, Integer))
             fi.Read(blobFile, 0, CType(fi.Length, Integer))
             fi.Close()
@@ -404,6 +405,7 @@ Public Class DocFile
                 Return False
             End If
         Catch ex As Exception
+            If Not IsNothing(fi) Then fi.Dispose()
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "")
             blobFile = Nothing
             Return False
@@ -798,6 +800,10 @@ Public Class DocFile
                 DocFileNiv = 0
                 idTDocFile = oDataDocFile.insertDocFile(idTDoc, fileName, fileCreaDate, fileMajDate, fileTypeNum, DocFileNiv, bZipFile, bZipPdf)
                 returnCode = idTDocFile
+                oDataDoc.dispose()
+                oDataDoc = Nothing
+                oDataDocFile.dispose()
+                oDataDocFile = Nothing
             End If
         End If
 
@@ -859,6 +865,10 @@ Public Class DocFile
             End If
             idTDocFile = oDataDocFile.insertDocFile(idTDoc, fileName, Me.fileCreaDate, Me.fileMajDate, fileTypeNum, 0, bZip, Nothing)
             returnCode = 1
+            oDataDoc.dispose()
+            oDataDoc = Nothing
+            oDataDocFile.dispose()
+            oDataDocFile = Nothing
         End If
         bZip = Nothing
         Return returnCode
@@ -887,6 +897,8 @@ Public Class DocFile
             End If
             Dim oFile As New DataDocFile(Db)
             idTDocFile = oFile.insertDocFile(idTDoc, PjName, Me.fileCreaDate, Me.fileMajDate, fileTypeNum, 1, bZip, bPdfZip)
+            oFile.dispose()
+            oFile = Nothing
 
             retCode = 1
             retCode = idTDocFile
@@ -1248,6 +1260,8 @@ Public Class DocFile
 
             bFile = oFile.getImage(idtDocFile)
             If IsNothing(bFile) Then
+                oFile.dispose()
+                oFile = Nothing
                 Return Nothing
             End If
             convertZipBytesToUnZipBytes(bFile, bFileUnzip)
@@ -1315,6 +1329,8 @@ Public Class DocFile
 
         bFile = oFile.getImage(idTDocFile)
         If IsNothing(bFile) Then
+            oFile.dispose()
+            oFile = Nothing
             Return Nothing
         End If
         convertZipBytesToUnZipBytes(bFile, bFileUnzip)
