@@ -64,11 +64,15 @@ Public Class DrawControl
 
                 bi = New Bitmap(rectGrad.Width, rectGrad.Height)
 
+                g.Dispose()
                 g = Graphics.FromImage(bi)
 
                 Dim lgb As New Drawing2D.LinearGradientBrush(rectGrad, oColorStart, oColorEnd, Drawing2D.LinearGradientMode.Vertical)
 
                 g.FillRectangle(lgb, rectGrad)
+
+                lgb.Dispose()
+                g.Dispose()
 
                 oControlTarget.BackgroundImage = bi
                 oControlTarget.BackgroundImageLayout = ImageLayout.Stretch
@@ -96,9 +100,13 @@ Public Class DrawControl
 
                     oImgStream = New System.IO.FileStream(strImgPath, IO.FileMode.Open, IO.FileAccess.Read)
 
+                    Try
+
                     If withOpacity = False Then
 
-                        oControlTarget.BackgroundImage = System.Drawing.Image.FromStream(oImgStream)
+                        Using oImg As Image = System.Drawing.Image.FromStream(oImgStream)
+                            oControlTarget.BackgroundImage = New Bitmap(oImg)
+                        End Using
 
                     Else
 
@@ -112,8 +120,10 @@ Public Class DrawControl
 
                     oControlTarget.BackgroundImageLayout = iLayout
 
-                    oImgStream.Close()
-                    oImgStream.Dispose()
+                    Finally
+                        oImgStream.Close()
+                        oImgStream.Dispose()
+                    End Try
 
                     oImgStream = Nothing
 
@@ -133,10 +143,15 @@ Public Class DrawControl
 
                     oImgStream = New System.IO.FileStream(strImgPath, IO.FileMode.Open, IO.FileAccess.Read)
 
-                    oControlTarget.Image = System.Drawing.Image.FromStream(oImgStream)
+                    Try
+                    Using oImg As Image = System.Drawing.Image.FromStream(oImgStream)
+                        oControlTarget.Image = New Bitmap(oImg)
+                    End Using
 
-                    oImgStream.Close()
-                    oImgStream.Dispose()
+                    Finally
+                        oImgStream.Close()
+                        oImgStream.Dispose()
+                    End Try
 
                     oImgStream = Nothing
 
@@ -166,10 +181,8 @@ Public Class DrawControl
 
         If setTransparency >= 255 Then
 
-            ' The first FromStream read the stream, so it is rewound before loading the unchanged
-            ' image.
-            objImgStream.Position = 0
-            oBackImg = System.Drawing.Image.FromStream(objImgStream)
+            ' The unchanged image is copied, so it does not depend on the stream the caller closes.
+            oBackImg = New Bitmap(image)
 
         Else
 
