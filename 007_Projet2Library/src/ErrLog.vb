@@ -18,7 +18,7 @@ Public Class ErrLog
                 MsgBox(sLine, MsgBoxStyle.Critical, My.Resources.ResDocument.TxtWarning)
             Case Else
         End Select
-        fichierTemp.WriteLine(My.Resources.ResDocument.TxtDateHHMMSS & ": " & sLine)
+        fichierTemp.WriteLine(Now.ToString(My.Resources.ResDocument.TxtDateHHMMSS) & ": " & sLine)
     End Sub
     Public Sub CloseFile()
         Select Case fichierTemp Is Nothing
