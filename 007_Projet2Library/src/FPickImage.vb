@@ -124,6 +124,7 @@ Public Class FPickImage
 
                 Me.vBitmap = New Bitmap(rectangl.Width, rectangl.Height)
 
+                graph.Dispose()
                 graph = Graphics.FromImage(vBitmap)
                 graph.CopyFromScreen(rectangl.X, rectangl.Y, 0, 0, New Size(rectangl.Width, rectangl.Height))
 
