@@ -48,6 +48,7 @@ Public Class SerialColor
         reader.ReadStartElement("Blue")
         Blue = reader.ReadContentAs(Blue.GetType, Nothing)
         reader.ReadEndElement()
+        reader.ReadEndElement()
     End Sub
 
     Public Function GetSchema() As System.Xml.Schema.XmlSchema Implements System.Xml.Serialization.IXmlSerializable.GetSchema
