@@ -330,6 +330,7 @@ Public Class SqlTool
             ' vcn and vda are kept in fields, so vdbUpdateDataset and vda_RowUpdated work against
             ' the most recent query only. The connection is not opened here; Fill opens and closes
             ' it itself.
+            disposeConnection(vcn)
             vcn = New SQLiteConnection(Me.ConnectionString)
             vda = New SQLiteDataAdapter(commandLine, vcn)
             ' The builder attached to vda generates the insert, update and delete commands that
@@ -484,7 +485,7 @@ Public Class SqlTool
 
             Try
                 myTransaction.Rollback()
-            Catch mErr As System.Data.Odbc.OdbcException
+            Catch mErr As Exception
             End Try
 
             boolReturn = -1
@@ -696,6 +697,7 @@ Public Class SqlTool
 
         ' Opened outside the Try, so a failure to connect throws. vocon and vtransaction stay open
         ' until endTransact or dispose, and exeInTransact depends on both.
+        disposeConnection(vocon)
         vocon = vobGetConnection()
 
         Try
@@ -704,6 +706,7 @@ Public Class SqlTool
             result = 1
 
         Catch ex As Exception
+            disposeConnection(vocon)
             result = -1
         End Try
 
@@ -745,9 +748,9 @@ Public Class SqlTool
     ' </summary>
     ' <param name="sqlCmd">commande Sql</param>
     Public Function exeInTransact(ByVal sqlCmd As String) As Integer
-        Dim bResult As Boolean
+        Dim bResult As Integer
 
-        bResult = True
+        bResult = 1
 
         Try
 
@@ -758,11 +761,11 @@ Public Class SqlTool
                 voCmd.ExecuteNonQuery()
             End Using
 
-            bResult = True
+            bResult = 1
 
         Catch ex As Exception
 
-            bResult = True
+            bResult = -1
         End Try
 
         Return bResult
@@ -814,15 +817,19 @@ Public Class SqlTool
     ' <param name="commandLine">Une requete Sql</param>
     Public Function exeQuery(ByVal commandLine As String) As Integer
         Dim exeReturn As Integer
-        Dim mySqliteCmd As SQLiteCommand
+        Dim mySqliteCmd As SQLiteCommand = Nothing
 
         Try
             ' Runs on vcn, so exeOpenConnection must have succeeded first. Any failure is reported
             ' as -1 rather than thrown.
             mySqliteCmd = New SQLiteCommand(commandLine, vcn)
             exeReturn = mySqliteCmd.ExecuteNonQuery()
+            mySqliteCmd.Dispose()
 
         Catch Myex As Exception
+            If Not mySqliteCmd Is Nothing Then
+                mySqliteCmd.Dispose()
+            End If
             exeReturn = -1
         End Try
 
@@ -837,7 +844,7 @@ Public Class SqlTool
     ' <returns>True ou False</returns>
     Public Function setPwd(ByVal pwd As String) As Boolean
         Dim boolReturn As Boolean
-        Dim myConnection As SQLiteConnection
+        Dim myConnection As SQLiteConnection = Nothing
 
         Try
             myConnection = vobGetConnection()
@@ -855,6 +862,7 @@ Public Class SqlTool
             boolReturn = True
         Catch ex As Exception
 
+            disposeConnection(myConnection)
             boolReturn = False
         End Try
 
