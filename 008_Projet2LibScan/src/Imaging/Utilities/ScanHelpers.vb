@@ -203,6 +203,7 @@ Module ScanHelpers
 
             pdf.CloseDocument()
         Else
+            pdf.CloseDocument()
             success = False
         End If
 
