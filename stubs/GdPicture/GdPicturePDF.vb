@@ -12,6 +12,7 @@ Imports PdfSharp.Pdf.IO
 Namespace GdPicture
 
     Public Class GdPicturePDF
+        Implements IDisposable
         Private doc As PdfDocument
         Private source() As Byte
         Private password As String
@@ -103,6 +104,10 @@ Namespace GdPicture
             current = 0
             Return GdPictureStatus.OK
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            CloseDocument()
+        End Sub
 
         Public Function GetPageCount() As Integer
             Return If(doc Is Nothing, 0, doc.PageCount)

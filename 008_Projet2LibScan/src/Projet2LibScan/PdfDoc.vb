@@ -20,8 +20,20 @@ Public Class PdfDoc
     End Sub
 
     Public Sub dispose()
-        If (Not IsNothing(myPdfDoc)) Then myPdfDoc = Nothing
-        If (Not IsNothing(bPdfToMerge)) Then bPdfToMerge = Nothing
+        If (Not IsNothing(myPdfDoc)) Then
+            myPdfDoc.CloseDocument()
+            myPdfDoc.Dispose()
+            myPdfDoc = Nothing
+        End If
+        If (Not IsNothing(bPdfToMerge)) Then
+            For Each pdfToClose As GdPicturePDF In bPdfToMerge
+                If (Not IsNothing(pdfToClose)) Then
+                    pdfToClose.CloseDocument()
+                    pdfToClose.Dispose()
+                End If
+            Next
+            bPdfToMerge = Nothing
+        End If
         If Not IsNothing(msPdfToMerge) Then
             msPdfToMerge.Close()
             msPdfToMerge = Nothing
@@ -42,7 +54,7 @@ Public Class PdfDoc
         msPdfToMerge = New System.IO.MemoryStream(bPdfToMerge)
         ' numPdf counts from 1. It must lie between 1 and the count given to initToMerge.
         Me.bPdfToMerge(numPdf - 1) = New GdPicturePDF
-        Me.bPdfToMerge(numPdf - 1).LoadFromStream(msPdfToMerge)
+        If (Me.bPdfToMerge(numPdf - 1).LoadFromStream(msPdfToMerge) <> GdPicture.GdPictureStatus.OK) Then Return False
 
         Return True
     End Function
@@ -126,12 +138,12 @@ Public Class PdfDoc
                 imgID = myPdfDoc.RenderPageToGdPictureImage(size, True)
 
                 'Compression de l'image pour la vignette
-                myImaging.SaveAsByteArray(imgID, bPageImg, imgLength, CType(7, GdPicture.DocumentFormat), 4)
+                Dim saveStatus As GdPicture.GdPictureStatus = myImaging.SaveAsByteArray(imgID, bPageImg, imgLength, CType(7, GdPicture.DocumentFormat), 4)
 
                 'libération de l'image
                 myImaging.ReleaseGdPictureImage(imgID)
 
-                bResult = True
+                bResult = (saveStatus = GdPicture.GdPictureStatus.OK)
             End If
         Catch ex As Exception
 
