@@ -227,7 +227,7 @@ Public Class ScanViewDoc : Inherits Panel
             If (m_GdPictureImaging.TwainGetPaperSize() = GdPicture.TwainPaperSize.USLegal) Then Return ScanLegal
             If (m_GdPictureImaging.TwainGetPaperSize() = GdPicture.TwainPaperSize.USLedger) Then Return ScanAuto
 
-            m_GdPictureImaging.WiaGetImageLayout(dLeft, dTop, dWidth, dHeight)
+            m_GdPictureImaging.TwainGetImageLayout(dLeft, dTop, dWidth, dHeight)
             iWidth = CInt(Int(dWidth))
             iHeight = CInt(Int(dHeight))
 
@@ -1167,8 +1167,7 @@ Public Class ScanViewDoc : Inherits Panel
                             sStat = m_GdPictureImaging.PdfAddGdPictureImageToPdfOCR(m_PdfOcrId, m_LastImage, dictShortName, DictionaryPath, m_sScanPaperFormat)
                             CallByName(dlgm, ViewImage.LookupString(1593487649), CallType.Method)
                             Application.DoEvents()
-                            ' Each page is released as soon as it has been added to the PDF.
-                            m_GdPictureImaging.ReleaseGdPictureImage(m_LastImage)
+                            ' Each page stays held for the viewer until the next page or disposal releases it.
                         ElseIf (firstPage) Then
                             'no page acquired
                             istatus = -2
@@ -1396,6 +1395,8 @@ Public Class ScanViewDoc : Inherits Panel
         m_ms.Close()
         m_ms.Dispose()
 
+        m_ms = New MemoryStream()
+
         Return m_ScanBytes
     End Function
 
@@ -1411,6 +1412,7 @@ Public Class ScanViewDoc : Inherits Panel
                 m_GdPictureImaging.PdfOCRStop(m_PdfOcrId)
             Catch ex As Exception
             End Try
+            m_PdfOcrId = 0
         End If
 
         Try
