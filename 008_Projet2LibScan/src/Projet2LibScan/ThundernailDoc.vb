@@ -73,6 +73,7 @@ Public Class ThundernailDoc
                     ' the list keeps its own image.
                     mGdviewer.ReleaseGdPictureImage(ThumbImage)
                 Else
+                    mGdviewer.ReleaseGdPictureImage(ThumbImage)
                     toReturn = False
                 End If
 
