@@ -86,6 +86,7 @@ Public Class ColumnVisibilityForm
             message = New MessageDialog(rsx.GetDataRsx("Non"), rsx.GetDataRsx("Oui"))
             message.StartPosition = FormStartPosition.CenterScreen
             message.ShowDialog()
+            message.Dispose()
         End If
     End Sub
 
@@ -167,6 +168,7 @@ Public Class ColumnVisibilityForm
         Dgr1.DataSource = columnSource
         Dim lastRow As Integer = Dgr1.RowCount - 1
         ' masquage des lignes non affichables
+        Dgr1.CurrentCell = Nothing
         For rowIndex = 0 To lastRow
             ' Cells(1) is the HeaderText column because of the order the columns are added above.
             ' Rows for "No" columns are hidden, matching the filter used by the select buttons.
