@@ -242,10 +242,14 @@ Namespace ColumnVisibility
                 End If
 
                 If sortValue > -1 Then
-                    ' This requires lookupTable to hold a row for every non-negative key reached
-                    ' here. An empty Select result makes the (0) index throw, and the throw leaves
-                    ' binding suspended.
-                    gridTable.Rows(rowIndex)(My.Resources.Resources.LookupString(567903805)) = lookupTable.Select(keyField & My.Resources.Resources.LookupString(567903804) & CStr(sortValue))(0)(My.Resources.Resources.LookupString(567903803))
+                    ' A key with no row in lookupTable gets the same empty-state text as -1;
+                    ' otherwise the first match is used.
+                    mappedRows = lookupTable.Select(keyField & My.Resources.Resources.LookupString(567903804) & CStr(sortValue))
+                    If mappedRows.Length > 0 Then
+                        gridTable.Rows(rowIndex)(My.Resources.Resources.LookupString(567903805)) = mappedRows(0)(My.Resources.Resources.LookupString(567903803))
+                    Else
+                        gridTable.Rows(rowIndex)(My.Resources.Resources.LookupString(567903805)) = My.Resources.Resources.LookupString(567903780)
+                    End If
                 Else
                     gridTable.Rows(rowIndex)(My.Resources.Resources.LookupString(567903805)) = My.Resources.Resources.LookupString(567903780)
                 End If

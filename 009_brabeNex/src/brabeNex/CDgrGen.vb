@@ -238,9 +238,14 @@ Public Class CDgrGen
 
                 'Dans ce cas le tri correspondra à id selectionné
                 If id > -1 Then
-                    ' This expects subDataEntity to hold a row for every id above -1, because
-                    ' Select(...)(0) takes the first match.
-                    Me.dtTEntity.Rows(i).Item(DataGridViewColumnTag.v(567903805)) = subDataEntity.Select(columnNameDoc + DataGridViewColumnTag.v(567903804) + CStr(id))(0).Item(DataGridViewColumnTag.v(567903803))
+                    ' An id with no row in subDataEntity gets the same default value as -1;
+                    ' otherwise the first match is used.
+                    oRows = subDataEntity.Select(columnNameDoc + DataGridViewColumnTag.v(567903804) + CStr(id))
+                    If oRows.Length > 0 Then
+                        Me.dtTEntity.Rows(i).Item(DataGridViewColumnTag.v(567903805)) = oRows(0).Item(DataGridViewColumnTag.v(567903803))
+                    Else
+                        Me.dtTEntity.Rows(i).Item(DataGridViewColumnTag.v(567903805)) = DataGridViewColumnTag.v(567903780)
+                    End If
                 Else
                     Me.dtTEntity.Rows(i).Item(DataGridViewColumnTag.v(567903805)) = DataGridViewColumnTag.v(567903780)
                 End If
