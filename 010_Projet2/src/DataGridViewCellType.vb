@@ -10,12 +10,12 @@ Public Class DataGridViewCellType
         Dim v As String
         v = ""
 
-        ' Rows with a true value are shaded and shrunk; nothing here restores rows whose value
+        ' Rows with a true value are shaded and hidden; nothing here restores rows whose value
         ' becomes false.
         If value = True Then
             Me.DataGridView.Rows(rowIndex).Visible = True
             Me.DataGridView.Rows(rowIndex).DefaultCellStyle.BackColor = Color.DarkGray
-            Me.DataGridView.Rows(rowIndex).Height = 0
+            Me.DataGridView.Rows(rowIndex).Visible = False
         End If
         ' An empty string as both value and formatted value makes every cell paint blank.
         MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, v, v, errorText, cellStyle, advancedBorderStyle, paintParts)

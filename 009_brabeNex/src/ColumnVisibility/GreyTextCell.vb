@@ -6,12 +6,12 @@ Public Class GreyTextCell
 
         Dim displayText As String = My.Resources.LookupString(567903780)
 
-        ' A true value makes the row read-only, dark grey and zero height, and this is set while
+        ' A true value makes the row read-only, dark grey and hidden, and this is set while
         ' the cell paints.
         If value = True Then
             Me.DataGridView.Rows(rowIndex).ReadOnly = True
             Me.DataGridView.Rows(rowIndex).DefaultCellStyle.BackColor = Color.DarkGray
-            Me.DataGridView.Rows(rowIndex).Height = 0
+            Me.DataGridView.Rows(rowIndex).Visible = False
         End If
 
 

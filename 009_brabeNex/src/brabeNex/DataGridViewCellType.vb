@@ -14,8 +14,8 @@ Public Class DataGridViewCellType
             Me.DataGridView.Rows(rowIndex).Visible = True
 
             Me.DataGridView.Rows(rowIndex).DefaultCellStyle.BackColor = Color.DarkGray
-            ' Collapsing the height hides the row from the list.
-            Me.DataGridView.Rows(rowIndex).Height = 0
+            ' Hiding the row removes it from the list.
+            Me.DataGridView.Rows(rowIndex).Visible = False
         End If
 
         ' Passes the same text as both value and formatted value, so every cell in the column
