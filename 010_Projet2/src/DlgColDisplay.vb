@@ -137,6 +137,7 @@ Public Class DlgColDisplay
             Dim oDlgInfo As New DlgInfo(oDataRsx.GetDataRsx("DlgFontInfoMsg"), oDataRsx.GetDataRsx("D_BDD_Info_Title"))
             oDlgInfo.StartPosition = FormStartPosition.CenterScreen
             oDlgInfo.ShowDialog()
+            oDlgInfo.Dispose()
         End If
     End Sub
 
@@ -238,6 +239,7 @@ Public Class DlgColDisplay
             Dim iiRow As Integer
             ' The rows exist only once DataSource is set, so this loop must come after that
             ' assignment.
+            .CurrentCell = Nothing
             For iiRow = 0 To .RowCount - 1
                 ' Rows whose header text is "Folder" or "EDMS_Ident_Oper" are hidden from the
                 ' list.

@@ -81,6 +81,7 @@ Public Class DlgColDisplay
             Dim dlgnocolinfo As New DlgInfo(rsx.GetDataRsx("Nocol1"), rsx.GetDataRsx("Nocol2"))
             dlgnocolinfo.StartPosition = FormStartPosition.CenterScreen
             dlgnocolinfo.ShowDialog()
+            dlgnocolinfo.Dispose()
         End If
     End Sub
 
@@ -143,7 +144,7 @@ Public Class DlgColDisplay
         Dgr1.Columns.Add(col)
         col.DataPropertyName = "objetid"
         col.Name = rsx.GetDataRsx("NoObjid")
-        col.Width = 0
+        col.Width = col.MinimumWidth
         col.Visible = True
         col.ReadOnly = True
         col.DefaultCellStyle.BackColor() = Color.DarkGray
@@ -158,6 +159,7 @@ Public Class DlgColDisplay
         col.DefaultCellStyle.BackColor() = Color.DarkGray
         Dgr1.DataSource = colBinding
         ' Rows whose objet cell is empty are hidden, not removed from colBinding.
+        Dgr1.CurrentCell = Nothing
         For varI = 0 To Dgr1.RowCount - 1
             If Dgr1.Rows(varI).Cells(1).Value = vbNullString Then
                 Dgr1.Rows(varI).Visible = False
