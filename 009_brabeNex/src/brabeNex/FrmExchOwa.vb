@@ -28,6 +28,7 @@ Public Class frmExchOwa
     Dim fswSync As FileSystemWatcher
     Dim forcesync As Boolean
     Dim lastcolsort As String
+    Dim boldFont As Font
 
     Private Sub frmExchOwa_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim dlg As QuestionDialog
@@ -132,6 +133,7 @@ Public Class frmExchOwa
         exchOwa = Nothing
         TaggedTextCell.DisposeMail(disMail, 392, 510)
         disMail = Nothing
+        If Not IsNothing(boldFont) Then boldFont.Dispose()
 
     End Sub
 
@@ -422,6 +424,7 @@ Public Class frmExchOwa
         Me.Cursor = Cursors.WaitCursor
         Dim a As New DlgMail(Me.exchOwa, CStr(Me.MessageGrid.CurrentRow.Cells("MsgUniqueId").Value), CDate(Me.MessageGrid.CurrentRow.Cells("MsgDate").Value))
         a.ShowDialog()
+        a.Dispose()
 
         Me.Cursor = Cursors.Default
 
@@ -499,12 +502,16 @@ Public Class frmExchOwa
 
         ' Header cells have RowIndex -1 and are skipped. For unread rows the font is swapped
         ' before default painting, so the whole row is drawn bold.
-        If eArgs.RowIndex >= 0 Then
+        If eArgs.RowIndex >= 0 AndAlso eArgs.ColumnIndex >= 0 Then
             i = My.MyComputer.GetColumnText(Me.MessageGrid.Columns(eArgs.ColumnIndex), 886, 805)
 
             If Me.MessageGrid.Rows(eArgs.RowIndex).Cells("MsgIsRead").Value = False Then
                 cstyle = eArgs.CellStyle.Font
-                eArgs.CellStyle.Font = New System.Drawing.Font(cstyle, FontStyle.Bold)
+                If IsNothing(boldFont) OrElse Not (boldFont.Name = cstyle.Name And boldFont.Size = cstyle.Size) Then
+                    If Not IsNothing(boldFont) Then boldFont.Dispose()
+                    boldFont = New System.Drawing.Font(cstyle, FontStyle.Bold)
+                End If
+                eArgs.CellStyle.Font = boldFont
             End If
         End If
 
@@ -606,6 +613,7 @@ Public Class frmExchOwa
                 fswSync = New FileSystemWatcher()
                 fswSync.Path = CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail"))
                 fswSync.Filter = tmpFilter
+                fswSync.SynchronizingObject = Me
                 AddHandler fswSync.Created, AddressOf fswCreated
                 fswSync.EnableRaisingEvents = True
 

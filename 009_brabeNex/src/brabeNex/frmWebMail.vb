@@ -57,6 +57,11 @@ Namespace brabeNex
         ''' </summary>
         Dim sortString As String
 
+        ''' <summary>
+        ''' Bold font for unread rows, built once per base font and released when the form closes.
+        ''' </summary>
+        Dim boldFont As Font
+
 #Region "Load_main"
 
         Private Sub frmWebMail_Load(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -113,7 +118,7 @@ Namespace brabeNex
                 ' Anchored only Top and Left, so the grid does not follow form resizes by itself.
                 ' The resize and splitter handlers set its size by hand.
                 oCDgeGen.Anchor = (AnchorStyles.Top Or AnchorStyles.Left)
-                oCDgeGen.StyleHeaderLabel(szLabelFolder, tvFolderMail.ToString)
+                oCDgeGen.StyleHeaderLabel(szLabelFolder, If(tvFolderMail, String.Empty))
                 oCDgeGen.PopulateRows(-1, 1)
 
                 oCDgeGen.AllowDrop = True
@@ -174,6 +179,10 @@ Namespace brabeNex
             iMail = Nothing
             iMails.dispose()
             iMails = Nothing
+            If Not IsNothing(boldFont) Then
+                boldFont.Dispose()
+                boldFont = Nothing
+            End If
 
         End Sub
 
@@ -608,6 +617,7 @@ Namespace brabeNex
             dlg = New DlgMail(iMail, CStr(oCDgeGen.CurrentRow.Cells(My.Resources.Resources.LookupString(567903931)).Value), CDate(oCDgeGen.CurrentRow.Cells(My.Resources.Resources.LookupString(567903930)).Value))
             dlg.ShowDialog()
             Me.Cursor = Cursors.Default
+            dlg.Dispose()
 
         End Sub
 
@@ -680,7 +690,7 @@ Namespace brabeNex
 
         Private Sub oCDgeGen_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles oCDgeGen.CellPainting
 
-            If e.RowIndex >= 0 Then
+            If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
 
                 Dim s As String = My.MyComputer.GetColumnText(oCDgeGen.Columns(e.ColumnIndex), 431, 508)
 
@@ -689,7 +699,11 @@ Namespace brabeNex
                 If oCDgeGen.Rows(e.RowIndex).Cells(My.Resources.Resources.LookupString(567903925)).Value = False Then
 
                     Dim fnt As Font = e.CellStyle.Font
-                    e.CellStyle.Font = New Font(fnt, FontStyle.Bold)
+                    If IsNothing(boldFont) OrElse Not (boldFont.Name = fnt.Name And boldFont.Size = fnt.Size) Then
+                        If Not IsNothing(boldFont) Then boldFont.Dispose()
+                        boldFont = New Font(fnt, FontStyle.Bold)
+                    End If
+                    e.CellStyle.Font = boldFont
 
                 End If
 
@@ -702,7 +716,7 @@ Namespace brabeNex
             Dim rect As Rectangle
 
             If oCDgeGen.Rows.Count > 0 Then
-                If e.Button = System.Windows.Forms.MouseButtons.Right Then
+                If e.Button = System.Windows.Forms.MouseButtons.Right And e.RowIndex < 0 Then
 
                     iColIndex = e.ColumnIndex
 
@@ -750,7 +764,7 @@ Namespace brabeNex
 
             Dim rect As Rectangle
 
-            If e.Button = System.Windows.Forms.MouseButtons.Right Then
+            If e.Button = System.Windows.Forms.MouseButtons.Right And e.RowIndex >= 0 Then
 
                 If oCDgeGen.Rows.Count > 0 And Not IsNothing(oCDgeGen.CurrentRow) Then
 
@@ -809,6 +823,7 @@ Namespace brabeNex
                         fsWatcher = New FileSystemWatcher
                         fsWatcher.Path = CStr(AppBootstrap.Settings.getSettingsVal(My.Resources.Resources.LookupString(567903785), My.Resources.Resources.LookupString(567903868), My.Resources.Resources.LookupString(567903859)))
                         fsWatcher.Filter = fileName
+                        fsWatcher.SynchronizingObject = Me
                         AddHandler fsWatcher.Created, AddressOf fsWatcher_Created
                         fsWatcher.EnableRaisingEvents = True
 
