@@ -54,16 +54,18 @@ Public Class C3DArrow
 
         ' Selection swaps the colours: the outer path takes color1 and the inner path color2 when
         ' selected, and the reverse otherwise.
+        Using brush1 As New System.Drawing.SolidBrush(m_color1), brush2 As New System.Drawing.SolidBrush(m_color2), outline As New System.Drawing.Pen(System.Drawing.Color.White)
         If selected Then
-            g.FillPath(New System.Drawing.SolidBrush(m_color1), selectedPath)
-            g.FillPath(New System.Drawing.SolidBrush(m_color2), vpath)
+            g.FillPath(brush1, selectedPath)
+            g.FillPath(brush2, vpath)
         Else
-            g.FillPath(New System.Drawing.SolidBrush(m_color2), selectedPath)
-            g.FillPath(New System.Drawing.SolidBrush(m_color1), vpath)
+            g.FillPath(brush2, selectedPath)
+            g.FillPath(brush1, vpath)
 
         End If
         ' The white outline is drawn last so it stays on top of both fills.
-        g.DrawPath(New System.Drawing.Pen(System.Drawing.Color.White), selectedPath)
+        g.DrawPath(outline, selectedPath)
+        End Using
     End Sub
 
     ''' <summary>
