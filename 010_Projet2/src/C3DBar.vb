@@ -70,9 +70,17 @@ Public Class C3DBar
     Public Sub drawVol(ByVal g As Graphics)
         ' The container is filled first so the cursor fill stays on top of it; outlines are drawn
         ' last so no fill covers them.
-        g.FillPath(New System.Drawing.SolidBrush(m_color2), containerPath)
-        g.FillPath(New System.Drawing.SolidBrush(m_color1), cursorPath)
-        g.DrawPath(New System.Drawing.Pen(Color.FromArgb(&HFF, &HC2, &H21)), containerPath)
-        g.DrawPath(New System.Drawing.Pen(Drawing.Color.Black), cursorPath)
+        Using b As New System.Drawing.SolidBrush(m_color2)
+            g.FillPath(b, containerPath)
+        End Using
+        Using b As New System.Drawing.SolidBrush(m_color1)
+            g.FillPath(b, cursorPath)
+        End Using
+        Using p As New System.Drawing.Pen(Color.FromArgb(&HFF, &HC2, &H21))
+            g.DrawPath(p, containerPath)
+        End Using
+        Using p As New System.Drawing.Pen(Drawing.Color.Black)
+            g.DrawPath(p, cursorPath)
+        End Using
     End Sub
 End Class
