@@ -314,7 +314,7 @@ nodefined:
             ' Tag tells the tick handler which way to scroll: 1 is left, 2 is right. If the timer
             ' is already running, only the direction changes, and the base handler is skipped for
             ' that move.
-            If e.X <= Me.Location.X + 30 Then
+            If e.X <= 30 Then
                 Me.oTimer.Tag = 1
                 If Me.oTimer.Enabled Then
                     Exit Sub
@@ -323,7 +323,7 @@ nodefined:
                 MyBase.OnMouseMove(e)
                 Exit Sub
             End If
-            If e.X >= Me.Location.X + Me.Width - 30 Then
+            If e.X >= Me.Width - 30 Then
                 Me.oTimer.Tag = 2
                 If Me.oTimer.Enabled Then
                     Exit Sub
