@@ -212,6 +212,11 @@ Public Class CSearchComb
             lastCurrentFaceXY = currentFace
             changedCurrentFaceXY = True
         End If
+        If currentFace = 0 Then
+            currentElemFAce = VolEt.getCurrentElemFace(xMouse, yMouse)
+        ElseIf currentFace = 4 Then
+            currentElemFAce = 0
+        End If
         If currentElemFAce = lastCurrentElemFaceXY Then
             changedCurrentElemFaceXY = False
         Else
@@ -222,10 +227,8 @@ Public Class CSearchComb
         ' Face 0 picks a shelf element, and face 4 resets the element to 0. The result is False
         ' only when nothing was hit.
         If currentFace = 0 Then
-            currentElemFAce = VolEt.getCurrentElemFace(xMouse, yMouse)
             Return True
         ElseIf currentFace = 4 Then
-            currentElemFAce = 0
             Return True
         ElseIf currentFace > 0 Then
             Return True
