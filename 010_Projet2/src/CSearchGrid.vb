@@ -47,6 +47,7 @@ Public Class CSearchGrid : Implements IDisposable
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         If (disposing) Then
             Vol = Nothing
+            titleFont.Dispose()
         End If
     End Sub
 
