@@ -60,6 +60,9 @@ Public Class CSearchHeader : Implements IDisposable
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         If (disposing) Then
             Vol = Nothing
+            mainTitleFont.Dispose()
+            secondTitleFont.Dispose()
+            mcFont.Dispose()
         End If
     End Sub
 
