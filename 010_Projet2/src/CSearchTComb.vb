@@ -248,6 +248,7 @@ Public Class CSearchTComb
     Public Sub calculPosGraphic(valpha As Single, offsetX As Integer)
         Dim i As Integer
         alpha = valpha
+        nbShowedComb = 0
 
         For i = firstIndTComb To TCombTrouv.Count - 1
             TCombTrouv(i).calculPos(valpha, offsetX)
