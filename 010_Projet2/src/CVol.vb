@@ -257,9 +257,9 @@ Partial Public Class CVol
         'param?tres couleurs et contour de la face
         '*******************************************
 
-        Dim grBrush As PathGradientBrush
-        Dim gbackPath As GraphicsPath
-        Dim penFore As System.Drawing.Pen
+        Dim grBrush As PathGradientBrush = Nothing
+        Dim gbackPath As GraphicsPath = Nothing
+        Dim penFore As System.Drawing.Pen = Nothing
 
         ' Any exception here is swallowed, so no error reaches the caller.
         Try
@@ -276,12 +276,13 @@ Partial Public Class CVol
             penFore = New System.Drawing.Pen(penColor, penWidth)
             penFore.Alignment = PenAlignment.Inset
             g.DrawPath(penFore, gbackPath)
-            penFore.Dispose()
-            grBrush.Dispose()
             polyPoints = Nothing
-            gbackPath.Dispose()
         Catch ex As Exception
 
+        Finally
+            If penFore IsNot Nothing Then penFore.Dispose()
+            If grBrush IsNot Nothing Then grBrush.Dispose()
+            If gbackPath IsNot Nothing Then gbackPath.Dispose()
         End Try
 
     End Sub
@@ -482,7 +483,9 @@ Partial Public Class CVol
 
         ' The antialias mode stays set on g after this returns.
         g.SmoothingMode = SmoothingMode.AntiAlias
-        g.FillPath(New SolidBrush(foreColor), gpath)
+        Using textBrush As New SolidBrush(foreColor)
+            g.FillPath(textBrush, gpath)
+        End Using
 
         Erase DestSmooth
         rectText = Nothing
