@@ -100,10 +100,12 @@ Partial Public Class CVolComb
         camera.p3d.z = camZ
 
         ' The array is copied, so later edits to the caller's array do not change this unit; if
-        ' tnbMc is empty, m_tnbMc is not allocated here.
+        ' tnbMc is empty, m_tnbMc is set to an empty array.
         If tnbMc.Length > 0 Then
             ReDim m_tnbMc(tnbMc.Length - 1)
             Array.Copy(tnbMc, m_tnbMc, tnbMc.Length)
+        Else
+            m_tnbMc = New Integer() {}
         End If
 
         ' These lists are stored by reference, so the caller and this unit share the same lists.
