@@ -47,14 +47,20 @@ Public Class DataGridViewCellColor2
 
       ' Exact match, so any extra state flag falls through to the gradient branch.
       If elementState = (DataGridViewElementStates.Displayed Or DataGridViewElementStates.Selected Or DataGridViewElementStates.Visible) Then
+         Brush.Dispose()
          Brush = New SolidBrush(cellStyle.SelectionBackColor)
          graphics.FillRectangle(Brush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height))
-         graphics.DrawString(formattedValue, cellStyle.Font, New SolidBrush(Color.White), New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), myFormat)
+         Using textBrush As New SolidBrush(Color.White)
+            graphics.DrawString(formattedValue, cellStyle.Font, textBrush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), myFormat)
+         End Using
       Else
          ' Angle 0 runs StartColor at the left edge to EndColor at the right.
          lgbrush = New Drawing2D.LinearGradientBrush(New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), c1, c2, 0.0F)
          graphics.FillRectangle(lgbrush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height))
-         graphics.DrawString(formattedValue, cellStyle.Font, New SolidBrush(Me.DataGridView.RowsDefaultCellStyle.Tag.TextColor), New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), myFormat)
+         lgbrush.Dispose()
+         Using textBrush As New SolidBrush(Me.DataGridView.RowsDefaultCellStyle.Tag.TextColor)
+            graphics.DrawString(formattedValue, cellStyle.Font, textBrush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), myFormat)
+         End Using
       End If
 
       Brush.Dispose()
