@@ -58,17 +58,23 @@ Public Class DataGridViewCellColor
         ' unselected gradient.
         If elementState = DataGridViewElementStates.Selected + DataGridViewElementStates.Visible + DataGridViewElementStates.Displayed Then
             'Fond lorsque selectionné
+            myBrush.Dispose()
             myBrush = New SolidBrush(cellStyle.SelectionBackColor)
             graphics.FillRectangle(myBrush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height))
 
-            graphics.DrawString(CStr(formattedValue), cellStyle.Font, New SolidBrush(cellStyle.SelectionForeColor), New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), format)
+            Using textBrush As New SolidBrush(cellStyle.SelectionForeColor)
+                graphics.DrawString(CStr(formattedValue), cellStyle.Font, textBrush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), format)
+            End Using
         Else
             'Ici comme nous voulons un dégradé, cela nécessite deux couleurs.
             mode = New Drawing2D.LinearGradientBrush(New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width * 2, cellBounds.Height), cellStyle.BackColor, bgColor, 0)
             graphics.FillRectangle(mode, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height))
+            mode.Dispose()
             'Le texte
             'Puis on affiche les textes
-            graphics.DrawString(CStr(formattedValue), cellStyle.Font, New SolidBrush(cellStyle.ForeColor), New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), format)
+            Using textBrush As New SolidBrush(cellStyle.ForeColor)
+                graphics.DrawString(CStr(formattedValue), cellStyle.Font, textBrush, New Rectangle(cellBounds.X, cellBounds.Y, cellBounds.Width, cellBounds.Height), format)
+            End Using
 
         End If
         myBrush.Dispose()

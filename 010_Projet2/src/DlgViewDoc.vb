@@ -794,9 +794,11 @@ Public Class DlgViewDoc
             Try
                 ' Cell background: highlighted for the current page
                 If e.RowIndex = Me.dgr1.CurrentRow.Index Then
-                    e.Graphics.FillRectangle(New SolidBrush(Color.SteelBlue), New Rectangle(e.CellBounds.Location, e.CellBounds.Size))
+                    e.Graphics.FillRectangle(Brushes.SteelBlue, New Rectangle(e.CellBounds.Location, e.CellBounds.Size))
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(Me.dgr1.BackgroundColor), New Rectangle(e.CellBounds.Location, e.CellBounds.Size))
+                    Using brBack As New SolidBrush(Me.dgr1.BackgroundColor)
+                        e.Graphics.FillRectangle(brBack, New Rectangle(e.CellBounds.Location, e.CellBounds.Size))
+                    End Using
                 End If
 
                 ' The layout fits the row and column sizes set in initDgr1. The image spans y + 5
