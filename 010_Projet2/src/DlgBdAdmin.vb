@@ -189,6 +189,7 @@ Public Class DlgBdAdmin
                     lbWait.Text = oDataRsx.GetDataRsx("")
                 End If
 
+                curBd.dispose()
                 curBd = Nothing
                 ' Hiding btnAction lets each action run at most once per opening. Re-enabling OK
                 ' lets the form close again.
@@ -226,16 +227,19 @@ Public Class DlgBdAdmin
 
             'Ajourne la base de données
             oDataBaseUpdate = New DataBaseUpdate(CStr(MData.oDataSettings.getSettingsVal("", "", "")))
-            oDataBaseUpdate.ctrlVersions()
-            ' The updater is released as soon as the version check returns.
-            oDataBaseUpdate.dispose()
-            oDataBaseUpdate = Nothing
+            Try
+                oDataBaseUpdate.ctrlVersions()
+            Finally
+                ' The updater is released as soon as the version check returns.
+                oDataBaseUpdate.dispose()
+                oDataBaseUpdate = Nothing
+                Me.Cursor = Windows.Forms.Cursors.Default
+                OK_Button.Enabled = True
+            End Try
 
             'Désaffiche le "Please wait ..."
             lbWait.Text = oDataRsx.GetDataRsx("")
-            Me.Cursor = Windows.Forms.Cursors.Default
             btnAction.Visible = False
-            OK_Button.Enabled = True
         End If
 
         If Not IsNothing(curBd) Then 'libère les ressources.
@@ -247,7 +251,11 @@ Public Class DlgBdAdmin
     Private Sub bw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bw.DoWork
         Dim oDbadmin As DbAdmin = Nothing
         oDbadmin = New DbAdmin(m_ConnectionString)
-        oDbadmin.load()
+        Try
+            oDbadmin.load()
+        Finally
+            oDbadmin.dispose()
+        End Try
         oDbadmin = Nothing
     End Sub
 
@@ -257,7 +265,11 @@ Public Class DlgBdAdmin
     ''' controls directly. It gives back both buttons and the normal cursor.
     ''' </summary>
     Private Sub bw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw.RunWorkerCompleted
-        Me.lbWait.Text = oDataRsx.GetDataRsx("")
+        If e.Error IsNot Nothing Then
+            Me.lbWait.Text = e.Error.Message
+        Else
+            Me.lbWait.Text = oDataRsx.GetDataRsx("")
+        End If
         Me.btnAction.Enabled = True
         Me.OK_Button.Enabled = True
         Me.Cursor = Windows.Forms.Cursors.Default
