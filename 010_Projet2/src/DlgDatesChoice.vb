@@ -41,7 +41,7 @@ Public Class DlgDatesChoice
         ep1 = New ErrorProvider()
         ep1.BlinkRate = 200
 
-        ep1.SetError(Me.dtpWhenUntil, "Date invalide")
+        ep1.SetError(Me.dtpWhenUntil, My.Resources.SemptyString)
         ' Assigning SelectedIndex raises cbWhen_SelectedIndexChanged_1, which sets which pickers
         ' are visible; codeWhen must be 0 to 3 and the stored dates must lie within the pickers'
         ' MinDate and MaxDate, or the assignment throws.
