@@ -324,7 +324,7 @@ Public Class DlgDoc
                        ByVal e As System.EventArgs) Handles Me.Shown
     ' The size saved in FormClosed is applied once the form is shown.
     Me.Width = MData.oDataSettings.getSettingsVal(CVol.IDT_DOCUMENT, CVol.DIT_PROFDIALOG_SIZE, CVol.IPROFDIALOG_SIZE).Width
-    Me.Height = MData.oDataSettings.getSettingsVal("DlgDoc", CVol.DIT_PROFDIALOG_SIZE, CVol.IPROFDIALOG_SIZE).Height
+    Me.Height = MData.oDataSettings.getSettingsVal(CVol.IDT_DOCUMENT, CVol.DIT_PROFDIALOG_SIZE, CVol.IPROFDIALOG_SIZE).Height
 
     'Si syntaxe date invalide...
     If errDate Then
@@ -436,7 +436,7 @@ Public Class DlgDoc
       Me.enableUpdate = False
       restoreRowFilter()
       Me.DialogResult = Windows.Forms.DialogResult.OK
-      MData.oDataSettings.setDataSettings(CVol.IDT_DOCUMENT, CVol.IDIALOG_POSITION, DlgBdChoice.CLOSE_POS, Me.Location)
+      MData.oDataSettings.setDataSettings(CVol.IDT_DOCUMENT, CVol.IPROFDIALOG_POSITION, CVol.DEFAULT_PROFDIALOG_POSITION, Me.Location)
       Close()
     End If
   End Sub
@@ -545,7 +545,7 @@ Public Class DlgDoc
     ' error.
     If Me.DtpCreaDate.Value.Date <= Date.Now.Date And Me.DtpMajDate.Value.Date <= Date.Now.Date Then
       If Me.DtpCreaDate.Value.Date > Me.DtpMajDate.Value.Date Then
-        If Me.DtpCreaDate.Value.DayOfYear = Me.DtpMajDate.Value.DayOfYear Then
+        If Me.DtpCreaDate.Value.Date = Me.DtpMajDate.Value.Date Then
           Me.DtpMajDate.Value = New Date(DtpCreaDate.Value.Ticks)
           ep1.SetError(Me.DtpMajDate, "")
         Else
@@ -579,7 +579,7 @@ Public Class DlgDoc
       Me.TbContact.Text = MData.oDataContact.dt.Select(CVol.INUM_ID & " = " & _
               Me.BindingContext(Me.m_dtTDoc).Current.Item(CVol.ICONTACT))(0).Item(CVol.ILABEL)
     Else
-      Me.TbDocType.Text = ""
+      Me.TbContact.Text = ""
     End If
 
     Me.TbDocType.Text = MData.oDataDocType.dt.Select(CVol.ID_TYPE_DOC & " = " & _
@@ -642,7 +642,9 @@ Public Class DlgDoc
     Me.mcTermDate.Tag = CVol.ITYPE_DOCTERMDATE
     Me.mcTermDate.Visible = True
     Me.mcTermDate.Focus()
-    mcTermDate.CreateGraphics.DrawRectangle(Pens.Black, 0, 0, mcTermDate.Width - 1, mcTermDate.Height - 1)
+    Using g As System.Drawing.Graphics = mcTermDate.CreateGraphics()
+      g.DrawRectangle(Pens.Black, 0, 0, mcTermDate.Width - 1, mcTermDate.Height - 1)
+    End Using
   End Sub
 
   Private Sub tbDate1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbDate1.Click
@@ -654,7 +656,9 @@ Public Class DlgDoc
     Me.mcTermDate.Tag = CVol.ITYPE_DOCDATE1
     Me.mcTermDate.Visible = True
     Me.mcTermDate.Focus()
-    mcTermDate.CreateGraphics.DrawRectangle(Pens.Black, 0, 0, mcTermDate.Width - 1, mcTermDate.Height - 1)
+    Using g As System.Drawing.Graphics = mcTermDate.CreateGraphics()
+      g.DrawRectangle(Pens.Black, 0, 0, mcTermDate.Width - 1, mcTermDate.Height - 1)
+    End Using
   End Sub
 
   Private Sub tbDate2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbDate2.Click
@@ -666,7 +670,9 @@ Public Class DlgDoc
     Me.mcTermDate.Tag = CVol.ITYPE_DOCDATE2
     Me.mcTermDate.Visible = True
     Me.mcTermDate.Focus()
-    mcTermDate.CreateGraphics.DrawRectangle(Pens.Black, 0, 0, mcTermDate.Width - 1, mcTermDate.Height - 1)
+    Using g As System.Drawing.Graphics = mcTermDate.CreateGraphics()
+      g.DrawRectangle(Pens.Black, 0, 0, mcTermDate.Width - 1, mcTermDate.Height - 1)
+    End Using
   End Sub
 
   ''' <summary>
