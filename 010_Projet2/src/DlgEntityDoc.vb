@@ -97,7 +97,7 @@ Public Class DlgEntityDoc
         CbDocSubType1.DataBindings.Add("SelectedValue", dt, "iddocSubType1")
 
         TbAddress1.DataBindings.Add("Text", dt, "entityDocAddress1")
-        TbAddress2.DataBindings.Add("Text", dt, "MED055")
+        TbAddress2.DataBindings.Add("Text", dt, "entityDocAddress2")
 
         TbTel.DataBindings.Add("Text", dt, "entityDocTel")
         TbNotes.DataBindings.Add("Text", dt, "entityDocNotes")
