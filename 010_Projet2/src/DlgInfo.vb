@@ -21,7 +21,9 @@ Public Class DlgInfo
         Dim tailleMsg As New SizeF
         ' Only the title is measured here; lbOut is AutoSize, so its Width already fits the
         ' message.
-        tailleMsg = Me.CreateGraphics().MeasureString(Me.Text, Me.Font)
+        Using g As Graphics = Me.CreateGraphics()
+            tailleMsg = g.MeasureString(Me.Text, Me.Font)
+        End Using
         sizeForm = tailleMsg.Width
 
         ' Width is the wider of label plus 50 or title plus 80, e.g. a 300 label gives 350 and a
@@ -51,7 +53,9 @@ Public Class DlgInfo
 
         Dim sizeForm As Integer
         Dim tailleMsg As New SizeF
-        tailleMsg = Me.CreateGraphics().MeasureString(Me.Text, Me.Font)
+        Using g As Graphics = Me.CreateGraphics()
+            tailleMsg = g.MeasureString(Me.Text, Me.Font)
+        End Using
         sizeForm = tailleMsg.Width
 
         If Me.lbOut.Width > sizeForm Then
@@ -86,7 +90,9 @@ Public Class DlgInfo
         Me.lbOut.Text = message
 
         Dim sizeForm As Integer
-        sizeForm = Me.CreateGraphics().MeasureString(Me.Text, Me.Font).Width
+        Using g As Graphics = Me.CreateGraphics()
+            sizeForm = g.MeasureString(Me.Text, Me.Font).Width
+        End Using
 
         If Me.lbOut.Width > sizeForm Then
             Me.Width = Me.lbOut.Width + 50
