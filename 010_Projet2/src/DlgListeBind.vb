@@ -94,7 +94,7 @@ Public Class DlgListeBind
     ''' <remarks></remarks>
     Private Sub SupprimerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SupprimerToolStripMenuItem.Click
         If lbChoix.SelectedIndices.Count = 1 Then
-            Dim row As DataRow = m_dtSearch.Select(m_ValueColumn & "='" & lbChoix.SelectedValue)(0)
+            Dim row As DataRow = m_dtSearch.Select(m_ValueColumn & "='" & lbChoix.SelectedValue & "'")(0)
             Dim i As Integer = m_dtSearch.Rows.IndexOf(row)
             Dim id As Integer = CInt(m_dtSearch.Rows(i).Item("ID"))
             m_dtSearch.Rows(i).Delete()
@@ -112,7 +112,7 @@ Public Class DlgListeBind
             ' Delete from the highest index down. The bound view drops rows as they are deleted,
             ' so later items shift up, but lower indices still point at the same entries.
             For i As Integer = Idx.Length - 1 To 0 Step -1
-                Dim row As DataRow = m_dtSearch.Select(m_ValueColumn & "='" & lbChoix.Items(Idx(i))(0))(0)
+                Dim row As DataRow = m_dtSearch.Select(m_ValueColumn & "='" & CType(lbChoix.Items(Idx(i)), DataRowView)(m_ValueColumn) & "'")(0)
                 Dim k As Integer = m_dtSearch.Rows.IndexOf(row)
                 ' Delete() marks an existing row as Deleted and removes a newly added row
                 ' outright.
