@@ -168,11 +168,11 @@ Public Class DlgListeMove
                     ' With FullRowSelect, making row 0 current also selects it, so contacts are
                     ' filtered by the first entity of the new type. With no entity rows, "1=0"
                     ' empties the contact grid.
-                    Case Me.Dgr2.Rows.Count > 0 AndAlso Me.Dgr2.SelectedRows.Count <> 0
+                    Case Me.Dgr2.Rows.Count > 0
 
                         Me.Dgr2.CurrentCell = Me.Dgr2.Rows(0).Cells("Value")
 
-                        Me.bs21.Filter = "EntityDocID = " & Me.Dgr2.SelectedRows(0).Cells("ID").Value
+                        Me.bs21.Filter = "EntityDocID = " & Me.Dgr2.Rows(0).Cells("ID").Value
 
                     Case Else
 
@@ -402,6 +402,7 @@ Public Class DlgListeMove
             lbMsg = Replace(oDataRsx.GetDataRsx("strWarningMove"), "{0}", Me.lbFrom.Text)
             lbMsg = Replace(lbMsg, "{1}", Me.lbTo.Text)
 
+            If oDlgQuestion IsNot Nothing Then oDlgQuestion.Dispose()
             oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx("strWarning"), lbMsg, True)
             oDlgQuestion.ShowDialog()
 
@@ -507,11 +508,13 @@ Public Class DlgListeMove
 
                     Case -1
 
+                        If oDlgQuestion IsNot Nothing Then oDlgQuestion.Dispose()
                         oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx("strError"), oDataRsx.GetDataRsx("strErrMove"), False)
                         oDlgQuestion.ShowDialog()
 
                     Case -2
 
+                        If oDlgQuestion IsNot Nothing Then oDlgQuestion.Dispose()
                         oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx("strWarning"), oDataRsx.GetDataRsx("strWarningMove"), False)
                         oDlgQuestion.ShowDialog()
 
