@@ -252,13 +252,13 @@ Public Class DlgMailSetting
         ' Index 2 is never drawn with the black selection when exchangeEnable is False, and is
         ' filled light gray instead.
         If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) And ((e.Index) <> 2 Or Me.exchangeEnable = True) Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.Black), e.Bounds)
+            e.Graphics.FillRectangle(System.Drawing.Brushes.Black, e.Bounds)
             e.Graphics.DrawString(sLabel, oFont, System.Drawing.Brushes.White, e.Bounds.X, e.Bounds.Y)
         Else
             If ((e.Index) <> 2 Or Me.exchangeEnable = True) Then
-                e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                e.Graphics.FillRectangle(System.Drawing.Brushes.White, e.Bounds)
             Else
-                e.Graphics.FillRectangle(New SolidBrush(Color.LightGray), e.Bounds)
+                e.Graphics.FillRectangle(System.Drawing.Brushes.LightGray, e.Bounds)
             End If
             e.Graphics.DrawString(sLabel, oFont, System.Drawing.Brushes.Black, e.Bounds.X, e.Bounds.Y)
         End If
@@ -268,14 +268,19 @@ Public Class DlgMailSetting
     'combo box 'exchange version'
     Private Sub cbExchVersions_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles cbExchVersions.DrawItem
 
+        If (e.Index < 0) Then
+            e.DrawBackground()
+            Return
+        End If
+
         Dim sLabel As String = CStr(CType(sender, ComboBox).Items(e.Index))
         Dim oFont As Font = e.Font
 
         If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.Black), e.Bounds)
+            e.Graphics.FillRectangle(System.Drawing.Brushes.Black, e.Bounds)
             e.Graphics.DrawString(sLabel, oFont, System.Drawing.Brushes.White, e.Bounds.X, e.Bounds.Y)
         Else
-            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+            e.Graphics.FillRectangle(System.Drawing.Brushes.White, e.Bounds)
             e.Graphics.DrawString(sLabel, oFont, System.Drawing.Brushes.Black, e.Bounds.X, e.Bounds.Y)
         End If
 
