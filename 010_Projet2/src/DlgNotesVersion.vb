@@ -17,6 +17,7 @@ Public Class DlgNotesVersion
     Private m_verDesc As String
 
     Private ep1 As ErrorProvider
+    Private m_closeOnLoad As Boolean
 
     Private oDataDocVer As DataDocVer
 
@@ -99,7 +100,7 @@ Public Class DlgNotesVersion
                 Me.Text = Replace(oDataRsx.GetDataRsx("IDS_BDMODIDTVER"), "X", m_labelVersion) + " : " + m_fileName
             Else
                 'sortie anormale
-                Me.Close()
+                m_closeOnLoad = True
             End If
 
         End If
@@ -118,8 +119,13 @@ Public Class DlgNotesVersion
     End Sub
 
     Private Sub DlgNotesVersion_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        If m_closeOnLoad Then
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Me.Close()
+            Exit Sub
+        End If
         ' Selecting the whole label lets typing replace the default "V1".
-        tbLabelVersion.Focus()
+        tbLabelVersion.Select()
         tbLabelVersion.SelectionStart = 0
         tbLabelVersion.SelectionLength = tbLabelVersion.Text.Length()
     End Sub
