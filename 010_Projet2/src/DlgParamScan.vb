@@ -88,7 +88,7 @@ Partial Public Class DlgParamScan
         lbFeederOffsetValue.Left = tbFeederOffsetValue.Left - 10 - lbFeederOffsetValue.Width
 
         WiaFeederOffsetMax = CDbl(oDataSettings.getSettingsVal(_DOCSCAN, _FEEDEROFFSET, _FEEDEROFFSETMAX_DFT))
-        WiaFeederOffsetAuto = CBool(oDataSettings.getSettingsVal(_DOCSCAN, _FEEDEROFFSET, _FEEDEROFFSET_AUTO_DFT))
+        WiaFeederOffsetAuto = CBool(oDataSettings.getSettingsVal(_DOCWEB, _WIASCANNER, _FEEDEROFFSET_AUTO))
         chkFeederOffsetAuto.Checked = WiaFeederOffsetAuto
         ' When auto is on, updateOffsetIhm is not called, so the feeder controls keep their
         ' designer visibility until the checkbox or scanner changes.
@@ -494,6 +494,7 @@ Partial Public Class DlgParamScan
                 If dvl.DialogResult = Windows.Forms.DialogResult.OK Then
                     m_oScanViewDoc.selectListScanners(l, dvl.ListBox1.SelectedIndex)
                 End If
+                dvl.Dispose()
 
             End If
 
