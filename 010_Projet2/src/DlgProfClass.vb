@@ -175,6 +175,8 @@ Public Class DlgProfClass
             Dim g As Graphics = Graphics.FromImage(imageTraceFleche)
             MForm.TraceFlecheHD(g, Me.btnAdd.Width, Me.btnAdd.Height, 10, 0, 20, Me.OK_Button.ForeColor, True)
             e.Graphics.DrawImage(imageTraceFleche, 0, 0)
+            g.Dispose()
+            imageTraceFleche.Dispose()
 
         End If
 
@@ -264,6 +266,8 @@ Public Class DlgProfClass
                         cl1 <> Me.dgr1.Rows(i).Cells("tDocClass1").Value Or _
                         cl2 <> Me.dgr1.Rows(i).Cells("tDocClass2").Value Then
                         res = 0
+                    Else
+                        Exit For
                     End If
                 End If
             Next
