@@ -26,6 +26,7 @@ Public Class DlgQuestion
         Dim g As System.Drawing.Graphics
         g = Me.CreateGraphics
         Dim iWidth As Integer = CInt(g.MeasureString(Me.Text, Me.Font).Width())
+        g.Dispose()
         ' Width follows the wider of question and title. Example: a 300 px label against a 200 px
         ' title gives 350; a 150 px label against that title gives 280.
         If lbQuestion.Width > iWidth Then Me.Width = lbQuestion.Width + 50 Else Me.Width = iWidth + 80
@@ -61,6 +62,7 @@ Public Class DlgQuestion
         Dim g As System.Drawing.Graphics
         g = Me.CreateGraphics
         Dim iWidth As Integer = CInt(g.MeasureString(Me.Text, Me.Font).Width())
+        g.Dispose()
         If lbQuestion.Width > iWidth Then Me.Width = lbQuestion.Width + 50 Else Me.Width = iWidth + 80
         Me.Height = Me.Height + lbQuestion.Height
     End Sub
