@@ -179,8 +179,8 @@ Public Class DlgSourceScanner
         End If
 
         ' Runs on both paths, after either branch above.
-        btnScan.Visible = True
-        btnMultiScan.Visible = True
+        btnScan.Visible = Not noScan
+        btnMultiScan.Visible = Not noScan
 
     End Sub
     Private Sub RegisterEventHandler()
