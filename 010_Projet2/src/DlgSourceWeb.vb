@@ -87,7 +87,7 @@ Public Class DlgSourceWeb
         Me.oViewDoc.BorderStyle = BorderStyle.None
         Me.oViewDoc.Anchor = AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Top Or AnchorStyles.Bottom
         Me.oViewDoc.Left = Me.gpVisu.Left + Me.gpVisu.Width + 10
-        Me.oViewDoc.Top = Me.lbUrlValue.Width + Me.lbUrlValue.Top + 10
+        Me.oViewDoc.Top = Me.lbUrlValue.Height + Me.lbUrlValue.Top + 10
         setEdit(Me.oViewDoc, False)
         setHideSelection(Me.oViewDoc, False)
 
@@ -193,6 +193,7 @@ Public Class DlgSourceWeb
             Me.url = CStr(oDlgListe.ListBox2.Items(oDlgListe.ListBox2.SelectedIndex))
             Me.lbUrlValue.Text = Me.url
         End If
+        oDlgListe.Dispose()
 
     End Sub
     Private Sub btnImage_Click(sender As System.Object, e As System.EventArgs) Handles btnImage.Click
@@ -272,6 +273,11 @@ Public Class DlgSourceWeb
         ' contain only new captures.
         Me.m_fileBytesWeb = Nothing
         Me.ImageUrl = Nothing
+        If IsNothing(Me.ImageBitmapList) = False Then
+            For Each oBitmap As Drawing.Bitmap In Me.ImageBitmapList
+                oBitmap.Dispose()
+            Next
+        End If
         Me.ImageBitmapList = Nothing
         Me.ImageTitle = Nothing
         Me.oViewDoc.resetShowDoc()
@@ -372,7 +378,7 @@ Public Class DlgSourceWeb
     End Function
     Private Sub DlgSourceWeb_ResizeEnd(sender As System.Object, e As System.EventArgs) Handles MyBase.ResizeEnd
         Me.oViewDoc.Left = Me.gpVisu.Left + Me.gpVisu.Width + 10
-        Me.oViewDoc.Top = Me.lbUrlValue.Width + Me.lbUrlValue.Top + 10
+        Me.oViewDoc.Top = Me.lbUrlValue.Height + Me.lbUrlValue.Top + 10
         Me.oViewDoc.Width = Me.Panel1.Width - Me.gpVisu.Left - Me.gpVisu.Width - 10
         Me.oViewDoc.Height = Me.Panel1.Height - Me.lbUrlValue.Top - Me.lbUrlValue.Height - 10
         ' The bounds are set first so that setNewSize works with the new size.
