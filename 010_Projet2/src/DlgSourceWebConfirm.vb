@@ -35,7 +35,7 @@ Public Class DlgSourceWebConfirm
     End Sub
 
     Private Sub DlgSourceWebConfirm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.tbTitre.Focus()
+        Me.tbTitre.Select()
     End Sub
 
 
