@@ -353,7 +353,7 @@ Public Class DlgVersions
         With dgr1
             .EditMode = DataGridViewEditMode.EditProgrammatically
             .GridColor = Color.DimGray
-            .AllowUserToAddRows = True
+            .AllowUserToAddRows = False
 
             'Resizablility
             .AllowUserToResizeRows = False
@@ -446,7 +446,6 @@ Public Class DlgVersions
             dgr1.Columns(5).SortMode = DataGridViewColumnSortMode.NotSortable
 
             dgr1.ShowCellToolTips = True
-            Col1.Dispose()
             Col1 = Nothing
 
         End With
@@ -464,10 +463,13 @@ Public Class DlgVersions
         cms2IndexColumn = e.ColumnIndex
 
         ' e.X/e.Y are relative to the clicked cell, so they are added to the cell's display
-        ' rectangle. Without a current row, the column's rectangle is used instead.
+        ' rectangle. Without a clicked row, the column's rectangle is used instead.
         Dim rectDgr As Rectangle
-        If (dgr1.Rows.Count > 0) And Not IsNothing(dgr1.CurrentRow) Then
-            rectDgr = CType(sender.GetCellDisplayRectangle(e.ColumnIndex, dgr1.CurrentRow.Index, True), Rectangle)
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso Not dgr1.Rows(e.RowIndex).Selected Then
+            dgr1.CurrentCell = dgr1.Rows(e.RowIndex).Cells(e.ColumnIndex)
+        End If
+        If e.RowIndex >= 0 OrElse e.ColumnIndex < 0 Then
+            rectDgr = CType(sender.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True), Rectangle)
         Else
             rectDgr = CType(sender.GetColumnDisplayRectangle(e.ColumnIndex, True), Rectangle)
         End If
@@ -565,6 +567,8 @@ Public Class DlgVersions
                 Me.Cursor = Cursors.Default
                 oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx(idMsgBox.title_info.ToString), oDataRsx.GetDataRsx(idMsgBox.err_no_pdf.ToString), False)
                 oDlgQuestion.ShowDialog()
+                oDocFile.dispose()
+                oDocFile = Nothing
             Else
                 oViewDoc = New DlgViewDoc(2, GdLn1, GdLn2, _lvmd3d, pdfBytes, viewWidth, viewHeight, docName)
                 oViewDoc.Width = viewWidth
