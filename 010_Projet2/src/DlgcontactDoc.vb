@@ -117,9 +117,8 @@ Public Class DlgcontactDoc
 
         End If
 
-        ' The name box edits the CDid column, which is the column the new-row search tests for
-        ' null.
-        TbName.DataBindings.Add("Text", dt, "CDid")
+        ' The name box edits the contact name column.
+        TbName.DataBindings.Add("Text", dt, "fcName")
         TbSubName.DataBindings.Add("Text", dt, "fcsubName")
         TbAddress1.DataBindings.Add("Text", dt, "fcAddress1")
         TbMobile.DataBindings.Add("Text", dt, "fcmobile")
