@@ -443,15 +443,18 @@ Module MData
                 ' These objects replace the module caches, and they are set to Nothing once the
                 ' purge is done. After purging another database, the MC caches of the current one
                 ' are rebuilt on the next read.
-                oDataMc = New DataMc(2, dbConnection)
-                Call DlgListeBind.LoadMcAl(oDataMc, 506, 463)
-                oDataDocFileMc = New DataDocFileMc(dbConnection)
-                Call DlgTool.LinkDocFileMc(oDataDocFileMc, oDataMc, 220, 205)
-                oDataSearch = New DataSearch(dbConnection)
-                oDataSearch.purgeMc(oDataMc)
-                oDataMc = Nothing
-                oDataDocFileMc = Nothing
-                oDataSearch = Nothing
+                Try
+                    oDataMc = New DataMc(2, dbConnection)
+                    Call DlgListeBind.LoadMcAl(oDataMc, 506, 463)
+                    oDataDocFileMc = New DataDocFileMc(dbConnection)
+                    Call DlgTool.LinkDocFileMc(oDataDocFileMc, oDataMc, 220, 205)
+                    oDataSearch = New DataSearch(dbConnection)
+                    oDataSearch.purgeMc(oDataMc)
+                Finally
+                    oDataMc = Nothing
+                    oDataDocFileMc = Nothing
+                    oDataSearch = Nothing
+                End Try
             End If
         Catch ex As Exception
             Return False
