@@ -488,7 +488,7 @@ Module MDoc
         ' Nothing is sent for an empty list or when a check above failed.
         If InsertFile And alIdTDoc.Count > 0 Then
             If mailClientPrefered = 1 Then
-                ' Every error in this branch is swallowed, and the user gets no message.
+                ' Any error in this branch is shown to the user with its message.
                 Try
                     listDocFile = ""
                     mailFile = CStr(oDataSettings.getSettingsVal("", "", "") & "")
@@ -526,6 +526,11 @@ Module MDoc
                     oProcess.StartInfo.CreateNoWindow = True
                     oProcess.Start()
                 Catch ex As Exception
+                    If Not IsNothing(odocfile) Then
+                        odocfile.dispose()
+                        odocfile = Nothing
+                    End If
+                    MsgBox(ex.Message, MsgBoxStyle.OkOnly, "")
                 End Try
             ElseIf mailClientPrefered = 2 Then
                 ' option TB
@@ -564,6 +569,11 @@ Module MDoc
                         Shell(objSendMailThb.getShellCommmand(), AppWinStyle.NormalFocus, False, -1)
                     End If
                 Catch ex As Exception
+                    If Not IsNothing(odocfile) Then
+                        odocfile.dispose()
+                        odocfile = Nothing
+                    End If
+                    MsgBox(ex.Message, MsgBoxStyle.OkOnly, "")
                 End Try
             End If
         End If
@@ -813,12 +823,12 @@ Module MDoc
             buf = New System.Text.StringBuilder()
             labelMc = New System.Text.StringBuilder()
 
-            ' The pattern is case-sensitive and matches the literal label followed by any spaces.
-            ' The first match's text is returned unchanged. Nothing is returned when there is no
-            ' match or fileText is Nothing.
-            matches = System.Text.RegularExpressions.Regex.Matches(fileText, "(" + "e-mail:" + ")[ ]*")
+            ' The pattern is case-sensitive and matches the literal label followed by any spaces
+            ' and the address. The address of the first match is returned. Nothing is returned
+            ' when there is no match or fileText is Nothing.
+            matches = System.Text.RegularExpressions.Regex.Matches(fileText, "(" + "e-mail:" + ")[ ]*(\S+)")
             If matches.Count > 0 Then
-                res = matches(0).Value
+                res = matches(0).Groups(2).Value
             End If
 
         End If
