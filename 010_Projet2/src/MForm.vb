@@ -346,6 +346,7 @@ Module MForm
         backBrush.Dispose()
         textBrush.Dispose()
         InfoFont.Dispose()
+        stringFormat.Dispose()
 
     End Sub
     Public Sub TraceFlecheVB(ByVal canvas As Graphics, ByVal PictureW As Integer, ByVal pictureH As Integer, ByVal lineColor As Color, ByVal valid As Boolean)
@@ -494,8 +495,8 @@ Module MForm
         Dim rx As Integer = 0
         Dim ry As Integer = 1
         Dim rt As Integer = 1
-        Dim xp As Integer = CInt(rect.Height + shadowWith - shadowOffset)
-        Dim yp As Integer = CInt(rect.Width + shadowWith - shadowOffset)
+        Dim xp As Integer = CInt(rect.Width + shadowWith - shadowOffset)
+        Dim yp As Integer = CInt(rect.Height + shadowWith - shadowOffset)
         ' round top right
         rt = d * 2
         pathRect.AddArc(shadowWith + rect.Width + xp - rt, shadowWith + rect.Height + rx, rt, rt, 270.0F, 90.0F)
