@@ -659,15 +659,17 @@ Exitsub:
         thT2.Start()
         Application.DoEvents()
 
-        pBarPos = MForm.initPBar(nbRowTDoc, oInfo.pBarSource)
+        If showWait Then
+            pBarPos = MForm.initPBar(nbRowTDoc, oInfo.pBarSource)
+        End If
         'Thread 1 = TDoc
         MData.oDataDoc = New DataDoc(ConnectionString)
         ' Both loads below advance the same progress bar that initPBar sized from the TDoc row
         ' count.
-        MData.oDataDoc.loadDataDoc(oInfo.pBarSource, pBarPos)
+        MData.oDataDoc.loadDataDoc(If(showWait, oInfo.pBarSource, Nothing), pBarPos)
 
         MData.oDataDocCount = New DataDocCount(ConnectionString)        'initialisation de la variable de données
-        MData.oDataDocCount.loadDataDoc(oInfo.pBarSource, pBarPos)          'récupère les données pour cet objet de données dédié
+        MData.oDataDocCount.loadDataDoc(If(showWait, oInfo.pBarSource, Nothing), pBarPos)          'récupère les données pour cet objet de données dédié
         If showWait Then
             ' A Windows Forms timer ticks only through the message pump, so DoEvents is needed for
             ' TimerEventProcessor to fire. The handler stops the timer on its first tick, so once
@@ -678,7 +680,9 @@ Exitsub:
             oInfo.Close()
         End If
 
-        oTimer.Dispose()
+        If Not IsNothing(oTimer) Then
+            oTimer.Dispose()
+        End If
         oTimer = Nothing
     End Sub
 
