@@ -26,8 +26,8 @@ Public NotInheritable Class dlgAbout
         MForm.setButton(Button1)
 
         ' The parts are joined with no separator before the platform, so 2, 1, 5 and "x64" give
-        ' "2No81.5x64".
-        sVersionApp = versionApp1 & "No8" & versionApp2 & "." & versionApp3 & "" & versionPlateform
+        ' "2.1.5x64".
+        sVersionApp = versionApp1 & "." & versionApp2 & "." & versionApp3 & "" & versionPlateform
         ' For example, 3 and 12 give "3.12".
         sVersionDB = versionDB1 & "." & versionDB2
 
