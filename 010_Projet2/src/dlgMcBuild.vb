@@ -159,11 +159,12 @@ Public Class dlgMcBuild
 
                 If oDataDoc IsNot Nothing Then
                     idParent = CInt(MData.oDataDocFile.dt.Rows(i)(My.MySettingsProperty.Ⴃ(512233734)))
+                    idDocFile = Nothing
                     matchingIds = oDataDoc.Select(My.MySettingsProperty.Ⴃ(512233737) & idParent.ToString)
 
                     ' Only the first matching row is used, and a DBNull value becomes Nothing.
-                    ' idDocFile is not reset for each row, so when nothing matches, the previous
-                    ' row's value is passed on.
+                    ' idDocFile is reset for each row, so when nothing matches, Nothing is
+                    ' passed on.
                     If matchingIds IsNot Nothing AndAlso matchingIds.Length > 0 Then
                         If IsDBNull(matchingIds(0)(CVol.Ⴃ(1062258229))) Then
                             idDocFile = Nothing
