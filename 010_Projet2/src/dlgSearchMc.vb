@@ -523,7 +523,7 @@ Public Class dlgSearchMc
     Private Function storeValueTbi(ByVal tb As TextBox) As Boolean
         Dim foundMc As DataRow() = Nothing : storeValueTbi = False
         If tb.Text > BEGINTB Then
-            foundMc = MData.oDataMc.dtMc.Select("mcKeyword = " & tb.Text & "")
+            foundMc = MData.oDataMc.dtMc.Select("mcKeyword = '" & tb.Text.Replace("'", "''") & "'")
             If IsNothing(foundMc) Then
                 'rien
             ElseIf foundMc.Length > 0 Then
@@ -581,7 +581,7 @@ Public Class dlgSearchMc
         Next
 
         If bMcIsSelected Then
-            If m_oDataSearchMc.dt.Rows.Count > 0 Then
+            If m_oDataSearchMc.dt.Select("", "", DataViewRowState.CurrentRows).Length > 0 Then
                 m_oDataSearchMc.dt.AcceptChanges()
                 Dim mcLabel As String = m_oDataSearchMc.creaLabel(MData.oDataMc, oDataRsx.GetDataRsx("dlgMcBuild.labelET"), oDataRsx.GetDataRsx("dlgMcBuild.labelOU"))
 
