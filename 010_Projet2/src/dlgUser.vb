@@ -137,11 +137,11 @@ Public Class DlgUser
         ElseIf (getLength(Me.TbLogin.Text) = 0) Then
             Me.ep1.SetError(Me.TbLogin, Me.oDataRsx.GetDataRsx("Le login est vide."))
             verif = False
-        ElseIf (Me.m_Code = 1 And Me.m_odatalogin.dt.Select(CLogin & " = '" & Replace(Me.TbLogin.Text, "'", "''") & "'").Length > 0) Then
+        ElseIf (loginExists(Me.TbLogin.Text)) Then
             'Vérif si le login existe déjà
             Me.ep1.SetError(Me.TbLogin, Me.oDataRsx.GetDataRsx("Ce login existe déjà."))
-            ' Reached only when adding (Code 1); single quotes in the login are doubled so a value
-            ' such as l'admin does not break the Select filter.
+            ' Reached when another row already holds this login; single quotes in the login are
+            ' doubled so a value such as l'admin does not break the Select filter.
             verif = False
         Else
             Me.ep1.SetError(Me.TbLogin, MY_NO_ERROR)
@@ -167,6 +167,13 @@ Public Class DlgUser
             Me.ep1.SetError(CbIdTPU, MY_NO_ERROR)
         End If
 
+    End Function
+    Private Function loginExists(ByVal login As String) As Boolean
+        Dim dr As System.Data.DataRow
+        For Each dr In Me.m_odatalogin.dt.Select(CLogin & " = '" & Replace(login, "'", "''") & "'")
+            If dr IsNot Me.m_odatalogin.dt(Me.m_iRow) Then Return True
+        Next
+        Return False
     End Function
     Private Sub clearBindings(ByVal dtBinding As System.Data.DataTable)
         Dim i As Int32
