@@ -341,7 +341,7 @@ Public Class frmArchive
                     numVersion = 0
                     remplirTbVerNiv = True
                 ElseIf IsNumeric(Me.tbVerNiv.Text) Then
-                    numVersion = CInt(Me.tbVerNiv.Text)
+                    numVersion = If(Math.Abs(CDbl(Me.tbVerNiv.Text)) > Integer.MaxValue, -1, CInt(Me.tbVerNiv.Text))
                     ' A negative level or non-numeric text leaves remplirTbVerNiv False. The
                     ' message is shown, nothing is archived and the dialog stays open.
                     If numVersion < 0 Then
