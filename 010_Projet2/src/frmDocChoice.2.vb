@@ -223,7 +223,8 @@ Partial Public Class frmDocChoice
 
             If Not m_displayWhat Then
                 Panel2.Visible = False
-                Me.Width = Panel2.Width + 20
+                Panel2.Left = Panel1.Left + Panel1.Width - Panel2.Width
+                Me.Width = Panel1.Left + Panel1.Width + 10
             End If
 
             If m_useOkCancel Then
