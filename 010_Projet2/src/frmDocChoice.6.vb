@@ -49,7 +49,7 @@ Partial Public Class frmDocChoice
     End Sub
     Private Sub dgr1_MouseUp2(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgr3.MouseUp, dgr4.MouseUp, dgr5.MouseUp
         If e.Button = MouseButtons.Left Then
-            refreshData(1)
+            refreshData(2)
             refreshTableaux()
         End If
     End Sub
