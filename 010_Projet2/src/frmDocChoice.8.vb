@@ -315,6 +315,7 @@ fp:
 
         titreFont.Dispose()
         titreFont = Nothing
+        stringFormat.Dispose()
         rec = Nothing
         recF = Nothing
 
@@ -374,7 +375,6 @@ fp:
         dtc.Name = ""
         dtc.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
 
-        dtc.Dispose()
         dtc = Nothing
 
         dgrx_paint_more(dgr1, Panel1)

@@ -100,7 +100,6 @@ Partial Public Class frmImport
             dgr1.Columns(4).SortMode = DataGridViewColumnSortMode.NotSortable
             dgr1.ShowCellToolTips = True
         End With
-        col.Dispose()
         col = Nothing
     End Sub
 
