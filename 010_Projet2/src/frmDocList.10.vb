@@ -283,6 +283,9 @@ Partial Public Class frmDocList
             Me.Cursor = Cursors.Default
             oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx(CONVERT), oDataRsx.GetDataRsx(WAIT), False)
             oDlgQuestion.ShowDialog()
+            oDlgQuestion.Dispose()
+            oDocFile.dispose()
+            oDocFile = Nothing
         End If
     End Sub
 
