@@ -27,6 +27,7 @@ Partial Public Class frmDocList
         Dim newFileName As String
         Dim nb As Integer = 0
         ' je vais entrer dans un chemin Zip alors j'ai besoin de savoir si je suis dans le fichier original ou le fichier Pdf
+        Try
         For Each oRow As DataGridViewRow In Me.oCDgeGen.Rows
             ' When the dialog was hidden but should be visible, it is put back at its last
             ' position and its bar is reset to the number of rows already handled.
@@ -70,9 +71,11 @@ Partial Public Class frmDocList
             nb += 1
         Next
 
+        Finally
         'Libérer
         oDocFile.dispose()
         oDocFile = Nothing
+        End Try
         Me.dlgi.Close()
     End Sub
 
