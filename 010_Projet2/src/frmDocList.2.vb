@@ -30,9 +30,9 @@ Partial Public Class frmDocList
             ' showDoc(-1) runs after the grid and label are resized, so it works with the new
             ' size.
             showDoc(-1)
+            oCDgeGen.Focus()
         End If
 
-        oCDgeGen.Focus()
         If beginDisplay Then
             enableBGI = True
         End If
