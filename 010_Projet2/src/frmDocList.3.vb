@@ -18,6 +18,7 @@ Partial Public Class frmDocList
         Dim CmsSep12 As New ToolStripSeparator
         Dim CmsSep13 As New ToolStripSeparator
         Dim CmsSep14 As New ToolStripSeparator
+        Dim CmsSep15 As New ToolStripSeparator
 
         ' Each call creates new items and reassigns the WithEvents fields. VB moves Handles-based
         ' handlers from the old instances to the new ones, so handlers follow whichever menu was
@@ -45,7 +46,7 @@ Partial Public Class frmDocList
         Me.cms2Item18 = New System.Windows.Forms.ToolStripMenuItem()
         Me.cms2Item19 = New System.Windows.Forms.ToolStripMenuItem()
         ' cms2
-        Me.cms2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cms2Item3, Me.cms2Item5, Me.cms2Item4, Me.cms2Item6, CmsSep11, Me.cms2Item1, Me.cms2Item13, Me.cms2Item10, Me.cms2Item2, Me.cms2Item7, CmsSep12, Me.cms2Item8, Me.cms2Item17, Me.cms2Item18, Me.cms2Item9, Me.cms2Item11, Me.cms2Item111, Me.cms2Item14, CmsSep13, Me.cms2Item12, CmsSep14, Me.cms2Item15, CmsSep11, Me.cms2Item19})
+        Me.cms2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cms2Item3, Me.cms2Item5, Me.cms2Item4, Me.cms2Item6, CmsSep11, Me.cms2Item1, Me.cms2Item13, Me.cms2Item10, Me.cms2Item2, Me.cms2Item7, CmsSep12, Me.cms2Item8, Me.cms2Item17, Me.cms2Item18, Me.cms2Item9, Me.cms2Item11, Me.cms2Item111, Me.cms2Item14, CmsSep13, Me.cms2Item12, CmsSep14, Me.cms2Item15, CmsSep15, Me.cms2Item19})
 
         ' cms2Item171 and cms2Item172 sit in cms2Item17's dropdown, so they can only be reached
         ' while cms2Item17 is enabled.
