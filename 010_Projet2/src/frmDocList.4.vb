@@ -166,7 +166,9 @@ Partial Public Class frmDocList
                             imgTromb = bmpTromb
                             ' Handled=True also stops the default border, so the background and
                             ' the bottom and right grid lines are painted here.
-                            e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), e.CellBounds)
+                            Using brBack As New SolidBrush(e.CellStyle.BackColor)
+                                e.Graphics.FillRectangle(brBack, e.CellBounds)
+                            End Using
                             pen1 = New Pen(oCDgeGen.GridColor)
                             e.Graphics.DrawLine(pen1, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
                             e.Graphics.DrawLine(pen1, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
