@@ -65,17 +65,18 @@ Partial Public Class frmDocList
 
     Private Sub oCDgeGen_CellMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles oCDgeGen.CellMouseUp
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If oCDgeGen.CurrentCell.OwningColumn.DataPropertyName = My.Settings.ColIdTAttach Then
-                If Not IsDBNull(sender.CurrentCell.Value) Then
+            If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso oCDgeGen.Columns(e.ColumnIndex).DataPropertyName = My.Settings.ColIdTAttach Then
+                If Not IsDBNull(oCDgeGen.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) Then
                     ' Empty cells open nothing. With UseShellExecute the value is opened by its
                     ' associated program, and ErrorDialog shows the system dialog when that fails.
-                    If sender.CurrentCell.Value <> vbNullString Then
-                        Dim oProcess As New System.Diagnostics.Process()
-                        oProcess.StartInfo.FileName = sender.CurrentCell.Value
-                        oProcess.StartInfo.ErrorDialog = True
-                        oProcess.StartInfo.UseShellExecute = True
+                    If oCDgeGen.Rows(e.RowIndex).Cells(e.ColumnIndex).Value <> vbNullString Then
+                        Using oProcess As New System.Diagnostics.Process()
+                            oProcess.StartInfo.FileName = oCDgeGen.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+                            oProcess.StartInfo.ErrorDialog = True
+                            oProcess.StartInfo.UseShellExecute = True
 
-                        oProcess.Start()
+                            oProcess.Start()
+                        End Using
 
                     End If
                 End If
