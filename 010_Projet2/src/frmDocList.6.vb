@@ -22,8 +22,8 @@ Partial Public Class frmDocList
                 Dim coord As Point = New Point(CInt(sender.Owner.Location.X), CInt(sender.Owner.Location.Y))
                 coord = DlgListeChoix.setDlgPos(Me, coord)
                 With oDlgColDisplay
-                    .VLeft = CInt(sender.Owner.Location.X)
-                    .VTop = CInt(sender.Owner.Location.Y)
+                    .VLeft = coord.X
+                    .VTop = coord.Y
                     .ShowDialog()
                     If .DialogResult = Windows.Forms.DialogResult.OK Then
                         oCDgeGen.setDataParam()
