@@ -230,7 +230,7 @@ Partial Public Class frmDocList
             li = New ArrayList
             li.Add(ChoixDocExtract)
             sendbEmai = CInt(MData.oDataSettings.getSettingsVal(MySettings.SSENDB_EMAI, MySettings.CChangeVersion, MySettings.CEXTEND))
-            defautMail = CStr(MData.oDataSettings.getSettingsVal(MySettings.SMAIL_DEST, MySettings.CChangeVersion, MySettings.CEXTEND))
+            defautMail = CStr(MData.oDataSettings.getSettingsVal(MySettings.SMAIL_DEST, MySettings.CChangeVersion, MySettings.CNone))
 
             MDoc.sendDocByMail(2, li, sendbEmai, defautMail)
             li.Clear()
