@@ -169,7 +169,7 @@ Partial Public Class frmDocList
         '########################
         'remove the previous list file
         '########################
-        If Dir(MData.oDataSettings.getSettingsVal("PATH", "TEMP_DIR", "") & "\" & "result.txt", FileAttribute.Normal) <> "" Then
+        If Dir(MData.oDataSettings.getSettingsVal("IMPORT", "LIST_DIR", "") & "\" & "list.txt", FileAttribute.Normal) <> "" Then
             Try
                 Kill(MData.oDataSettings.getSettingsVal("IMPORT", "LIST_DIR", "") & "\" & "list.txt")
             Catch ex As Exception
@@ -323,6 +323,7 @@ Partial Public Class frmDocList
 
             For Each oldProcess As System.Diagnostics.Process In oldProcesses
                 oldProcess.Kill()
+                oldProcess.Dispose()
             Next
 
             addonProcess = System.Diagnostics.Process.Start(paramAddon)
@@ -354,6 +355,8 @@ Partial Public Class frmDocList
                 End If
 
             End If
+
+            addonProcess.Dispose()
 
             MData.lastUpdateDoc = Date.Now
 
