@@ -121,7 +121,9 @@ Partial Public Class frmDocSearchResult
                                 f = ico
                                 ' The background and borders are painted by hand because e.Handled
                                 ' = True below skips the grid's own painting.
-                                e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), e.CellBounds)
+                                Using backBrush As New SolidBrush(e.CellStyle.BackColor)
+                                    e.Graphics.FillRectangle(backBrush, e.CellBounds)
+                                End Using
 
                                 pencadre = New Pen(oCDgeGen.GridColor)
 
@@ -139,7 +141,7 @@ Partial Public Class frmDocSearchResult
                                  e.CellBounds.Right - 1, _
                                  e.CellBounds.Bottom)
 
-                                x = e.CellBounds.X + 1 + (e.CellBounds.Width - ico.Width) / 2
+                                x = e.CellBounds.X + 1 + (e.CellBounds.Width - (e.CellBounds.Height - 4) * ratio) / 2
                                 y = e.CellBounds.Y + 1
                                 width = e.CellBounds.Width - 4
                                 imageheight = e.CellBounds.Height - 4
@@ -148,6 +150,8 @@ Partial Public Class frmDocSearchResult
                                     CInt(imageheight * ratio), CInt(imageheight))
 
                                 e.Graphics.DrawImage(f, dRect)
+                                pencadre.Dispose()
+                                ico.Dispose()
                                 e.Handled = True
                             End If
                         Catch exp As Exception
@@ -184,6 +188,10 @@ Partial Public Class frmDocSearchResult
     Private Sub oCDgeGen_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles oCDgeGen.DoubleClick
 
         Dim bufiddocColumn As Integer
+
+        If IsNothing(Me.oCDgeGen.CurrentRow) Then
+            Exit Sub
+        End If
 
         bufiddocColumn = CInt(Me.oCDgeGen.CurrentRow.Cells(My.MySettingsProperty.Ⴓ(63152221)).Value)
 
