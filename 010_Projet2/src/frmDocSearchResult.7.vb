@@ -37,6 +37,7 @@ Partial Public Class frmDocSearchResult
 
                 Me.Cursor = Cursors.WaitCursor
 
+                oScanViewDoc.dispose()
                 oScanViewDoc = Nothing
                 bFile = Nothing
                 Me.Cursor = Cursors.Default
