@@ -172,7 +172,7 @@ Partial Public Class frmDocList
                             pen1 = New Pen(oCDgeGen.GridColor)
                             e.Graphics.DrawLine(pen1, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
                             e.Graphics.DrawLine(pen1, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
-                            posX = e.CellBounds.X + 1 + (e.CellBounds.Width - bmpTromb.Width) / 2
+                            posX = e.CellBounds.X + 1 + (e.CellBounds.Width - (e.CellBounds.Height - 4) * ratio) / 2
                             posY = e.CellBounds.Y + 1
                             wCell = e.CellBounds.Width - 4
                             hCell = e.CellBounds.Height - 4

@@ -31,10 +31,14 @@ Partial Public Class frmImport
                         If e.Value <> 1 Then
                             If e.Value = -2 Then
                                 colSetting = Color.Red
-                                e.Graphics.FillRectangle(New SolidBrush(colSetting), e.CellBounds)
+                                Using brCell As New SolidBrush(colSetting)
+                                    e.Graphics.FillRectangle(brCell, e.CellBounds)
+                                End Using
                             ElseIf e.Value = 0 Then
                                 colSetting = Color.LightGray
-                                e.Graphics.FillRectangle(New SolidBrush(colSetting), e.CellBounds)
+                                Using brCell As New SolidBrush(colSetting)
+                                    e.Graphics.FillRectangle(brCell, e.CellBounds)
+                                End Using
                                 e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                                 penHover = New Pen(dgr1.GridColor)
                                 ' These two diagonals form an X across the grey cell.
@@ -43,11 +47,13 @@ Partial Public Class frmImport
                                 e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.Default
                             ElseIf e.Value = 2 Then
                                 colSetting = Color.FromArgb(255, 125, 0)
-                                e.Graphics.FillRectangle(New SolidBrush(colSetting), e.CellBounds)
+                                Using brCell As New SolidBrush(colSetting)
+                                    e.Graphics.FillRectangle(brCell, e.CellBounds)
+                                End Using
                             End If
                             ' Setting Handled stops the grid from painting the cell, including its
                             ' borders, so the bottom and right grid lines are redrawn here.
-                            penHover = New Pen(dgr1.GridColor)
+                            If IsNothing(penHover) Then penHover = New Pen(dgr1.GridColor)
                             e.Graphics.DrawLine(penHover, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
                             e.Graphics.DrawLine(penHover, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
                             e.Handled = True
@@ -78,17 +84,21 @@ Partial Public Class frmImport
                             ' This fill covers whatever was painted above, so it reuses the status
                             ' colour chosen earlier and the icon sits on the same background.
                             If e.Value <> 1 Then
-                                e.Graphics.FillRectangle(New SolidBrush(colSetting), e.CellBounds)
+                                Using brCell As New SolidBrush(colSetting)
+                                    e.Graphics.FillRectangle(brCell, e.CellBounds)
+                                End Using
                             Else
-                                e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), e.CellBounds)
+                                Using brCell As New SolidBrush(e.CellStyle.BackColor)
+                                    e.Graphics.FillRectangle(brCell, e.CellBounds)
+                                End Using
                             End If
-                            penHover = New Pen(dgr1.GridColor)
+                            If IsNothing(penHover) Then penHover = New Pen(dgr1.GridColor)
                             e.Graphics.DrawLine(penHover, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
                             e.Graphics.DrawLine(penHover, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
 
-                            ' Centring uses the bitmap's own width. For example, a 40-wide cell
-                            ' and a 16-wide icon give X + 13.
-                            x = e.CellBounds.X + 1 + (e.CellBounds.Width - bmpTromb.Width) / 2
+                            ' Centring uses the scaled width of the drawn icon. For example, a 40-wide
+                            ' cell and a 12-wide drawn icon give X + 15.
+                            x = e.CellBounds.X + 1 + (e.CellBounds.Width - (e.CellBounds.Height - 4) * imgRatio) / 2
                             y = e.CellBounds.Y + 1
                             width = e.CellBounds.Width - 4
                             height = e.CellBounds.Height - 4
@@ -189,7 +199,7 @@ Partial Public Class frmImport
             If dgr1.Rows.Count > 0 And Not IsNothing(dgr1.CurrentRow) Then
                 ' The click offsets are relative to the cell, so adding the cell rectangle and the
                 ' grid position gives form coordinates for the menu.
-                rectDgr = sender.GetCellDisplayRectangle(e.ColumnIndex, dgr1.CurrentRow.Index, True)
+                rectDgr = sender.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
             Else
                 ' With no rows, the column rectangle is used to position the menu.
                 rectDgr = sender.GetColumnDisplayRectangle(e.ColumnIndex, True)
@@ -200,6 +210,7 @@ Partial Public Class frmImport
             ' Right-clicks on the column header show no menu.
             If e.RowIndex >= 0 Then
                 If isSelectedPdfToOcr() Then
+                    cms2Item3.Visible = True
                     If dgr1.SelectedRows.Count = 1 Then
                         cms2Item3.Enabled = True
                     End If
