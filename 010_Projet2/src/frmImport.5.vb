@@ -50,7 +50,7 @@ Partial Public Class frmImport
         If (dlg.DialogResult = Windows.Forms.DialogResult.OK) Then
             MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DName) = dlg.tbFilename.Text
             MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DCreation) = dlg.dtpCreation.Value
-            If (dlg.dtpCreation.Value.CompareTo(MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DModif)) < 0) Then
+            If (dlg.dtpCreation.Value.CompareTo(MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DModif)) > 0) Then
                 MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DModif) = dlg.dtpCreation.Value
             End If
             MData.oDataDocFileTemp.dt.Rows(indx1).Item(MData.CgCnId3DNotes) = dlg.TbNotes.Text
@@ -104,7 +104,7 @@ Partial Public Class frmImport
 
                     Dim doc As New Projet2Library.DocFile(CStr(MData.oDataSettings.getSettingsVal(CgSetting, MData.CgIdDefaultDir, CgEmpty)),
                                                           GdLn1, GdLn2, liZipFile, tempDirPdf, CStr(dgr1.CurrentRow.Cells(oDataRsx.GetDataRsx(MData.Cg48_Name)).Value), pwdZipFile, My.Application.Culture.EnglishName,
-                                                          CStr(MData.oDataSettings.getSettingsVal(CgSetting, MData.CgIdDefaultDir, CgEmpty)))
+                                                          CStr(MData.oDataSettings.getSettingsVal(CgSetting, MData.CgIdMaxpages, CgEmpty)))
                     If (doc.rotateDocFileTemp(indxTemp, MData.oDataDocFileTemp, dlg.Rotation, Me.lbPageOcr, Me.pBarSource, Me.PictureBox1.Width, Me.PictureBox1.Height, Me.btnStopProcess)) Then
                         MData.oDataDocFileTemp.UpdateChange()
                     End If
@@ -161,6 +161,7 @@ Partial Public Class frmImport
                 End If
 
                 doc.dispose() : doc = Nothing
+                Me.btnStopProcess.Visible = False
                 Me.Cursor = Cursors.Default
             End If
         End If
@@ -236,7 +237,7 @@ Partial Public Class frmImport
                                 ' bar and the "j / n" label keep advancing.
                                 If (Not IsNothing(MData.oDataDocFileTemp.getFirstPageImg(CInt(dgr1.Rows(indx).Cells(MData.CgIdFileName).Value)))) Then
 
-                                    doc = New Projet2Library.DocFile(CStr(MData.oDataSettings.getSettingsVal(CgSetting, MData.CgIdMaxoctetsFtp, CgEmpty)), GdLn1, GdLn2, liZipFile, tempDirPdf, CStr(dgr1.CurrentRow.Cells(oDataRsx.GetDataRsx(MData.Cg48_Name)).Value), pwdZipFile, My.Application.Culture.EnglishName,
+                                    doc = New Projet2Library.DocFile(CStr(MData.oDataSettings.getSettingsVal(CgSetting, MData.CgIdMaxoctetsFtp, CgEmpty)), GdLn1, GdLn2, liZipFile, tempDirPdf, CStr(dgr1.Rows(indx).Cells(oDataRsx.GetDataRsx(MData.Cg48_Name)).Value), pwdZipFile, My.Application.Culture.EnglishName,
                                                                       CStr(MData.oDataSettings.getSettingsVal(CgSetting, MData.CgIdMaxpages, CgEmpty)))
 
                                     ' Nothing is passed for the progress bar, so pBarSource keeps
@@ -264,6 +265,8 @@ Partial Public Class frmImport
 
                 End If
             End If
+            dlg.Dispose()
+            dlg = Nothing
         End If
 
     End Sub
