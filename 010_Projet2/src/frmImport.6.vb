@@ -58,6 +58,7 @@ Partial Public Class frmImport
             End If
 
         End If
+        oDlgQuestion.Dispose()
 
         ' Runs after both branches, so it runs even when the user cancels the question.
         MData.oDataDocFileTemp.UpdateDelete()
@@ -79,6 +80,7 @@ Partial Public Class frmImport
 
             oDlgQuestion = New DlgQuestion(DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴃ(512233652), 6, 28), DlgBdPwd.Ⴃ(oDataRsx, CVol.Ⴃ(1062258671), 440, 418), False)
             oDlgQuestion.ShowDialog()
+            oDlgQuestion.Dispose()
 
         Else
 
@@ -113,6 +115,7 @@ Partial Public Class frmImport
                         MHelp.showHelp(Me, CVol.Ⴃ(1062258648))
 
                     End If
+                    oDlgQuestion.Dispose()
 
                 End If
 
@@ -369,9 +372,11 @@ Partial Public Class frmImport
             'kill all old exe
             For Each pr As Process In p
                 pr.Kill()
+                pr.Dispose()
             Next
 
             clientApp = New Process()
+            clientApp.Dispose()
 
             clientApp = Process.Start(pi)
 
@@ -382,6 +387,7 @@ Partial Public Class frmImport
             Loop
 
             ret = clientApp.ExitCode
+            clientApp.Dispose()
 
         End If
 
