@@ -44,6 +44,7 @@ Partial Public Class frmImport
             oDlgQuestion.Top = Me.PointToScreen(New Point(sender.Left, sender.Top)).Y + sender.Height + 2
         End With
         oDlgQuestion.ShowDialog()
+        oDlgQuestion.Dispose()
     End Sub
 
     Private Sub pb14_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pb14.Click
