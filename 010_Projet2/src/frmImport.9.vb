@@ -183,7 +183,7 @@ Partial Public Class frmImport
 
     Private Sub frmProjet2_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
 
-        If Not dragDropInEnCours And oCtrPrf.gapu("95DropFileImportAllowed") Then
+        If Not dragDropInEnCours And oCtrPrf.gapu(CI.IdApp & "_DropDocumentsAllowed") Then
 
 
             ' Copy is granted only if DragEnter accepted the data. Otherwise the effect is left as
