@@ -191,7 +191,7 @@ Partial Public Class frmImport
         Me.PanelChoix1.DataBindings.Add(New Binding(My.MySettingsProperty.Ⴓ(63152521), MGen.ofrmSettings, My.MySettingsProperty.Ⴗ(1378149363), True, DataSourceUpdateMode.OnPropertyChanged))
         Me.PanelChoix1.BackColor = MGen.ofrmSettings.frmImport_PanelChoix1_BackColor
         Me.PanelChoix2.DataBindings.Add(New Binding(CVol.Ⴈ(1709634215), MGen.ofrmSettings, My.MySettingsProperty.Ⴃ(512233513), True, DataSourceUpdateMode.OnPropertyChanged))
-        Me.PanelChoix2.BackColor = MGen.ofrmSettings.frmImport_PanelChoix1_BackColor
+        Me.PanelChoix2.BackColor = MGen.ofrmSettings.frmImport_PanelChoix2_BackColor
 
         initCMS2(My.Settings) ' Initialisation de l'objet contextMenu
 
@@ -331,6 +331,7 @@ Partial Public Class frmImport
             ' read here.
             oDlgQuestion = New DlgQuestion(oDataRsx.GetDataRsx(My.MySettingsProperty.Ⴃ(512233971)), oDataRsx.GetDataRsx(CVol.Ⴃ(1062258190)), False)
             oDlgQuestion.ShowDialog()
+            oDlgQuestion.Dispose()
         End If
     End Sub
 
