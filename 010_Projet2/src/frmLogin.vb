@@ -275,8 +275,8 @@ Partial Public Class frmLogin
         If oDlgBdChoice.DialogResult = Windows.Forms.DialogResult.OK Then
             fisrtUseBdmyDoc3D = True
         Else
-            ' This is a string ordering test against cstSctmyDoc3dXML, not an equality test.
-            If MSql.DataBaseName > cstSctmyDoc3dXML Then
+            ' This is an inequality test against cstSctmyDoc3dXML: only the XML base skips the save prompt.
+            If MSql.DataBaseName <> cstSctmyDoc3dXML Then
                 If Not IsNothing(oCtrPrf) Then
 
                     rc = ctrlDbToSave(oDataSettings)
