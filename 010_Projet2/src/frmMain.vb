@@ -10,6 +10,7 @@ Public Class frmMain
     Private oDataFrmSettings As DataSettings
     Private oSourceControl As Object 'source, qui appelle le menu
     Private targetToolStrip3 As ToolStrip
+    Private toolStrip3LabelFont As Font
     Protected _lvmd3d As LicenseValidator
     Public Label1 As myLabel = New myLabel(My.Resources.Resources.stringfrmMainLabel1)
     Public Label2 As myLabel = New myLabel(My.Resources.Resources.stringfrmMainLabel2)
@@ -227,6 +228,9 @@ Public Class frmMain
 
     Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
+        If Not IsNothing(targetToolStrip3) Then
+            ToolStripManager.RevertMerge(targetToolStrip3, ToolStrip3)
+        End If
         oDataFrmSettings = Nothing
         oSourceControl = Nothing
         Label1.Dispose()
@@ -242,7 +246,10 @@ Public Class frmMain
     Public Sub IniToolStrip3()
 
         ToolStrip3Label1.Name = ""
-        ToolStrip3Label1.Font = New Font("", 12.0F, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
+        If IsNothing(toolStrip3LabelFont) Then
+            toolStrip3LabelFont = New Font("", 12.0F, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
+        End If
+        ToolStrip3Label1.Font = toolStrip3LabelFont
         ToolStrip3Label1.ForeColor = CType(MData.oDataSettings.getSettingsVal(My.Settings.defaultColTitle0,
                                                                           My.Settings.DefaultForeColor,
                                                                           My.Settings.frmMainToolStrip3Color), Color)
