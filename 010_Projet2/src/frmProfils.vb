@@ -301,6 +301,7 @@ Public Class frmProfils
         Else
             m_odataPU.RejectChange()
         End If
+        dlgProf.Dispose()
 
     End Sub
     Private Sub modifProfil()
