@@ -79,11 +79,11 @@ Partial Public Class frmProjet2
             If oDlgListeV.supItem Then
                 oDbAdmin.setlp(oDataSettings, table)
             End If
-            oDbAdmin.dispose()
-            oDbAdmin = Nothing
             oDlgListeV.Dispose()
             table = Nothing
         End If
+        oDbAdmin.dispose()
+        oDbAdmin = Nothing
         oDlgVerLt.Dispose()
         oDlgVerLt = Nothing
     End Sub
