@@ -48,6 +48,7 @@ Partial Public Class frmProjet2
         If msg.DialogResult = Windows.Forms.DialogResult.OK Then
             Process.Start(oDataRsx.GetDataRsx(mySettings.GoWeb))
         End If
+        msg.Dispose()
     End Sub
 
 
