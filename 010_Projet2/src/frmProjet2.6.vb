@@ -78,7 +78,7 @@ Partial Public Class frmProjet2
         Me.TSMain1.Items(2).Text = oDataRsx.GetDataRsx(My.Resources.TxtBarCode)
 
         Me.TSMain1.Items(3).Text = oDataRsx.GetDataRsx(My.Resources.TxtPcSCan)
-        Me.TSMain2.Items(0).Name = oDataRsx.GetDataRsx(My.Resources.ProjetLabel)
+        Me.TSMain2.Items(0).Text = oDataRsx.GetDataRsx(My.Resources.ProjetLabel)
         Me.CmsSettingsEng.Text = oDataRsx.GetDataRsx(My.Resources.Culture_Eng)
         Me.CmsSettingsFre.Text = oDataRsx.GetDataRsx(My.Resources.Culture_FR)
         MData.oDocChoice.updateCI(oDataRsx)
