@@ -120,7 +120,7 @@ Partial Public Class frmImport
 
             StrTemp = New StringBuilder("")
             i = 76
-            While DataTemp(i) <> 0
+            While i < DataTemp.Length AndAlso DataTemp(i) <> 0
                 StrTemp.Append(Convert.ToChar(DataTemp(i)))
                 i = i + 1
             End While

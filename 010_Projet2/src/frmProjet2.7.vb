@@ -166,15 +166,15 @@ Partial Public Class frmProjet2
             Dim iCount As Integer
             Dim contentStream As Stream
 
-            contentStream = CType(dragEventArgs.Data.GetData("FileContents"), Stream)
+            contentStream = CType(dragEventArgs.Data.GetData("FileGroupDescriptor"), Stream)
             ' The upper bound is 511, so the array holds 512 bytes, indexes 0 to 511.
             Dim bytes(511) As Byte
             contentStream.Read(bytes, 0, 512)
             GFileName = New StringBuilder("")
             iCount = 76
             ' The name is read as single-byte characters starting at offset 76 and stopping at the
-            ' first zero byte in the 512-byte block.
-            Do While bytes(iCount) <> 0
+            ' first zero byte or at the end of the 512-byte block.
+            Do While iCount < bytes.Length AndAlso bytes(iCount) <> 0
                 GFileName.Append(Convert.ToChar(bytes(iCount)))
                 iCount += 1
             Loop
@@ -194,9 +194,9 @@ Partial Public Class frmProjet2
             '>Live Update
 
             Dim memFile As System.IO.MemoryStream
-            ' The file data is taken from the "FileName" format with conversion allowed. The bytes
-            ' read from FileContents are not written.
-            memFile = CType(dragEventArgs.Data.GetData("FileName", True), System.IO.MemoryStream)
+            ' The file data is taken from the "FileContents" format. The bytes read from the
+            ' descriptor are not written.
+            memFile = CType(dragEventArgs.Data.GetData("FileContents"), System.IO.MemoryStream)
             ' The upper bound is Length - 1, so a 300-byte stream gives 300 elements, indexes 0 to
             ' 299.
             Dim dataBytes(CInt(memFile.Length - 1)) As Byte
