@@ -336,8 +336,7 @@ Partial Public Class frmDocList
 
 #End Region
 
-            ' When the exit code is 0 or below, MGen.alReturnIdTDoc keeps its previous value and
-            ' is still passed to addDocuments.
+            ' When the exit code is 0 or below, MGen.alReturnIdTDoc is set to an empty list.
             If addonProcess.ExitCode > 0 Then
 
                 resultReader = New System.IO.StreamReader(MData.oDataSettings.getSettingsVal("PATH", "TEMP_DIR", "").ToString() & "\" & MData.oDataSettings.getSettingsVal("MAIL", "RESULT_FILE", "").ToString())
@@ -354,6 +353,8 @@ Partial Public Class frmDocList
                     MGen.alReturnIdTDoc = New ArrayList
                 End If
 
+            Else
+                MGen.alReturnIdTDoc = New ArrayList
             End If
 
             addonProcess.Dispose()

@@ -20,6 +20,7 @@ Partial Public Class frmProjet2
         Dim listPath As String
         Dim fileNames As StringBuilder
 
+        resultProcess = 0
         If typeImport > 0 Then
             If lastFormNameDrop = "davantage" Then
                 isMore = 1
@@ -108,6 +109,7 @@ Partial Public Class frmProjet2
             ' Exit code read by majAftertDragDrop: above 0 means ids were written, 2 also opens
             ' manual selection.
             resultProcess = ocrProcess.ExitCode
+            ocrProcess.Dispose()
         End If
 
         ' Hands lastFormNameDrop to the handler on the form's thread. This runs even when no
@@ -128,8 +130,8 @@ Partial Public Class frmProjet2
         ' The wait display and the drop flag are cleared first, whatever the exit code.
         Dis3DWait()
         dragDropInEnCours = False
-        ' The id file is read only for a positive exit code. Otherwise alReturnIdTDoc is left as
-        ' it was.
+        ' The id file is read only for a positive exit code. Otherwise alReturnIdTDoc is set to
+        ' an empty list.
         If resultProcess > 0 Then
             'Lecture des id TDoc
             file = New StreamReader(CStr(MData.oDataSettings.getSettingsVal("DIRSCAN01", "ENDDIRSCAN01", "")) &
@@ -146,6 +148,8 @@ Partial Public Class frmProjet2
                 ' No data -> no document to add
                 alReturnIdTDoc = New ArrayList()
             End If
+        Else
+            alReturnIdTDoc = New ArrayList()
         End If
 
         ' Choice of the last Available DocChoice to Display
