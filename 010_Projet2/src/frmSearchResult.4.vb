@@ -211,7 +211,7 @@ Partial Public Class frmSearchResult
         ArrayAttach = New ArrayList()
         ' Mode 2 is given the document id directly, without a getDocFromID check.
         ArrayAttach.Add(codeDB)
-        DbSel = CInt(MData.oDataSettings.getSettingsVal("General", "MailDoc", "0"))
+        DbSel = CInt(MData.oDataSettings.getSettingsVal("Options", "MailDbSel", "0"))
         sMailDocPwd = CStr(MData.oDataSettings.getSettingsVal("Doc", "MailDocPwd", ""))
         MDoc.sendDocByMail(2, ArrayAttach, DbSel, sMailDocPwd)
         ArrayAttach.Clear()
@@ -263,6 +263,7 @@ Partial Public Class frmSearchResult
                 PdfFiles2 = Nothing
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
+                docFile.dispose()
                 docFile = Nothing
 
                 bytesPdf = Nothing
