@@ -39,7 +39,7 @@ Partial Public Class frmSearchResult
             rs = rowDocFile(0)(getTitre_ID(8))
         End If
 
-        If IsDBNull(rowDoc(0)(getTitre_ID(12))) Then
+        If rowDoc.Length <= 0 OrElse IsDBNull(rowDoc(0)(getTitre_ID(12))) Then
             Return rs
         End If
 
@@ -192,7 +192,7 @@ Partial Public Class frmSearchResult
 
                         ' A positive value in column 14 disables the four items. DBNull, zero or a
                         ' negative value leaves them enabled.
-                        If Not IsDBNull(rowDoc(0)(getTitre_ID(14))) Then
+                        If rowDoc.Length > 0 AndAlso Not IsDBNull(rowDoc(0)(getTitre_ID(14))) Then
                             If rowDoc(0)(getTitre_ID(14)) > 0 Then
                                 Me.cms2Item4.Enabled = False
                                 Me.cms2Item11.Enabled = False
