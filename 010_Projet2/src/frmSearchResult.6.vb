@@ -146,7 +146,7 @@ Partial Public Class frmSearchResult
             For j = 0 To icomb.TCDocFileTrouv.Count - 1
                 If CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1378148464), CallType.Get) Then
                     Dim res As New System.Text.StringBuilder
-                    For k = 0 To CallByName(CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1062257779), CallType.Get), oDataRsx.GetDataRsx(512234423), CallType.Get) + 1
+                    For k = 0 To CallByName(CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1062257779), CallType.Get), oDataRsx.GetDataRsx(512234423), CallType.Get) - 1
                         If CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(1062257779), CallType.Get, k) <> 0 Then
                             res.Append(tMcLabel(k) + oDataRsx.GetDataRsx(512234422) + CallByName(icomb.TCDocFileTrouv(j), oDataRsx.GetDataRsx(512234425), CallType.Get, k) + oDataRsx.GetDataRsx(63152738))
                         End If
