@@ -202,7 +202,7 @@ Public Class frmUsers
                 ' A value of 0 is left as it is. Any other value must match a row in odataPU.dt,
                 ' because indexing the Select result with (0) throws when nothing matches.
                 If e.Value <> 0 Then
-                    e.Value = odataPU.dt.Select(sDocCheck & "=" & e.Value)(0)(sLibelleTProfileUser) & " " & odataPU.dt.Select(sTag & "=" & e.Value)(0)(sTag)
+                    e.Value = odataPU.dt.Select(sDocCheck & "=" & e.Value)(0)(sLibelleTProfileUser) & " " & odataPU.dt.Select(sDocCheck & "=" & e.Value)(0)(sTag)
                 End If
             End If
         End If
