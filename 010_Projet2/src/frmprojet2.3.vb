@@ -236,6 +236,9 @@ Partial Public Class frmProjet2
         ' Persists the display choice so it applies to later scans.
         oDataSettings.setSettingsVal("[303915645]", "[1062258564]", "[63152718]", displayScanner)
 
+        oDlgParamScan.Dispose()
+        oScanViewDoc.Dispose()
+
     End Sub
 #End Region
 
