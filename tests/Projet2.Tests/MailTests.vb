@@ -106,11 +106,20 @@ Public Class MailTests
         Assert.True(thunderbird.readMail(0, bytes))
         Assert.True(thunderbird.getMailAttr(100, Nothing, Nothing))
         Assert.Equal("Contrat signé", thunderbird.Subject)
+        Assert.Equal("Contrat signé.eml", thunderbird.getMailName(0, False))
         Assert.Equal(1, thunderbird.getMailAttachNb())
         Assert.True(thunderbird.isRealAttach(0))
         Assert.True(thunderbird.ReadMailAttach(0, name, data))
         Assert.Equal("contrat.pdf", name)
         Assert.Equal(pdf, data)
+
+        ' A sender with no display name is shown by its address.
+        Dim plain As String = Path.Combine(dir, "simple.eml")
+        File.WriteAllText(plain, "From: paul@example.org" & vbCrLf & "Subject: Devis" & vbCrLf & vbCrLf & "Bonjour" & vbCrLf)
+        Dim bare As New MailThunderbird({plain})
+        Assert.True(bare.readMail(0, bytes))
+        Assert.True(bare.getMailAttr(100, Nothing, Nothing))
+        Assert.Equal("paul@example.org", bare.Sender)
     End Sub
 
     <Fact>

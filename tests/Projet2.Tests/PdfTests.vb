@@ -41,6 +41,9 @@ Public Class PdfTests
             Assert.Equal(1053, doc.GetPage(1).Width, 0)
             Assert.Equal(1580, doc.GetPage(1).Height, 0)
         End Using
+        ' The section loader gives a PDF of one page too, not the image's own bytes.
+        Assert.True(CAspose.ConvertImageToPdf3(PngBytes(192, 96, 96), pdf))
+        Assert.Equal(1, PageCount(pdf))
     End Sub
 
     <Fact>
@@ -100,6 +103,11 @@ Public Class PdfTests
         Dim converter As New OfficeToPdfConverter(Path.GetTempPath())
         Assert.False(converter.convertOdtToPdf(binary, temp, pdf))
         Assert.False(File.Exists(temp))
+        ' Writing over a longer file leaves only the new bytes.
+        File.WriteAllBytes(temp, New Byte(99) {})
+        Assert.True(converter.convertByteToFile({1, 2, 3}, temp))
+        Assert.Equal(New Byte() {1, 2, 3}, File.ReadAllBytes(temp))
+        File.Delete(temp)
     End Sub
 
     <Fact>
