@@ -84,6 +84,24 @@ Public Class DialogsTests
         list.dispose()
     End Sub
 
+    ' The keyword list's delete (dlgSearchMc) removes the selected entry only.
+    <Fact>
+    Public Sub KeywordListDeletesTheSelectedEntry()
+        Dim dt As New DataTable()
+        dt.Columns.Add("ID", GetType(Integer))
+        dt.Columns.Add("Value")
+        dt.Rows.Add(1, "A")
+        dt.Rows.Add(2, "B")
+        dt.AcceptChanges()
+        Using dlg As New DlgListeBind(dt, "Value", "Value")
+            dlg.Show()
+            dlg.lbChoix.SelectedItems.Clear()
+            dlg.lbChoix.SelectedIndex = 0
+            GetType(DlgListeBind).GetMethod("SupprimerToolStripMenuItem_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg, {dlg, EventArgs.Empty})
+        End Using
+        Assert.Equal({DataRowState.Deleted, DataRowState.Unchanged}, dt.Rows.Cast(Of DataRow)().Select(Function(r) r.RowState).ToArray())
+    End Sub
+
     <Fact>
     Public Sub ColumnDialogHidesAColumnOfTheCallersGrid()
         Using host As New Form, docs As New DataGridView

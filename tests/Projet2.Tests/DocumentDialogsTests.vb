@@ -120,6 +120,8 @@ Public Class DocumentDialogsTests
                                                        End Sub)
         Using f As New DlgVersions(New LicenseValidator(), 21, Date.Today, "rapport.txt")
             f.Show()
+            ' The two versions, and no blank new row under them.
+            Assert.Equal(2, f.dgr1.Rows.Count)
             Dim newest As DataGridViewRow = f.dgr1.Rows(0)
             Assert.Equal(21, CInt(newest.Cells("IdTDoc").Value))
             f.dgr1.CurrentCell = newest.Cells("LabelVersion")
@@ -127,6 +129,18 @@ Public Class DocumentDialogsTests
             tm.Dispose()
             Assert.Equal("Paul second 2024-02-05", shown)
             Assert.Equal("V2b", f.lastVersionUpdated)
+            ' A right-click on the older version makes the menu's edit act on it, not on the
+            ' current row.
+            f.dgr1.CurrentCell = f.dgr1.Rows(0).Cells("LabelVersion")
+            tm = OnDialog(Of DlgNotesVersion)(Sub(d)
+                                                  shown = d.tbVerAuteur.Text & " " & d.tbVerDesc.Text
+                                                  d.Cancel_Button.PerformClick()
+                                              End Sub)
+            GetType(DlgVersions).GetMethod("dgr1_CellMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.dgr1, New DataGridViewCellMouseEventArgs(1, 1, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))})
+            f.cms2.Close()
+            f.cms2Item1.PerformClick()
+            tm.Dispose()
+            Assert.Equal("Anne premier", shown)
         End Using
         ver = New DataDocVer(cs)
         ver.getDocVer(21)
@@ -191,6 +205,12 @@ Public Class DocumentDialogsTests
         MDoc.purgeTempFiles(Nothing)
         Assert.Equal({False, True, True}, files.Select(Function(f) IO.File.Exists(f)).ToArray())
         IO.File.Delete(files(2))
+    End Sub
+
+    ' The mail read from a document's text is the address after the label.
+    <Fact>
+    Public Sub MailFromTextIsTheAddressAfterTheLabel()
+        Assert.Equal("jean@exemple.fr", MDoc.getMailFromText("Société X  e-mail:  jean@exemple.fr  tél 01"))
     End Sub
 
     <Fact>
