@@ -68,6 +68,12 @@ Public Class DataLayerTests
         Assert.Equal(-1, gen.exeInTransaction("T", cmds))
         Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM T")))
         Assert.Equal(-1, gen.getInt("SELECT v FROM Missing"))
+        ' One statement at a time in an open transaction (DataMc, DataDocFileTemp): 1 on success, -1 on failure.
+        Assert.Equal(1, gen.transactionBegin())
+        Assert.Equal(1, gen.transactionCmd("INSERT INTO T (v) VALUES ('z')"))
+        Assert.Equal(-1, gen.transactionCmd("INSERT INTO Missing (v) VALUES ('y')"))
+        Assert.Equal(1, gen.transactionEnd())
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM T")))
         gen.dispose()
     End Sub
 
@@ -90,6 +96,17 @@ Public Class DataLayerTests
         Assert.True(files.getDocFile(first))
         Assert.Equal("l'offre.pdf", files.dt.Rows(0)("NameFile"))
         files.dispose()
+    End Sub
+
+    <Fact>
+    Public Sub EachFileThumbnailIsReadBackUnderItsOwnKey()
+        Exec("CREATE TABLE t_docfile (CINSERTKEY INTEGER, CINSERTKEY__FILE INTEGER, __THumbnail blob, CCheckSum varchar)")
+        Dim img As New DataDocImg(cs)
+        img.insert(3, New Byte() {3, 3})
+        img.insert(4, New Byte() {4})
+        Assert.Equal(New Byte() {3, 3}, img.getImageFile(3))
+        Assert.Equal(New Byte() {4}, img.getImageFile(4))
+        img.dispose()
     End Sub
 
     <Fact>
@@ -259,6 +276,7 @@ Public Class DataLayerTests
         Dim ds As New DataSettings(New Projet2.frmSettings())
         Dim panel As New Projet2.CPanelRnd()
         panel.Name = "Panel1"
+        panel.ImageFile = "fond.png"
         Using host As New Form()
             host.Controls.Add(panel)
             host.Show()
@@ -278,6 +296,7 @@ Public Class DataLayerTests
                 Click(dlg, "Cancel_Button")
             End Using
             Assert.Equal(Color.Black.ToArgb(), panel.BackColor.ToArgb())
+            Assert.Equal("fond.png", panel.ImageFile)
         End Using
         Assert.Equal(Color.Black.ToArgb(), CType(ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor"), Color).ToArgb())
         Assert.Equal(panel.BackColor2, ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor2"))

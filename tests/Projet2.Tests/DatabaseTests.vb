@@ -58,6 +58,23 @@ Public Class DatabaseTests
         Dim comment As String = Nothing
         Assert.True(upd.getVersion(v1, v2, comment))
         Assert.Equal(31, v2)
+        ' The delete trigger of the file table: the file row goes, its document's sort key is reset.
+        Dim data As New DataGen(cs)
+        Assert.Equal(4, data.update("INSERT INTO TDoc (iddoc, vDLastName, Sort) VALUES (1, 'a', 'x'), (2, 'b', 'x'); INSERT INTO TDocFile (iddoc, vDFLastName) VALUES (1, 'f'), (1, 'g');"))
+        upd.creaTrigDocCount()
+        Assert.Equal(1, data.update("DELETE FROM TDocFile WHERE vDFLastName = 'f'"))
+        Assert.Equal(1L, CLng(data.getObj("SELECT COUNT(*) FROM TDocFile")))
+        Assert.Equal("", data.getObj("SELECT Sort FROM TDoc WHERE iddoc = 1"))
+        Assert.Equal("x", data.getObj("SELECT Sort FROM TDoc WHERE iddoc = 2"))
+        data.dispose()
+        ' The counts saved for the two tables are their row counts.
+        Dim counts As New DataDbGen(cs)
+        counts.getDbGen()
+        Assert.True(counts.setNbTableRows())
+        counts.getDbGen()
+        Assert.Equal(2, counts.getNbTDocRows())
+        Assert.Equal(1, counts.getNbTDocFileRows())
+        counts.dispose()
         upd.dispose()
 
         ' Applying the schema again keeps what is there.
