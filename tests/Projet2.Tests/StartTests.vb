@@ -392,6 +392,21 @@ Public Class StartTests
         MData.oDataDocCount = Nothing : MData.oDataMc = Nothing
     End Sub
 
+    ' After a drop whose import ended with an exit code of 0, the ids of the drop before are not added again.
+    <Fact>
+    Public Sub ADropWhoseImportFoundNothingAddsNoDocument()
+        BuildDocChoiceCaches(DatabaseTests.NewDatabase(dbFile))
+        Dim frm As frmProjet2 = MainWindow()
+        MGen.alReturnIdTDoc = New ArrayList({"7"})
+        ' It stops after the profile's update, at a hidden date name (DataDbGen.setLastDateDatabase).
+        Try
+            frm.majAftertDragDrop("")
+        Catch ex As ArgumentException
+        End Try
+        Assert.Empty(MGen.alReturnIdTDoc)
+        MData.oDataDocCount = Nothing
+    End Sub
+
     <Fact>
     Public Sub ChangerDeBaseOpensTheLoginWithTheDatabaseChoiceAndQuitterCloses()
         DatabaseTests.NewDatabase(dbFile)
