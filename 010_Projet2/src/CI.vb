@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Named stand-ins for the current language, theme and application id of the import screen
-''' (frmImport.9), whose values are lost.
+''' (frmImport.DragDrop), whose values are lost.
 ''' </summary>
 Module CI
 

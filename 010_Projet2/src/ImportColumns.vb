@@ -1,10 +1,10 @@
 ' The import screen's (frmImport's) column map, and the other named stand-ins for constants its
-' pieces read on MData. Grid columns carry the names frmImport.8 gives them (colIdDocFileTemp,
-' colIdDocFile, colNumPage) or, where it names none, frmImport.3's; each shows the docFileTemp
+' pieces read on MData. Grid columns carry the names frmImport.SaveImport gives them (colIdDocFileTemp,
+' colIdDocFile, colNumPage) or, where it names none, frmImport.GridInit's; each shows the docFileTemp
 ' column that 007's DataDocFileTemp writes.
 Partial Module MData
 
-    ' Grid columns (frmImport.3 builds them) and the docFileTemp column each one shows.
+    ' Grid columns (frmImport.GridInit builds them) and the docFileTemp column each one shows.
     Public Const CgIdFileName As String = "colIdDocFileTemp"
     Public Const CgCnIdFileTemp As String = "idTDocFileTemp"
     Public Const CgColFileName As String = "colFileName"

@@ -106,7 +106,7 @@ Public Class DocumentDialogsTests
 
     <Fact>
     Public Sub EditingAVersionChangesThatVersionOnly()
-        ' Two versions chained as an import files them (frmImport.8: DataDocVer.insert).
+        ' Two versions chained as an import files them (frmImport.SaveImport: DataDocVer.insert).
         Dim ver As New DataDocVer(cs)
         Assert.True(ver.insert(-1, Date.MinValue, 20, "V1", New Date(2024, 1, 5), "Anne", "premier"))
         Assert.True(ver.insert(20, New Date(2024, 1, 5), 21, "V2", New Date(2024, 2, 5), "Paul", "second"))

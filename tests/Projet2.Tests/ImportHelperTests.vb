@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Projet2Library
 Imports Xunit
 
-' The import helper 004 (doc_select.exe), as 010 starts it: its 19 arguments in frmImport.11's
+' The import helper 004 (doc_select.exe), as 010 starts it: its 19 arguments in frmImport.AfterDragDrop's
 ' order, each its own quoted argument. Every import mode builds a McImporter before its first
 ' file, and McImporter runs DataMc's SQL, which the first commit hides (blank): the import stops
 ' there, so these tests go as far as that point.
