@@ -298,7 +298,7 @@ Public Class DataDbGen
 		Return dbGen.RejectChange(tableName)
 	End Function
 
-    Friend Shared Function Ⴈ(ByVal value As String, ByVal delimiter As String, ByVal limit As Integer, ByVal compare As CompareMethod, ByVal key1 As Integer, ByVal key2 As Integer) As String()
+    Friend Shared Function SplitText(ByVal value As String, ByVal delimiter As String, ByVal limit As Integer, ByVal compare As CompareMethod, ByVal key1 As Integer, ByVal key2 As Integer) As String()
         Return Split(value, delimiter, limit, compare)
     End Function
 

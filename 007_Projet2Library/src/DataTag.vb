@@ -30,7 +30,7 @@ Public Class DataTag
 
   Public Function getDisplay() As String
     Dim display As Integer
-    Dim s() As String = DataDbGen.Ⴈ(Me.tagValue, DataSearchMc.Ⴗ(154107977), -1, CompareMethod.Binary, 725, 748)
+    Dim s() As String = DataDbGen.SplitText(Me.tagValue, DataSearchMc.Ⴗ(154107977), -1, CompareMethod.Binary, 725, 748)
     If s.Length > 0 Then
       ' The first part becomes the display number, which the function returns as text.
       display = DataEntityType.Ⴐ(My.MyComputer.Ⴅ(s(0), 399, 477), 235, 180)
@@ -43,7 +43,7 @@ Public Class DataTag
 
   Public Function getFirstDisplayName() As String
     Dim firstDisplayName As String
-    Dim s() As String = DataDbGen.Ⴈ(Me.tagValue, DataSearchMc.Ⴈ(907188183), -1, CompareMethod.Binary, 165, 156)
+    Dim s() As String = DataDbGen.SplitText(Me.tagValue, DataSearchMc.Ⴈ(907188183), -1, CompareMethod.Binary, 165, 156)
     If s.Length > 1 Then
       firstDisplayName = s(1)
     Else
