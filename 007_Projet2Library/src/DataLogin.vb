@@ -325,7 +325,7 @@ Public Class DataLogin
         Return final_decOutput
     End Function
 
-    Friend Shared Function Ⴓ(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function NumberToText(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Str(value)
     End Function
 
