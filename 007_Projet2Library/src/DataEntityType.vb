@@ -127,7 +127,7 @@ Public Class DataEntityType
         Return System.Configuration.SettingsBase.Synchronized(settings)
     End Function
 
-    Friend Shared Function Ⴐ(ByVal value As Double, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+    Friend Shared Function DoubleToInteger(ByVal value As Double, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return CInt(value)
     End Function
 

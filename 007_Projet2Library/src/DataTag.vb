@@ -33,7 +33,7 @@ Public Class DataTag
     Dim s() As String = DataDbGen.SplitText(Me.tagValue, DataSearchMc.Ⴗ(154107977), -1, CompareMethod.Binary, 725, 748)
     If s.Length > 0 Then
       ' The first part becomes the display number, which the function returns as text.
-      display = DataEntityType.Ⴐ(My.MyComputer.Ⴅ(s(0), 399, 477), 235, 180)
+      display = DataEntityType.DoubleToInteger(My.MyComputer.Ⴅ(s(0), 399, 477), 235, 180)
     Else
       ' When there are no parts, "0" is returned instead of raising an error.
       display = 0
