@@ -30,7 +30,7 @@ Public Class ErrLog
         fichierTemp = Nothing
     End Sub
 
-    Friend Shared Function Ⴅ(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+    Friend Shared Function TextLength(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return Len(value)
     End Function
 

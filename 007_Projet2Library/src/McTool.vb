@@ -24,7 +24,7 @@ Public Class McTool
         ' Starts as a space so that the underscore rule below cannot fire on the first character.
         Dim dernier_c As Char = " "c
         ' The index starts at 1, not 0.
-        For idxChaine = 1 To ErrLog.Ⴅ(chaine, 203, 165)
+        For idxChaine = 1 To ErrLog.TextLength(chaine, 203, 165)
 
             c = Ⴈ.Ⴐ.Ⴓ(DataSearch.Ⴅ(chaine, idxChaine, 1, 1018, 1014), 729, 668)
 
@@ -163,7 +163,7 @@ Public Class McTool
         ' This is the same starting value as in getAscii, so the underscore rule cannot fire on
         ' the first character.
         dernier_c = " "c
-        For idxChaine = 1 To ErrLog.Ⴅ(chaine, 723, 701)
+        For idxChaine = 1 To ErrLog.TextLength(chaine, 723, 701)
             c = Ⴈ.Ⴐ.Ⴓ(DataSearch.Ⴅ(chaine, idxChaine, 1, 1006, 994), 829, 888)
 
             Select Case c
