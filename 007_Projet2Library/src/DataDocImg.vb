@@ -121,7 +121,7 @@ Public Class DataDocImg
         Return myData.UpdateChange(CkeyName)
     End Function
 
-    Friend Shared Function Ⴅ(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+    Friend Shared Function IsNullOrEmpty(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Return String.IsNullOrEmpty(value)
     End Function
 

@@ -15,7 +15,7 @@ Public Class DataTag
 
   Public Sub New(ByVal display As Integer, _
                  ByVal FirstDisplayName As Object)
-    If DataDocImg.Ⴅ(My.MyComputer.Ⴄ(FirstDisplayName, 570, 530), 1, 5) Then
+    If DataDocImg.IsNullOrEmpty(My.MyComputer.Ⴄ(FirstDisplayName, 570, 530), 1, 5) Then
       Me.tagValue = SerialColor.Ⴃ(DataLogin.NumberToText(display, 8, 12), 747, 747)
     Else
       Me.tagValue = SerialColor.Ⴃ(DataLogin.NumberToText(display, 35, 39), 738, 738) & DataSearchMc.Ⴈ(907188183) & FirstDisplayName

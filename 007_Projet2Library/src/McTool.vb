@@ -14,7 +14,7 @@ Public Class McTool
     Public Function getAscii(ByVal bufascii As String) As String
         ' When this check is true the result is Nothing, not an empty string, so callers must
         ' handle Nothing.
-        If DataDocImg.Ⴅ(bufascii, 513, 517) Then
+        If DataDocImg.IsNullOrEmpty(bufascii, 513, 517) Then
             Return Nothing
         End If
         Dim newString As New System.Text.StringBuilder
