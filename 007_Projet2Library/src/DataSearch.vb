@@ -179,7 +179,7 @@ Public Class DataSearch
     ' This always returns True.
     Return True
   End Function
-    Friend Shared Function Ⴅ(ByVal value As String, ByVal start As Integer, ByVal length As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function MidText(ByVal value As String, ByVal start As Integer, ByVal length As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Mid(value, start, length)
     End Function
 
