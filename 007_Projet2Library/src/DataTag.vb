@@ -15,7 +15,7 @@ Public Class DataTag
 
   Public Sub New(ByVal display As Integer, _
                  ByVal FirstDisplayName As Object)
-    If DataDocImg.IsNullOrEmpty(My.MyComputer.Ⴄ(FirstDisplayName, 570, 530), 1, 5) Then
+    If DataDocImg.IsNullOrEmpty(My.MyComputer.ToText(FirstDisplayName, 570, 530), 1, 5) Then
       Me.tagValue = SerialColor.Ⴃ(DataLogin.NumberToText(display, 8, 12), 747, 747)
     Else
       Me.tagValue = SerialColor.Ⴃ(DataLogin.NumberToText(display, 35, 39), 738, 738) & DataSearchMc.Ⴈ(907188183) & FirstDisplayName
@@ -33,7 +33,7 @@ Public Class DataTag
     Dim s() As String = DataDbGen.SplitText(Me.tagValue, DataSearchMc.Ⴗ(154107977), -1, CompareMethod.Binary, 725, 748)
     If s.Length > 0 Then
       ' The first part becomes the display number, which the function returns as text.
-      display = DataEntityType.DoubleToInteger(My.MyComputer.Ⴅ(s(0), 399, 477), 235, 180)
+      display = DataEntityType.DoubleToInteger(My.MyComputer.TextToNumber(s(0), 399, 477), 235, 180)
     Else
       ' When there are no parts, "0" is returned instead of raising an error.
       display = 0

@@ -2,11 +2,11 @@ Namespace My
 
     Partial Friend Class MyComputer
 
-        Friend Shared Function Ⴄ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Friend Shared Function ToText(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As String
             Return CStr(value)
         End Function
 
-        Friend Shared Function Ⴅ(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Double
+        Friend Shared Function TextToNumber(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As Double
             Return Val(value)
         End Function
 
