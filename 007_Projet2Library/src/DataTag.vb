@@ -16,9 +16,9 @@ Public Class DataTag
   Public Sub New(ByVal display As Integer, _
                  ByVal FirstDisplayName As Object)
     If DataDocImg.IsNullOrEmpty(My.MyComputer.ToText(FirstDisplayName, 570, 530), 1, 5) Then
-      Me.tagValue = SerialColor.Ⴃ(DataLogin.NumberToText(display, 8, 12), 747, 747)
+      Me.tagValue = SerialColor.TrimText(DataLogin.NumberToText(display, 8, 12), 747, 747)
     Else
-      Me.tagValue = SerialColor.Ⴃ(DataLogin.NumberToText(display, 35, 39), 738, 738) & DataSearchMc.Ⴈ(907188183) & FirstDisplayName
+      Me.tagValue = SerialColor.TrimText(DataLogin.NumberToText(display, 35, 39), 738, 738) & DataSearchMc.Ⴈ(907188183) & FirstDisplayName
     End If
     ' Str pads a non-negative number with a leading space, which Trim removes. For example,
     ' Str(42) gives " 42", which is stored as "42".

@@ -18,7 +18,7 @@ Public Class McTool
             Return Nothing
         End If
         Dim newString As New System.Text.StringBuilder
-        Dim chaine As String = SerialColor.Ⴃ(bufascii, 1007, 1005)
+        Dim chaine As String = SerialColor.LowerCaseText(bufascii, 1007, 1005)
         Dim idxChaine As Integer
         Dim c As Char
         ' Starts as a space so that the underscore rule below cannot fire on the first character.
@@ -159,7 +159,7 @@ Public Class McTool
 
         Dim dernier_c As Char
         String2 = New System.Text.StringBuilder()
-        chaine = SerialColor.Ⴃ(bufascii, 551, 549)
+        chaine = SerialColor.LowerCaseText(bufascii, 551, 549)
         ' This is the same starting value as in getAscii, so the underscore rule cannot fire on
         ' the first character.
         dernier_c = " "c
@@ -306,7 +306,7 @@ Public Class McTool
     ''' unchanged.
     ''' </summary>
     Public Function getAsciiChar(charInString As String) As Char
-        Dim newString As String = SerialColor.Ⴃ(charInString, 491, 489)
+        Dim newString As String = SerialColor.LowerCaseText(charInString, 491, 489)
         Dim c As Char = Ⴈ.Ⴐ.Ⴓ(DataSearch.MidText(newString, 1, 1, 414, 402), 15, 74)
         Dim retour As Char
         ' Only codes 224 to 255 and 339 have plain-letter targets. Several cases in between return

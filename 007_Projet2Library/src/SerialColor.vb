@@ -55,11 +55,11 @@ Public Class SerialColor
         Return Nothing 'no schema will be generated to the file
     End Function
 
-    ''' <summary>
-    ''' Two helpers share this name: key1 Xor key2 = 2 lowers the case (McTool), 0 trims (DataTag).
-    ''' </summary>
-    Friend Shared Function Ⴃ(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
-        If (key1 Xor key2) = 2 Then Return LCase(value)
+    Friend Shared Function LowerCaseText(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Return LCase(value)
+    End Function
+
+    Friend Shared Function TrimText(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Trim(value)
     End Function
 
