@@ -119,7 +119,4 @@ Public Class DataDocClass2
     ''' </summary>
     Friend Shared Sub Initialize()
     End Sub
-    Friend Shared Sub Ⴍ()
-        Initialize()
-    End Sub
 End Class

@@ -6,7 +6,7 @@ Public Class DataTag
   Dim tagValue As String
 
   Shared Sub New()
-    DataDocClass2.Ⴍ()
+    DataDocClass2.Initialize()
   End Sub
 
   Public Sub New(ByVal valTag As String)

@@ -15,7 +15,7 @@ Friend NotInheritable Class Ⴅ
   ''' Runs once, before the first helper call on this class.
   ''' </summary>
   Shared Sub New()
-    Projet2Library.DataDocClass2.Ⴍ()
+    Projet2Library.DataDocClass2.Initialize()
   End Sub
 
   Friend Shared Function da(value As Object, keyA As System.Int32, keyB As System.Int32) As String
