@@ -114,7 +114,7 @@ Public Class DataDocClass2
         Return gen.RejectChange(m_dtName)
     End Function
     ''' <summary>
-    ''' Called first by the shared constructors of DataSearchMc, DataTag and Ⴈ.Ⴅ; nothing there
+    ''' Called first by the shared constructors of DataSearchMc, DataTag and Proxies.KeyCheckedHelpers; nothing there
     ''' reads any state from it, so there is nothing to set up.
     ''' </summary>
     Friend Shared Sub Initialize()

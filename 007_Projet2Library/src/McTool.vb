@@ -26,7 +26,7 @@ Public Class McTool
         ' The index starts at 1, not 0.
         For idxChaine = 1 To ErrLog.TextLength(chaine, 203, 165)
 
-            c = Ⴈ.Ⴐ.Ⴓ(DataSearch.MidText(chaine, idxChaine, 1, 1018, 1014), 729, 668)
+            c = Proxies.CharHelpers.ToChar(DataSearch.MidText(chaine, idxChaine, 1, 1018, 1014), 729, 668)
 
             ' Select Case takes the first matching branch, so a character is handled by exactly
             ' one case. Only lowercase a-z match the range here. Any character not listed falls to
@@ -164,7 +164,7 @@ Public Class McTool
         ' the first character.
         dernier_c = " "c
         For idxChaine = 1 To ErrLog.TextLength(chaine, 723, 701)
-            c = Ⴈ.Ⴐ.Ⴓ(DataSearch.MidText(chaine, idxChaine, 1, 1006, 994), 829, 888)
+            c = Proxies.CharHelpers.ToChar(DataSearch.MidText(chaine, idxChaine, 1, 1006, 994), 829, 888)
 
             Select Case c
 
@@ -307,7 +307,7 @@ Public Class McTool
     ''' </summary>
     Public Function getAsciiChar(charInString As String) As Char
         Dim newString As String = SerialColor.LowerCaseText(charInString, 491, 489)
-        Dim c As Char = Ⴈ.Ⴐ.Ⴓ(DataSearch.MidText(newString, 1, 1, 414, 402), 15, 74)
+        Dim c As Char = Proxies.CharHelpers.ToChar(DataSearch.MidText(newString, 1, 1, 414, 402), 15, 74)
         Dim retour As Char
         ' Only codes 224 to 255 and 339 have plain-letter targets. Several cases in between return
         ' c, with the same result as Case Else.
