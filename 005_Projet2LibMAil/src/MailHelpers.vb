@@ -59,7 +59,7 @@ Partial Public Class RecMailThunderbird
         watcher.Filter = filter
     End Sub
 
-    Friend Shared Sub setLvMail(ByVal lv As ListView, ByVal view As View, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetListViewView(ByVal lv As ListView, ByVal view As View, ByVal key1 As Integer, ByVal key2 As Integer)
         lv.View = view
     End Sub
 
@@ -67,19 +67,19 @@ Partial Public Class RecMailThunderbird
         lv.AutoArrange = value
     End Sub
 
-    Friend Shared Sub setAutoSoLv(ByVal lv As ListView, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetListViewAutoSize(ByVal lv As ListView, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         lv.AutoSize = value
     End Sub
 
-    Friend Shared Sub setBoolcheckBox(ByVal lv As ListView, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetListViewCheckBoxes(ByVal lv As ListView, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         lv.CheckBoxes = value
     End Sub
 
-    Friend Shared Sub setMaxWlv(ByVal lv As ListView, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetListViewWidth(ByVal lv As ListView, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         lv.Width = value
     End Sub
 
-    Friend Shared Sub setMaxHLv(ByVal lv As ListView, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetListViewHeight(ByVal lv As ListView, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         lv.Height = value
     End Sub
 
@@ -95,15 +95,15 @@ Partial Public Class RecMailThunderbird
         Return msg.Attachments
     End Function
 
-    Friend Shared Function DisplayNameAttach(ByVal attach As Attachment, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetAttachmentName(ByVal attach As Attachment, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return attach.Name
     End Function
 
-    Friend Shared Function DisplaySubject(ByVal msg As MailMessage, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetSubject(ByVal msg As MailMessage, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return msg.Subject
     End Function
 
-    Friend Shared Function DisplayBodyHead(ByVal msg As MailMessage, ByVal key1 As Integer, ByVal key2 As Integer) As MailAddressCollection
+    Friend Shared Function GetRecipients(ByVal msg As MailMessage, ByVal key1 As Integer, ByVal key2 As Integer) As MailAddressCollection
         Return msg.To
     End Function
 
@@ -113,7 +113,7 @@ Partial Public Class RecMailThunderbird
     End Function
 
     ''' <summary>Drops the quotes that some mail programs put around a sender's name.</summary>
-    Friend Shared Function replaceChar(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function RemoveQuotes(ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Replace(value, """", "")
     End Function
 End Class

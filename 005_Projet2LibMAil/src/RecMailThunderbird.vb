@@ -86,13 +86,13 @@ Partial Public Class RecMailThunderbird
     Public Sub initLv1(ByVal CSM1 As ContextMenuStrip)
         ReclistView = New ListView
         Me.Controls.Add(ReclistView)
-        setLvMail(ReclistView, View.Details, 473, 446)
+        SetListViewView(ReclistView, View.Details, 473, 446)
         setAutoArrangeLv(ReclistView, True, 932, 997)
-        setAutoSoLv(ReclistView, True, 192, 130)
+        SetListViewAutoSize(ReclistView, True, 192, 130)
         ReclistView.Sorting = SortOrder.None
-        setBoolcheckBox(ReclistView, multiImport, 255, 188)
-        setMaxWlv(ReclistView, Width, 643, 662)
-        setMaxHLv(ReclistView, Height, 308, 290)
+        SetListViewCheckBoxes(ReclistView, multiImport, 255, 188)
+        SetListViewWidth(ReclistView, Width, 643, 662)
+        SetListViewHeight(ReclistView, Height, 308, 290)
         ReclistView.Anchor = AnchorStyles.Left Or AnchorStyles.Bottom
         'setter the columns of the listview
         ReclistView.Columns.Add(strMailSujet, ReclistView.Width, HorizontalAlignment.Center)
@@ -185,7 +185,7 @@ Partial Public Class RecMailThunderbird
             Dim fullpathMail As String
             For Each attachItem In getAttachCollMessage(msgIM, 508, 398)
                 'giving full path to retrieve
-                fullpathMail = getFullPathSave(tempDirMailTh, nameApp, Path.GetFileName(DisplayNameAttach(attachItem, 479, 446)), 450, 403)
+                fullpathMail = getFullPathSave(tempDirMailTh, nameApp, Path.GetFileName(GetAttachmentName(attachItem, 479, 446)), 450, 403)
                 attachItem.Save(fullpathMail)
             Next
             Return True
@@ -198,7 +198,7 @@ Partial Public Class RecMailThunderbird
         If Not IsNothing(msgIM) Then
             ' Only the upper bound is tested; an index at or past Count returns Nothing.
             If idAttachment < getAttachCollMessage(msgIM, 464, 418).Count Then
-                fullpathMail = getFullPathSave(tempDirMailTh, nameApp, Path.GetFileName(DisplayNameAttach(getAttachCollMessage(msgIM, 481, 403)(idAttachment), 494, 399)), 972, 925)
+                fullpathMail = getFullPathSave(tempDirMailTh, nameApp, Path.GetFileName(GetAttachmentName(getAttachCollMessage(msgIM, 481, 403)(idAttachment), 494, 399)), 972, 925)
                 ' Any existing file with the same name is deleted before saving. If the delete
                 ' fails, the error is swallowed and the save is still attempted.
                 If Dir(fullpathMail, FileAttribute.Normal) > "" Then
@@ -218,15 +218,15 @@ Partial Public Class RecMailThunderbird
     'getting attributes values
     Public Function getMsgAttr(ByVal mailMaxLength As Integer, ByVal testSender As String, ByVal testRecipient As String) As Boolean
         If Not IsNothing(msgIM) Then
-            Subject = DisplaySubject(msgIM, 545, 569)
+            Subject = GetSubject(msgIM, 545, 569)
             ' A non-Nothing testSender overrides the sender read from the message.
             If Not IsNothing(testSender) Then
                 Sender = testSender
             ElseIf Not IsNothing(My.MyApplication.getSenderName(msgIM, 97, 80)) Then
-                Sender = replaceChar(My.MyApplication.getSenderName(msgIM, 708, 757), 185, 214)
+                Sender = RemoveQuotes(My.MyApplication.getSenderName(msgIM, 708, 757), 185, 214)
                 ' A second lookup is tried when the first gives an empty name.
                 If Sender = "" Then
-                    Sender = replaceChar(My.MyApplication.getSenderName(msgIM, 280, 297), 385, 497)
+                    Sender = RemoveQuotes(My.MyApplication.getSenderName(msgIM, 280, 297), 385, 497)
                 End If
             Else
                 Sender = ""
@@ -240,8 +240,8 @@ Partial Public Class RecMailThunderbird
             End If
             If Not IsNothing(testRecipient) Then
                 Recipient = testRecipient
-            ElseIf Not IsNothing(DisplayBodyHead(msgIM, 278, 267)) Then
-                Recipient = DisplayBodyHead(msgIM, 598, 587).ToString()
+            ElseIf Not IsNothing(GetRecipients(msgIM, 278, 267)) Then
+                Recipient = GetRecipients(msgIM, 598, 587).ToString()
             Else
                 Recipient = ""
             End If
