@@ -55,7 +55,7 @@ Partial Public Class OfficeToPdfConverter
     End Sub
 
     ''' <summary>key1 Xor key2 = 105 sets the top margin, 106 the bottom one.</summary>
-    Friend Shared Sub SetMarginTop(ByVal margin As Aspose.Pdf.Generator.MarginInfo, ByVal value As Double, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetVerticalMargin(ByVal margin As Aspose.Pdf.Generator.MarginInfo, ByVal value As Double, ByVal key1 As Integer, ByVal key2 As Integer)
         If (key1 Xor key2) = 105 Then
             margin.Top = value
         Else

@@ -76,8 +76,8 @@ Public Class PdfFile
 
         With MyGeneratorSection
             .IsLandscape = True
-            OfficeToPdfConverter.SetMarginTop(.PageSetup.Margin, 10, 254, 151)
-            OfficeToPdfConverter.SetMarginTop(.PageSetup.Margin, 10, 616, 514)
+            OfficeToPdfConverter.SetVerticalMargin(.PageSetup.Margin, 10, 254, 151)
+            OfficeToPdfConverter.SetVerticalMargin(.PageSetup.Margin, 10, 616, 514)
 
             If IsNothing(ImageBitmapList) Then
 
