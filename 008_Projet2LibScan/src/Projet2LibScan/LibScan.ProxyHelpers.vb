@@ -141,7 +141,7 @@ Partial Public Class ScanViewDoc
     ''' With key2 Xor key1, 68 sets the TWAIN resolution to value, and 69 tells whether the image
     ''' whose id is value is grey.
     ''' </summary>
-    Friend Shared Function SetImagingResolution(ByVal imaging As GdPictureImaging, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+    Friend Shared Function SetTwainResolutionOrIsGrayscale(ByVal imaging As GdPictureImaging, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Select Case key2 Xor key1
             Case 68
                 Return imaging.TwainSetResolution(value)

@@ -10,7 +10,7 @@ Module ScanHelpers
             Case 1
                 Projet2LibScan.PdfDoc.ConfigureScannerFeed(imaging, True, 632, 600)
                 Projet2LibScan.PdfDoc.ConfigureScannerFeed(imaging, True, 61, 28)
-                Projet2LibScan.ScanViewDoc.SetImagingResolution(imaging, 200, 513, 581)
+                Projet2LibScan.ScanViewDoc.SetTwainResolutionOrIsGrayscale(imaging, 200, 513, 581)
                 ' The pixel type is set before the bit depth because TWAIN accepts bit depths
                 ' relative to the current pixel type, so 1 bit is valid once black-and-white is
                 ' selected.
@@ -151,7 +151,7 @@ Module ScanHelpers
                                     If bitDepth > 8 Then
                                         Projet2LibScan.ScanViewDoc.SetPdfJpegQuality(pdf, colorQuality, 120, 2)
                                     ElseIf bitDepth = 8 Then
-                                        If Projet2LibScan.ScanViewDoc.SetImagingResolution(imaging, imageId, 701, 760) Then
+                                        If Projet2LibScan.ScanViewDoc.SetTwainResolutionOrIsGrayscale(imaging, imageId, 701, 760) Then
                                             Projet2LibScan.ScanViewDoc.SetPdfJpegQuality(pdf, grayQuality, 706, 696)
                                         Else
                                             Projet2LibScan.ScanViewDoc.SetPdfJpegQuality(pdf, colorQuality, 102, 28)
