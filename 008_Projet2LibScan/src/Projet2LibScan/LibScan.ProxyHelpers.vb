@@ -242,7 +242,7 @@ End Namespace
 
 Namespace My
 Partial Friend Class MyApplication
-    Friend Shared Function ProcessPdfStream(ByVal pdf As GdPicturePDF, ByVal stream As IO.Stream, ByVal key1 As Integer, ByVal key2 As Integer) As GdPictureStatus
+    Friend Shared Function LoadPdfFromStream(ByVal pdf As GdPicturePDF, ByVal stream As IO.Stream, ByVal key1 As Integer, ByVal key2 As Integer) As GdPictureStatus
         Return pdf.LoadFromStream(stream)
     End Function
 

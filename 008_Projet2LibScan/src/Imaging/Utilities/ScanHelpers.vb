@@ -106,7 +106,7 @@ Module ScanHelpers
 
         ' A password is tried only if the document loaded and is encrypted; a rejected password
         ' stops all recompression.
-        If My.MyApplication.ProcessPdfStream(pdf, st, 334, 256) = GdPicture.GdPictureStatus.OK Then
+        If My.MyApplication.LoadPdfFromStream(pdf, st, 334, 256) = GdPicture.GdPictureStatus.OK Then
             If Projet2LibScan.ImgDoc.IsPdfEncrypted(pdf, 350, 356) Then
                 If Projet2LibScan.ViewDoc.SetPdfPassword(pdf, Projet2LibScan.ViewImage.LookupString(1593487621), 942, 926) = False Then
                     success = False
