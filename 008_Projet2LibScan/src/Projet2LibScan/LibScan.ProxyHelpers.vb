@@ -234,7 +234,7 @@ Partial Module Resources2
         Return imaging.SaveAsByteArray(imageId, data, length, format, quality)
     End Function
 
-    Friend Sub SetImagingOption(ByVal imaging As GdPictureImaging, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Sub SetPreserveFrames(ByVal imaging As GdPictureImaging, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         imaging.PreserveFrames = value
     End Sub
 End Module

@@ -24,7 +24,7 @@ Public Class ViewImage
             oLicenseManager.RegisterKEY(ScanHelpers.BuildThumbnailKey(ln2))
             Controls.Add(oGdViewer)
             initViewer()
-            Resources2.SetImagingOption(Me.oGdImaging, True, 475, 399)
+            Resources2.SetPreserveFrames(Me.oGdImaging, True, 475, 399)
             oGdImaging.GifOpenMultiFrameForWrite(True)
             Me.nImageID = oGdImaging.CreateGdPictureImageFromByteArray(bImage)
             Me.nImageIDClone = oGdImaging.CreateClonedGdPictureImage(Me.nImageID)
