@@ -311,7 +311,7 @@ Module ScanHelpers
         viewer.Gamma = gamma
     End Sub
 
-    Friend Sub DocumentScanning(ByVal ex As Exception, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Sub RecordProjectError(ByVal ex As Exception, ByVal key1 As Integer, ByVal key2 As Integer)
         Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex)
     End Sub
 
