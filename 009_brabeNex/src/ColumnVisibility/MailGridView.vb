@@ -198,7 +198,7 @@ Namespace ColumnVisibility
 
             ' Binding is suspended and the table put in load mode before the row writes. This
             ' keeps the grid from reacting to each cell change, and ResumeBinding below undoes it.
-            ExceptionHelper(gridSource, 401, 396)
+            SuspendBinding(gridSource, 401, 396)
             My.MyComputer.BeginDataTableLoad(gridTable, 209, 150)
 
             ' Every row gets a value in the display column: the shared empty-state text when its
@@ -389,11 +389,11 @@ Namespace ColumnVisibility
             My.Resources.Resources.InitializeResolver()
         End Sub
 
-        Friend Shared Sub ControlStyler(ByVal application As WindowsFormsApplicationBase, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        Friend Shared Sub SetSaveSettingsOnExit(ByVal application As WindowsFormsApplicationBase, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
             application.SaveMySettingsOnExit = value
         End Sub
 
-        Friend Shared Sub ExceptionHelper(ByVal source As BindingSource, ByVal key1 As Integer, ByVal key2 As Integer)
+        Friend Shared Sub SuspendBinding(ByVal source As BindingSource, ByVal key1 As Integer, ByVal key2 As Integer)
             source.SuspendBinding()
         End Sub
 
@@ -401,7 +401,7 @@ Namespace ColumnVisibility
             Return SystemInformation.DragSize
         End Function
 
-        Friend Shared Sub ControlHelper(ByVal bar As ProgressBar, ByVal style As ProgressBarStyle, ByVal key1 As Integer, ByVal key2 As Integer)
+        Friend Shared Sub SetProgressBarStyle(ByVal bar As ProgressBar, ByVal style As ProgressBarStyle, ByVal key1 As Integer, ByVal key2 As Integer)
             bar.Style = style
         End Sub
 

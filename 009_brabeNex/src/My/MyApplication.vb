@@ -12,7 +12,7 @@ Namespace My
             MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
             Me.IsSingleInstance = False
             Me.EnableVisualStyles = True
-            Global.ColumnVisibility.MailGridView.ControlStyler(Me, True, 0, 0)
+            Global.ColumnVisibility.MailGridView.SetSaveSettingsOnExit(Me, True, 0, 0)
             Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
         End Sub
 
