@@ -45,7 +45,7 @@ Public Class TaggedTextCell
         label.AutoSize = value
     End Sub
 
-    Friend Shared Sub ApplyProgressSetting(ByVal bar As ProgressBar, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetProgressLimit(ByVal bar As ProgressBar, ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         If (key1 Xor key2) = 13 Then
             bar.Minimum = value
         Else

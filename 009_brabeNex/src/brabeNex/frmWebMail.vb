@@ -638,8 +638,8 @@ Namespace brabeNex
                 dlg.Text = iRsx.GetDataRsx(My.Resources.Resources.LookupString(567903929))
                 dlg.BarSourceLabel.Text = iRsx.GetDataRsx(My.Resources.Resources.LookupString(567903928))
 
-                TaggedTextCell.ApplyProgressSetting(dlg.ProgressBar, 1, 332, 321)
-                TaggedTextCell.ApplyProgressSetting(dlg.ProgressBar, oCDgeGen.SelectedRows.Count + 1, 546, 556)
+                TaggedTextCell.SetProgressLimit(dlg.ProgressBar, 1, 332, 321)
+                TaggedTextCell.SetProgressLimit(dlg.ProgressBar, oCDgeGen.SelectedRows.Count + 1, 546, 556)
                 dlg.ProgressBar.Value = 1
                 dlg.ProgressBar.Step = 1
                 dlg.Show()
