@@ -12,7 +12,7 @@ Partial Public Class LoadingDialog
         OkClicked = True
     End Sub
 
-    Friend Shared Function GetNodeLabel(ByVal node As TreeNode, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetNodeName(ByVal node As TreeNode, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return node.Name
     End Function
 
@@ -20,7 +20,7 @@ Partial Public Class LoadingDialog
         Return first & second & third
     End Function
 
-    Friend Shared Sub SetGridColor(ByVal grid As DataGridView, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetGridBackgroundColor(ByVal grid As DataGridView, ByVal color As Color, ByVal key1 As Integer, ByVal key2 As Integer)
         grid.BackgroundColor = color
     End Sub
 

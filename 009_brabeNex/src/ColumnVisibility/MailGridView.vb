@@ -151,7 +151,7 @@ Namespace ColumnVisibility
         Public Sub ConfigureGrid()
             frmWebMail.SetBindingSource(gridSource, gridTable, 755, 747)
             TemplatedColumn.ApplyGridOptions(Me, True, 745, 659)
-            LoadingDialog.SetGridColor(Me, TaggedTextCell.PickCellColor(830, 773), 162, 203)
+            LoadingDialog.SetGridBackgroundColor(Me, TaggedTextCell.PickCellColor(830, 773), 162, 203)
             TemplatedColumn.ApplyGridOptions(Me, True, 62, 69)
             TemplatedColumn.ApplyGridOptions(Me, True, 810, 854)
             TemplatedColumn.ApplyGridOptions(Me, False, 350, 291)

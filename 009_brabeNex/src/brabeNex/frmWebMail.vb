@@ -270,7 +270,7 @@ Namespace brabeNex
                     Application.DoEvents()
                 End If
 
-                MailGridView.SelectMailFolder(iMail, LoadingDialog.GetNodeLabel(e.Node, 389, 477), 839, 868)
+                MailGridView.SelectMailFolder(iMail, LoadingDialog.GetNodeName(e.Node, 389, 477), 839, 868)
 
                 ' A positive count means rows for this folder are already in the table. The header
                 ' then shows the cached count, and the server is only queried in the Else branch.
@@ -404,7 +404,7 @@ Namespace brabeNex
             If Not IsNothing(tv1.SelectedNode) Then
 
                 folderName = tv1.SelectedNode.Text
-                folderKey = LoadingDialog.GetNodeLabel(tv1.SelectedNode, 280, 320)
+                folderKey = LoadingDialog.GetNodeName(tv1.SelectedNode, 280, 320)
 
                 If bIsReadyForFilter And Not (folderName = iRsx.GetDataRsx(My.Resources.Resources.LookupString(567903839))) Then
 
