@@ -14,7 +14,7 @@ Public Class TemplateColumn
         Return table.Rows
     End Function
 
-    Friend Shared Function GetCurrentCell(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewCell
+    Friend Shared Function GetFirstDisplayedCell(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewCell
         Return grid.FirstDisplayedCell
     End Function
 

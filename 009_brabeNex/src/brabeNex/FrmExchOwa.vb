@@ -85,7 +85,7 @@ Public Class frmExchOwa
         ApplicationHelpers.LoadFolders(exchOwa, Me.FolderTree, 996, 992)
 
         If Me.MessageGrid.Rows.Count > 0 Then
-            Me.MessageGrid.CurrentCell = TemplateColumn.GetCurrentCell(Me.MessageGrid, 681, 659)
+            Me.MessageGrid.CurrentCell = TemplateColumn.GetFirstDisplayedCell(Me.MessageGrid, 681, 659)
         End If
 
         Me.Text = CStr("Exchange OWA - " & AppBootstrap.Settings.getSettingsVal("App", "Exch", "ServerName"))

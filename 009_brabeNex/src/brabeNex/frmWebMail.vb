@@ -343,7 +343,7 @@ Namespace brabeNex
 
             ' The current cell is set only when rows exist.
             If oCDgeGen.Rows.Count > 0 Then
-                oCDgeGen.CurrentCell = TemplateColumn.GetCurrentCell(oCDgeGen, 740, 734)
+                oCDgeGen.CurrentCell = TemplateColumn.GetFirstDisplayedCell(oCDgeGen, 740, 734)
             End If
 
             Me.Text = CStr(My.Resources.Resources.LookupString(567903902) & _
