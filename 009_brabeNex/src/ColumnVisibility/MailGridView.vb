@@ -142,7 +142,7 @@ Namespace ColumnVisibility
             frmExchOwa.SetControlBounds(headerLabel, 0, 155, 145)
             My.Resources.Resources.SetColors(headerLabel, TaggedTextCell.PickCellColor(73, 115), 901, 927)
             ' The label takes its back colour from the grid's cell style so it matches the grid.
-            headerLabel.BackColor = DlgMail.GetStyleColor(ColumnVisibilityForm.GetCellStyle(Me, 241, 178), 347, 347)
+            headerLabel.BackColor = DlgMail.GetSelectionBackColor(ColumnVisibilityForm.GetCellStyle(Me, 241, 178), 347, 347)
             headerLabel.Text = caption
             headerLabel.TextAlign = ContentAlignment.MiddleCenter
             headerLabel.Font = New System.Drawing.Font(My.Resources.Resources.LookupString(567903779), 12.0F, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))

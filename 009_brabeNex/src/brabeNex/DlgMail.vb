@@ -71,7 +71,7 @@ Namespace brabeNex
             Return Len(text)
         End Function
 
-        Friend Shared Function GetStyleColor(ByVal style As DataGridViewCellStyle, ByVal key1 As Integer, ByVal key2 As Integer) As Color
+        Friend Shared Function GetSelectionBackColor(ByVal style As DataGridViewCellStyle, ByVal key1 As Integer, ByVal key2 As Integer) As Color
             Return style.SelectionBackColor
         End Function
 
