@@ -221,7 +221,7 @@ Namespace ColumnVisibility
                     Else
                         ' The filter is built from a fixed prefix plus the row's value. The
                         ' matched map row supplies the integer key into lookupTable.
-                        mappedRows = frmExchOwa.SelectRows(mapTable, TemplatedColumn.ToText(QuestionDialog.ConcatenateOrSubtract(My.Resources.Resources.LookupString(567903806), QuestionDialog.GetRowValue(MessageDialog.GetDataRow(TemplateColumn.GetTableRows(gridTable, 182, 219), rowIndex, 82, 28), My.Resources.Resources.LookupString(567903807), 650, 701), 253, 254), 533, 582), 925, 972)
+                        mappedRows = frmExchOwa.SelectRows(mapTable, TemplatedColumn.ToText(QuestionDialog.ConcatenateObjects(My.Resources.Resources.LookupString(567903806), QuestionDialog.GetRowValue(MessageDialog.GetDataRow(TemplateColumn.GetTableRows(gridTable, 182, 219), rowIndex, 82, 28), My.Resources.Resources.LookupString(567903807), 650, 701), 253, 254), 533, 582), 925, 972)
                         If mappedRows.Length > 0 Then
                             ' Only the first matching map row counts. Duplicate mappings for one
                             ' value are ignored.

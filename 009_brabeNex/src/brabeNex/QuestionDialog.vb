@@ -69,7 +69,7 @@ Namespace brabeNex
             End If
         End Function
 
-        Friend Shared Function ConcatenateOrSubtract(ByVal first As Object, ByVal second As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+        Friend Shared Function ConcatenateObjects(ByVal first As Object, ByVal second As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
             Return CompilerServices.Operators.ConcatenateObject(first, second)
         End Function
 
