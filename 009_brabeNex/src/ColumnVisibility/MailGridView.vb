@@ -139,7 +139,7 @@ Namespace ColumnVisibility
 
         Public Sub StyleHeaderLabel(ByVal headerLabel As Label, ByVal caption As String)
             My.MyApplication.SetAnchor(headerLabel, AnchorStyles.Top Or AnchorStyles.Left, 67, 115)
-            frmExchOwa.SetControlBounds(headerLabel, 0, 155, 145)
+            frmExchOwa.SetControlLeft(headerLabel, 0, 155, 145)
             My.Resources.Resources.SetColors(headerLabel, TaggedTextCell.PickCellColor(73, 115), 901, 927)
             ' The label takes its back colour from the grid's cell style so it matches the grid.
             headerLabel.BackColor = DlgMail.GetSelectionBackColor(ColumnVisibilityForm.GetCellStyle(Me, 241, 178), 347, 347)

@@ -723,7 +723,7 @@ Public Class frmExchOwa
         Return table.Select(filter)
     End Function
 
-    Friend Shared Sub SetControlBounds(ByVal control As Control, ByVal left As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetControlLeft(ByVal control As Control, ByVal left As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         control.Left = left
     End Sub
 
