@@ -50,7 +50,7 @@ Partial Public Class frmMain
         Return first <> second
     End Function
 
-    Friend Shared Sub SetHostText(ByVal item As ToolStripItem, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetItemText(ByVal item As ToolStripItem, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
         item.Text = text
     End Sub
 

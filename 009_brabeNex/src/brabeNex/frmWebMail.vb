@@ -502,7 +502,7 @@ Namespace brabeNex
                 .AccessibleDescription = Nothing
                 .AccessibleName = Nothing
                 .BackgroundImage = Nothing
-                frmMain.SetHostText(cms1Item11, iRsx.GetDataRsx(My.Resources.Resources.LookupString(567903906)), 435, 428)
+                frmMain.SetItemText(cms1Item11, iRsx.GetDataRsx(My.Resources.Resources.LookupString(567903906)), 435, 428)
                 My.MyComputer.SetTextBoxText(.TextBox, My.Resources.Resources.LookupString(567903780), 618, 541)
 
             End With
