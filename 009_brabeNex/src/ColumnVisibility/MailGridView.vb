@@ -61,7 +61,7 @@ Namespace ColumnVisibility
                     ' With no stored rows, a default layout is built from the per-column resource
                     ' specs. Columns without a spec are left out of Parameters.
                     For columnIndex = 0 To frmExchOwa.GetCollectionCount(ColumnVisibilityForm.GetColumns(Me, 655, 688), 442, 432) - 1
-                        columnName = My.MyApplication.TransformPathText(My.MyComputer.GetColumnText(TemplatedColumn.GetColumnAt(ColumnVisibilityForm.GetColumns(Me, 866, 861), columnIndex, 872, 889), 947, 993), 829, 819)
+                        columnName = My.MyApplication.ToLowerOrUnchanged(My.MyComputer.GetColumnText(TemplatedColumn.GetColumnAt(ColumnVisibilityForm.GetColumns(Me, 866, 861), columnIndex, 872, 889), 947, 993), 829, 819)
                         If TryParseSpec(resourcePrefix, columnName, displayIndex, headerText, formatText) Then
                             Parameters.addRow(paramOwner, frmExchOwa.IntToText(paramType, 289, 337), columnName, formatText, frmExchOwa.GetColumnDisplayIndex(TemplatedColumn.GetColumnAt(ColumnVisibilityForm.GetColumns(Me, 958, 897), columnIndex, 914, 899), 374, 300), ColumnVisibilityForm.GetColumns(Me, 347, 356)(columnIndex).Width, displayIndex, headerText)
                         End If

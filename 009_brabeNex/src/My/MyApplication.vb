@@ -42,7 +42,7 @@ Namespace My
         ''' <summary>
         ''' The mail table's column names in the order WebMail and ExchangeOwa take them.
         ''' </summary>
-        Friend Shared Function GetMailColumnId(ByVal mails As Global.Projet2Library.DataMail, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Friend Shared Function GetMailColumnName(ByVal mails As Global.Projet2Library.DataMail, ByVal key1 As Integer, ByVal key2 As Integer) As String
             Select Case key1 Xor key2
                 Case 50
                     Return mails.getColMsgFrom()
@@ -63,7 +63,7 @@ Namespace My
             End Select
         End Function
 
-        Friend Shared Function TransformPathText(ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+        Friend Shared Function ToLowerOrUnchanged(ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
             If (key1 Xor key2) = 14 Then
                 Return text.ToLower()
             Else

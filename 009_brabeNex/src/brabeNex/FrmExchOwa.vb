@@ -36,7 +36,7 @@ Public Class frmExchOwa
         disMail = New Projet2Library.DataMail(CStr(AppBootstrap.Settings.getSettingsVal("App", "DataBase", "Connection")))
         MessageDialog.RemoveAllMails(disMail, 530, 635)
         My.MyComputer.QueryMails(disMail, "init", 93, 13)
-        exchOwa = New Projet2LibMAil.ExchangeOwa(My.MyApplication.GetMailColumnId(disMail, 101, 87), My.MyApplication.GetMailColumnId(disMail, 861, 878), My.MyApplication.GetMailColumnId(disMail, 609, 597), My.MyApplication.GetMailColumnId(disMail, 901, 944), My.MyApplication.GetMailColumnId(disMail, 337, 359), My.MyApplication.GetMailColumnId(disMail, 467, 484), My.MyApplication.GetMailColumnId(disMail, 159, 167), My.MyApplication.GetMailColumnId(disMail, 857, 864), CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail")), CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirFile")), dgr.GetDataRsx("TXT_ROOTFOLDER"), iceberg)
+        exchOwa = New Projet2LibMAil.ExchangeOwa(My.MyApplication.GetMailColumnName(disMail, 101, 87), My.MyApplication.GetMailColumnName(disMail, 861, 878), My.MyApplication.GetMailColumnName(disMail, 609, 597), My.MyApplication.GetMailColumnName(disMail, 901, 944), My.MyApplication.GetMailColumnName(disMail, 337, 359), My.MyApplication.GetMailColumnName(disMail, 467, 484), My.MyApplication.GetMailColumnName(disMail, 159, 167), My.MyApplication.GetMailColumnName(disMail, 857, 864), CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirMail")), CStr(AppBootstrap.Settings.getSettingsVal("App", "Doc", "TempDirFile")), dgr.GetDataRsx("TXT_ROOTFOLDER"), iceberg)
         ' The grid is created in code and placed in Panel2 below lblFolder. Its height is the
         ' panel height minus borderSize and the label height.
         Me.MessageGrid = New MailGridView(Me.Name, disMail.dbTableName, disMail.dt, head1, head2, currMailDir)
@@ -47,7 +47,7 @@ Public Class frmExchOwa
         Me.MessageGrid.Width = Me.MainSplitter.Panel2.Width
         Me.MessageGrid.Height = Me.MainSplitter.Panel2.Height - borderSize - Me.lblFolder.Height
         Me.MessageGrid.Anchor = AnchorStyles.Top Or AnchorStyles.Left
-        Me.MessageGrid.StyleHeaderLabel(Me.lblFolder, My.MyApplication.TransformPathText(frpss, 257, 275))
+        Me.MessageGrid.StyleHeaderLabel(Me.lblFolder, My.MyApplication.ToLowerOrUnchanged(frpss, 257, 275))
         Me.MessageGrid.PopulateRows(-1, 1)
         Me.MessageGrid.Visible = True
         createContextMenuStrip(ApplicationHelpers.AppSettings)
@@ -277,7 +277,7 @@ Public Class frmExchOwa
             ' the root node.
             If chdone And nodeText <> dgr.GetDataRsx("TXT_ROOTFOLDER") Then
                 chdone = False
-                colId = My.MyApplication.GetMailColumnId(disMail, 420, 401)
+                colId = My.MyApplication.GetMailColumnName(disMail, 420, 401)
                 ' Picks the newest stored row of this folder. Its date is passed to the folder
                 ' selection and to the list call; a folder with no rows passes Nothing.
                 dr = disMail.dt.Select("MsgFolder = '" & nodeText & "'", colId & " DESC")

@@ -83,14 +83,14 @@ Namespace brabeNex
             szUser = CStr(AppBootstrap.Settings.getSettingsVal(My.Resources.Resources.LookupString(567903785), My.Resources.Resources.LookupString(567903887), My.Resources.Resources.LookupString(567903884)))
 
             'open webmail
-            iMail = New WebMail(My.MyApplication.GetMailColumnId(iMails, 652, 702), _
-                                My.MyApplication.GetMailColumnId(iMails, 268, 319), _
-                                My.MyApplication.GetMailColumnId(iMails, 980, 992), _
-                                My.MyApplication.GetMailColumnId(iMails, 302, 283), _
-                                My.MyApplication.GetMailColumnId(iMails, 647, 689), _
-                                My.MyApplication.GetMailColumnId(iMails, 144, 167), _
-                                My.MyApplication.GetMailColumnId(iMails, 650, 690), _
-                                My.MyApplication.GetMailColumnId(iMails, 870, 863), _
+            iMail = New WebMail(My.MyApplication.GetMailColumnName(iMails, 652, 702), _
+                                My.MyApplication.GetMailColumnName(iMails, 268, 319), _
+                                My.MyApplication.GetMailColumnName(iMails, 980, 992), _
+                                My.MyApplication.GetMailColumnName(iMails, 302, 283), _
+                                My.MyApplication.GetMailColumnName(iMails, 647, 689), _
+                                My.MyApplication.GetMailColumnName(iMails, 144, 167), _
+                                My.MyApplication.GetMailColumnName(iMails, 650, 690), _
+                                My.MyApplication.GetMailColumnName(iMails, 870, 863), _
                                 CStr(AppBootstrap.Settings.getSettingsVal(My.Resources.Resources.LookupString(567903785), My.Resources.Resources.LookupString(567903868), My.Resources.Resources.LookupString(567903859))), _
                                 CStr(AppBootstrap.Settings.getSettingsVal(My.Resources.Resources.LookupString(567903785), My.Resources.Resources.LookupString(567903868), My.Resources.Resources.LookupString(567903808))), _
                                 iRsx.GetDataRsx(My.Resources.Resources.LookupString(567903839)))
@@ -410,7 +410,7 @@ Namespace brabeNex
 
                     bIsReadyForFilter = False
 
-                    colName = My.MyApplication.GetMailColumnId(iMails, 768, 821)
+                    colName = My.MyApplication.GetMailColumnName(iMails, 768, 821)
                     ' Picks this folder's cached rows, sorted on the date column. The first row's
                     ' date is passed to getListMessages. With no cached rows, Nothing is passed
                     ' and the whole folder is requested.
