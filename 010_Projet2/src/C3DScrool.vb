@@ -208,7 +208,7 @@ Public Class C3DScrool
 
 
     ' Proxy (key1 Xor key2 = 1): sets the text of a label.
-    Friend Shared Sub Ⴗ(ByVal label As Label, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetLabelText(ByVal label As Label, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
         label.Text = text
     End Sub
 End Class

@@ -134,7 +134,7 @@ Partial Public Class frmImport
 
             If DlgExtractEmail.Ⴐ(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 402, 478), 259, 258) > 0 Then
 
-                C3DScrool.Ⴗ(lbImport, DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴓ(63152518), 798, 772), 323, 322)
+                C3DScrool.SetLabelText(lbImport, DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴓ(63152518), 798, 772), 323, 322)
 
                 ' Shows the import panel, bar and image before the save and hides the bar
                 ' afterwards, so progress is visible only while saveImport runs.
