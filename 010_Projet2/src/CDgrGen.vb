@@ -388,12 +388,12 @@ nodefined:
 
 
     ' Proxy (key1 Xor key2 = 36): the name of a file without its folder.
-    Friend Shared Function Ⴀ(ByVal path As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetFileNameOfPath(ByVal path As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return System.IO.Path.GetFileName(path)
     End Function
 
     ' Proxy (key1 Xor key2 = 40): repaints a form.
-    Friend Shared Sub Ⴄ(ByVal form As Form, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub RefreshForm(ByVal form As Form, ByVal key1 As Integer, ByVal key2 As Integer)
         form.Refresh()
     End Sub
 

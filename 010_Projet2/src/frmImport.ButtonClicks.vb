@@ -274,7 +274,7 @@ Partial Public Class frmImport
 
         If (typeImport > 0) Then
 
-            CDgrGen.Ⴄ(Me, 780, 804)
+            CDgrGen.RefreshForm(Me, 780, 804)
 
             ' The argument string is built positionally; the order of the appends below sets what
             ' the helper receives in each position.

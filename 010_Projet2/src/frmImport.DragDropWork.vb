@@ -43,7 +43,7 @@ Partial Public Class frmImport
 
                     ReDim listFileNameDest(listFileName.Length - 1)
                     For i = 0 To listFileName.Count - 1 Step 1
-                        tempFile = CDgrGen.Ⴀ(listFileName(i), 962, 998)
+                        tempFile = CDgrGen.GetFileNameOfPath(listFileName(i), 962, 998)
                         listFileNameDest(i) = MData.oDataSettings.getSettingsVal("tempimport", "", "") & "\" & tempFile
 
                         FileCopy(listFileName(i), listFileNameDest(i))

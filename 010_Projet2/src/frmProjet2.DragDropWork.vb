@@ -55,7 +55,7 @@ Partial Public Class frmProjet2
 
                     ReDim listFile(Me.listFileName.Length - 1)
                     For i = 0 To System.Linq.Enumerable.Count(Me.listFileName) - 1
-                        fileName = CDgrGen.Ⴀ(Me.listFileName(i), 962, 998)
+                        fileName = CDgrGen.GetFileNameOfPath(Me.listFileName(i), 962, 998)
                         listFile(i) = CStr(MData.oDataSettings.getSettingsVal("IMPORT", "LnkPat", "Folder") & "\" & fileName)
 
                         '<Live Update
