@@ -108,7 +108,7 @@ Partial Public Class CGridComb
 
 
     ' Proxy (key1 Xor key2 = 64): an integer as text.
-    Friend Shared Function Ⴐ(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function IntegerToString(ByVal value As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return CStr(value)
     End Function
 
