@@ -2,7 +2,7 @@ Public Class CMcTrouv
     Public NbMaxMc As Integer
 
     ' Proxy (key1 Xor key2 = 99): sets the title of a form.
-    Friend Shared Sub Ⴄ(ByVal form As Form, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetFormText(ByVal form As Form, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
         form.Text = text
     End Sub
 End Class
@@ -47,7 +47,7 @@ Public Class CDocFileTrouv
 
 
     ' Proxy (key1 Xor key2 = 109): sets the result of a dialog.
-    Friend Shared Sub Ⴅ(ByVal form As Form, ByVal result As DialogResult, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetFormDialogResult(ByVal form As Form, ByVal result As DialogResult, ByVal key1 As Integer, ByVal key2 As Integer)
         form.DialogResult = result
     End Sub
 End Class

@@ -129,7 +129,7 @@ Partial Public Class frmDocChoice
         ' Le cancel doit retourner la valeur d'entrée
         DlgParamScan.Ⴈ(m_oDocChoice, oDocChoiceSave, 97, 38)
 
-        CDocFileTrouv.Ⴅ(Me, Windows.Forms.DialogResult.Cancel, 48, 93)
+        CDocFileTrouv.SetFormDialogResult(Me, Windows.Forms.DialogResult.Cancel, 48, 93)
 
         If updateDate Then
         End If

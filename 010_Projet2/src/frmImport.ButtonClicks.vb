@@ -96,7 +96,7 @@ Partial Public Class frmImport
 
             Dim oFrmDocChoice = New frmDocChoice(False, True, True, False, True, True, True, True, False, m_oDocChoice, False, _lvmd3d, -1, Nothing)
 
-            CMcTrouv.Ⴄ(oFrmDocChoice, DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴗ(1378149319), 338, 328), 595, 560)
+            CMcTrouv.SetFormText(oFrmDocChoice, DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴗ(1378149319), 338, 328), 595, 560)
             dlgScanChoice.Ⴗ(oFrmDocChoice, 239, 160)
 
             If DlgSourceScanner.Ⴈ(oFrmDocChoice, 580, 543) = Windows.Forms.DialogResult.OK Then
