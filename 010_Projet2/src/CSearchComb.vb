@@ -477,7 +477,7 @@ Public Class CSearchComb
     End Function
 
     ' Proxy (key1 Xor key2 = 6): a = b, compared as Visual Basic compares objects.
-    Friend Shared Function Ⴗ(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+    Friend Shared Function ObjectsEqual(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Return Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(a, b, textCompare)
     End Function
 

@@ -57,7 +57,7 @@ Partial Public Class frmDocChoice
                 End If
 
                 ' ftree_number is overwritten on each match, so the last matching index wins.
-                If CSearchComb.Ⴗ(frmMain.Ⴗ(addedRow, Nothing, My.MySettingsProperty.Ⴃ(512233567), New Object() {}, Nothing, Nothing, Nothing, 341, 383), DataRowState.Added, False, 1011, 1013) Then
+                If CSearchComb.ObjectsEqual(frmMain.Ⴗ(addedRow, Nothing, My.MySettingsProperty.Ⴃ(512233567), New Object() {}, Nothing, Nothing, Nothing, 341, 383), DataRowState.Added, False, 1011, 1013) Then
                     ftree_number = Row
                 End If
             End If
