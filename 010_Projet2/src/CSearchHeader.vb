@@ -177,7 +177,7 @@ Public Class CSearchHeader : Implements IDisposable
 
 
     ' Proxy (key1 Xor key2 = 121): the value of a grid cell.
-    Friend Shared Function Ⴓ(ByVal cell As DataGridViewCell, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    Friend Shared Function GetCellValue(ByVal cell As DataGridViewCell, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return cell.Value
     End Function
 End Class
