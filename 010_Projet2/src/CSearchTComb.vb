@@ -473,7 +473,7 @@ Public Class CSearchTComb
 
 
     ' Proxy: sets a switch of a file dialog (key1 Xor key2 = 67 Multiselect, 68 CheckFileExists).
-    Friend Shared Sub Ⴀ(ByVal dlg As OpenFileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetFileDialogFlag(ByVal dlg As OpenFileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         If (key1 Xor key2) = 67 Then
             dlg.Multiselect = value
         Else
@@ -482,12 +482,12 @@ Public Class CSearchTComb
     End Sub
 
     ' Proxy (key1 Xor key2 = 116): the item of a list at an index.
-    Friend Shared Function Ⴍ(ByVal list As ArrayList, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    Friend Shared Function GetListItem(ByVal list As ArrayList, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return list(index)
     End Function
 
     ' Proxy (key1 Xor key2 = 29): sets the window style of a process to start.
-    Friend Shared Sub ႭႥ(ByVal info As ProcessStartInfo, ByVal style As ProcessWindowStyle, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetWindowStyle(ByVal info As ProcessStartInfo, ByVal style As ProcessWindowStyle, ByVal key1 As Integer, ByVal key2 As Integer)
         info.WindowStyle = style
     End Sub
 

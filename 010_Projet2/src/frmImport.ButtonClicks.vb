@@ -215,8 +215,8 @@ Partial Public Class frmImport
         Dim Index As Integer
 
         dlg = New OpenFileDialog()
-        CSearchTComb.Ⴀ(dlg, True, 705, 642)
-        CSearchTComb.Ⴀ(dlg, True, 192, 132)
+        CSearchTComb.SetFileDialogFlag(dlg, True, 705, 642)
+        CSearchTComb.SetFileDialogFlag(dlg, True, 192, 132)
         DlgBdAdmin.Ⴀ(dlg, True, 143, 254)
 
         frmDocSearchResult.Ⴅ(dlg, True, 32, 43)
@@ -280,7 +280,7 @@ Partial Public Class frmImport
             ' the helper receives in each position.
             pi = New ProcessStartInfo(dlgImportOption.Ⴄ(DlgParamConnexion.Ⴓ(386, 485), My.MySettingsProperty.Ⴃ(512234450), 139, 237))
 
-            CSearchTComb.ႭႥ(pi, ProcessWindowStyle.Normal, 914, 911)
+            CSearchTComb.SetWindowStyle(pi, ProcessWindowStyle.Normal, 914, 911)
 
             sb = New StringBuilder()
             DlgFileExport.Ⴃ(sb, MData.Ⴅ(MData.Ⴅ(CVol.Ⴃ(1062258665), DlgColDisplay.Ⴗ(MData.oDataSettings, CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378148928), My.MySettingsProperty.Ⴃ(512233619), 741, 682), 500, 473), My.MySettingsProperty.Ⴓ(63152638), 777, 804), 600, 570)

@@ -112,7 +112,7 @@ Partial Public Class frmProjet2
                 ' One entry for each mail ID, filled below from the library folder.
                 ReDim listFileName(DlgNotesVersion.Ⴍ(listOutlookMailId, 515, 565) - 1)
                 For countFileName = 0 To DlgNotesVersion.Ⴍ(listOutlookMailId, 103, 81) - 1
-                    listFileName(countFileName) = CStr(MData.oDataSettings.getSettingsVal("LIBR", "LnkPat", "Folder") & "\" & CSearchTComb.Ⴍ(listOutlookMailId, countFileName, 619, 543))
+                    listFileName(countFileName) = CStr(MData.oDataSettings.getSettingsVal("LIBR", "LnkPat", "Folder") & "\" & CSearchTComb.GetListItem(listOutlookMailId, countFileName, 619, 543))
                 Next
                 ' Only the first entry decides formatImport for the whole batch.
                 If frmLic.Ⴗ(listFileName(0), 671, 713) = My.MySettingsProperty.Ⴜ(303915594) Then
