@@ -136,7 +136,7 @@ Public Class CVolEtMc
 
 
     ' Proxy (key1 Xor key2 = 61): the path of a special folder.
-    Friend Shared Function Ⴓ(ByVal folder As Environment.SpecialFolder, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetSpecialFolderPath(ByVal folder As Environment.SpecialFolder, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Environment.GetFolderPath(folder)
     End Function
 

@@ -230,7 +230,7 @@ Partial Public Class frmImport
 
         If (MyRenderer.Ⴄ(dir, My.MySettingsProperty.Ⴃ(512233942), False, 148, 152) <= 0) Then
 
-            dir = CVolEtMc.Ⴓ(Environment.SpecialFolder.Desktop, 933, 920)
+            dir = CVolEtMc.GetSpecialFolderPath(Environment.SpecialFolder.Desktop, 933, 920)
 
         End If
 
