@@ -95,7 +95,7 @@ Public Class DataGridViewCellColor
     End Function
 
     ' Proxy (key1 Xor key2 = 127): the wait cursor.
-    Friend Shared Function Ⴗ(ByVal key1 As Integer, ByVal key2 As Integer) As Cursor
+    Friend Shared Function GetWaitCursor(ByVal key1 As Integer, ByVal key2 As Integer) As Cursor
         Return Cursors.WaitCursor
     End Function
 End Class
