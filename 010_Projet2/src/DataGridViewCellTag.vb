@@ -45,7 +45,7 @@ Public Class DataGridViewCellTag
     End Function
 
     ' Proxy (key1 Xor key2 = 65): the selected row at an index.
-    Friend Shared Function Ⴐ(ByVal rows As DataGridViewSelectedRowCollection, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRow
+    Friend Shared Function GetSelectedRow(ByVal rows As DataGridViewSelectedRowCollection, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRow
         Return rows(index)
     End Function
 End Class
