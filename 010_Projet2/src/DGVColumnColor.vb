@@ -101,7 +101,7 @@ Public Class DataGridViewColumnColor2
 
 
     ' Proxy (key1 Xor key2 = 109): an object converted to Integer.
-    Friend Shared Function Ⴗ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+    Friend Shared Function ObjectToInteger(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(value)
     End Function
 
