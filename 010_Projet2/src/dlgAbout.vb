@@ -77,7 +77,7 @@ Public NotInheritable Class dlgAbout
     End Sub
 
     ' Proxy (key1 Xor key2 = 39): copies a file.
-    Friend Shared Sub Ⴃ(ByVal source As String, ByVal dest As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub CopyFile(ByVal source As String, ByVal dest As String, ByVal key1 As Integer, ByVal key2 As Integer)
         FileCopy(source, dest)
     End Sub
 

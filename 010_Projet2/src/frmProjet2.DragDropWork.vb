@@ -66,7 +66,7 @@ Partial Public Class frmProjet2
                             End Try
                         End If
                         '>Live Update
-                        dlgAbout.Ⴃ(Me.listFileName(i), listFile(i), 620, 587)
+                        dlgAbout.CopyFile(Me.listFileName(i), listFile(i), 620, 587)
                     Next
 
                     ' ReDim without Preserve drops the dropped-file names. They are not read again
