@@ -276,7 +276,7 @@ Public Class DlgBdAdmin
     End Sub
 
     ' Proxy (key1 Xor key2 = 113): whether a file dialog follows shortcuts.
-    Friend Shared Sub Ⴀ(ByVal dlg As FileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetDereferenceLinks(ByVal dlg As FileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         dlg.DereferenceLinks = value
     End Sub
 End Class

@@ -217,7 +217,7 @@ Partial Public Class frmImport
         dlg = New OpenFileDialog()
         CSearchTComb.SetFileDialogFlag(dlg, True, 705, 642)
         CSearchTComb.SetFileDialogFlag(dlg, True, 192, 132)
-        DlgBdAdmin.Ⴀ(dlg, True, 143, 254)
+        DlgBdAdmin.SetDereferenceLinks(dlg, True, 143, 254)
 
         frmDocSearchResult.Ⴅ(dlg, True, 32, 43)
         frmSettings.Ⴓ(dlg, True, 392, 387)
