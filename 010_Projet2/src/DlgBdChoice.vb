@@ -302,12 +302,12 @@ Public Class DlgBdChoice
     End Sub
 
     ' Proxy (key1 Xor key2 = 119): the file name that matches a path, "" when none does.
-    Friend Shared Function Ⴃ(ByVal path As String, ByVal attributes As FileAttribute, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function FindFirstFile(ByVal path As String, ByVal attributes As FileAttribute, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Dir(path, attributes)
     End Function
 
     ' Proxy (key1 Xor key2 = 50): releases a dialog.
-    Friend Shared Sub Ⴜ(ByVal dlg As IDisposable, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub DisposeObject(ByVal dlg As IDisposable, ByVal key1 As Integer, ByVal key2 As Integer)
         dlg.Dispose()
     End Sub
 

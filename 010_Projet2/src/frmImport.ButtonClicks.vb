@@ -183,7 +183,7 @@ Partial Public Class frmImport
 
         Dim myDlgSourceScanner As New DlgSourceScanner(m_changeUsed, MData.oDataDocFileTemp, True, _lvmd3d)
         dlgScanChoice.Ⴗ(myDlgSourceScanner, 782, 833)
-        DlgBdChoice.Ⴜ(myDlgSourceScanner, 143, 189)
+        DlgBdChoice.DisposeObject(myDlgSourceScanner, 143, 189)
 
         My.MyApplication.Ⴃ(443, 506)
         DlgBdNew.ႥႣ(MData.oDataDocFileTemp, MGen.idTLogin, m_changeUsed, 310, 267)
@@ -241,7 +241,7 @@ Partial Public Class frmImport
             dir = DlgSourceWebConfirm.Ⴐ(DlgMessage.Ⴗ(dlg, 239, 239), 102, 118)
             frmSearchResult.Ⴅ(MData.oDataSettings, My.MySettingsProperty.Ⴃ(512233510), My.MySettingsProperty.Ⴜ(303915451), CVol.Ⴃ(1062258649), dir, 245, 150)
 
-            If (MyRenderer.Ⴄ(DlgBdChoice.Ⴃ(DlgMessage.Ⴗ(dlg, 896, 896), FileAttribute.Normal, 577, 566), CVol.Ⴃ(1062258272), False, 522, 518) > 0) Then
+            If (MyRenderer.Ⴄ(DlgBdChoice.FindFirstFile(DlgMessage.Ⴗ(dlg, 896, 896), FileAttribute.Normal, 577, 566), CVol.Ⴃ(1062258272), False, 522, 518) > 0) Then
 
                 nbFile = DlgChangeFile.ႥႣ(dlg, 384, 499).Length
 
@@ -260,7 +260,7 @@ Partial Public Class frmImport
 
         End If
 
-        DlgBdChoice.Ⴜ(dlg, 469, 487)
+        DlgBdChoice.DisposeObject(dlg, 469, 487)
 
         ' nbFile stays 0 when the dialog is cancelled or the check on the selection fails, so
         ' nothing is started.
