@@ -463,7 +463,7 @@ Public Class DlgBdNew
     End Function
 
     ' Proxy (key1 Xor key2 = 61): loads the user's files being imported.
-    Friend Shared Sub ႥႣ(ByVal oDataDocFileTemp As DataDocFileTemp, ByVal idTLogin As Integer, ByVal changeUsed As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub LoadMainDocFiles(ByVal oDataDocFileTemp As DataDocFileTemp, ByVal idTLogin As Integer, ByVal changeUsed As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         oDataDocFileTemp.getDocFilesMain(idTLogin, changeUsed)
     End Sub
 End Class

@@ -186,7 +186,7 @@ Partial Public Class frmImport
         DlgBdChoice.DisposeObject(myDlgSourceScanner, 143, 189)
 
         My.MyApplication.Ⴃ(443, 506)
-        DlgBdNew.ႥႣ(MData.oDataDocFileTemp, MGen.idTLogin, m_changeUsed, 310, 267)
+        DlgBdNew.LoadMainDocFiles(MData.oDataDocFileTemp, MGen.idTLogin, m_changeUsed, 310, 267)
         ' False means only the values changed, not the list schema, so the grid rebinds its rows
         ' without rebuilding its columns.
         bs1.ResetBindings(False)
