@@ -97,7 +97,7 @@ Public Class DlgBdPwd
     End Sub
 
     ' Proxy (key1 Xor key2 = 26): a text of the resources.
-    Friend Shared Function Ⴃ(ByVal rsx As DataRsx, ByVal key As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetRsxText(ByVal rsx As DataRsx, ByVal key As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return rsx.GetDataRsx(key)
     End Function
 End Class

@@ -114,7 +114,7 @@ Partial Public Class frmDocChoice
             Close()
         Else
             ' ne pas envoyer directement le message box, mais un dialogue plus joli pour dire qu'il y a un probleme
-            infoDialog = New DlgInfo(DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴃ(512233627), 556, 566), DlgBdPwd.Ⴃ(oDataRsx, CVol.Ⴃ(1062258374), 535, 525))
+            infoDialog = New DlgInfo(DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴃ(512233627), 556, 566), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258374), 535, 525))
             'Start the Form Centered on the Screen
             infoDialog.StartPosition = FormStartPosition.CenterScreen
             ' Shown modally, so this handler waits until the notice is closed, then releases it.

@@ -19,7 +19,7 @@ Partial Public Class frmImport
 
         If DlgMessage.Ⴓ(DlgChangeFile.Ⴓ(dgr1, 9, 38), 883, 875) = 1 Then
 
-            oDlgQuestion = New DlgQuestion(DlgBdPwd.Ⴃ(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.Ⴗ(MData.Ⴅ(MData.Ⴅ(dlgImportOption.Ⴄ(DlgBdPwd.Ⴃ(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.Ⴃ(DlgInput.Ⴃ(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.Ⴃ(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
+            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.Ⴗ(MData.Ⴅ(MData.Ⴅ(dlgImportOption.Ⴄ(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.Ⴃ(DlgInput.Ⴃ(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
 
             dlgScanChoice.Ⴗ(oDlgQuestion, 75, 4)
 
@@ -35,7 +35,7 @@ Partial Public Class frmImport
 
             ' Str puts a leading space before a positive count, so the selected-row count is
             ' spaced from the preceding text.
-            oDlgQuestion = New DlgQuestion(DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴜ(303915034), 433, 427), DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴃ(512233826), 500, 494) & My.MySettingsProperty.Ⴗ(1378149003) & Str(dgr1.SelectedRows.Count) & CVol.Ⴈ(1709634513) & oDataRsx.GetDataRsx(CVol.Ⴃ(1062258259)), True)
+            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴜ(303915034), 433, 427), DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴃ(512233826), 500, 494) & My.MySettingsProperty.Ⴗ(1378149003) & Str(dgr1.SelectedRows.Count) & CVol.Ⴈ(1709634513) & oDataRsx.GetDataRsx(CVol.Ⴃ(1062258259)), True)
             oDlgQuestion.ShowDialog()
 
             If oDlgQuestion.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -78,7 +78,7 @@ Partial Public Class frmImport
 
         If (m_changeUsed = 1 And DlgExtractEmail.Ⴐ(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 196, 136), 910, 911) > 0) Then
 
-            oDlgQuestion = New DlgQuestion(DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴃ(512233652), 6, 28), DlgBdPwd.Ⴃ(oDataRsx, CVol.Ⴃ(1062258671), 440, 418), False)
+            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴃ(512233652), 6, 28), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258671), 440, 418), False)
             oDlgQuestion.ShowDialog()
             oDlgQuestion.Dispose()
 
@@ -96,7 +96,7 @@ Partial Public Class frmImport
 
             Dim oFrmDocChoice = New frmDocChoice(False, True, True, False, True, True, True, True, False, m_oDocChoice, False, _lvmd3d, -1, Nothing)
 
-            CMcTrouv.SetFormText(oFrmDocChoice, DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴗ(1378149319), 338, 328), 595, 560)
+            CMcTrouv.SetFormText(oFrmDocChoice, DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴗ(1378149319), 338, 328), 595, 560)
             dlgScanChoice.Ⴗ(oFrmDocChoice, 239, 160)
 
             If DlgSourceScanner.Ⴈ(oFrmDocChoice, 580, 543) = Windows.Forms.DialogResult.OK Then
@@ -107,7 +107,7 @@ Partial Public Class frmImport
                 ' is offered the help topic.
                 If Not (m_oDocChoice.idTentityDoc > 0 And m_oDocChoice.idTDocType > 0) Then
 
-                    oDlgQuestion = New DlgQuestion(DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴃ(512233971), 490, 496), DlgBdPwd.Ⴃ(oDataRsx, CVol.Ⴃ(1062258631), 440, 418), True)
+                    oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴃ(512233971), 490, 496), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258631), 440, 418), True)
                     oDlgQuestion.ShowDialog()
 
                     If oDlgQuestion.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -134,7 +134,7 @@ Partial Public Class frmImport
 
             If DlgExtractEmail.Ⴐ(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 402, 478), 259, 258) > 0 Then
 
-                C3DScrool.SetLabelText(lbImport, DlgBdPwd.Ⴃ(oDataRsx, My.MySettingsProperty.Ⴓ(63152518), 798, 772), 323, 322)
+                C3DScrool.SetLabelText(lbImport, DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴓ(63152518), 798, 772), 323, 322)
 
                 ' Shows the import panel, bar and image before the save and hides the bar
                 ' afterwards, so progress is visible only while saveImport runs.
