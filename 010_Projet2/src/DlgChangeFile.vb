@@ -85,17 +85,17 @@ Public Class DlgChangeFile
 
 
     ' Proxy (key1 Xor key2 = 47): the grid's selected rows.
-    Friend Shared Function Ⴓ(ByVal dgr As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewSelectedRowCollection
+    Friend Shared Function GetSelectedRows(ByVal dgr As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewSelectedRowCollection
         Return dgr.SelectedRows
     End Function
 
     ' Proxy (key1 Xor key2 = 115): the files chosen in the dialog.
-    Friend Shared Function ႥႣ(ByVal dlg As OpenFileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As String()
+    Friend Shared Function GetFileNames(ByVal dlg As OpenFileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As String()
         Return dlg.FileNames
     End Function
 
     ' Proxy (key1 Xor key2 = 65): waits, in milliseconds.
-    Friend Shared Sub ႥႷ(ByVal milliseconds As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SleepMilliseconds(ByVal milliseconds As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         Threading.Thread.Sleep(milliseconds)
     End Sub
 End Class

@@ -125,7 +125,7 @@ Partial Public Class frmProjet2
             ' Keeps repeating until the Dir test succeeds. The condition is the only way out, so
             ' there is no time limit.
             Do Until Dir(CStr(MData.oDataSettings.getSettingsVal("IMPORT", "Folder", "LnkPat") & "\" & MData.oDataSettings.getSettingsVal("IMPORT", My.MySettingsProperty.Ⴗ(1378149313), My.MySettingsProperty.Ⴃ(512234397))), FileAttribute.Normal) > CVol.Ⴈ(1709634522)
-                DlgChangeFile.ႥႷ(100, 961, 896)
+                DlgChangeFile.SleepMilliseconds(100, 961, 896)
             Loop
 
         ElseIf dragEventArgs.Data.GetDataPresent(DataFormats.Text) Then
