@@ -123,7 +123,7 @@ Public Class DlgClose
     End Sub
 
     ' Proxy (key1 Xor key2 = 116): repaints a control.
-    Friend Shared Sub Ⴀ(ByVal ctl As Control, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub RefreshControl(ByVal ctl As Control, ByVal key1 As Integer, ByVal key2 As Integer)
         ctl.Refresh()
     End Sub
 

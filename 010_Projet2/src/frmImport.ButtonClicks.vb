@@ -141,11 +141,11 @@ Partial Public Class frmImport
                 DlgErr.Ⴗ(PBarImport, True, 487, 474)
 
                 DlgErr.Ⴗ(pb4bis, True, 183, 138)
-                DlgClose.Ⴀ(pb4bis, 387, 503)
+                DlgClose.RefreshControl(pb4bis, 387, 503)
 
                 DlgErr.Ⴗ(PanelImport, True, 921, 932)
 
-                DlgClose.Ⴀ(PanelImport, 543, 619)
+                DlgClose.RefreshControl(PanelImport, 543, 619)
                 saveImport(-1) 'automat import
 
                 lbImport.Text = oDataRsx.GetDataRsx(My.MySettingsProperty.Ⴜ(303915449))
