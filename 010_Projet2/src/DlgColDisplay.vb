@@ -320,12 +320,12 @@ Public Class DlgColDisplay
     End Function
 
     ' Proxy (key1 Xor key2 = 79): a setting's value.
-    Friend Shared Function SetStringItemFldCode(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    Friend Shared Function GetSettingsValue(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return oDataSettings.getSettingsVal(formName, controlName, propertyName)
     End Function
 
-    ' Proxy (key1 Xor key2 = 79): SetStringItemFldCode under its other name.
-    Friend Shared Function Ⴗ(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    ' Proxy (key1 Xor key2 = 79): GetSettingsValue under its other name.
+    Friend Shared Function ReadSettingsValue(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return oDataSettings.getSettingsVal(formName, controlName, propertyName)
     End Function
 End Class
