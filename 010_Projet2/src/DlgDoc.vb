@@ -704,7 +704,7 @@ Public Class DlgDoc
   End Sub
 
   ' Proxy (key1 Xor key2 = 47): shows the dialog and gives its result.
-  Friend Shared Function Ⴍ(ByVal dlg As OpenFileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As DialogResult
+  Friend Shared Function ShowFileDialog(ByVal dlg As OpenFileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As DialogResult
     Return dlg.ShowDialog()
   End Function
 End Class

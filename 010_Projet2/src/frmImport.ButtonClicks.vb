@@ -236,7 +236,7 @@ Partial Public Class frmImport
 
         DlgVersions.Ⴈ(dlg, dir, 97, 89)
 
-        If (DlgDoc.Ⴍ(dlg, 470, 505) = Windows.Forms.DialogResult.OK) Then
+        If (DlgDoc.ShowFileDialog(dlg, 470, 505) = Windows.Forms.DialogResult.OK) Then
 
             dir = DlgSourceWebConfirm.Ⴐ(DlgMessage.Ⴗ(dlg, 239, 239), 102, 118)
             frmSearchResult.Ⴅ(MData.oDataSettings, My.MySettingsProperty.Ⴃ(512233510), My.MySettingsProperty.Ⴜ(303915451), CVol.Ⴃ(1062258649), dir, 245, 150)
