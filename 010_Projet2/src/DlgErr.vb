@@ -63,7 +63,7 @@ Public Class DlgErr
     End Sub
 
     ' Proxy (key1 Xor key2 = 61): shows or hides a control.
-    Friend Shared Sub Ⴗ(ByVal ctl As Control, ByVal visible As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetControlVisible(ByVal ctl As Control, ByVal visible As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         ctl.Visible = visible
     End Sub
 End Class

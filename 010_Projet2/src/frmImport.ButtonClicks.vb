@@ -138,12 +138,12 @@ Partial Public Class frmImport
 
                 ' Shows the import panel, bar and image before the save and hides the bar
                 ' afterwards, so progress is visible only while saveImport runs.
-                DlgErr.Ⴗ(PBarImport, True, 487, 474)
+                DlgErr.SetControlVisible(PBarImport, True, 487, 474)
 
-                DlgErr.Ⴗ(pb4bis, True, 183, 138)
+                DlgErr.SetControlVisible(pb4bis, True, 183, 138)
                 DlgClose.RefreshControl(pb4bis, 387, 503)
 
-                DlgErr.Ⴗ(PanelImport, True, 921, 932)
+                DlgErr.SetControlVisible(PanelImport, True, 921, 932)
 
                 DlgClose.RefreshControl(PanelImport, 543, 619)
                 saveImport(-1) 'automat import
