@@ -66,7 +66,7 @@ Public Class DlgExtractEmail
     End Sub
 
     ' Proxies (key1 Xor key2 = 1): the number of rows.
-    Friend Shared Function Ⴐ(ByVal rows As DataRowCollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+    Friend Shared Function CountRows(ByVal rows As DataRowCollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return rows.Count
     End Function
     Friend Shared Function GetRowCount(ByVal rows As DataRowCollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer

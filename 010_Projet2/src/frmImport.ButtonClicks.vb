@@ -76,7 +76,7 @@ Partial Public Class frmImport
 
     Private Sub pb1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pb1.Click
 
-        If (m_changeUsed = 1 And DlgExtractEmail.Ⴐ(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 196, 136), 910, 911) > 0) Then
+        If (m_changeUsed = 1 And DlgExtractEmail.CountRows(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 196, 136), 910, 911) > 0) Then
 
             oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴃ(512233652), 6, 28), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258671), 440, 418), False)
             oDlgQuestion.ShowDialog()
@@ -132,7 +132,7 @@ Partial Public Class frmImport
 
         If (pb4OK) Then
 
-            If DlgExtractEmail.Ⴐ(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 402, 478), 259, 258) > 0 Then
+            If DlgExtractEmail.CountRows(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 402, 478), 259, 258) > 0 Then
 
                 C3DScrool.SetLabelText(lbImport, DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴓ(63152518), 798, 772), 323, 322)
 
