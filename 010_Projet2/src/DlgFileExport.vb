@@ -341,7 +341,7 @@ Public Class DlgFileExport
 
 
     ' Proxy (key1 Xor key2 = 98): appends the text to the builder.
-    Friend Shared Sub Ⴃ(ByVal sb As System.Text.StringBuilder, ByVal s As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub AppendText(ByVal sb As System.Text.StringBuilder, ByVal s As String, ByVal key1 As Integer, ByVal key2 As Integer)
         sb.Append(s)
     End Sub
 End Class
