@@ -63,7 +63,7 @@ Public Class dlgImportOption
     End Sub
 
     ' Proxy (key1 Xor key2 = 102): two strings end to end.
-    Friend Shared Function Ⴄ(ByVal a As String, ByVal b As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function JoinText(ByVal a As String, ByVal b As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return a & b
     End Function
 

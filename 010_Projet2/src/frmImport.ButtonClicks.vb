@@ -19,7 +19,7 @@ Partial Public Class frmImport
 
         If DlgMessage.Ⴓ(DlgChangeFile.GetSelectedRows(dgr1, 9, 38), 883, 875) = 1 Then
 
-            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.Ⴗ(MData.Ⴅ(MData.Ⴅ(dlgImportOption.Ⴄ(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.Ⴃ(DlgInput.Ⴃ(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
+            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.Ⴗ(MData.Ⴅ(MData.Ⴅ(dlgImportOption.JoinText(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.Ⴃ(DlgInput.Ⴃ(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
 
             dlgScanChoice.Ⴗ(oDlgQuestion, 75, 4)
 
@@ -278,7 +278,7 @@ Partial Public Class frmImport
 
             ' The argument string is built positionally; the order of the appends below sets what
             ' the helper receives in each position.
-            pi = New ProcessStartInfo(dlgImportOption.Ⴄ(DlgParamConnexion.Ⴓ(386, 485), My.MySettingsProperty.Ⴃ(512234450), 139, 237))
+            pi = New ProcessStartInfo(dlgImportOption.JoinText(DlgParamConnexion.Ⴓ(386, 485), My.MySettingsProperty.Ⴃ(512234450), 139, 237))
 
             CSearchTComb.SetWindowStyle(pi, ProcessWindowStyle.Normal, 914, 911)
 
@@ -299,9 +299,9 @@ Partial Public Class frmImport
 
             DlgFileExport.AppendText(sb, MData.Ⴅ(My.MySettingsProperty.Ⴗ(1378149003), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴜ(303915106), CVol.Ⴃ(1062258651), My.MySettingsProperty.Ⴓ(63152517), 617, 550), 63, 18), 647, 741)
 
-            DlgInfo.Ⴗ(sb, dlgImportOption.Ⴄ(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(MGen.idTLogin, 650, 714), 413, 507), 389, 463)
+            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(MGen.idTLogin, 650, 714), 413, 507), 389, 463)
 
-            DlgInfo.Ⴗ(sb, dlgImportOption.Ⴄ(My.MySettingsProperty.Ⴃ(512233941), CGridComb.IntegerToString(m_changeUsed, 736, 672), 148, 242), 819, 889)
+            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(My.MySettingsProperty.Ⴃ(512233941), CGridComb.IntegerToString(m_changeUsed, 736, 672), 148, 242), 819, 889)
 
             DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(My.MySettingsProperty.Ⴜ(303915514), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152246), CVol.Ⴈ(1709634430), My.MySettingsProperty.Ⴗ(1378149147), 297, 358), 909, 928), CVol.Ⴃ(1062258665), 589, 608), 944, 978)
 
@@ -310,9 +310,9 @@ Partial Public Class frmImport
             DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(My.MySettingsProperty.Ⴓ(63152637), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233500), My.MySettingsProperty.Ⴜ(303915453), 651, 708), 947, 926), CVol.Ⴈ(1709634129), 890, 855), 895, 797)
 
             ' Two -1 values here and four more after, then typeImport.
-            DlgInfo.Ⴗ(sb, dlgImportOption.Ⴄ(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 707, 643), 449, 423), 918, 988)
+            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 707, 643), 449, 423), 918, 988)
 
-            DlgInfo.Ⴗ(sb, dlgImportOption.Ⴄ(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 671, 735), 156, 250), 521, 579)
+            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 671, 735), 156, 250), 521, 579)
 
             sb.Append(CVol.Ⴈ(1709634513) & -1)
             sb.Append(CVol.Ⴈ(1709634513) & -1)
