@@ -120,7 +120,7 @@ Public Class DlgInfo
     End Sub
 
     ' Proxy (key1 Xor key2 = 74): appends a text.
-    Friend Shared Sub Ⴗ(ByVal sb As System.Text.StringBuilder, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub AppendText(ByVal sb As System.Text.StringBuilder, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
         sb.Append(text)
     End Sub
 End Class

@@ -287,21 +287,21 @@ Partial Public Class frmImport
 
             If (Not frmDocChoice.Ⴃ(MHelp.helpfile, 324, 314) AndAlso MyRenderer.Ⴄ(MHelp.helpfile, My.MySettingsProperty.Ⴃ(512233941), False, 247, 251) > 0) Then
 
-                DlgInfo.Ⴗ(sb, MyRenderer.Ⴃ(CVol.Ⴃ(1062258650), MHelp.helpfile, CVol.Ⴈ(1709634129), 194, 253), 562, 632)
-                DlgInfo.Ⴗ(sb, CVol.Ⴈ(1709634063), 870, 812)
+                DlgInfo.AppendText(sb, MyRenderer.Ⴃ(CVol.Ⴃ(1062258650), MHelp.helpfile, CVol.Ⴈ(1709634129), 194, 253), 562, 632)
+                DlgInfo.AppendText(sb, CVol.Ⴈ(1709634063), 870, 812)
 
             Else
 
-                DlgInfo.Ⴗ(sb, My.MySettingsProperty.Ⴜ(303915450), 956, 1014)
-                DlgInfo.Ⴗ(sb, My.MySettingsProperty.Ⴃ(512234453), 231, 173)
+                DlgInfo.AppendText(sb, My.MySettingsProperty.Ⴜ(303915450), 956, 1014)
+                DlgInfo.AppendText(sb, My.MySettingsProperty.Ⴃ(512234453), 231, 173)
 
             End If
 
             DlgFileExport.AppendText(sb, MData.Ⴅ(My.MySettingsProperty.Ⴗ(1378149003), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴜ(303915106), CVol.Ⴃ(1062258651), My.MySettingsProperty.Ⴓ(63152517), 617, 550), 63, 18), 647, 741)
 
-            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(MGen.idTLogin, 650, 714), 413, 507), 389, 463)
+            DlgInfo.AppendText(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(MGen.idTLogin, 650, 714), 413, 507), 389, 463)
 
-            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(My.MySettingsProperty.Ⴃ(512233941), CGridComb.IntegerToString(m_changeUsed, 736, 672), 148, 242), 819, 889)
+            DlgInfo.AppendText(sb, dlgImportOption.JoinText(My.MySettingsProperty.Ⴃ(512233941), CGridComb.IntegerToString(m_changeUsed, 736, 672), 148, 242), 819, 889)
 
             DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(My.MySettingsProperty.Ⴜ(303915514), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152246), CVol.Ⴈ(1709634430), My.MySettingsProperty.Ⴗ(1378149147), 297, 358), 909, 928), CVol.Ⴃ(1062258665), 589, 608), 944, 978)
 
@@ -310,9 +310,9 @@ Partial Public Class frmImport
             DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(My.MySettingsProperty.Ⴓ(63152637), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233500), My.MySettingsProperty.Ⴜ(303915453), 651, 708), 947, 926), CVol.Ⴈ(1709634129), 890, 855), 895, 797)
 
             ' Two -1 values here and four more after, then typeImport.
-            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 707, 643), 449, 423), 918, 988)
+            DlgInfo.AppendText(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 707, 643), 449, 423), 918, 988)
 
-            DlgInfo.Ⴗ(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 671, 735), 156, 250), 521, 579)
+            DlgInfo.AppendText(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 671, 735), 156, 250), 521, 579)
 
             sb.Append(CVol.Ⴈ(1709634513) & -1)
             sb.Append(CVol.Ⴈ(1709634513) & -1)
