@@ -109,7 +109,7 @@ Public Class DlgInput
     End Sub
 
     ' Proxy (key1 Xor key2 = 111): the rows of a grid.
-    Friend Shared Function Ⴃ(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRowCollection
+    Friend Shared Function GetGridRows(ByVal grid As DataGridView, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRowCollection
         Return grid.Rows
     End Function
 End Class
