@@ -558,7 +558,7 @@ Public Class DlgListeChoix
 
 
     ' Proxy (key1 Xor key2 = 127): the row at an index.
-    Friend Shared Function Ⴃ(ByVal rows As DataGridViewRowCollection, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRow
+    Friend Shared Function GetRowAt(ByVal rows As DataGridViewRowCollection, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer) As DataGridViewRow
         Return rows(index)
     End Function
 

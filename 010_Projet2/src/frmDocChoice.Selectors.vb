@@ -335,7 +335,7 @@ Partial Public Class frmDocChoice
         If Ⴃ(MyRenderer.Ⴓ(frmMain.Ⴗ(sender, Nothing, CVol.Ⴃ(1062258475), New Object() {}, Nothing, Nothing, Nothing, 300, 262), 834, 893), 0, 126) Then
             Exit Sub
         End If
-        m_oDocChoice.idTDocType = LicenseValidator.Ⴓ(DlgListeChoix.Ⴃ(DlgInput.GetGridRows(dgr3, 709, 682), DataGridViewColumnColor2.ObjectToInteger(frmMain.Ⴗ(frmMain.Ⴗ(sender, Nothing, My.MySettingsProperty.Ⴓ(63152433), New Object() {}, Nothing, Nothing, Nothing, 200, 226), Nothing, My.MySettingsProperty.Ⴜ(303915321), New Object() {}, Nothing, Nothing, Nothing, 354, 328), 268, 353), 121, 6), 155, 135)(My.MySettingsProperty.Ⴓ(63152162)).Value
+        m_oDocChoice.idTDocType = LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr3, 709, 682), DataGridViewColumnColor2.ObjectToInteger(frmMain.Ⴗ(frmMain.Ⴗ(sender, Nothing, My.MySettingsProperty.Ⴓ(63152433), New Object() {}, Nothing, Nothing, Nothing, 200, 226), Nothing, My.MySettingsProperty.Ⴜ(303915321), New Object() {}, Nothing, Nothing, Nothing, 354, 328), 268, 353), 121, 6), 155, 135)(My.MySettingsProperty.Ⴓ(63152162)).Value
         m_oDocChoice.idTDocClass1 = -1
         m_oDocChoice.idTDocClass2 = -1
         ' The preferred values track what the user picked explicitly, which the preferred-type
