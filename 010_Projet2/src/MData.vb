@@ -101,12 +101,12 @@ Module MData
         Loop
         If WhattoDo = 1 Then
             '=================================================================
-            oDataEntityType = New DataEntityType(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 248, 183), 594, 612))
-            oDataEntity = New DataEntity(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 138, 197), 52, 2))
-            oDataContact = New DataContact(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Version_User, GSTR_CurrentUser, GSTR_APPNAME_NAME, 153, 214), 20, 34))
-            oDataDocType = New DataDocType(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 714, 645), 374, 320))
-            oDataDocClass1 = New DataDocClass1(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 802, 877), 277, 291), "", GSTR_CurrentUser2)
-            oDataDocClass2 = New DataDocClass2(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 12, 67), 215, 225), "", GSTR_Machine_User)
+            oDataEntityType = New DataEntityType(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 248, 183), 594, 612))
+            oDataEntity = New DataEntity(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 138, 197), 52, 2))
+            oDataContact = New DataContact(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Version_User, GSTR_CurrentUser, GSTR_APPNAME_NAME, 153, 214), 20, 34))
+            oDataDocType = New DataDocType(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 714, 645), 374, 320))
+            oDataDocClass1 = New DataDocClass1(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 802, 877), 277, 291), "", GSTR_CurrentUser2)
+            oDataDocClass2 = New DataDocClass2(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 12, 67), 215, 225), "", GSTR_Machine_User)
         End If
         '=================================================================
         oDataEntityType.getEntityTypes(oCtrPrf.liET)
@@ -143,7 +143,7 @@ Module MData
         ' one.
         If WhattoDo = 1 Then
             '=================================================================
-            oDataDocCount = New DataDocCount(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 765, 690), 490, 476))
+            oDataDocCount = New DataDocCount(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 765, 690), 490, 476))
         End If
         '=================================================================
         oDataDocCount.getDocCount(oCtrPrf.liET, oCtrPrf.liE, oCtrPrf.liC, oCtrPrf.liDT, oCtrPrf.liC1, oCtrPrf.liC2, oCtrPrf.getDtPuDoc)
@@ -170,7 +170,7 @@ Module MData
         Loop
         If WhattoDo = 1 Then
             '=================================================================
-            oDataDocCountFull = New DataDocCountFull(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Machine_Version, GSTR_CurrentUser, 1008, 959), 848, 870))
+            oDataDocCountFull = New DataDocCountFull(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Machine_Version, GSTR_CurrentUser, 1008, 959), 848, 870))
         End If
         '=================================================================
         oDataDocCountFull.getDocCount(oCtrPrf.liET, oCtrPrf.liE, oCtrPrf.liC, oCtrPrf.liDT, oCtrPrf.liC1, oCtrPrf.liC2, oCtrPrf.getDtPuDoc)
@@ -235,7 +235,7 @@ Module MData
 
         ' Reached only with 1 or 2. Only 1 builds a new DataDoc. Both refill through dlgVerLi.
         If WhattoDo = 1 Then
-            oDataDoc = New DataDoc(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Version_User, GSTR_CurrentUser, GSTR_APPNAME_NAME, 647, 712), 359, 337))
+            oDataDoc = New DataDoc(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Version_User, GSTR_CurrentUser, GSTR_APPNAME_NAME, 647, 712), 359, 337))
         End If
         Call dlgVerLi.setVersion(oDataDoc, 1, m_oDocChoice.idTentityDocType, m_oDocChoice.idTentityDoc, m_oDocChoice.idTContactDoc, m_oDocChoice.idTDocType, m_oDocChoice.idTDocClass1, m_oDocChoice.idTDocClass2, m_oDocChoice.codeWhen, m_oDocChoice.dateSince, m_oDocChoice.dateUntil, (m_oDocChoice.versionsLast <> 0), m_oDocChoice.versionsLast, oCtrPrf.liD, 529, 559)
 
@@ -255,7 +255,7 @@ Module MData
         '=================================================================
         Do While True
             If frmDocChoice.IsNothingObject(oDataDocFile, 672, 734) Then
-                oDataDocFile = New DataDocFile(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 725, 666), 356, 338))
+                oDataDocFile = New DataDocFile(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 725, 666), 356, 338))
                 readData = True
                 Exit Do
             Else
@@ -283,8 +283,8 @@ Module MData
         Loop
         If WhattoDo = 1 Then
             '=================================================================
-            oDataMc = New DataMc(DtAl, dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 315, 372), 92, 106))
-            oDataDocFileMc = New DataDocFileMc(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Version_User, GSTR_CurrentUser, GSTR_APPNAME_NAME, 307, 380), 451, 501))
+            oDataMc = New DataMc(DtAl, dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Machine_Version, My.Application.Info.Version.ToString, GSTR_Version_User, 315, 372), 92, 106))
+            oDataDocFileMc = New DataDocFileMc(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Version_User, GSTR_CurrentUser, GSTR_APPNAME_NAME, 307, 380), 451, 501))
         End If
         '=================================================================
         ' get profils data
@@ -393,7 +393,7 @@ Module MData
     ''' lastDocChoice are left as they are, because the missing objects alone force the reloads.
     ''' </summary>
     Public Function resetAllData()
-        oDataDbGen = New DataDbGen(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, "", "", "", 689, 766), 953, 911))
+        oDataDbGen = New DataDbGen(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, "", "", "", 689, 766), 953, 911))
         Call C3DArrow.InitDbGen(oDataDbGen, 45, 7)
         oDataDocCount = Nothing
         oDataDocCountFull = Nothing
@@ -436,7 +436,7 @@ Module MData
                 Call DlgTool.LinkDocFileMc(oDataDocFileMc, oDataMc, 678, 695)
                 ' rechrecher les fichiers sans MC. tble DocFileMC -is not in ( ISNULL(idfile=select distinct idfile from tbDocFileMC) = fichier a suppirmer
                 If frmDocChoice.IsNothingObject(oDataSearch, 841, 823) Then
-                    oDataSearch = New DataSearch(dlgMcBuild.SetStringItemFldLibelle(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 934, 1001), 651, 701))
+                    oDataSearch = New DataSearch(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 934, 1001), 651, 701))
                 End If
                 Call CSearchTComb.PurgeSearchMc(oDataSearch, oDataMc, 303, 298)
             Else

@@ -249,12 +249,12 @@ Public Class dlgMcBuild
 #End Region
 
     ' Proxy (key1 Xor key2 = 54): a setting's value as text.
-    Friend Shared Function SetStringItemFldLibelle(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function ValueToString(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return CStr(value)
     End Function
 
-    ' Proxy (key1 Xor key2 = 54): SetStringItemFldLibelle under its other name.
-    Friend Shared Function Ⴗ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    ' Proxy (key1 Xor key2 = 54): ValueToString under its other name.
+    Friend Shared Function ObjectToString(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return CStr(value)
     End Function
 End Class

@@ -19,7 +19,7 @@ Partial Public Class frmImport
 
         If DlgMessage.Ⴓ(DlgChangeFile.GetSelectedRows(dgr1, 9, 38), 883, 875) = 1 Then
 
-            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.Ⴗ(MData.Ⴅ(MData.Ⴅ(dlgImportOption.JoinText(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
+            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.ObjectToString(MData.Ⴅ(MData.Ⴅ(dlgImportOption.JoinText(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
 
             dlgScanChoice.Ⴗ(oDlgQuestion, 75, 4)
 
@@ -226,7 +226,7 @@ Partial Public Class frmImport
         DlgVersions.Ⴈ(dlg, My.MySettingsProperty.Ⴜ(303915448), 258, 315)
         My.Resources.Resources.Ⴈ(dlg, 1, 846, 793)
 
-        dir = dlgMcBuild.Ⴗ(DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152522), CVol.Ⴈ(1709634064), My.MySettingsProperty.Ⴗ(1378149312), 339, 284), 635, 589)
+        dir = dlgMcBuild.ObjectToString(DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152522), CVol.Ⴈ(1709634064), My.MySettingsProperty.Ⴗ(1378149312), 339, 284), 635, 589)
 
         If (MyRenderer.Ⴄ(dir, My.MySettingsProperty.Ⴃ(512233942), False, 148, 152) <= 0) Then
 
