@@ -36,12 +36,12 @@ Public Class DlgMessage
     End Sub
 
     ' Proxy (key1 Xor key2 = 0): the file a file dialog chose.
-    Friend Shared Function Ⴗ(ByVal dlg As FileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetDialogFileName(ByVal dlg As FileDialog, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return dlg.FileName
     End Function
 
     ' Proxy (key1 Xor key2 = 24): the number of items of a collection.
-    Friend Shared Function Ⴓ(ByVal items As ICollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+    Friend Shared Function CountItems(ByVal items As ICollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return items.Count
     End Function
 End Class

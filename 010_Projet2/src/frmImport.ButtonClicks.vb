@@ -17,7 +17,7 @@ Partial Public Class frmImport
         ' end of the method on every path.
         lockShowDoc = True
 
-        If DlgMessage.Ⴓ(DlgChangeFile.GetSelectedRows(dgr1, 9, 38), 883, 875) = 1 Then
+        If DlgMessage.CountItems(DlgChangeFile.GetSelectedRows(dgr1, 9, 38), 883, 875) = 1 Then
 
             oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.ObjectToString(MData.Ⴅ(MData.Ⴅ(dlgImportOption.JoinText(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
 
@@ -238,10 +238,10 @@ Partial Public Class frmImport
 
         If (DlgDoc.ShowFileDialog(dlg, 470, 505) = Windows.Forms.DialogResult.OK) Then
 
-            dir = DlgSourceWebConfirm.Ⴐ(DlgMessage.Ⴗ(dlg, 239, 239), 102, 118)
+            dir = DlgSourceWebConfirm.Ⴐ(DlgMessage.GetDialogFileName(dlg, 239, 239), 102, 118)
             frmSearchResult.Ⴅ(MData.oDataSettings, My.MySettingsProperty.Ⴃ(512233510), My.MySettingsProperty.Ⴜ(303915451), CVol.Ⴃ(1062258649), dir, 245, 150)
 
-            If (MyRenderer.Ⴄ(DlgBdChoice.FindFirstFile(DlgMessage.Ⴗ(dlg, 896, 896), FileAttribute.Normal, 577, 566), CVol.Ⴃ(1062258272), False, 522, 518) > 0) Then
+            If (MyRenderer.Ⴄ(DlgBdChoice.FindFirstFile(DlgMessage.GetDialogFileName(dlg, 896, 896), FileAttribute.Normal, 577, 566), CVol.Ⴃ(1062258272), False, 522, 518) > 0) Then
 
                 nbFile = DlgChangeFile.GetFileNames(dlg, 384, 499).Length
 
