@@ -191,12 +191,12 @@ Public Class DlgNotesVersion
     End Function
 
     ' Proxy (key1 Xor key2 = 75): a text without its surrounding spaces.
-    Friend Shared Function GetText(ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function TrimText(ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Trim(text)
     End Function
 
     ' Proxy (key1 Xor key2 = 54): the number of items of a list.
-    Friend Shared Function Ⴍ(ByVal list As ICollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+    Friend Shared Function CountItems(ByVal list As ICollection, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return list.Count
     End Function
 End Class

@@ -96,7 +96,7 @@ Partial Public Class frmProjet2
             listOutlookMailId = CType(dragEventArgs.Data.GetData(DataFormats.Serializable), ArrayList)
 
             ''TEST IF MULTI FILES
-            If DlgNotesVersion.Ⴍ(listOutlookMailId, 980, 994) > 0 Then
+            If DlgNotesVersion.CountItems(listOutlookMailId, 980, 994) > 0 Then
                 typeImport = 4
 
                 'The path for creating labels file
@@ -110,8 +110,8 @@ Partial Public Class frmProjet2
 
                 My.MyApplication.Ⴃ(944, 1008)
                 ' One entry for each mail ID, filled below from the library folder.
-                ReDim listFileName(DlgNotesVersion.Ⴍ(listOutlookMailId, 515, 565) - 1)
-                For countFileName = 0 To DlgNotesVersion.Ⴍ(listOutlookMailId, 103, 81) - 1
+                ReDim listFileName(DlgNotesVersion.CountItems(listOutlookMailId, 515, 565) - 1)
+                For countFileName = 0 To DlgNotesVersion.CountItems(listOutlookMailId, 103, 81) - 1
                     listFileName(countFileName) = CStr(MData.oDataSettings.getSettingsVal("LIBR", "LnkPat", "Folder") & "\" & CSearchTComb.GetListItem(listOutlookMailId, countFileName, 619, 543))
                 Next
                 ' Only the first entry decides formatImport for the whole batch.
