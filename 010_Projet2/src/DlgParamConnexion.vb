@@ -21,7 +21,7 @@ Public Class DlgParamConnexion
     End Sub
 
     ' Proxy (key1 Xor key2 = 103): the program's folder.
-    Friend Shared Function Ⴓ(ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetStartupPath(ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return Application.StartupPath
     End Function
 End Class

@@ -278,7 +278,7 @@ Partial Public Class frmImport
 
             ' The argument string is built positionally; the order of the appends below sets what
             ' the helper receives in each position.
-            pi = New ProcessStartInfo(dlgImportOption.JoinText(DlgParamConnexion.Ⴓ(386, 485), My.MySettingsProperty.Ⴃ(512234450), 139, 237))
+            pi = New ProcessStartInfo(dlgImportOption.JoinText(DlgParamConnexion.GetStartupPath(386, 485), My.MySettingsProperty.Ⴃ(512234450), 139, 237))
 
             CSearchTComb.SetWindowStyle(pi, ProcessWindowStyle.Normal, 914, 911)
 
