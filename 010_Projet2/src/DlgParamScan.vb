@@ -518,11 +518,11 @@ Partial Public Class DlgParamScan
 
 
     ' Proxy (key1 Xor key2 = 71): copies a document choice into another.
-    Friend Shared Sub Ⴈ(ByVal target As DocChoice, ByVal source As DocChoice, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub CopyChoiceFrom(ByVal target As DocChoice, ByVal source As DocChoice, ByVal key1 As Integer, ByVal key2 As Integer)
         target.copyFrom(source)
     End Sub
 
-    ' Proxy (key1 Xor key2 = 71), the same copy as Ⴈ: a document choice copied into another.
+    ' Proxy (key1 Xor key2 = 71), the same copy as CopyChoiceFrom: a document choice copied into another.
     Friend Shared Sub CopyDocChoice(ByVal target As DocChoice, ByVal source As DocChoice, ByVal key1 As Integer, ByVal key2 As Integer)
         target.copyFrom(source)
     End Sub

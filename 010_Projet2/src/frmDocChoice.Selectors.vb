@@ -127,7 +127,7 @@ Partial Public Class frmDocChoice
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         ' Le cancel doit retourner la valeur d'entrée
-        DlgParamScan.Ⴈ(m_oDocChoice, oDocChoiceSave, 97, 38)
+        DlgParamScan.CopyChoiceFrom(m_oDocChoice, oDocChoiceSave, 97, 38)
 
         CDocFileTrouv.SetFormDialogResult(Me, Windows.Forms.DialogResult.Cancel, 48, 93)
 
