@@ -542,7 +542,7 @@ Public Class DlgProfClass
     End Function
 
     ' Proxy (key1 Xor key2 = 82): a control enabled or disabled.
-    Friend Shared Sub Ⴅ(ByVal ctl As Control, ByVal enabled As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetControlEnabled(ByVal ctl As Control, ByVal enabled As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         ctl.Enabled = enabled
     End Sub
 End Class

@@ -70,7 +70,7 @@ Partial Public Class frmImport
 
     Private Sub btnStopProcess_Click(sender As Object, e As EventArgs) Handles btnStopProcess.Click
 
-        DlgProfClass.Ⴅ(btnStopProcess, False, 643, 721)
+        DlgProfClass.SetControlEnabled(btnStopProcess, False, 643, 721)
 
     End Sub
 
