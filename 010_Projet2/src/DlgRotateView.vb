@@ -114,12 +114,12 @@ Public Class DlgRotateView
 
 
     ' Proxy (key1 Xor key2 = 27): a = b, compared as Visual Basic compares objects.
-    Friend Shared Function Ⴅ(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+    Friend Shared Function ObjectsEqual(ByVal a As Object, ByVal b As Object, ByVal textCompare As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Return Microsoft.VisualBasic.CompilerServices.Operators.ConditionalCompareObjectEqual(a, b, textCompare)
     End Function
 
     ' Proxy (key1 Xor key2 = 18): sets the form's cursor.
-    Friend Shared Sub Ⴄ(ByVal frm As Form, ByVal c As Cursor, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetFormCursor(ByVal frm As Form, ByVal c As Cursor, ByVal key1 As Integer, ByVal key2 As Integer)
         frm.Cursor = c
     End Sub
 End Class

@@ -46,7 +46,7 @@ Partial Public Class frmDocChoice
             End If
 
             ' The Added test below runs only for rows found Unchanged here.
-            If DlgRotateView.Ⴅ(frmMain.Ⴗ(stateRow, Nothing, CVol.Ⴈ(1709634205), New Object() {}, Nothing, Nothing, Nothing, 614, 588), DataRowState.Unchanged, False, 13, 22) Then
+            If DlgRotateView.ObjectsEqual(frmMain.Ⴗ(stateRow, Nothing, CVol.Ⴈ(1709634205), New Object() {}, Nothing, Nothing, Nothing, 614, 588), DataRowState.Unchanged, False, 13, 22) Then
                 restoreNoData = True
 
                 rowArgs = New Object() {Row}
