@@ -20,7 +20,7 @@ Module dlgScanChoice
     End Sub
 
     ' Proxy (key1 Xor key2 = 79): a dialog shown modally.
-    Friend Sub Ⴗ(ByVal frm As Form, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Sub ShowFormModal(ByVal frm As Form, ByVal key1 As Integer, ByVal key2 As Integer)
         frm.ShowDialog()
     End Sub
 

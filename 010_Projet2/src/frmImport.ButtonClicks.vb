@@ -21,7 +21,7 @@ Partial Public Class frmImport
 
             oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.ObjectToString(MData.Ⴅ(MData.Ⴅ(dlgImportOption.JoinText(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
 
-            dlgScanChoice.Ⴗ(oDlgQuestion, 75, 4)
+            dlgScanChoice.ShowFormModal(oDlgQuestion, 75, 4)
 
             If DlgSourceScanner.Ⴈ(oDlgQuestion, 697, 738) = Windows.Forms.DialogResult.OK Then
 
@@ -97,7 +97,7 @@ Partial Public Class frmImport
             Dim oFrmDocChoice = New frmDocChoice(False, True, True, False, True, True, True, True, False, m_oDocChoice, False, _lvmd3d, -1, Nothing)
 
             CMcTrouv.SetFormText(oFrmDocChoice, DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴗ(1378149319), 338, 328), 595, 560)
-            dlgScanChoice.Ⴗ(oFrmDocChoice, 239, 160)
+            dlgScanChoice.ShowFormModal(oFrmDocChoice, 239, 160)
 
             If DlgSourceScanner.Ⴈ(oFrmDocChoice, 580, 543) = Windows.Forms.DialogResult.OK Then
 
@@ -182,7 +182,7 @@ Partial Public Class frmImport
     Private Sub pb11_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pb11.Click
 
         Dim myDlgSourceScanner As New DlgSourceScanner(m_changeUsed, MData.oDataDocFileTemp, True, _lvmd3d)
-        dlgScanChoice.Ⴗ(myDlgSourceScanner, 782, 833)
+        dlgScanChoice.ShowFormModal(myDlgSourceScanner, 782, 833)
         DlgBdChoice.DisposeObject(myDlgSourceScanner, 143, 189)
 
         My.MyApplication.Ⴃ(443, 506)
