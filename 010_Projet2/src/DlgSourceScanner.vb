@@ -530,7 +530,7 @@ Public Class DlgSourceScanner
 
 
     ' Proxies (key1 Xor key2 = 76): the rows of a table.
-    Friend Shared Function Ⴐ(ByVal dt As DataTable, ByVal key1 As Integer, ByVal key2 As Integer) As DataRowCollection
+    Friend Shared Function GetTableRows(ByVal dt As DataTable, ByVal key1 As Integer, ByVal key2 As Integer) As DataRowCollection
         Return dt.Rows
     End Function
     Friend Shared Function GetRows(ByVal dt As DataTable, ByVal key1 As Integer, ByVal key2 As Integer) As DataRowCollection
@@ -538,7 +538,7 @@ Public Class DlgSourceScanner
     End Function
 
     ' Proxy (key1 Xor key2 = 91): the result a form closed with.
-    Friend Shared Function Ⴈ(ByVal frm As Form, ByVal key1 As Integer, ByVal key2 As Integer) As DialogResult
+    Friend Shared Function GetDialogResult(ByVal frm As Form, ByVal key1 As Integer, ByVal key2 As Integer) As DialogResult
         Return frm.DialogResult
     End Function
 End Class

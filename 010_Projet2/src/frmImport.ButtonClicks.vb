@@ -23,7 +23,7 @@ Partial Public Class frmImport
 
             dlgScanChoice.ShowFormModal(oDlgQuestion, 75, 4)
 
-            If DlgSourceScanner.Ⴈ(oDlgQuestion, 697, 738) = Windows.Forms.DialogResult.OK Then
+            If DlgSourceScanner.GetDialogResult(oDlgQuestion, 697, 738) = Windows.Forms.DialogResult.OK Then
 
                 DlgRotateView.SetFormCursor(Me, DataGridViewCellColor.GetWaitCursor(160, 223), 159, 141)
                 My.MyApplication.Ⴃ(728, 664)
@@ -76,7 +76,7 @@ Partial Public Class frmImport
 
     Private Sub pb1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pb1.Click
 
-        If (m_changeUsed = 1 And DlgExtractEmail.CountRows(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 196, 136), 910, 911) > 0) Then
+        If (m_changeUsed = 1 And DlgExtractEmail.CountRows(DlgSourceScanner.GetTableRows(MData.oDataDocFileTemp.dt, 196, 136), 910, 911) > 0) Then
 
             oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴃ(512233652), 6, 28), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258671), 440, 418), False)
             oDlgQuestion.ShowDialog()
@@ -99,7 +99,7 @@ Partial Public Class frmImport
             CMcTrouv.SetFormText(oFrmDocChoice, DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴗ(1378149319), 338, 328), 595, 560)
             dlgScanChoice.ShowFormModal(oFrmDocChoice, 239, 160)
 
-            If DlgSourceScanner.Ⴈ(oFrmDocChoice, 580, 543) = Windows.Forms.DialogResult.OK Then
+            If DlgSourceScanner.GetDialogResult(oFrmDocChoice, 580, 543) = Windows.Forms.DialogResult.OK Then
 
                 setIhm()
 
@@ -132,7 +132,7 @@ Partial Public Class frmImport
 
         If (pb4OK) Then
 
-            If DlgExtractEmail.CountRows(DlgSourceScanner.Ⴐ(MData.oDataDocFileTemp.dt, 402, 478), 259, 258) > 0 Then
+            If DlgExtractEmail.CountRows(DlgSourceScanner.GetTableRows(MData.oDataDocFileTemp.dt, 402, 478), 259, 258) > 0 Then
 
                 C3DScrool.SetLabelText(lbImport, DlgBdPwd.GetRsxText(oDataRsx, My.MySettingsProperty.Ⴓ(63152518), 798, 772), 323, 322)
 
