@@ -386,7 +386,7 @@ Public Class DlgSourceWeb
     End Sub
 
     ' Proxy (key1 Xor key2 = 41): the type of a type handle.
-    Friend Shared Function Ⴄ(ByVal handle As RuntimeTypeHandle, ByVal key1 As Integer, ByVal key2 As Integer) As Type
+    Friend Shared Function TypeFromHandle(ByVal handle As RuntimeTypeHandle, ByVal key1 As Integer, ByVal key2 As Integer) As Type
         Return Type.GetTypeFromHandle(handle)
     End Function
 End Class
