@@ -40,7 +40,7 @@ Public Class DlgSourceWebConfirm
 
 
     ' Proxy (key1 Xor key2 = 16): the folder of a path.
-    Friend Shared Function Ⴐ(ByVal path As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetDirectoryName(ByVal path As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return System.IO.Path.GetDirectoryName(path)
     End Function
 
