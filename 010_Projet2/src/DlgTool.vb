@@ -255,7 +255,7 @@ Public Class DlgTool
     End Sub
 
     ' Proxy (key1 Xor key2 = 17): the keyword list drops the keywords no document file uses.
-    Friend Shared Sub LinkDocFileMc(ByVal oDataDocFileMc As DataDocFileMc, ByVal oDataMc As DataMc, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub PurgeDocFileMc(ByVal oDataDocFileMc As DataDocFileMc, ByVal oDataMc As DataMc, ByVal key1 As Integer, ByVal key2 As Integer)
         oDataDocFileMc.purgeMc(oDataMc)
     End Sub
 End Class

@@ -433,7 +433,7 @@ Module MData
             If CSearchComb.SameConnection(dbConnection, DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 174, 225), False, 569, 575) = True Then
                 ' purges des fichiers ncessaires.
                 Call readDataMc(True, 2)
-                Call DlgTool.LinkDocFileMc(oDataDocFileMc, oDataMc, 678, 695)
+                Call DlgTool.PurgeDocFileMc(oDataDocFileMc, oDataMc, 678, 695)
                 ' rechrecher les fichiers sans MC. tble DocFileMC -is not in ( ISNULL(idfile=select distinct idfile from tbDocFileMC) = fichier a suppirmer
                 If frmDocChoice.IsNothingObject(oDataSearch, 841, 823) Then
                     oDataSearch = New DataSearch(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_APPNAME_NAME, GSTR_Version_User, GSTR_CurrentUser, 934, 1001), 651, 701))
@@ -447,7 +447,7 @@ Module MData
                     oDataMc = New DataMc(2, dbConnection)
                     Call DlgListeBind.LoadMcAl(oDataMc, 506, 463)
                     oDataDocFileMc = New DataDocFileMc(dbConnection)
-                    Call DlgTool.LinkDocFileMc(oDataDocFileMc, oDataMc, 220, 205)
+                    Call DlgTool.PurgeDocFileMc(oDataDocFileMc, oDataMc, 220, 205)
                     oDataSearch = New DataSearch(dbConnection)
                     oDataSearch.purgeMc(oDataMc)
                 Finally
