@@ -237,7 +237,7 @@ Module MData
         If WhattoDo = 1 Then
             oDataDoc = New DataDoc(dlgMcBuild.ValueToString(DlgColDisplay.GetSettingsValue(oDataSettings, GSTR_Version_User, GSTR_CurrentUser, GSTR_APPNAME_NAME, 647, 712), 359, 337))
         End If
-        Call dlgVerLi.setVersion(oDataDoc, 1, m_oDocChoice.idTentityDocType, m_oDocChoice.idTentityDoc, m_oDocChoice.idTContactDoc, m_oDocChoice.idTDocType, m_oDocChoice.idTDocClass1, m_oDocChoice.idTDocClass2, m_oDocChoice.codeWhen, m_oDocChoice.dateSince, m_oDocChoice.dateUntil, (m_oDocChoice.versionsLast <> 0), m_oDocChoice.versionsLast, oCtrPrf.liD, 529, 559)
+        Call dlgVerLi.LoadDocuments(oDataDoc, 1, m_oDocChoice.idTentityDocType, m_oDocChoice.idTentityDoc, m_oDocChoice.idTContactDoc, m_oDocChoice.idTDocType, m_oDocChoice.idTDocClass1, m_oDocChoice.idTDocClass2, m_oDocChoice.codeWhen, m_oDocChoice.dateSince, m_oDocChoice.dateUntil, (m_oDocChoice.versionsLast <> 0), m_oDocChoice.versionsLast, oCtrPrf.liD, 529, 559)
 
         '=================================================================
         If updateDate Then

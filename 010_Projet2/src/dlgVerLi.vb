@@ -90,7 +90,7 @@ Public Class dlgVerLi
     End Sub
 
     ' Proxy (key1 Xor key2 = 62): reads the documents of a choice again.
-    Friend Shared Sub setVersion(ByVal oDataDoc As DataDoc, ByVal code As Integer, ByVal idTEntityDocType As Integer, ByVal idTEntityDoc As Integer, ByVal idTContactDoc As Integer, ByVal idTDocType As Integer, ByVal idTDocClass1 As Integer, ByVal idTDocClass2 As Integer, ByVal codeWhen As Integer, ByVal dateSince As Date, ByVal dateUntil As Date, ByVal versionsCurrent As Boolean, ByVal versionsLast As Integer, ByVal liIdTDoc As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub LoadDocuments(ByVal oDataDoc As DataDoc, ByVal code As Integer, ByVal idTEntityDocType As Integer, ByVal idTEntityDoc As Integer, ByVal idTContactDoc As Integer, ByVal idTDocType As Integer, ByVal idTDocClass1 As Integer, ByVal idTDocClass2 As Integer, ByVal codeWhen As Integer, ByVal dateSince As Date, ByVal dateUntil As Date, ByVal versionsCurrent As Boolean, ByVal versionsLast As Integer, ByVal liIdTDoc As String, ByVal key1 As Integer, ByVal key2 As Integer)
         oDataDoc.getDocuments(code, idTEntityDocType, idTEntityDoc, idTContactDoc, idTDocType, idTDocClass1, idTDocClass2, codeWhen, dateSince, dateUntil, versionsCurrent, versionsLast, liIdTDoc)
     End Sub
 End Class
