@@ -646,7 +646,7 @@ Public Class DlgVersions
 #End Region 'Viewing documents
 
     ' Proxy: key1 Xor key2 = 57 sets the dialog's filter, 56 its initial folder.
-    Friend Shared Sub Ⴈ(ByVal dlg As OpenFileDialog, ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetFileDialogText(ByVal dlg As OpenFileDialog, ByVal value As String, ByVal key1 As Integer, ByVal key2 As Integer)
         If (key1 Xor key2) = 57 Then
             dlg.Filter = value
         Else

@@ -223,7 +223,7 @@ Partial Public Class frmImport
         frmSettings.Ⴓ(dlg, True, 392, 387)
         frmDocSearchResult.Ⴅ(dlg, True, 647, 653)
 
-        DlgVersions.Ⴈ(dlg, My.MySettingsProperty.Ⴜ(303915448), 258, 315)
+        DlgVersions.SetFileDialogText(dlg, My.MySettingsProperty.Ⴜ(303915448), 258, 315)
         My.Resources.Resources.Ⴈ(dlg, 1, 846, 793)
 
         dir = dlgMcBuild.ObjectToString(DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152522), CVol.Ⴈ(1709634064), My.MySettingsProperty.Ⴗ(1378149312), 339, 284), 635, 589)
@@ -234,7 +234,7 @@ Partial Public Class frmImport
 
         End If
 
-        DlgVersions.Ⴈ(dlg, dir, 97, 89)
+        DlgVersions.SetFileDialogText(dlg, dir, 97, 89)
 
         If (DlgDoc.ShowFileDialog(dlg, 470, 505) = Windows.Forms.DialogResult.OK) Then
 
