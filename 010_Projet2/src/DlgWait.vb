@@ -13,7 +13,7 @@ Public Class DlgWait
     End Sub
 
     ' Proxy (key1 Xor key2 = 73): the base name of a resource manager.
-    Friend Shared Function GetResourceText(ByVal rm As Resources.ResourceManager, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function GetResourceBaseName(ByVal rm As Resources.ResourceManager, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return rm.BaseName
     End Function
 

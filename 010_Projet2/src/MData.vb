@@ -201,7 +201,7 @@ Module MData
             '=================================================================
             If frmDocChoice.IsNothingObject(lastDocChoice, 493, 403) Then
                 '=================================================================
-                sText = DlgWait.GetResourceText(My.Resources.ResourceManager, 137, 192)
+                sText = DlgWait.GetResourceBaseName(My.Resources.ResourceManager, 137, 192)
                 rsx = New DataRsx(DlgNotesVersion.TrimText(sText, 610, 553), GSTR_Version_User, frmDocChoice.GetAssembly(DlgSourceWeb.GetTypeFromHandle(GetType(frmLogin).TypeHandle, 355, 330), 516, 540), New System.Globalization.CultureInfo(DlgBdChoice.GetCultureName(My.Resources.GetAppCulture(My.Application, 301, 357), 387, 444)))
                 lastDocChoice = New DocChoice(rsx)
                 DlgParamScan.CopyDocChoice(lastDocChoice, m_oDocChoice, 223, 152)
