@@ -5,7 +5,7 @@ Partial Public Class frmDocChoice
 
 
     ' Proxy (key1 Xor key2 = 126): whether an object is Nothing.
-    Friend Shared Function Ⴃ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+    Friend Shared Function IsNothingValue(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Return IsNothing(value)
     End Function
 

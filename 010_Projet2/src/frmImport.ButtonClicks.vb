@@ -285,7 +285,7 @@ Partial Public Class frmImport
             sb = New StringBuilder()
             DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(CVol.Ⴃ(1062258665), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378148928), My.MySettingsProperty.Ⴃ(512233619), 741, 682), 500, 473), My.MySettingsProperty.Ⴓ(63152638), 777, 804), 600, 570)
 
-            If (Not frmDocChoice.Ⴃ(MHelp.helpfile, 324, 314) AndAlso MyRenderer.Ⴄ(MHelp.helpfile, My.MySettingsProperty.Ⴃ(512233941), False, 247, 251) > 0) Then
+            If (Not frmDocChoice.IsNothingValue(MHelp.helpfile, 324, 314) AndAlso MyRenderer.Ⴄ(MHelp.helpfile, My.MySettingsProperty.Ⴃ(512233941), False, 247, 251) > 0) Then
 
                 DlgInfo.AppendText(sb, MyRenderer.Ⴃ(CVol.Ⴃ(1062258650), MHelp.helpfile, CVol.Ⴈ(1709634129), 194, 253), 562, 632)
                 DlgInfo.AppendText(sb, CVol.Ⴈ(1709634063), 870, 812)
