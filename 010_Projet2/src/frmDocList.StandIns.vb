@@ -91,7 +91,7 @@ Partial Public Class frmDocList
     End Sub
 
     ' Proxy (key1 Xor key2 = 55): closes a file being written.
-    Friend Shared Sub ႥႣ(ByVal writer As System.IO.StreamWriter, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub CloseWriter(ByVal writer As System.IO.StreamWriter, ByVal key1 As Integer, ByVal key2 As Integer)
         writer.Close()
     End Sub
 

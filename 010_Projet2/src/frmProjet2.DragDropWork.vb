@@ -105,7 +105,7 @@ Partial Public Class frmProjet2
                 ''We create and fill the label file
                 Dim stw As New StreamWriter(filePath)
                 frmImport.ႭႭ(stw, "DOC2", 537, 554)
-                frmDocList.ႥႣ(stw, 48, 7)
+                frmDocList.CloseWriter(stw, 48, 7)
                 stw = Nothing
 
                 My.MyApplication.Ⴃ(944, 1008)
