@@ -266,7 +266,7 @@ Partial Public Class frmDocSearchResult
 
 
     ' Proxy: sets a switch of a file dialog (key1 Xor key2 = 11 CheckPathExists, 10 RestoreDirectory).
-    Friend Shared Sub Ⴅ(ByVal dlg As OpenFileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetFileDialogOption(ByVal dlg As OpenFileDialog, ByVal value As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         If (key1 Xor key2) = 11 Then
             dlg.CheckPathExists = value
         Else

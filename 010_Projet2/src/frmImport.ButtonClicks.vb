@@ -219,9 +219,9 @@ Partial Public Class frmImport
         CSearchTComb.SetFileDialogFlag(dlg, True, 192, 132)
         DlgBdAdmin.SetDereferenceLinks(dlg, True, 143, 254)
 
-        frmDocSearchResult.Ⴅ(dlg, True, 32, 43)
+        frmDocSearchResult.SetFileDialogOption(dlg, True, 32, 43)
         frmSettings.Ⴓ(dlg, True, 392, 387)
-        frmDocSearchResult.Ⴅ(dlg, True, 647, 653)
+        frmDocSearchResult.SetFileDialogOption(dlg, True, 647, 653)
 
         DlgVersions.SetFileDialogText(dlg, My.MySettingsProperty.Ⴜ(303915448), 258, 315)
         My.Resources.Resources.Ⴈ(dlg, 1, 846, 793)
