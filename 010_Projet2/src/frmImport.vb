@@ -378,7 +378,7 @@ Partial Public Class frmImport
     End Sub
 
     ' Proxy (key1 Xor key2 = 51): a line written to a file.
-    Friend Shared Sub ႭႭ(ByVal stw As System.IO.StreamWriter, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub WriteTextLine(ByVal stw As System.IO.StreamWriter, ByVal text As String, ByVal key1 As Integer, ByVal key2 As Integer)
         stw.WriteLine(text)
     End Sub
 

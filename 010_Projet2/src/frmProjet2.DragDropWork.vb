@@ -104,7 +104,7 @@ Partial Public Class frmProjet2
 
                 ''We create and fill the label file
                 Dim stw As New StreamWriter(filePath)
-                frmImport.ႭႭ(stw, "DOC2", 537, 554)
+                frmImport.WriteTextLine(stw, "DOC2", 537, 554)
                 frmDocList.CloseWriter(stw, 48, 7)
                 stw = Nothing
 
