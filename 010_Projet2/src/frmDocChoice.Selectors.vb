@@ -142,7 +142,7 @@ Partial Public Class frmDocChoice
     ''' both see the new filter state.
     ''' </summary>
     Private Sub chkTDocTypeFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkTDocTypeFilter.Click
-        If frmLogin.Ⴅ(chkTDocTypeFilter, 618, 526) Then
+        If frmLogin.IsChecked(chkTDocTypeFilter, 618, 526) Then
             enableTDocTypeFilter = True
         Else
             enableTDocTypeFilter = False

@@ -27,7 +27,7 @@ Partial Public Class frmImport
 
                 DlgRotateView.SetFormCursor(Me, DataGridViewCellColor.GetWaitCursor(160, 223), 159, 141)
                 My.MyApplication.Ⴃ(728, 664)
-                frmLogin.Ⴄ(DlgInput.GetGridRows(dgr1, 956, 979), DataGridViewCellTag.GetSelectedRow(DlgChangeFile.GetSelectedRows(dgr1, 964, 1003), 0, 774, 839), 36, 116)
+                frmLogin.RemoveGridRow(DlgInput.GetGridRows(dgr1, 956, 979), DataGridViewCellTag.GetSelectedRow(DlgChangeFile.GetSelectedRows(dgr1, 964, 1003), 0, 774, 839), 36, 116)
 
             End If
 

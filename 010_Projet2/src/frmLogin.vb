@@ -541,12 +541,12 @@ Partial Public Class frmLogin
 
 
     ' Proxy (key1 Xor key2 = 100): whether a check box is checked.
-    Friend Shared Function Ⴅ(ByVal box As CheckBox, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
+    Friend Shared Function IsChecked(ByVal box As CheckBox, ByVal key1 As Integer, ByVal key2 As Integer) As Boolean
         Return box.Checked
     End Function
 
     ' Proxy (key1 Xor key2 = 80): removes a row from a grid.
-    Friend Shared Sub Ⴄ(ByVal rows As DataGridViewRowCollection, ByVal row As DataGridViewRow, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub RemoveGridRow(ByVal rows As DataGridViewRowCollection, ByVal row As DataGridViewRow, ByVal key1 As Integer, ByVal key2 As Integer)
         rows.Remove(row)
     End Sub
 End Class
