@@ -406,7 +406,7 @@ Public Class frmMain
     End Sub
 
     ' Proxy (key1 Xor key2 = 42): late-bound read of a member of an object.
-    Friend Shared Function Ⴗ(ByVal instance As Object, ByVal type As Type, ByVal memberName As String, ByVal arguments As Object(), ByVal argumentNames As String(), ByVal typeArguments As Type(), ByVal copyBack As Boolean(), ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    Friend Shared Function LateGetMember(ByVal instance As Object, ByVal type As Type, ByVal memberName As String, ByVal arguments As Object(), ByVal argumentNames As String(), ByVal typeArguments As Type(), ByVal copyBack As Boolean(), ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateGet(instance, type, memberName, arguments, argumentNames, typeArguments, copyBack)
     End Function
 End Class
