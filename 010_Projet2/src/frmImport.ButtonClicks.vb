@@ -239,7 +239,7 @@ Partial Public Class frmImport
         If (DlgDoc.ShowFileDialog(dlg, 470, 505) = Windows.Forms.DialogResult.OK) Then
 
             dir = DlgSourceWebConfirm.GetDirectoryName(DlgMessage.GetDialogFileName(dlg, 239, 239), 102, 118)
-            frmSearchResult.Ⴅ(MData.oDataSettings, My.MySettingsProperty.Ⴃ(512233510), My.MySettingsProperty.Ⴜ(303915451), CVol.Ⴃ(1062258649), dir, 245, 150)
+            frmSearchResult.SaveSettingValue(MData.oDataSettings, My.MySettingsProperty.Ⴃ(512233510), My.MySettingsProperty.Ⴜ(303915451), CVol.Ⴃ(1062258649), dir, 245, 150)
 
             If (MyRenderer.Ⴄ(DlgBdChoice.FindFirstFile(DlgMessage.GetDialogFileName(dlg, 896, 896), FileAttribute.Normal, 577, 566), CVol.Ⴃ(1062258272), False, 522, 518) > 0) Then
 

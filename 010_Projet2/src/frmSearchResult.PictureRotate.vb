@@ -288,7 +288,7 @@ Partial Public Class frmSearchResult
     End Sub
 
     ' Proxy (key1 Xor key2 = 99): stores a setting.
-    Friend Shared Sub Ⴅ(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SaveSettingValue(ByVal oDataSettings As DataSettings, ByVal formName As String, ByVal controlName As String, ByVal propertyName As String, ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer)
         oDataSettings.setDataSettings(formName, controlName, propertyName, value)
     End Sub
 End Class
