@@ -42,7 +42,7 @@ Partial Public Class frmDocChoice
             ' When copyBack(0) is still True after the call, Row is reloaded from rowArgs(0), so
             ' any index written back is used for the rest of this pass.
             If copyBack(0) Then
-                Row = CInt(frmSettings.Ⴍ(MyRenderer.Ⴓ(rowArgs(0), 433, 398), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 823, 798), 360, 331))
+                Row = CInt(frmSettings.ConvertToType(MyRenderer.Ⴓ(rowArgs(0), 433, 398), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 823, 798), 360, 331))
             End If
 
             ' The Added test below runs only for rows found Unchanged here.
@@ -53,7 +53,7 @@ Partial Public Class frmDocChoice
                 copyBack = New Boolean() {True}
                 addedRow = frmMain.LateGetMember(frmMain.LateGetMember(oDataChoix, Nothing, My.MySettingsProperty.Ⴗ(1378149092), New Object() {}, Nothing, Nothing, Nothing, 102, 76), Nothing, My.MySettingsProperty.Ⴓ(63152435), rowArgs, Nothing, Nothing, copyBack, 1005, 967)
                 If copyBack(0) Then
-                    Row = CInt(frmSettings.Ⴍ(MyRenderer.Ⴓ(rowArgs(0), 631, 584), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 59, 18), 681, 650))
+                    Row = CInt(frmSettings.ConvertToType(MyRenderer.Ⴓ(rowArgs(0), 631, 584), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 59, 18), 681, 650))
                 End If
 
                 ' ftree_number is overwritten on each match, so the last matching index wins.

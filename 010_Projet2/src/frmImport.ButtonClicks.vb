@@ -220,7 +220,7 @@ Partial Public Class frmImport
         DlgBdAdmin.SetDereferenceLinks(dlg, True, 143, 254)
 
         frmDocSearchResult.SetFileDialogOption(dlg, True, 32, 43)
-        frmSettings.Ⴓ(dlg, True, 392, 387)
+        frmSettings.SetAutoUpgradeEnabled(dlg, True, 392, 387)
         frmDocSearchResult.SetFileDialogOption(dlg, True, 647, 653)
 
         DlgVersions.SetFileDialogText(dlg, My.MySettingsProperty.Ⴜ(303915448), 258, 315)

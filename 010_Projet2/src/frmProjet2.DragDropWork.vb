@@ -72,7 +72,7 @@ Partial Public Class frmProjet2
                     ' ReDim without Preserve drops the dropped-file names. They are not read again
                     ' after the copy loop.
                     ReDim Me.listFileName(listFile.Length - 1)
-                    frmSettings.ႭႭ(listFile, Me.listFileName, 0, 323, 257)
+                    frmSettings.CopyArrayTo(listFile, Me.listFileName, 0, 323, 257)
                 Else
                     ' Dropped files that are not handled above are left where they are and
                     ' imported as type 1.

@@ -1342,17 +1342,17 @@ Friend NotInheritable Class frmSettings
     End Property
 
     ' Proxy (key1 Xor key2 = 35): an object converted to the given type.
-    Friend Shared Function Ⴍ(ByVal value As Object, ByVal targetType As Type, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    Friend Shared Function ConvertToType(ByVal value As Object, ByVal targetType As Type, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return Microsoft.VisualBasic.CompilerServices.Conversions.ChangeType(value, targetType)
     End Function
 
     ' Proxy (key1 Xor key2 = 11): whether the dialog uses the current system look.
-    Friend Shared Sub Ⴓ(ByVal dlg As OpenFileDialog, ByVal b As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub SetAutoUpgradeEnabled(ByVal dlg As OpenFileDialog, ByVal b As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
         dlg.AutoUpgradeEnabled = b
     End Sub
 
     ' Proxy (key1 Xor key2 = 66): copies an array into another from an index.
-    Friend Shared Sub ႭႭ(ByVal source As Array, ByVal dest As Array, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
+    Friend Shared Sub CopyArrayTo(ByVal source As Array, ByVal dest As Array, ByVal index As Integer, ByVal key1 As Integer, ByVal key2 As Integer)
         source.CopyTo(dest, index)
     End Sub
 
