@@ -573,7 +573,7 @@ Module MData
 #End Region
 
     ' Proxy: key1 Xor key2 = 46 subtracts b from a, 45 joins a and b as text.
-    Friend Function Ⴅ(ByVal a As Object, ByVal b As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    Friend Function SubtractOrJoin(ByVal a As Object, ByVal b As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         If (key1 Xor key2) = 46 Then
             Return Microsoft.VisualBasic.CompilerServices.Operators.SubtractObject(a, b)
         End If

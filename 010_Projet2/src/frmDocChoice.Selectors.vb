@@ -28,7 +28,7 @@ Partial Public Class frmDocChoice
         ' however many rows match.
         restoreNoData = False
 
-        rowscount = DataGridViewColumnColor2.ObjectToInteger(MData.Ⴅ(frmMain.LateGetMember(frmMain.LateGetMember(frmMain.LateGetMember(oDataChoix, Nothing, CVol.Ⴈ(1709634206), New Object() {}, Nothing, Nothing, Nothing, 267, 289), Nothing, CVol.Ⴃ(1062258519), New Object() {}, Nothing, Nothing, Nothing, 178, 152), Nothing, My.MySettingsProperty.Ⴃ(512233564), New Object() {}, Nothing, Nothing, Nothing, 829, 791), 1, 111, 65), 730, 695)
+        rowscount = DataGridViewColumnColor2.ObjectToInteger(MData.SubtractOrJoin(frmMain.LateGetMember(frmMain.LateGetMember(frmMain.LateGetMember(oDataChoix, Nothing, CVol.Ⴈ(1709634206), New Object() {}, Nothing, Nothing, Nothing, 267, 289), Nothing, CVol.Ⴃ(1062258519), New Object() {}, Nothing, Nothing, Nothing, 178, 152), Nothing, My.MySettingsProperty.Ⴃ(512233564), New Object() {}, Nothing, Nothing, Nothing, 829, 791), 1, 111, 65), 730, 695)
         Row = 0
 
         ' Row runs from 0 through rowscount, both ends included.

@@ -19,7 +19,7 @@ Partial Public Class frmImport
 
         If DlgMessage.CountItems(DlgChangeFile.GetSelectedRows(dgr1, 9, 38), 883, 875) = 1 Then
 
-            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.ObjectToString(MData.Ⴅ(MData.Ⴅ(dlgImportOption.JoinText(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
+            oDlgQuestion = New DlgQuestion(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴃ(1062258255), 772, 798), dlgMcBuild.ObjectToString(MData.SubtractOrJoin(MData.SubtractOrJoin(dlgImportOption.JoinText(DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634520), 112, 106), My.MySettingsProperty.Ⴃ(512233600), 792, 894), CSearchHeader.GetCellValue(frmLic.Ⴓ(LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr1, 105, 6), iRow, 1008, 911), 477, 449), DlgBdPwd.GetRsxText(oDataRsx, CVol.Ⴈ(1709634065), 679, 701), 440, 422), 841, 816), 111, 66), My.MySettingsProperty.Ⴓ(63152356), 133, 168), 1012, 962), True)
 
             dlgScanChoice.ShowFormModal(oDlgQuestion, 75, 4)
 
@@ -283,7 +283,7 @@ Partial Public Class frmImport
             CSearchTComb.SetWindowStyle(pi, ProcessWindowStyle.Normal, 914, 911)
 
             sb = New StringBuilder()
-            DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(CVol.Ⴃ(1062258665), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378148928), My.MySettingsProperty.Ⴃ(512233619), 741, 682), 500, 473), My.MySettingsProperty.Ⴓ(63152638), 777, 804), 600, 570)
+            DlgFileExport.AppendText(sb, MData.SubtractOrJoin(MData.SubtractOrJoin(CVol.Ⴃ(1062258665), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378148928), My.MySettingsProperty.Ⴃ(512233619), 741, 682), 500, 473), My.MySettingsProperty.Ⴓ(63152638), 777, 804), 600, 570)
 
             If (Not frmDocChoice.IsNothingValue(MHelp.helpfile, 324, 314) AndAlso MyRenderer.Ⴄ(MHelp.helpfile, My.MySettingsProperty.Ⴃ(512233941), False, 247, 251) > 0) Then
 
@@ -297,17 +297,17 @@ Partial Public Class frmImport
 
             End If
 
-            DlgFileExport.AppendText(sb, MData.Ⴅ(My.MySettingsProperty.Ⴗ(1378149003), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴜ(303915106), CVol.Ⴃ(1062258651), My.MySettingsProperty.Ⴓ(63152517), 617, 550), 63, 18), 647, 741)
+            DlgFileExport.AppendText(sb, MData.SubtractOrJoin(My.MySettingsProperty.Ⴗ(1378149003), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴜ(303915106), CVol.Ⴃ(1062258651), My.MySettingsProperty.Ⴓ(63152517), 617, 550), 63, 18), 647, 741)
 
             DlgInfo.AppendText(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(MGen.idTLogin, 650, 714), 413, 507), 389, 463)
 
             DlgInfo.AppendText(sb, dlgImportOption.JoinText(My.MySettingsProperty.Ⴃ(512233941), CGridComb.IntegerToString(m_changeUsed, 736, 672), 148, 242), 819, 889)
 
-            DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(My.MySettingsProperty.Ⴜ(303915514), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152246), CVol.Ⴈ(1709634430), My.MySettingsProperty.Ⴗ(1378149147), 297, 358), 909, 928), CVol.Ⴃ(1062258665), 589, 608), 944, 978)
+            DlgFileExport.AppendText(sb, MData.SubtractOrJoin(MData.SubtractOrJoin(My.MySettingsProperty.Ⴜ(303915514), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152246), CVol.Ⴈ(1709634430), My.MySettingsProperty.Ⴗ(1378149147), 297, 358), 909, 928), CVol.Ⴃ(1062258665), 589, 608), 944, 978)
 
-            DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(CVol.Ⴃ(1062258650), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378149313), My.MySettingsProperty.Ⴃ(512234452), 674, 749), 410, 439), My.MySettingsProperty.Ⴓ(63152638), 291, 270), 782, 876)
+            DlgFileExport.AppendText(sb, MData.SubtractOrJoin(MData.SubtractOrJoin(CVol.Ⴃ(1062258650), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378149313), My.MySettingsProperty.Ⴃ(512234452), 674, 749), 410, 439), My.MySettingsProperty.Ⴓ(63152638), 291, 270), 782, 876)
 
-            DlgFileExport.AppendText(sb, MData.Ⴅ(MData.Ⴅ(My.MySettingsProperty.Ⴓ(63152637), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233500), My.MySettingsProperty.Ⴜ(303915453), 651, 708), 947, 926), CVol.Ⴈ(1709634129), 890, 855), 895, 797)
+            DlgFileExport.AppendText(sb, MData.SubtractOrJoin(MData.SubtractOrJoin(My.MySettingsProperty.Ⴓ(63152637), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴗ(1378148957), My.MySettingsProperty.Ⴃ(512233500), My.MySettingsProperty.Ⴜ(303915453), 651, 708), 947, 926), CVol.Ⴈ(1709634129), 890, 855), 895, 797)
 
             ' Two -1 values here and four more after, then typeImport.
             DlgInfo.AppendText(sb, dlgImportOption.JoinText(CVol.Ⴈ(1709634513), CGridComb.IntegerToString(-1, 707, 643), 449, 423), 918, 988)
