@@ -26,7 +26,7 @@ Partial Public Class frmImport
             If DlgSourceScanner.GetDialogResult(oDlgQuestion, 697, 738) = Windows.Forms.DialogResult.OK Then
 
                 DlgRotateView.SetFormCursor(Me, DataGridViewCellColor.GetWaitCursor(160, 223), 159, 141)
-                My.MyApplication.Ⴃ(728, 664)
+                My.MyApplication.DoEventsOrCollectGarbage(728, 664)
                 frmLogin.RemoveGridRow(DlgInput.GetGridRows(dgr1, 956, 979), DataGridViewCellTag.GetSelectedRow(DlgChangeFile.GetSelectedRows(dgr1, 964, 1003), 0, 774, 839), 36, 116)
 
             End If
@@ -185,7 +185,7 @@ Partial Public Class frmImport
         dlgScanChoice.ShowFormModal(myDlgSourceScanner, 782, 833)
         DlgBdChoice.DisposeObject(myDlgSourceScanner, 143, 189)
 
-        My.MyApplication.Ⴃ(443, 506)
+        My.MyApplication.DoEventsOrCollectGarbage(443, 506)
         DlgBdNew.LoadMainDocFiles(MData.oDataDocFileTemp, MGen.idTLogin, m_changeUsed, 310, 267)
         ' False means only the values changed, not the list schema, so the grid rebinds its rows
         ' without rebuilding its columns.

@@ -108,7 +108,7 @@ Partial Public Class frmProjet2
                 frmDocList.CloseWriter(stw, 48, 7)
                 stw = Nothing
 
-                My.MyApplication.Ⴃ(944, 1008)
+                My.MyApplication.DoEventsOrCollectGarbage(944, 1008)
                 ' One entry for each mail ID, filled below from the library folder.
                 ReDim listFileName(DlgNotesVersion.CountItems(listOutlookMailId, 515, 565) - 1)
                 For countFileName = 0 To DlgNotesVersion.CountItems(listOutlookMailId, 103, 81) - 1

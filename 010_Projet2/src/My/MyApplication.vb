@@ -39,7 +39,7 @@ Namespace My
         End Sub
 
         ' Proxy: key1 Xor key2 = 64 lets the window repaint; 65 frees unused memory.
-        Friend Shared Sub Ⴃ(ByVal key1 As Integer, ByVal key2 As Integer)
+        Friend Shared Sub DoEventsOrCollectGarbage(ByVal key1 As Integer, ByVal key2 As Integer)
             If (key1 Xor key2) = 65 Then
                 GC.Collect()
             Else
