@@ -46,17 +46,17 @@ Public Class MyRenderer
 
 
     ' Proxy (key1 Xor key2 = 63): the value of a boxed object.
-    Friend Shared Function Ⴓ(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
+    Friend Shared Function GetObjectValue(ByVal value As Object, ByVal key1 As Integer, ByVal key2 As Integer) As Object
         Return System.Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(value)
     End Function
 
     ' Proxy (key1 Xor key2 = 63): three texts joined.
-    Friend Shared Function Ⴃ(ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
+    Friend Shared Function JoinThreeTexts(ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal key1 As Integer, ByVal key2 As Integer) As String
         Return s1 & s2 & s3
     End Function
 
     ' Proxy (key1 Xor key2 = 12): the order of two texts, ignoring case when asked.
-    Friend Shared Function Ⴄ(ByVal s1 As String, ByVal s2 As String, ByVal ignoreCase As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
+    Friend Shared Function CompareTexts(ByVal s1 As String, ByVal s2 As String, ByVal ignoreCase As Boolean, ByVal key1 As Integer, ByVal key2 As Integer) As Integer
         Return String.Compare(s1, s2, ignoreCase)
     End Function
 End Class

@@ -42,7 +42,7 @@ Partial Public Class frmDocChoice
             ' When copyBack(0) is still True after the call, Row is reloaded from rowArgs(0), so
             ' any index written back is used for the rest of this pass.
             If copyBack(0) Then
-                Row = CInt(frmSettings.ConvertToType(MyRenderer.Ⴓ(rowArgs(0), 433, 398), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 823, 798), 360, 331))
+                Row = CInt(frmSettings.ConvertToType(MyRenderer.GetObjectValue(rowArgs(0), 433, 398), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 823, 798), 360, 331))
             End If
 
             ' The Added test below runs only for rows found Unchanged here.
@@ -53,7 +53,7 @@ Partial Public Class frmDocChoice
                 copyBack = New Boolean() {True}
                 addedRow = frmMain.LateGetMember(frmMain.LateGetMember(oDataChoix, Nothing, My.MySettingsProperty.Ⴗ(1378149092), New Object() {}, Nothing, Nothing, Nothing, 102, 76), Nothing, My.MySettingsProperty.Ⴓ(63152435), rowArgs, Nothing, Nothing, copyBack, 1005, 967)
                 If copyBack(0) Then
-                    Row = CInt(frmSettings.ConvertToType(MyRenderer.Ⴓ(rowArgs(0), 631, 584), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 59, 18), 681, 650))
+                    Row = CInt(frmSettings.ConvertToType(MyRenderer.GetObjectValue(rowArgs(0), 631, 584), DlgSourceWeb.TypeFromHandle(GetType(Integer).TypeHandle, 59, 18), 681, 650))
                 End If
 
                 ' ftree_number is overwritten on each match, so the last matching index wins.
@@ -209,7 +209,7 @@ Partial Public Class frmDocChoice
     ''' </summary>
     Private Sub dgr1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgr1.Click
 
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴗ(1378149205), New Object() {}, Nothing, Nothing, Nothing, 951, 925), 451, 508), 65, 63) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴗ(1378149205), New Object() {}, Nothing, Nothing, Nothing, 951, 925), 451, 508), 65, 63) Then
             Exit Sub
         End If
         m_oDocChoice.idTentityDocType = dgr1.Rows(sender.CurrentCell.RowIndex).Cells(My.MySettingsProperty.Ⴃ(512233565)).Value
@@ -224,7 +224,7 @@ Partial Public Class frmDocChoice
     ''' </summary>
     Private Sub dgr1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgr1.KeyUp
 
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, CVol.Ⴈ(1709634203), New Object() {}, Nothing, Nothing, Nothing, 556, 518), 849, 878), 685, 723) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, CVol.Ⴈ(1709634203), New Object() {}, Nothing, Nothing, Nothing, 556, 518), 849, 878), 685, 723) Then
             Exit Sub
         End If
         If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then
@@ -250,7 +250,7 @@ Partial Public Class frmDocChoice
 
     Private Sub dgr2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgr2.Click
 
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, CVol.Ⴃ(1062258475), New Object() {}, Nothing, Nothing, Nothing, 664, 690), 86, 105), 300, 338) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, CVol.Ⴃ(1062258475), New Object() {}, Nothing, Nothing, Nothing, 664, 690), 86, 105), 300, 338) Then
             Exit Sub
         End If
         m_oDocChoice.idTentityDoc = dgr2.Rows(sender.CurrentCell.RowIndex).Cells(My.MySettingsProperty.Ⴃ(512233684)).Value
@@ -262,7 +262,7 @@ Partial Public Class frmDocChoice
 
     Private Sub dgr2_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgr2.KeyUp
 
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴜ(303915318), New Object() {}, Nothing, Nothing, Nothing, 734, 756), 667, 676), 967, 953) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴜ(303915318), New Object() {}, Nothing, Nothing, Nothing, 734, 756), 667, 676), 967, 953) Then
             Exit Sub
         End If
         If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then
@@ -286,7 +286,7 @@ Partial Public Class frmDocChoice
         m_oDocChoice.idTContactDoc = -1
     End Sub
     Private Sub dgr21_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgr21.Click
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴗ(1378149205), New Object() {}, Nothing, Nothing, Nothing, 838, 876), 643, 700), 173, 211) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴗ(1378149205), New Object() {}, Nothing, Nothing, Nothing, 838, 876), 643, 700), 173, 211) Then
             Exit Sub
         End If
         m_oDocChoice.idTContactDoc = dgr21.Rows(sender.CurrentCell.RowIndex).Cells(My.MySettingsProperty.Ⴓ(63152446)).Value
@@ -296,7 +296,7 @@ Partial Public Class frmDocChoice
 
     Private Sub dgr21_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgr21.KeyUp
 
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, CVol.Ⴈ(1709634203), New Object() {}, Nothing, Nothing, Nothing, 868, 846), 499, 460), 704, 702) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, CVol.Ⴈ(1709634203), New Object() {}, Nothing, Nothing, Nothing, 868, 846), 499, 460), 704, 702) Then
             Exit Sub
         End If
         If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then
@@ -332,7 +332,7 @@ Partial Public Class frmDocChoice
     ''' from another type is not kept.
     ''' </summary>
     Private Sub dgr3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgr3.Click
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, CVol.Ⴃ(1062258475), New Object() {}, Nothing, Nothing, Nothing, 300, 262), 834, 893), 0, 126) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, CVol.Ⴃ(1062258475), New Object() {}, Nothing, Nothing, Nothing, 300, 262), 834, 893), 0, 126) Then
             Exit Sub
         End If
         m_oDocChoice.idTDocType = LicenseValidator.Ⴓ(DlgListeChoix.GetRowAt(DlgInput.GetGridRows(dgr3, 709, 682), DataGridViewColumnColor2.ObjectToInteger(frmMain.LateGetMember(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴓ(63152433), New Object() {}, Nothing, Nothing, Nothing, 200, 226), Nothing, My.MySettingsProperty.Ⴜ(303915321), New Object() {}, Nothing, Nothing, Nothing, 354, 328), 268, 353), 121, 6), 155, 135)(My.MySettingsProperty.Ⴓ(63152162)).Value
@@ -350,7 +350,7 @@ Partial Public Class frmDocChoice
     ''' clears the preferred class and subclass.
     ''' </summary>
     Private Sub dgr3_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgr3.KeyUp
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴜ(303915318), New Object() {}, Nothing, Nothing, Nothing, 978, 1016), 94, 97), 910, 1008) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴜ(303915318), New Object() {}, Nothing, Nothing, Nothing, 978, 1016), 94, 97), 910, 1008) Then
             Exit Sub
         End If
         If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then
@@ -384,7 +384,7 @@ Partial Public Class frmDocChoice
     ''' </summary>
     Private Sub dgr4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgr4.Click
 
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴗ(1378149205), New Object() {}, Nothing, Nothing, Nothing, 555, 513), 173, 146), 991, 929) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, My.MySettingsProperty.Ⴗ(1378149205), New Object() {}, Nothing, Nothing, Nothing, 555, 513), 173, 146), 991, 929) Then
             Exit Sub
         End If
         m_oDocChoice.idTDocClass1 = dgr4.Rows(sender.CurrentCell.RowIndex).Cells(My.MySettingsProperty.Ⴃ(512233809)).Value
@@ -400,7 +400,7 @@ Partial Public Class frmDocChoice
     ''' Only Up and Down change the class; the grids are then refreshed with level 2.
     ''' </summary>
     Private Sub dgr4_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgr4.KeyUp
-        If IsNothingValue(MyRenderer.Ⴓ(frmMain.LateGetMember(sender, Nothing, CVol.Ⴈ(1709634203), New Object() {}, Nothing, Nothing, Nothing, 87, 125), 760, 711), 460, 434) Then
+        If IsNothingValue(MyRenderer.GetObjectValue(frmMain.LateGetMember(sender, Nothing, CVol.Ⴈ(1709634203), New Object() {}, Nothing, Nothing, Nothing, 87, 125), 760, 711), 460, 434) Then
             Exit Sub
         End If
         If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then

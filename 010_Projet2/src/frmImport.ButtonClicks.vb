@@ -228,7 +228,7 @@ Partial Public Class frmImport
 
         dir = dlgMcBuild.ObjectToString(DlgColDisplay.ReadSettingsValue(MData.oDataSettings, My.MySettingsProperty.Ⴓ(63152522), CVol.Ⴈ(1709634064), My.MySettingsProperty.Ⴗ(1378149312), 339, 284), 635, 589)
 
-        If (MyRenderer.Ⴄ(dir, My.MySettingsProperty.Ⴃ(512233942), False, 148, 152) <= 0) Then
+        If (MyRenderer.CompareTexts(dir, My.MySettingsProperty.Ⴃ(512233942), False, 148, 152) <= 0) Then
 
             dir = CVolEtMc.GetSpecialFolderPath(Environment.SpecialFolder.Desktop, 933, 920)
 
@@ -241,7 +241,7 @@ Partial Public Class frmImport
             dir = DlgSourceWebConfirm.GetDirectoryName(DlgMessage.GetDialogFileName(dlg, 239, 239), 102, 118)
             frmSearchResult.SaveSettingValue(MData.oDataSettings, My.MySettingsProperty.Ⴃ(512233510), My.MySettingsProperty.Ⴜ(303915451), CVol.Ⴃ(1062258649), dir, 245, 150)
 
-            If (MyRenderer.Ⴄ(DlgBdChoice.FindFirstFile(DlgMessage.GetDialogFileName(dlg, 896, 896), FileAttribute.Normal, 577, 566), CVol.Ⴃ(1062258272), False, 522, 518) > 0) Then
+            If (MyRenderer.CompareTexts(DlgBdChoice.FindFirstFile(DlgMessage.GetDialogFileName(dlg, 896, 896), FileAttribute.Normal, 577, 566), CVol.Ⴃ(1062258272), False, 522, 518) > 0) Then
 
                 nbFile = DlgChangeFile.GetFileNames(dlg, 384, 499).Length
 
@@ -285,9 +285,9 @@ Partial Public Class frmImport
             sb = New StringBuilder()
             DlgFileExport.AppendText(sb, MData.SubtractOrJoin(MData.SubtractOrJoin(CVol.Ⴃ(1062258665), DlgColDisplay.ReadSettingsValue(MData.oDataSettings, CVol.Ⴈ(1709634523), My.MySettingsProperty.Ⴗ(1378148928), My.MySettingsProperty.Ⴃ(512233619), 741, 682), 500, 473), My.MySettingsProperty.Ⴓ(63152638), 777, 804), 600, 570)
 
-            If (Not frmDocChoice.IsNothingValue(MHelp.helpfile, 324, 314) AndAlso MyRenderer.Ⴄ(MHelp.helpfile, My.MySettingsProperty.Ⴃ(512233941), False, 247, 251) > 0) Then
+            If (Not frmDocChoice.IsNothingValue(MHelp.helpfile, 324, 314) AndAlso MyRenderer.CompareTexts(MHelp.helpfile, My.MySettingsProperty.Ⴃ(512233941), False, 247, 251) > 0) Then
 
-                DlgInfo.AppendText(sb, MyRenderer.Ⴃ(CVol.Ⴃ(1062258650), MHelp.helpfile, CVol.Ⴈ(1709634129), 194, 253), 562, 632)
+                DlgInfo.AppendText(sb, MyRenderer.JoinThreeTexts(CVol.Ⴃ(1062258650), MHelp.helpfile, CVol.Ⴈ(1709634129), 194, 253), 562, 632)
                 DlgInfo.AppendText(sb, CVol.Ⴈ(1709634063), 870, 812)
 
             Else
