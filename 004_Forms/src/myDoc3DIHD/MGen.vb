@@ -121,7 +121,7 @@ Namespace myDoc3DIHD
     Module FormHelpers
         ' 104: the title bar's help button (frmLANNEVEL handles HelpButtonClicked; its designer
         ' leaves the button out).
-        Friend Sub SetControlVisible(ByVal frm As Form, ByVal visible As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
+        Friend Sub SetHelpButtonVisible(ByVal frm As Form, ByVal visible As Boolean, ByVal key1 As Integer, ByVal key2 As Integer)
             frm.HelpButton = visible
         End Sub
 

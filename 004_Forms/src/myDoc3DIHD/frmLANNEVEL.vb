@@ -31,7 +31,7 @@ Public Class frmLANNEVEL
         ControlHelpers.ApplyFlatButtonStyle(Me.CancelButton)
         ControlHelpers.ApplyFlatButtonStyle(Me.ErrorButton)
         ControlHelpers.CurrentSettings = New DataSettings(My.Settings)
-        FormHelpers.SetControlVisible(Me, True, 527, 615)
+        FormHelpers.SetHelpButtonVisible(Me, True, 527, 615)
         'Lecture des paramètres
         Dim tParam() As String = Environment.GetCommandLineArgs()
         Dim ficLANNEVEL As String
