@@ -33,7 +33,7 @@ namespace LibWebU
 				byte[] array = ddeClient.RequestData("WBgetWarehouseTopic", DdeClient.ClipboardFormat.Text);
 				if (array != null)
 				{
-					string s = Encoding.UTF7.GetString(array);
+					string s = Encoding.Default.GetString(array).TrimEnd('\0');
 					ddeClient.Disconnect();
 					return s.Split(new char[1] { ',' });
 				}
