@@ -70,9 +70,6 @@ Public Class DlgFileExport
     Private Sub DlgFileExport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim baseName As String
 
-        rbOriginFormat.Checked = m_expoAuto           'True => Pas de choix du format
-        rbPdfFormat.Checked = m_expoPdfAuto           'True => Pas de choix du format
-
         baseName = My.Resources.ResourceManager.BaseName
 
         oDataRsx = New DataRsx(IO.Path.GetFileNameWithoutExtension(baseName), Me.Name, GetType(frmLogin).Assembly, New CultureInfo(My.Application.Culture.Name))
@@ -90,6 +87,10 @@ Public Class DlgFileExport
                                 My.Application.Culture.EnglishName, CStr(oDataSettings.getSettingsVal(SETTINGS_IMPORT, SETTINGS_CONVERSION_ROOT_DIR, DOCUMENTUR_LOC_LSL)))
 
         LbExportPathValue.Text = NO_FILE_PATH
+
+        ' Set once oDocFile and oDataRsx exist: checking a format fetches its bytes.
+        rbOriginFormat.Checked = m_expoAuto           'True => Pas de choix du format
+        rbPdfFormat.Checked = m_expoPdfAuto           'True => Pas de choix du format
 
         ' Automatically adds a file extension if the user does not type one in.
         ' The default is false.

@@ -226,6 +226,13 @@ Public Class DocumentDialogsTests
             Assert.Equal(DialogResult.OK, f.DialogResult)
             Assert.Equal(content, IO.File.ReadAllBytes(target))
         End Using
+        ' Opened with the original format set, as the menus do when the choice is automatic.
+        Dim tm As Timer = OnDialog(Of DlgErr)(Sub(d) d.Close())
+        Using f As New DlgFileExport(12, 0, New LicenseValidator(), True, False, Nothing)
+            f.Show()
+            tm.Dispose()
+            Assert.Equal(IO.Path.Combine(exportDir, "facture.txt"), f.LbExportPathValue.Text.Replace("\", IO.Path.DirectorySeparatorChar))
+        End Using
     End Sub
 
     <Fact>
