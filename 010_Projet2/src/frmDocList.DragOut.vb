@@ -58,7 +58,7 @@ Partial Public Class frmDocList
         End If
 
         If rowView >= 0 Then
-            idTDoc = CInt(oCDgeGen.Rows(rowView).Cells(DocListColumn.iIdTDocFile).Value)
+            idTDoc = CInt(oCDgeGen.Rows(rowView).Cells(DocListColumn.iIdTDoc).Value)
             ' Maps the grid row to its row in the document table by IdTDoc. rowDoc is the index
             ' used to stamp the modification date.
             oRow = MData.oDataDoc.dt.Select("IdTDoc = " & idTDoc)(0)

@@ -156,6 +156,7 @@ Partial Public Class frmDocList
     ''' <summary>Columns of the document list read by the original-file and drag-out jobs.</summary>
     Private Class DocListColumn
         Public Const iIdTDocFile As String = "idTDocFile"
+        Public Const iIdTDoc As String = "idTDoc"
         Public Const sFext As String = "vDLastName"
         Public Const MHdtChd As String = "updateDate"
     End Class
