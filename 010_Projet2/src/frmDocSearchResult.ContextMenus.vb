@@ -227,7 +227,7 @@ Partial Public Class frmDocSearchResult
         Dim rsxName As String
 
         If isOnlyOneDocSelected(oCDgeGen.SelectedRows.Count) Then
-            iSearchDocId = CInt(oCDgeGen.CurrentRow.Cells(GtsEmgpId).Value)
+            iSearchDocId = CInt(oCDgeGen.CurrentRow.Cells(DataGridFieldName.IDTAB).Value)
             If iSearchDocId >= 0 Then
                 rsxName = My.Resources.ResourceManager.BaseName
                 oDocExp = New DocChoice(New DataRsx(rsxName.Trim(), DataRsx.R_IMPEXPDOC,
@@ -264,9 +264,8 @@ Partial Public Class frmDocSearchResult
                                     DataDocSub.T_DOCMFIELDS, DataDoc.F_DTYID, DataDocSub.F_DOCMFIELDS)
 
                     MyDataDocMfields.getDocSubType(oDocExp.idTDocType)
-                    ' The update targets the row whose ID equals Cl2Id, not the searched row
-                    ' itself.
-                    filterDocId = MData.oDataDoc.getCurrentidTDocClass2
+                    ' The update targets the document of the searched file.
+                    filterDocId = MData.oDataDoc.getCurrentidTDoc
                     iRowDocId = iSearchDocId
 
                     ' A row with that ID must exist. Otherwise Select returns an empty array and
