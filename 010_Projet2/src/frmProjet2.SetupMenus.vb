@@ -201,10 +201,10 @@ Partial Public Class frmProjet2
         End If
 
         oDlgParamScan = New DlgParamScan(oScanViewDoc, lvmd3d, scanOk)
-        ' The checkbox starts hidden and unchecked. The value saved at the end is its state when
-        ' the dialog closes.
+        ' The checkbox starts hidden and holds the display choice worked out above. The value
+        ' saved at the end is its state when the dialog closes.
         oDlgParamScan.chkDisplay.Visible = False
-        oDlgParamScan.chkDisplay.Checked = False
+        oDlgParamScan.chkDisplay.Checked = displayScanner
 
         ' Manual makes Windows Forms honour the Left and Top values set next.
         oDlgParamScan.StartPosition = FormStartPosition.Manual
