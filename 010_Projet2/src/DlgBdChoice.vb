@@ -265,9 +265,8 @@ Public Class DlgBdChoice
         End If
         ' --------------
         ' Recupérer le nom choisi  myDoc3DDBFile
-        If Dir(OpenFileDialog1.FileName, FileAttribute.Normal) <= CVol.constMyDoc3dDBFilename Then
-            ' Dir gives an empty string for a missing file, and an empty string always compares as
-            ' <= the constant, so that case returns "".
+        If Dir(OpenFileDialog1.FileName, FileAttribute.Normal) = "" Then
+            ' Dir gives an empty string for a missing file, so that case returns "".
             Return ""
         End If
         ' --------------
