@@ -39,6 +39,8 @@ Public Class DataDocVer
         sb = New StringBuilder()
         'par défaut, le premier DocFile de docVer
         idTDocFile = CInt(gen.getInt("SELECT " & OrmDocFile.Col.FirstVerIdTDocFile.ToString() & " FROM " & OrmDocFile.TableName & " WHERE " & OrmDocFile.Col.IdTDoc.ToString() & "=" & idTDoc.ToString))
+        ' A document with no version row leaves dt Nothing, not the rows of an earlier document.
+        dt = Nothing
         If idTDocFile >= 0 Then
             sb.Append("SELECT " & OrmDocVer.Col.LabelVersion.ToString() & ",")
             sb.Append(OrmDocVer.Col.IdTDocFile.ToString() & "," & OrmDocVer.Col.IdTDoc.ToString())

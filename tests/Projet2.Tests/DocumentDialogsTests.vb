@@ -145,6 +145,11 @@ Public Class DocumentDialogsTests
         ver = New DataDocVer(cs)
         ver.getDocVer(21)
         Dim rows = ver.dt.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("LabelVersion")) & " " & CStr(r("VerAuteur"))).ToArray()
+        ' A document with no version, deleted next through the same instance (DataDoc.UpdateDelete),
+        ' deletes none of document 21's versions.
+        Dim del As New ArrayList()
+        Assert.False(ver.addSqlDeleteCommand(30, del))
+        Assert.Empty(del)
         ver.dispose()
         Assert.Equal({"V2b Marie", "V1 Anne"}, rows)
     End Sub
