@@ -329,11 +329,12 @@ Public Class DataTypeParam
         Dim dr As DataRow()
         Dim x As Integer
         Dim Y As Integer
-        ' Code 1 maps rows to grid columns by position only when the first row's item is Nothing.
+        ' Code 1 maps rows to grid columns by position only when the first row's parameter type
+        ' (m_dbParamTypeColName) is Nothing.
         ' Code 2 and any other code map each row through its index in dt. The grid columns must be
         ' in the same order as the dt rows.
         If Code = 1 Then
-            If IsNothing(dt.Rows(0).Item(m_strSelect)) Then
+            If IsNothing(dt.Rows(0).Item(m_dbParamTypeColName)) Then
                 bByPosition = True
             Else
                 bByPosition = False

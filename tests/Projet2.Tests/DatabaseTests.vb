@@ -90,7 +90,9 @@ Public Class DatabaseTests
         NewDatabase(dbFile)
         Dim tp As New DataTypeParam(cs, "TDocTypeParam", "TypeParam", "tp")
         Assert.False(tp.getDataTypeParam(1, 0))
-        Assert.True(tp.addRow("TypeParam", "0", "NameFile", "Nom", 0, 120, 1, "String"))
+        Assert.True(tp.addRow("TypeParam", "0", "NameFile", "Nom", 0, 120, 1, "1"))
+        ' addRow leaves the frozen flag and the folder index null, which a grid's layout cannot read.
+        tp.dt.Rows(0)("Frozen") = 0 : tp.dt.Rows(0)("FolderIndex") = 0
         Assert.True(tp.UpdateChange() >= 0)
         tp.dispose()
 
@@ -101,6 +103,13 @@ Public Class DatabaseTests
         Assert.Equal("Nom", tp.getHearderText(0))
         Assert.Equal(120, tp.getDisplayWidth(0))
         Assert.True(tp.getVisible(0))
+        ' Code 1 lays out a grid's columns from those rows, as 009's grids (MailGridView) do.
+        Using grid As New Windows.Forms.DataGridView()
+            grid.Columns.Add("NameFile", "NameFile")
+            tp.getParamColumn(1, grid.Columns)
+            Assert.Equal("Nom", grid.Columns(0).HeaderText)
+            Assert.Equal(120, grid.Columns(0).Width)
+        End Using
         tp.dispose()
     End Sub
 
