@@ -259,18 +259,19 @@ suivant:
                setSettingsVal(vForm, vControl, vProperty, fontSettings)
                '
             ElseIf (vProperty = vsPropFont And codeProperty > 1) Then
-               Dim fontItem As Object
-               ' There is no Nothing check on this type, unlike the enum and style branches. If
-               ' the type cannot be read, GetValues throws, the import stops with False and the
-               ' file is kept.
-               For Each fontItem In [Enum].GetValues(getSettingsType(vForm, vControl, vsPropFont))
-                  ' The stored integer is matched against each member of the enum. If no member
-                  ' matches, the setting stays as it was.
-                  If CInt(fontItem) = oValue Then
-                     setSettingsVal(vForm, vControl, vProperty, fontItem)
-                     Exit For
-                  End If
-               Next
+               ' As in the enum and style branches, a setting whose type cannot be read (one that
+               ' is not registered) is skipped, and the rows after it are still applied.
+               If Not IsNothing(getSettingsType(vForm, vControl, vsPropFont)) Then
+                  Dim fontItem As Object
+                  For Each fontItem In [Enum].GetValues(getSettingsType(vForm, vControl, vsPropFont))
+                     ' The stored integer is matched against each member of the enum. If no member
+                     ' matches, the setting stays as it was.
+                     If CInt(fontItem) = oValue Then
+                        setSettingsVal(vForm, vControl, vProperty, fontItem)
+                        Exit For
+                     End If
+                  Next
+               End If
             ElseIf ((vProperty = vsPropColor1 Or vProperty = vsPropColor2 Or vProperty = vsPropColor3 Or vProperty = vsPropColor4) And codeProperty > 1) Then
                propColor = DirectCast(oValue, SerialColor)
                colorSettings = Color.FromArgb(propColor.Alpha, propColor.Red, propColor.Green, propColor.Blue)

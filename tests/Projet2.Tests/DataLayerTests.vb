@@ -301,4 +301,30 @@ Public Class DataLayerTests
         Assert.Equal(Color.Black.ToArgb(), CType(ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor"), Color).ToArgb())
         Assert.Equal(panel.BackColor2, ds.getSettingsVal("frmDocChoice", "Panel1", "BackColor2"))
     End Sub
+
+    ' A saved settings file restored (DlgTool's restore, XmlToSettings(2, 3)) whose font-style row
+    ' names a setting the program does not have: the rows after it are still applied.
+    <Fact>
+    Public Sub ASettingsFileIsRestoredPastASettingThatIsNotRegistered()
+        Dim dataDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p2set-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(dataDir, "Projet2", "Contact"))
+        Dim table As New DataTable("Settings")
+        For Each col As String In {"Form", "Control", "Property"}
+            table.Columns.Add(col, GetType(String))
+        Next
+        table.Columns.Add("Value", GetType(Object))
+        table.Rows.Add("frmGone", "Label1", "FontStyle", 1)
+        table.Rows.Add("frmDocChoice", "frmDocChoice", "Text", "Mes documents")
+        Assert.Equal(1, New DataXml(IO.Path.Combine(dataDir, "Projet2", "Contact", "Settings.xml")).WriteObjectToXml(table))
+        Dim look As New Projet2.frmSettings()
+        Dim before As String = Environment.GetEnvironmentVariable("ALLUSERSPROFILE")
+        Environment.SetEnvironmentVariable("ALLUSERSPROFILE", dataDir)
+        Try
+            Assert.True(New DataSettings(look).XmlToSettings(2, 3))
+        Finally
+            Environment.SetEnvironmentVariable("ALLUSERSPROFILE", before)
+            IO.Directory.Delete(dataDir, True)
+        End Try
+        Assert.Equal("Mes documents", look.frmDocChoice_frmDocChoice_Text)
+    End Sub
 End Class
