@@ -263,6 +263,14 @@ Public Class ScanTests
             End Using
         End Using
         File.Delete(path)
+        ' The image viewer's note setters do nothing while no note is selected.
+        Using img As New ViewImage("", "", 400, 300, Png(30, 20, Color.Red))
+            img.setAnnotationForeColor(Color.Blue)
+            img.setAnnotationBackColor(128, Color.Blue)
+            img.setAnnotationBordColor(Color.Blue)
+            img.setAnnotationFont("Arial", 10, FontStyle.Bold)
+            Assert.Equal(0, img.getAnnotationCount())
+        End Using
     End Sub
 
     <Fact>

@@ -415,8 +415,10 @@ Public Class ViewImage
     End Function
     Public Sub setAnnotationForeColor(ByVal oColor As System.Drawing.Color)
         Dim nAnnotation As Integer = Me.oGdViewer.GetSelectedAnnotationIdx()
-        Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
-        text.ForeColor = oColor
+        If nAnnotation >= 0 Then
+            Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
+            text.ForeColor = oColor
+        End If
     End Sub
     Public Function getAnnotationBackColor(ByRef oColor As System.Drawing.Color) As Boolean
         Dim nAnnotation As Integer = oGdViewer.GetSelectedAnnotationIdx()
@@ -441,8 +443,10 @@ Public Class ViewImage
     End Function
     Public Sub setAnnotationBackColor(ByVal opac As Integer, ByVal oColor As System.Drawing.Color)
         Dim nAnnotation As Integer = oGdViewer.GetSelectedAnnotationIdx()
-        Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
-        text.FillColor = System.Drawing.Color.FromArgb(opac, oColor.R, oColor.G, oColor.B)
+        If nAnnotation >= 0 Then
+            Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
+            text.FillColor = System.Drawing.Color.FromArgb(opac, oColor.R, oColor.G, oColor.B)
+        End If
 
     End Sub
     Public Function getAnnotationFont(ByRef fontName As String, ByRef fontSize As Single, ByRef fontStyle As System.Drawing.FontStyle) As Boolean
@@ -459,8 +463,10 @@ Public Class ViewImage
     End Function
     Public Sub setAnnotationBordColor(ByVal oColor As System.Drawing.Color)
         Dim nAnnotation As Integer = Me.oGdViewer.GetSelectedAnnotationIdx()
-        Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
-        text.StrokeColor = oColor
+        If nAnnotation >= 0 Then
+            Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
+            text.StrokeColor = oColor
+        End If
     End Sub
     Public Function getAnnotationBordColor(ByRef oColor As System.Drawing.Color) As Boolean
         Dim nAnnotation As Integer = Me.oGdViewer.GetSelectedAnnotationIdx()
@@ -502,10 +508,12 @@ Public Class ViewImage
     End Function
     Public Sub setAnnotationFont(ByVal fontName As String, ByVal fontSize As Single, ByVal fontStyle As System.Drawing.FontStyle)
         Dim nAnnotation As Integer = Me.oGdViewer.GetSelectedAnnotationIdx()
-        Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
-        text.FontName = fontName
-        text.FontSize = fontSize
-        text.FontStyle = fontStyle
+        If nAnnotation >= 0 Then
+            Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
+            text.FontName = fontName
+            text.FontSize = fontSize
+            text.FontStyle = fontStyle
+        End If
     End Sub
     Public Function getAnnotationText(ByRef oText As String) As Boolean
         Dim nAnnotation As Integer = Me.oGdViewer.GetSelectedAnnotationIdx()
