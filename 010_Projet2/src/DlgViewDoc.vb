@@ -694,12 +694,14 @@ Public Class DlgViewDoc
         MData.oDataSettings.setDataSettings(Me.formSettingName, My.Settings.lbNetBIOS, My.Settings.bfAscending2, Me.Size)
         MData.oDataSettings.setDataSettings(Me.formSettingName, My.Settings.LGCONV_CONFIG_FORMPOSITION, My.Settings.lbViewZoom, oViewDoc.zoomType)
 
-        ' The flag only asks the thread to stop; closing does not wait for it. The DoEvents call
-        ' processes thumbnail updates already posted to the UI thread.
+        ' The flag asks the thread to stop, and closing waits for it to end (it only BeginInvokes,
+        ' so the wait cannot block it). The DoEvents call then processes thumbnail updates already
+        ' posted to the UI thread.
         If Not IsNothing(Me.th1) Then
             If Me.th1.IsAlive Then
                 ' Ask the thumbnail thread to stop
                 Me.th1End = True
+                Me.th1.Join()
             End If
             System.Windows.Forms.Application.DoEvents()
         End If

@@ -46,7 +46,7 @@ Public Class ScanTests
     End Function
 
     ''' <summary>A PDF with one line of Helvetica text a page.</summary>
-    Private Shared Function TextPdf(ParamArray lines As String()) As Byte()
+    Friend Shared Function TextPdf(ParamArray lines As String()) As Byte()
         Dim objs As New List(Of String) From {"<< /Type /Catalog /Pages 2 0 R >>", "", "<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica >>"}
         Dim kids As New List(Of String)
         For Each l In lines

@@ -303,6 +303,14 @@ Public Class StartTests
         Item(frm, "StandardToolStripMenuItem").PerformClick()
         Assert.Equal("0", Projet2.My.MySettings.Default.App_Screen_Type)
         Assert.False(Item(frm, "TabletteToolStripMenuItem").Checked)
+        ' The standard viewer of a multi-page PDF builds its thumbnails on a thread; closing it
+        ' while a (long) page is being drawn waits for that thread to end.
+        Dim text As String = String.Join(" ", Enumerable.Repeat("beta", 6000))
+        Dim view As New DlgViewDoc(1, "", "", New LicenseValidator(), ScanTests.TextPdf(text, text), 600, 400, "x.pdf")
+        view.Show()
+        Dim th1 As Threading.Thread = CType(Field(view, "th1"), Threading.Thread)
+        view.Close()
+        Assert.False(th1.IsAlive)
     End Sub
 
     ' The menus that open a tool window: Outils (TSMain2), Compacter, Contrôler les versions, Indexer,
