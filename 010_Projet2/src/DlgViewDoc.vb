@@ -817,9 +817,13 @@ Public Class DlgViewDoc
                     ' A gamma of 1.5 makes the current page's thumbnail look different from the
                     ' others. Only the top-left 120×120 pixels of the source image are drawn.
                     imageAttr.SetGamma(1.5F)
-                    e.Graphics.DrawImage(Me.ImageList1.Images(e.RowIndex), rect, 0, 0, 120, 120, GraphicsUnit.Pixel, imageAttr)
+                    SyncLock Me.ImageList1
+                        e.Graphics.DrawImage(Me.ImageList1.Images(e.RowIndex), rect, 0, 0, 120, 120, GraphicsUnit.Pixel, imageAttr)
+                    End SyncLock
                 Else
-                    e.Graphics.DrawImage(Me.ImageList1.Images(e.RowIndex), rect)
+                    SyncLock Me.ImageList1
+                        e.Graphics.DrawImage(Me.ImageList1.Images(e.RowIndex), rect)
+                    End SyncLock
                 End If
 
                 ' Page number under the thumbnail
@@ -901,7 +905,9 @@ Public Class DlgViewDoc
     ''' </summary>
     Private Sub majImgDgr1(ByVal index As Integer)
         If m_viewOption = 1 Then    ' Dgr()
-            Me.bs1.ResetItem(index)
+            SyncLock Me.ImageList1
+                Me.bs1.ResetItem(index)
+            End SyncLock
             Me.dgr1.InvalidateRow(index)
         End If
     End Sub

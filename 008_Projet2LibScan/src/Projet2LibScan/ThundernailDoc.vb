@@ -67,7 +67,10 @@ Public Class ThundernailDoc
                 ' more.
                 If My.MyComputer.GetImages(ImageList1, 171, 246).Count > (indPage - 1) Then
                     'ajoute l'image à la la liste d image
-                    My.MyComputer.GetImages(ImageList1, 273, 332)(indPage - 1) = New Bitmap(PdfDoc.GetBitmapFromImage(mGdpictureImaging, ThumbImage, 100, 12))
+                    ' The UI thread reads the list while drawing, so the slot is written under its lock.
+                    SyncLock ImageList1
+                        My.MyComputer.GetImages(ImageList1, 273, 332)(indPage - 1) = New Bitmap(PdfDoc.GetBitmapFromImage(mGdpictureImaging, ThumbImage, 100, 12))
+                    End SyncLock
 
                     ' The handle is released only after the new Bitmap has been built from it, so
                     ' the list keeps its own image.
