@@ -269,6 +269,7 @@ Public Class ScanTests
             img.setAnnotationBackColor(128, Color.Blue)
             img.setAnnotationBordColor(Color.Blue)
             img.setAnnotationFont("Arial", 10, FontStyle.Bold)
+            img.setAnnotationText("note")
             Assert.Equal(0, img.getAnnotationCount())
         End Using
     End Sub

@@ -528,8 +528,10 @@ Public Class ViewImage
     End Function
     Public Sub setAnnotationText(ByVal oText As String)
         Dim nAnnotation As Integer = Me.oGdViewer.GetSelectedAnnotationIdx()
-        Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
-        text.Text = oText
+        If nAnnotation >= 0 Then
+            Dim text As AnnotationText = Me.oGdViewer.GetAnnotation(nAnnotation)
+            text.Text = oText
+        End If
     End Sub
     Public Function getAnnotationSelId() As Integer
         Return Me.oGdViewer.GetSelectedAnnotationIdx()
