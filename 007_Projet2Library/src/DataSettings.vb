@@ -220,8 +220,8 @@ suivant:
             If (vForm = keyForm And _
             vControl = ContactNone And _
             (vProperty = vsPropFileImage Or vProperty = vsPropStyle)) Then skip = 1
-            ' codeProperty chooses the groups: above 1 brings back fonts, colours and
-            ' enumerations, and 1 or 3 brings back texts, values and styles. So 1 is texts
+            ' codeProperty chooses the groups: above 1 brings back fonts, colours, enumerations
+            ' and image files, and 1 or 3 brings back texts, values and styles. So 1 is texts
             ' only, 2 is appearance only and 3 is both.
             If (vProperty = keyProperty And codeProperty > 1) Then
                Dim propFont As SerialFont
@@ -295,6 +295,8 @@ suivant:
             ElseIf (vProperty = vsPropValue3 And (codeProperty = 1 Or codeProperty = 3)) Then
                setSettingsVal(vForm, vControl, vProperty, oValue)
             ElseIf (vProperty = vsPropValue4 And (codeProperty = 1 Or codeProperty = 3)) Then
+               setSettingsVal(vForm, vControl, vProperty, oValue)
+            ElseIf (vProperty = vsPropFileImage And codeProperty > 1) Then
                setSettingsVal(vForm, vControl, vProperty, oValue)
             ElseIf (vProperty = vsPropStyle And (codeProperty = 1 Or codeProperty = 3)) Then
                If Not IsNothing(getSettingsType(vForm, vControl, vsPropStyle)) Then
@@ -401,6 +403,8 @@ suivant:
                oRow(vc2TableColumn7Value) = getSettingsVal(vForm, vControl, vProperty)
             ElseIf (vProperty = vsPropValue3 And (codeProperty = 1 Or codeProperty = 3)) Then
                oRow(vc2TableColumn7Value) = getSettingsVal(vForm, vControl, vProperty)
+            ElseIf (vProperty = vsPropValue4 And (codeProperty = 1 Or codeProperty = 3)) Then
+               oRow(vc2TableColumn7Value) = getSettingsVal(vForm, vControl, vProperty)
             ElseIf (vProperty = vsPropFileImage And codeProperty > 1) Then
                oRow(vc2TableColumn7Value) = getSettingsVal(vForm, vControl, vProperty)
             ElseIf (vProperty = vsPropStyle And codeProperty > 1) Then
@@ -420,7 +424,7 @@ suivant:
             fileXml = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & vsPathFileMc
          Else
             If codeXml = 2 Then ' Contact
-               fileXml = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & vsFolderContact
+               fileXml = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & vsFileContact
             End If
          End If
          cnxXml = New DataXml(fileXml)

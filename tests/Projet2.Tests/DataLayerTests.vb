@@ -327,4 +327,40 @@ Public Class DataLayerTests
         End Try
         Assert.Equal("Mes documents", look.frmDocChoice_frmDocChoice_Text)
     End Sub
+
+    ' A settings object as DataSettings uses it: Properties and Item, bound at run time.
+    Private Class ContactLook
+        Public ReadOnly Properties As New List(Of Configuration.SettingsProperty) From {New Configuration.SettingsProperty("frmT_Pnl_Value4"), New Configuration.SettingsProperty("frmT_Pnl_BackgroundImage")}
+        Private ReadOnly values As New Dictionary(Of String, Object)
+        Default Public Property Item(ByVal name As String) As Object
+            Get
+                Return values(name)
+            End Get
+            Set(value As Object)
+                values(name) = value
+            End Set
+        End Property
+    End Class
+
+    ' DlgTool's save then restore of the contact settings (SettingsToXml(2, 3), XmlToSettings(2, 3)): the file is
+    ' written where the restore reads it, and a Value4 and a background image come back.
+    <Fact>
+    Public Sub SavedContactSettingsAreRestoredWithTheirValue4AndImageFile()
+        Dim dataDir As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
+        Dim folder As String = IO.Path.Combine(dataDir, "Projet2")
+        IO.Directory.CreateDirectory(IO.Path.Combine(folder, "Contact"))
+        Dim before As String = Environment.GetEnvironmentVariable("ALLUSERSPROFILE")
+        Dim saved As New ContactLook(), restored As New ContactLook()
+        saved("frmT_Pnl_Value4") = "12" : saved("frmT_Pnl_BackgroundImage") = "fond.png"
+        Try
+            Call New DataSettings(saved).SettingsToXml(2, 3)
+            Environment.SetEnvironmentVariable("ALLUSERSPROFILE", dataDir)
+            Assert.True(New DataSettings(restored).XmlToSettings(2, 3))
+        Finally
+            Environment.SetEnvironmentVariable("ALLUSERSPROFILE", before)
+            IO.Directory.Delete(folder, True)
+        End Try
+        Assert.Equal("12", restored("frmT_Pnl_Value4"))
+        Assert.Equal("fond.png", restored("frmT_Pnl_BackgroundImage"))
+    End Sub
 End Class
