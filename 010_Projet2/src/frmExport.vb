@@ -81,7 +81,7 @@ Public Class frmExport
 
     Sub updateForm()
         updateZoom(False)
-        IniToolStrip3()
+        If Not m_UseDlg Then IniToolStrip3()
         If updateSettingsfExport Then
             ' Cleared before the work, so each pending change is applied only once.
             updateSettingsfExport = False

@@ -40,7 +40,7 @@ Public Class DocumentDialogsTests
     ''' Runs act on the first open form of type T once the message loop of a modal dialog is
     ''' running (the code under test opens it with ShowDialog).
     ''' </summary>
-    Private Shared Function OnDialog(Of T As Form)(ByVal act As Action(Of T)) As Timer
+    Friend Shared Function OnDialog(Of T As Form)(ByVal act As Action(Of T)) As Timer
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms

@@ -390,6 +390,13 @@ Public Class StartTests
             Application.DoEvents()
             Assert.Equal(screen, shown())
         Next
+        ' frmExport as a dialog, with no MDI parent, shows without the error window.
+        Dim errorWindow As Timer = DocumentDialogsTests.OnDialog(Of DlgErr)(Sub(d) d.Close())
+        Using asDialog As New frmExport(True, New LicenseValidator())
+            asDialog.Show()
+        End Using
+        Assert.True(errorWindow.Enabled)
+        errorWindow.Dispose()
         click(frm.TSMain2, 0)
         Assert.Equal("", shown())
         ' Quitter disposes the screens' rounded panels (left to the finalizer, they ended the process).
