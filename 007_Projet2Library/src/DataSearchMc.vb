@@ -86,7 +86,7 @@ Partial Public Class DataSearchMc
 
         If dt.Rows(idDt)(cNext) = 1 Then
             stb.Append("<span class=""MCnextlineOU"">" & lbGROUP & "</span>")
-        ElseIf dt.Rows(idDt)(cIsNext) = 2 Then
+        ElseIf dt.Rows(idDt)(cNext) = 2 Then
             stb.Append("<span class=""MCnextlineET"">" & lbOU & "</span>")
         End If
 

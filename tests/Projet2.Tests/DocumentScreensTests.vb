@@ -232,6 +232,9 @@ Public Class DocumentScreensTests
             MData.oSearchTComb.setCurrentCombVolFace(CInt(top.Average(Function(p) p.X)), CInt(top.Average(Function(p) p.Y)))
             Assert.Equal(-1, MData.oSearchTComb.getCurrentIdDocFile())
         End Using
+        ' A criterion followed by an OU one (Next 2) shows the OU label after its keyword.
+        crit.Rows(0)("Next") = 2 : crit.Rows(0)("IsNext") = 1
+        Assert.Equal("facture<span class=""MCnextlineET"">ou</span>", searchMc.creaMcShortLabel(MData.oDataMc, "et", "ou", 0))
     End Sub
 
 End Class
