@@ -280,7 +280,7 @@ Public Class frmExchOwa
                 colId = My.MyApplication.GetMailColumnName(disMail, 420, 401)
                 ' Picks the newest stored row of this folder. Its date is passed to the folder
                 ' selection and to the list call; a folder with no rows passes Nothing.
-                dr = disMail.dt.Select("MsgFolder = '" & nodeText & "'", colId & " DESC")
+                dr = disMail.dt.Select("MsgFolder = '" & Replace(nodeText, "'", "''") & "'", colId & " DESC")
 
                 If Not IsNothing(dr) AndAlso dr.Length > 0 Then
                     msgDate = CDate(dr(0)(colId))
