@@ -74,10 +74,10 @@ Partial Public Class frmDocList
                                               My.Application.UICulture.TwoLetterISOLanguageName,
                                               CStr(MData.oDataSettings.getSettingsVal("Ocr", "LangOcr", "")))
 
-        ' A value of -1 means the document comes from the grid's current row and not from the
-        ' caller.
+        ' A value of -1 means the document comes from the grid's row found above (the current row,
+        ' else the first selected one) and not from the caller.
         If idTDocFile = -1 Then
-            extractResult = oDocFile.getOriginFile(sCurrentLoadedImgFile, CInt(oCDgeGen.CurrentRow.Cells(DocListColumn.iIdTDocFile).Value), 0, TempDirFile)
+            extractResult = oDocFile.getOriginFile(sCurrentLoadedImgFile, CInt(oCDgeGen.Rows(rowView).Cells(DocListColumn.iIdTDocFile).Value), 0, TempDirFile)
             idTDocFile = MData.oDataDoc.getFirstDocFile(idTDoc)
         Else
             extractResult = oDocFile.getOriginFile(sCurrentLoadedImgFile, idTDocFile, TempDirFile)
@@ -101,7 +101,7 @@ Partial Public Class frmDocList
                                        idTDocFile,
                                        sCurrentLoadedImgFile,
                                        first,
-                                       oDocFile, CInt(oCDgeGen.CurrentRow.Cells("colDisplay").Value), rowDoc,
+                                       oDocFile, CInt(oCDgeGen.Rows(rowView).Cells("colDisplay").Value), rowDoc,
                                        CStr(MData.oDataSettings.getSettingsVal(184, 173, "0")))
 
             ' Results 2 and 3 only count in that viewer mode. With 2 the document's modification

@@ -92,7 +92,7 @@ Partial Public Class frmDocSearchResult
 
             ' With a real current row the menu anchors on that row's cell; otherwise it anchors on
             ' the column.
-            If (oCDgeGen.Rows.Count > 0 And Not oCDgeGen.CurrentRow.IsNewRow) Then
+            If (oCDgeGen.Rows.Count > 0 AndAlso Not oCDgeGen.CurrentRow.IsNewRow) Then
                 rect = CType(sender.GetCellDisplayRectangle(e.ColumnIndex, oCDgeGen.CurrentRow.Index, True), Rectangle)
             Else
                 rect = CType(sender.GetColumnDisplayRectangle(e.ColumnIndex, True), Rectangle)
@@ -100,7 +100,7 @@ Partial Public Class frmDocSearchResult
 
             ' The id is read from CurrentRow, not from e.RowIndex, so the menu acts on the current
             ' row even if another row was right-clicked.
-            idDoc = CInt(oCDgeGen.CurrentRow.Cells(DataGridFieldName.IDTAB).Value)
+            idDoc = If(IsNothing(oCDgeGen.CurrentRow), -1, CInt(oCDgeGen.CurrentRow.Cells(DataGridFieldName.IDTAB).Value))
 
             ' With a negative id the labels and enabled states stay as they were last set, but the
             ' menu still opens.
