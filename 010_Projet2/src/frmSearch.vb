@@ -458,6 +458,8 @@ Public Class frmSearch
             End If
             If chkVerLast.Checked Then
                 m_oDocChoice.versionsLast = 100
+            Else
+                m_oDocChoice.versionsLast = 0
             End If
             MData.readDataDoc(True, m_oDocChoice, True)
             MData.oDataDocFileMc.setlistDoc(m_oDocChoice.idTentityDocType, m_oDocChoice.idTentityDoc, _
