@@ -64,7 +64,7 @@ Public Class DlgSourceWeb
         ' The name is fixed when the dialog is built, so every save from this dialog uses the same
         ' timestamped file name.
         filePdfImageName = My.Settings.fileImage & Format(Now, "yyyyMMddHHmmss") & defFileDocPdf
-        UrlMaxLength = CInt(oDataSettings.getSettingsVal(My.Settings.SEC_SCAN, My.Settings.MaxImageToScan, ConstScan.maxImgToScan_def))
+        UrlMaxLength = CInt(oDataSettings.getSettingsVal(My.Settings.SEC_CONFIG, My.Settings.UrlBrowserSection, "UrlMaxLength"))
         Me.otherWebBrowsers = CType(oDataSettings.getSettingsVal(My.Settings.SEC_CONFIG, My.Settings.UrlBrowserSection, My.Settings.otherWebBrowsers), StringCollection)
         Dim oPoint As Object = oDataSettings.getSettingsVal(My.Settings.SEC_SCAN, My.Settings.Position, path.Point)
         If IsNothing(oPoint) = True Then
@@ -336,9 +336,6 @@ Public Class DlgSourceWeb
         Public Const splitPath As String = "\"
         Public Const Point As String = "Location"
         Public Const Size As String = "Size"
-    End Class
-    Private Class ConstScan
-        Public Const maxImgToScan_def As String = "Value"
     End Class
     Private Enum TDOCUMENT
         TEXT = 0

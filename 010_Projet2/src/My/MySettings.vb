@@ -297,7 +297,6 @@ Namespace My
         Public Shared ReadOnly Property lTypeDoc As String = "lTypeDoc"
         Public Shared ReadOnly Property lTypeLabel As String = "Mots clés : "
         Public Shared ReadOnly Property LVersionsPer As String = "LVersionsPer"
-        Public Shared ReadOnly Property MaxImageToScan As String = "MaxImageToScan"
         Public Shared ReadOnly Property MC_DESCRIPTION_NAME As String = "Text"
         Public Shared ReadOnly Property MC_MCS_NAME As String = "Mc"
         Public Shared ReadOnly Property ModeleClass As String = " : "
