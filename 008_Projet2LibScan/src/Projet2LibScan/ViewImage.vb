@@ -184,10 +184,12 @@ Public Class ViewImage
         End Try
     End Function
     Public Function loadBitmap(ByVal bmImage As System.Drawing.Bitmap) As Boolean
+        If Me.nImageID > 0 Then Me.oGdImaging.ReleaseGdPictureImage(Me.nImageID)
         Me.nImageID = Me.oGdImaging.CreateGdPictureImageFromBitmap(bmImage)
         Return True
     End Function
     Public Function loadClipBoard() As Boolean
+        If Me.nImageID > 0 Then Me.oGdImaging.ReleaseGdPictureImage(Me.nImageID)
         Me.nImageID = Me.oGdImaging.CreateGdPictureImageFromClipboard()
         Return True
     End Function
