@@ -597,7 +597,7 @@ Public Class DataDoc
                                 strDate = Format(dt.Rows(irowDt)(icolDt), DataSearchMc.GetStringA(1518919793))
                                 sqlSelect.Append(colName & DataSearchMc.GetStringC(907187974) & strDate & DataSearchMc.GetStringA(1518919866))
                             Else
-                                sqlSelect.Append(colName & DataSearchMc.GetStringC(907187972) & dt.Rows(irowDt)(icolDt))
+                                sqlSelect.Append(colName & DataSearchMc.GetStringC(907187972) & Convert.ToString(dt.Rows(irowDt)(icolDt), Globalization.CultureInfo.InvariantCulture))
                             End If
                             nbCol = nbCol + 1
                         End If
@@ -606,13 +606,13 @@ Public Class DataDoc
                     sqlSelect.Append(DataSearchMc.GetStringB(154108030))
                     If oDataGen.update(sqlSelect.ToString) <> -1 Then
                         nbRowChangeSuccess = nbRowChangeSuccess + 1
+                        dt.Rows(irowDt).AcceptChanges()
                     Else
                         errorUpdate = True
                     End If
                 End If
             Next
             If nbRowChangeSuccess > 0 Then
-                dt.AcceptChanges()
                 result = nbRowChangeSuccess
             ElseIf errorUpdate = True Then
                 result = -1
@@ -732,17 +732,17 @@ Public Class DataDoc
         '***********************************************************************
         ' Num reel 1
         '***********************************************************************
-        sqlInsertTDoc.Append(DataSearchMc.GetStringB(154107977) & Numreal1)
+        sqlInsertTDoc.Append(DataSearchMc.GetStringB(154107977) & Numreal1.ToString(Globalization.CultureInfo.InvariantCulture))
 
         '***********************************************************************
         ' Num reel 2
         '***********************************************************************
-        sqlInsertTDoc.Append(DataSearchMc.GetStringB(154107977) & Numreal2)
+        sqlInsertTDoc.Append(DataSearchMc.GetStringB(154107977) & Numreal2.ToString(Globalization.CultureInfo.InvariantCulture))
 
         '***********************************************************************
         ' Num reel 3
         '***********************************************************************
-        sqlInsertTDoc.Append(DataSearchMc.GetStringB(154107977) & Numreal3)
+        sqlInsertTDoc.Append(DataSearchMc.GetStringB(154107977) & Numreal3.ToString(Globalization.CultureInfo.InvariantCulture))
 
         '***********************************************************************
         ' idTDocSubType1
