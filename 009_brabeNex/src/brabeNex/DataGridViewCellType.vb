@@ -9,7 +9,7 @@ Public Class DataGridViewCellType
      ByVal advancedBorderStyle As DataGridViewAdvancedBorderStyle, _
      ByVal paintParts As DataGridViewPaintParts)
 
-        Dim userInfo As String = DataGridViewColumnTag.DataGridView
+        Dim userInfo As String = My.Resources.LookupString(567903780)
         If (value = True) Then
             Me.DataGridView.Rows(rowIndex).Visible = True
 
